@@ -1,0 +1,51 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuSlideShow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSettings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCanvasSize As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCanvasTrim As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuZoom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator40 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuGrid As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuGridAlign As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator41 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMetafileOption As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuResolution As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDecimal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuTransparency As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator42 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuWorkDir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileAssociate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuOthers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCalculator As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuWorkSheet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator43 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuLineEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPlaceFigure As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCutBitmap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator44 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuConvertFont As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFindText As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSpellCheck As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuOpenHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuShortCutKeys As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator45 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator46 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuEraseComposer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveMetafile_Canvas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveMetafile_Objects As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveMetafile_Rectarea As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveBitmap_Canvas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveBitmap_Objects As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveBitmap_Rectarea As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveEPS_Canvas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveEPS_Objects As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveEPS_Rectarea As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator47 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuSaveEPS_FontSet As System.Windows.Forms.ToolStripMenuItem
+End Class

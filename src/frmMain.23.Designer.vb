@@ -1,0 +1,49 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PMenuTransform As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuFlipLR As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuFlipUD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuRotateL As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuRotateR As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMoveCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMoveHorzCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMoveVertCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator99 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PMenuMoveOnCanvas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMoveOnAxis As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator100 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PMenuMoveToGuideCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMoveToGuideStart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMoveToGuideEnd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PopupMenuPage As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents PMenuPasteHere As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator101 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PMenuPageBkgColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuPrintableSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuPrintable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMasterSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PMenuMaster As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents timResize As System.Windows.Forms.Timer
+    Friend WithEvents MenuPutOnAxis As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator102 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuDrawCircleFromRadius As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawCircleFromDiameter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawCircleGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawCircleTangent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator103 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuDrawHemicircle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawHemicircleArc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator104 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuDrawEllipseHorzGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawEllipseVertGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator105 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuDrawTriangleRelated As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawInnerCircle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawOuterCircle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawSideCircle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawInnerCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawOuterCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDrawPerpendicularCenter As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,49 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents MenuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPreviewOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAppend As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuSaveMetafile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveBitmap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveEPS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuBkgPicture As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuLoadMetafile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuLoadDXF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHeader As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileBar As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuFileList_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileList_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileList_3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileList_4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileList_5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuTopPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrevPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNextPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuLastPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuNewPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAddPageCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDeletePage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMovePage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuCopyPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPastePage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuPageBkgColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPageName As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPagePrintable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPageMaster As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuThumbnail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPageView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuUndo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuRedo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuCut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCopyAppend As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPaste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPasteStyle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPasteGuideline As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuFind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuCopyMetafile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCopyBitmap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuVertexFigure As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStringFigure As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuPasteMetafile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConvertToBitmap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDeleteOutliers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDeleteDuplicated As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuGraphics As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolPointer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolCurve As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolFundamental As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolFunc1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolFunc2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolSpecial As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuConvert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSetStyles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConvertColors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuZOrder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuConnectedObject As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
+End Class

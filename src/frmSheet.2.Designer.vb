@@ -1,0 +1,50 @@
+Partial Class frmSheet
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents XSheet1 As MetafileComposer.XSheet
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents MenuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCopyAsValue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPaste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuSelectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuConversion As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuClose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCloseCancel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuModify As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuClipboard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuLeaveSelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDelRows As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuDelCols As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExchange As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMark As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMarks_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMarks_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMarks_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMarks_3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuProcess As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuResampling As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCulling As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSelData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExtract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCellFormat As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFormat As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuAlign As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAligns_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAligns_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAligns_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFontStyle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuBoldItalic_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuBoldItalic_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuBoldItalic_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuColor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuColors_0 As System.Windows.Forms.ToolStripMenuItem
+End Class
