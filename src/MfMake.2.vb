@@ -7,7 +7,6 @@ Partial Friend Class MfMake
     ''' Buffers grow in blocks of 100. BIN99 sets the new upper bound to dn + 99, which gives 100
     ''' fresh slots. Each method declares its own copies of these constants.
     ''' </summary>
-    Private Const BIN100 As Integer = 100
 
     Public Sub AddDataBezier(ByVal X As Single, ByVal Y As Single)
 

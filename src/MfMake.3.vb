@@ -3,7 +3,6 @@ Option Explicit On
 
 Partial Friend Class MfMake
 
-    Const BIN100 As Integer = 100
 
     ''' <summary>
     ''' Splits each cubic Bezier segment that crosses X. Points are laid out as start, two controls,

@@ -12,7 +12,6 @@ Partial Friend Class MfMake
 	''' ReDim Preserve to dn+99, done when dn is a multiple of 100, makes room for 100 more
 	''' points.
 	''' </summary>
-	Private Const BIN100 As Integer = 100
 
 	'=========================================================
 	'			　　　　子オブジェクト 

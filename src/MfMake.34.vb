@@ -4,7 +4,6 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System.Runtime.InteropServices
 Partial Friend Class MfMake
-    Private Const BIN100 As Integer = 100
     Public Sub ShowTrpUD(ByVal phdc As Integer, ByVal nIndex As Integer, ByVal nDeformMode As Integer, ByVal kPercent As Single, Optional ByVal ValueX0 As Single = 0, Optional ByVal ValueY0 As Single = 0, Optional ByVal ValueX1 As Single = 0, Optional ByVal ValueY1 As Single = 0, Optional ByVal bNoMarker As Boolean = False)
 
         Dim d1x, d1y, d2x, d2y As Single

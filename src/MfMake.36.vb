@@ -3,15 +3,7 @@ Imports System.Runtime.InteropServices
 
 Partial Friend Class MfMake
 
-    ''' <summary>
-    ''' Passing the first element ByRef hands over the array's address. The byte count is 4 per
-    ''' Single.
-    ''' </summary>
-    Private Declare Ansi Sub RtlMoveMemorySS Lib "kernel32" Alias "RtlMoveMemory" (ByRef lpDest As Single, ByRef lpSrc As Single, ByVal bytes As Integer)
-    Private Declare Ansi Sub RtlMoveMemoryBS Lib "kernel32" Alias "RtlMoveMemory" (ByRef lpDest As Byte, ByRef lpSrc As Single, ByVal bytes As Integer)
-    Private Declare Ansi Sub RtlMoveMemoryBB Lib "kernel32" Alias "RtlMoveMemory" (ByRef lpDest As Byte, ByRef lpSrc As Byte, ByVal bytes As Integer)
 
-    Public Property FundType As String
 
     ''' <summary>
     ''' Keeps its own copy of the curve points and bounds. sx and sy must hold at least the copied

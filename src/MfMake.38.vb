@@ -8,7 +8,6 @@ Partial Friend Class MfMake
 	''' <summary>
 	''' Base that separates the two arrow styles packed into m_ArrowStyle.
 	''' </summary>
-	Private Const BIN100 As Integer = 100
 	
 	''' <summary>
 	''' Number of whole steps of length DistanceStr along the polyline. Example: (0,0), (3,4),

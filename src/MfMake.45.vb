@@ -9,12 +9,6 @@ Partial Friend Class MfMake
     'UPGRADE_NOTE: オブジェクト Invisible の宣言をアップグレードしました。 詳細は 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"' をクリックしてください。
 
     'ポリゴン描画の多角形消去関数API
-    <System.Runtime.InteropServices.DllImportAttribute("gdi32", EntryPoint:="Polyline", SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi, ExactSpelling:=True, CallingConvention:=System.Runtime.InteropServices.CallingConvention.StdCall)> _
-    Private Shared Function Polyline(ByVal hdc As Integer, ByRef lpp As Integer, ByVal np As Integer) As Integer
-    End Function
-    <System.Runtime.InteropServices.DllImport("gdi32", EntryPoint:="Polygon", SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi, ExactSpelling:=True, CallingConvention:=System.Runtime.InteropServices.CallingConvention.StdCall)> _
-    Private Shared Function Polygon(ByVal hdc As Integer, ByRef lpp As Integer, ByVal np As Integer) As Integer
-    End Function
 
     Private Function PolygonEx _
                     (ByRef phdc As Integer, _

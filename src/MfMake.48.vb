@@ -4,7 +4,6 @@ Partial Friend Class MfMake
     ''' <summary>
     ''' Percent scale for echo colour channels, where 255 maps to 100.
     ''' </summary>
-    Private Const BIN100 = 100
     ''' <summary>
     ''' Перерисовка отрисованного полигона - "эха"
     ''' </summary>

@@ -6,8 +6,6 @@ Imports System.Math
 
 Partial Friend Class MfMake
 
-    Private Const BIN100 As Integer = 100 'バッファの増分
-    Private Const BIN99 As Integer = BIN100 - 1
 
     Private Sub PrepareArrow(Style As ArrowStyleConstants, ByRef pts(,) As Single, n As Integer, ByRef i As Integer, ByRef X As Single, ByRef Y As Single, lw As Single)
         Dim r As Single

@@ -1,13 +1,12 @@
 Partial Class MfMake
 
-    Public ExchangeXY As Boolean, XFuncStr$, YFuncStr$, LoopStr$, Caption$
-    Public RenderOffsetX!, RenderOffsetY!
-    Private Const BIN100 = 100, BIN99 = 99
+    Public ExchangeXY As Boolean
+    Public RenderOffsetX!
 
     Public FontBaseline!
 
-    Private dx!(), dy!()            ' auxiliary arrays for x- y- coord.
-    Private fxMin!, fyMin!
+    Private dx!()            ' auxiliary arrays for x- y- coord.
+    Private fxMin!
 
     Private Sub CPStoreClosePoint(ByRef zdxc!, ByRef zdyc!,
                                   ByRef zdx!(), ByRef zdy!(), zdn%)

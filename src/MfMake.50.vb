@@ -5,7 +5,6 @@ Imports System.Runtime.InteropServices
 Imports System.Math
 Partial Friend Class MfMake
 
-	Private Const BIN100 As Integer = 100
 	
 	Function TopDeletePoints(ByVal yTop As Single, ByVal bInterpolate As Boolean, ByVal nMode As Integer, ByVal xValue As Single, ByVal xValue2 As Single) As Integer
 		Dim indx2, nIndex, nBound As Integer

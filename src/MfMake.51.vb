@@ -10,7 +10,6 @@ Partial Friend Class MfMake
 	''' Point arrays grow in blocks of BIN100. When dn reaches a multiple of 100, ReDim Preserve to
 	''' dn + BIN99 gives 100 more slots; for example dn = 100 gives upper bound 199.
 	''' </summary>
-	Private Const BIN100 As Integer = 100
     '----------------------------------------------------
     '    Member for Children object
     'added to change error message and flexibility

@@ -4,7 +4,6 @@ Friend Partial Class MfMake
 	
     '----- Connection traces '-----
     '----- Bin  Constants '-----
-    Private Const BIN100 As Integer = 100
     '----- Figure Data -----
     Public Function IsGroupLineCurveOrFunc() As Boolean
 

@@ -1,7 +1,6 @@
 Imports System.Math
 Partial Friend Class MfMake
 
-    Private Const BIN100 As Integer = 100
 
     Private Sub SplineSub(ByRef p() As Single, ByRef sx() As Single, ByRef sy() As Single)
         Dim i As Integer

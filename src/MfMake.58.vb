@@ -9,7 +9,6 @@ Partial Friend Class MfMake
     '基本データ
 
     '子オブジェクト
-    Private Const BIN100 As Integer = 100
 
     Public Function QueryX(ByVal y As Single, ByRef nStartIndex As Integer, ByVal nDirection As Integer) As Single
         '座標(x,y)で水平線を引き、図形と交わる点のx座標の1つを返す

@@ -4,7 +4,6 @@ Partial Class MfMake
 
     '-------- コピーモード用フィールド --------
 
-    Private Const BIN100 As Integer = 100
     '描画オブジェクトのコレクション
     '図形の最小外接矩形の座標
     '矩形のフォント回転

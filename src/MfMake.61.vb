@@ -8,7 +8,6 @@ Partial Friend Class MfMake
 
     Private wg As Integer
 
-    Private Declare Function GetTextExtentPoint32 Lib "gdi32" Alias "GetTextExtentPoint32A" (ByVal hdc As Integer, ByVal lpsz As String, ByVal cbString As Integer, ByRef lpSize As Integer) As Integer
 
 
     Private Sub SetPPTLineStyle(ByVal shp As Object, ByVal lw As Single, ByVal ls As LineStyleConstants, ByVal lc As Integer, ByVal lbc As Integer, ByVal lp As Integer)

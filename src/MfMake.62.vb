@@ -11,7 +11,6 @@ Partial Friend Class MfMake
 	''' <summary>
 	''' Bisection step count used by GetYData.
 	''' </summary>
-	Private Const BIN100 As Int32 = 100
 	
     ''' <summary>
     ''' Merges this line's x values into xr, treating values within xLimit as equal. xr always keeps

@@ -3,7 +3,6 @@ Option Explicit On
 
 Partial Class MfMake
 
-    Private Const BIN100 As Integer = 100
 
     ''' <summary>
     ''' yd is resized to the bounds of xd and filled point by point. Returns False on an evaluator

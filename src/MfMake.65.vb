@@ -2,14 +2,7 @@ Imports System.Runtime.InteropServices
 
 Partial Friend Class MfMake
 
-    ''' <summary>
-    ''' Copies raw bytes, so callers pass 4 bytes per Single (4 * count).
-    ''' </summary>
-    <DllImport("kernel32", EntryPoint:="RtlMoveMemory", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
-    Private Shared Sub RtlMoveMemorySS(ByRef lpDest As Single, ByRef lpSrc As Single, ByVal bytes As Integer)
-    End Sub
 
-    Public Property FundType As String
 
     ''' <summary>
     ''' Refreshes this figure from its linked data. Grouped charts are handed to their own updater

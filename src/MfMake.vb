@@ -141,7 +141,7 @@ Partial Friend Class MfMake
     Private bWasZero As Boolean
     Private CaptionWidth As Single
     Private CaptionHeight As Single
-    Private Const BIN100 As Integer = 100
+    Private Const BIN100 As Integer = 100 'バッファの増分 (データは100単位で拡張される)
     Private Const BIN99 As Integer = 99
     Public tLastBold As Boolean
     Public tLastCharSet As Integer

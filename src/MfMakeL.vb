@@ -5,7 +5,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Runtime.InteropServices
 Partial Friend Class MfMake
 
-    Private Const BIN100 As Integer = 100
 
     Private Sub SetLine(ByRef dx() As Single, ByRef dy() As Single, ByVal dn As Integer)
         Dim i As Integer

@@ -12,7 +12,6 @@ Partial Friend Class XSheet
 	Inherits System.Windows.Forms.UserControl
 	
 	' 描画方法
-	Const DT_TABSTOP As Integer = &H80
 	
 	' ユーザー定義関数のエラー表示用文字列
 	

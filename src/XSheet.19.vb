@@ -5,7 +5,6 @@ Partial Class XSheet
     ''' Mask code for an array element whose evaluation failed. It is distinct from 1 (value) and 0
     ''' (blank).
     ''' </summary>
-    Private Const DT_TABSTOP As Integer = &H80
     Private Function equOneRangeFuncs(ByVal tt As String, ByVal nIndexC As Integer, ByVal nIndexR As Integer, ByVal nDepth As Integer,
         ByVal nFuncIndex As OneRangeFuncs, ByVal bHasOption As Boolean, ByVal bExitBlank As Boolean) As String
         Dim cc As Integer

@@ -14,7 +14,6 @@ Partial Friend Class XSheet
 
 	'셀갱신
 
-	Private Declare Function PtInRect Lib "user32" (ByRef lpRect As Integer, ByVal X As Integer, ByVal Y As Integer) As Integer
 
 	Public Property TextMode() As Boolean
 		Get

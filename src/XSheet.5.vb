@@ -9,7 +9,6 @@ Imports System.Math
 Partial Friend Class XSheet
     Inherits System.Windows.Forms.UserControl
 
-    Private Declare Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
 
     '****************************************************
     'Mivascal用拡張機能付き表計算シートコントロール

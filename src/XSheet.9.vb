@@ -6,13 +6,6 @@ Imports System.Array
 Partial Friend Class XSheet
     Inherits System.Windows.Forms.UserControl
 
-    Private Const ERR_PASTE As String = _
-                    "貼り付けに失敗しました。<BR>" & _
-                    "貼り付け元のセルの数などを確認してください。"
-
-    Private Const ASK_EXPAND As String = _
-                    "クリップボードのデータがテーブルのサイズを越えています。<BR>" & _
-                    "テーブルのサイズを拡大しますか。"
 
     ''' <summary>
     ''' Pastes tab and CRLF separated clipboard text, passing each value through Equation before

@@ -13,7 +13,6 @@ Partial Class XSheet
     Private Const DT_WORDBREAK As Integer = 16
     Private Const DT_SINGLELINE As Integer = 32
     Private Const DT_EXPANDTABS As Integer = 64
-    Private Const DT_TABSTOP As Integer = 128
     Private Const DT_NOCLIP As Integer = 256
     Private Const DT_EXTERNALLEADING As Integer = 512
     Private Const DT_CALCRECT As Integer = 1024

@@ -6,7 +6,6 @@ Partial Friend Class frmFund
 	
 #Region "Local Variables"
     Private fl As String
-    Public Property PictureName As String
 
 #End Region
 	

@@ -660,7 +660,7 @@ Partial Friend Class frmMain
         btnFontName.DropDownItems.Insert(btnFontName.DropDownItems.Count - 1, n)
     End Sub
 
-    Private Sub PopupMenuFont_Add_Click(sender As Object, e As EventArgs) Handles PopupMenuFont_Mincho.Click
+    Private Sub PopupMenuFont_Add_Click(sender As Object, e As EventArgs)
         LetFont(CType(sender, ToolStripMenuItem).Text, CType(CType(sender, ToolStripMenuItem).Tag, Byte))
     End Sub
 

@@ -23,7 +23,6 @@ Partial Class frmMain
     ''' This returns milliseconds since system start. Declared As Integer, it turns negative past
     ''' Integer.MaxValue.
     ''' </summary>
-    Private Declare Function GetTickCount Lib "kernel32" Alias "GetTickCount" () As Integer
 
     Private Sub btnFontSize_Click(sender As Object, e As EventArgs) Handles btnFontSize.Click
         ' This stays alive between clicks, so the list is rebuilt only when the attribute font

@@ -7,8 +7,6 @@ Partial Friend Class frmMain
 
 #Region "Imports and private"
 
-    Private Declare Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
-    Private Declare Function GetTickCount Lib "kernel32" () As Integer
 
     Dim shpThumbnail As SHAPE
     Dim imgThumbnail() As PictureBox

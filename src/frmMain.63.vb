@@ -9,7 +9,6 @@ Partial Friend Class frmMain
 	'＜オプション設定関連＞
 	Private LastOpenDir As String 'メニューの[ファイルのオープン]で使用するフォルダの初期値
 	
-	Private Declare Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
 	
 	Friend WithEvents timFolderView As System.Windows.Forms.Timer
 	

@@ -3,7 +3,7 @@ Imports VB = Microsoft.VisualBasic
 Imports System.IO.Compression
 Imports System.Runtime.InteropServices
 
-Partial Public Class frmMain
+Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

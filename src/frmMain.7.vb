@@ -26,8 +26,6 @@ Partial Friend Class frmMain
 	Private curDelPt() As Cursor
 	Private curDelPtX() As Cursor
 
-	Private Declare Ansi Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
-	Private Declare Ansi Function lstrlenA Lib "kernel32" (ByVal s As String) As Integer
 
 	Private Sub picCanvas_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picCanvas.MouseMove
 		Dim CurrentX, CurrentY As Single

@@ -6,7 +6,6 @@ Partial Friend Class frmMain
 	
 	Dim pArrowLineWidth As Single
 	
-	Private Declare Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
 	
 	Private Sub SetArrow()
 		Dim MfT As MfMake

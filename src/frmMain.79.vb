@@ -7,7 +7,6 @@ Partial Friend Class frmMain
     ''' This declaration hides System.Drawing.Rectangle inside this class, so the structure must be
     ''' written fully qualified, as in CanvasCirc.
     ''' </summary>
-    Private Declare Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
 
     Private Sub DoMenuSizeToPicture()
         Dim MF As MfMake

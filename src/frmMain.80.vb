@@ -568,18 +568,6 @@ Done:
         End If
     End Sub
 
-    Private Sub PopupMenuLineWidth_6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuLineWidth_6.Click
-        LetLineWidth(6)
-    End Sub
-
-    Private Sub PopupMenuLineWidth_7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuLineWidth_7.Click
-        LetLineWidth(7)
-    End Sub
-
-    Private Sub PopupMenuLineWidth_8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuLineWidth_8.Click
-        LetLineWidth(8)
-    End Sub
-
     Private Sub MenuSaveBitmap_PowerPoint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuSaveBitmap_PowerPoint.Click
         pubDialogTitle = GetMenuName(MenuSaveBitmap) 'MSG:ビットマップの書き込み
         ' Errors from the save are skipped so EndMenu still runs.

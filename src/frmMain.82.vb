@@ -7,7 +7,6 @@ Partial Friend Class frmMain
     Friend WithEvents MenuSpellCheck_ThisPage As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSpellCheck_AllPages As System.Windows.Forms.ToolStripMenuItem
 
-    Private Declare Function LineDDA Lib "gdi32" (ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer, ByVal lpFunc As LineDDADelegate, ByVal lpData As Integer) As Integer
 
     ''' <summary>
     ''' Each selected grouped line on an axis contributes one tab-separated column per line child.

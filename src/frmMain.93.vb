@@ -7,7 +7,6 @@ Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
 	
 	'----------------------------------------------------------------
-    Private Declare Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
     '-----------------------------------------------------------------
     Private components As System.ComponentModel.IContainer
 

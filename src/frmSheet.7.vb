@@ -2,7 +2,6 @@ Imports Microsoft.VisualBasic.Constants
 Partial Public Class frmSheet
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub UnionRect Lib "user32" (ByRef lpDest As RECTL, ByRef lpSrc1 As RECTL, ByRef lpSrc2 As RECTL)
 
     Private Sub MenuBackStyleSet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuBackStyleSet.Click
         Dim i As Integer

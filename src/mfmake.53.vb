@@ -4,10 +4,8 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Friend Class MfMake
 	
-    Public Property FundType As String
 	
 	
-	Private Const BIN100 As Integer = 100 'データは100単位で拡張される
 	
 	Public Overloads Function GetNameJ() As String
 		Dim typ1 As modMain.FigTypeConstants

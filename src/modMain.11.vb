@@ -6,7 +6,6 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Module modMain
     Public Const C_PI As Double = 3.141592653589793
-    Public Const WM_SETTEXT As Integer = 12
     '-------------------------------------------------------------------------------------------------
     '    「Val」関数
     '-------------------------------------------------------------------------------------------------

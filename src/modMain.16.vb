@@ -7,10 +7,6 @@ Imports MetafileComposer.CheckExcel
 
 Partial Module modMain
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
-    Public Declare Unicode Function VarFormat Lib "oleaut32" (ByVal pvariant As IntPtr, ByVal sFmt As String, ByVal dow As Integer, ByVal woy As Integer, ByVal dwFlags As Integer, <MarshalAs(UnmanagedType.BStr)> ByRef sb As String) As Integer
-    Public Declare Function SendMessageA Lib "user32" (ByVal hWnd As Integer, ByVal uMsg As Integer, ByVal wparam As Integer, ByVal lparam As Integer) As Integer
-    Private Declare Function lstrlenA Lib "kernel32" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String) As Integer
 
 
     ''' <summary>
@@ -133,22 +129,6 @@ Partial Module modMain
         Call VarClear()
     End Function
 
-    ''' <summary>
-    ''' Callers here use only the real part of the result.
-    ''' </summary>
-    Public Declare Function Eval Lib "VbEval.dll" (<MarshalAs(UnmanagedType.LPStr)> ByVal s As String) As <MarshalAs(UnmanagedType.Struct)> Complex
-
-    <DllImport("VbEval.dll", EntryPoint:="NumShared")>
-    Public Sub NumShared(<MarshalAs(UnmanagedType.LPStr)> ByVal NumStr As String, <MarshalAs(UnmanagedType.R8)> ByRef number As Double)
-    End Sub
-
-    <DllImport("VbEval.dll", EntryPoint:="VarClear")>
-    Public Sub VarClear()
-    End Sub
-
-    Private Declare Function MoveToEx Lib "gdi32" (ByVal hdc As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal lpZero As Integer) As Integer
-    Private Declare Function LineTo Lib "gdi32" (ByVal hdc As Integer, ByVal X As Integer, ByVal Y As Integer) As Integer
-    Private Declare Function PolyPolyline Lib "gdi32" (ByVal hdc As Integer, ByRef lppt As Integer, ByRef lpnt As Integer, ByVal n As Integer) As Integer
 
     Public Sub ToolButtonCheck(ByVal sender As Object, ByVal g As Graphics, ByVal r As Rectangle, ByVal X As Integer, ByVal Y As Integer)
         Dim im As Image, ia As Imaging.ImageAttributes

@@ -2,10 +2,7 @@ Imports MetafileComposer.MfMake
 
 Partial Module modMain
 
-    Public Const C_PI As Double = 3.1415926535897931
-    Public Const C_PI2 As Double = C_PI * 2
 
-    Public Const WM_SETTEXT As Integer = &HC
 
     ''' <summary>
     ''' Returns PhaseX minus PhaseY wrapped into [-π, π], since the atan2 arguments are sin(X-Y) and

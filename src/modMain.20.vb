@@ -2,7 +2,6 @@ Imports System.Text
 
 Partial Module modMain
 
-    Private Const WM_USER As Integer = 1024
 
     Public Sub RestoreTableSub(ma As MfMake, XFuncStr As String, YFuncStr As String, ByRef xsht As XSheet, nAlignMenu As Integer, bNoUndo As Boolean)
         Dim hdrRatio As Single

@@ -9,7 +9,6 @@ Partial Module modMain
 	''' <summary>
 	''' Coordinates closer than this count as equal when matching axis groups.
 	''' </summary>
-	Public Const C_INSERTLIMIT As Double = 0.0001
 	
 	''' <summary>
 	''' Closes the ring formed by m and m3 with two straight joins, m2 and m4, styled from mStyle.

@@ -4,7 +4,6 @@ Option Explicit On
 Imports System.Text
 
 Partial Module modMain
-    Public Const SIF_TRACKPOS As Integer = &H10
 
     ''' <summary>
     ''' The list is "flag,mode,v1,v2,...", and nothing is computed unless the flag is nonzero.

@@ -8,7 +8,6 @@ Partial Module modMain
 #End Region
 
 #Region "Declarations"
-    Public Const SIF_TRACKPOS As Integer = &H10
 
 
 #End Region

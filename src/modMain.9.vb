@@ -6,7 +6,6 @@ Imports System.Runtime.InteropServices
 Imports System.Math
 Partial Module modMain
 
-    Public Const C_UMAXSER As Integer = 99
 
     ''' <summary>
     ''' Splits the cell along the diagonal from (X2,Y1) to (X1,Y2) into two triangles and draws the
