@@ -351,7 +351,7 @@ Partial Friend Class MfMake
 			'線や曲線の頂点が異なっていたらエラー
 			If FigType = FigTypeConstants.FIG_LINE Or FigType = FigTypeConstants.FIG_CURVE Then
 				For i = 0 To dn - 1
-					If .Data(i) <> dx(i) Then Exit Function
+					If .DataX(i) <> dx(i) Then Exit Function
 					If .DataY(i) <> dy(i) Then Exit Function
 				Next i
 			End If

@@ -40,7 +40,7 @@ Partial Friend Class MfMake
                             xydiff = True : Exit For
                         Else
                             For j = 0 To i - 1
-                                If db(j) <> .Item(j) Then
+                                If db(j) <> .DataX(j) Then
                                     xydiff = True : Exit For
                                 End If
                             Next j
@@ -50,7 +50,7 @@ Partial Friend Class MfMake
                         i = .DataCount
                         ReDim db(i - 1)
                         For j = 0 To i - 1
-                            db(j) = .Item(j)
+                            db(j) = .DataX(j)
                         Next j
                     End If
                 End With
@@ -66,7 +66,7 @@ Partial Friend Class MfMake
                 For Each obj In Children
                     With obj
                         For i = 0 To col(ip) - 1
-                            da(i, idx) = .Item(i)
+                            da(i, idx) = .DataX(i)
                             da(i, idx + 1) = .DataY(i)
                         Next i
                         ip += 1 : idx += 2
@@ -79,7 +79,7 @@ Partial Friend Class MfMake
                     With obj
                         If idx = 0 Then
                             For i = 0 To mx - 1
-                                da(i, idx) = .Item(i)
+                                da(i, idx) = .DataX(i)
                             Next i
                             idx += 1
                         End If

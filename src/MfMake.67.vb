@@ -328,14 +328,14 @@ Partial Class MfMake
                         ' Inside Get, assigning to PageObject sets the return value, not the
                         ' setter, so m_PageObject stays Nothing and the collection is searched
                         ' again on every read.
-                        PageObject = MfCollection.Item(MfPage)
+                        PageObject = MfCollection(MfPage)
                     Else
                         Return m_PageObject
                     End If
                 Else
                     With MfTopParent
                         If .PageObject Is Nothing Then
-                            PageObject = MfCollection.Item(MfPage)
+                            PageObject = MfCollection(MfPage)
                         Else
                             Return .PageObject
                         End If

@@ -16,7 +16,7 @@ Public Class frmFind
 		' the active one is reached. The active object itself is never tested, so the search
 		' resumes just after it. If the active object is not on this page, nothing matches and the
 		' result is False.
-		For	Each mf In modMain.MfCollection.Item(modMain.MfPage)
+		For	Each mf In modMain.MfCollection(modMain.MfPage)
             If bStart = True Then
                 If Len(mf.Caption) > 0 Then
                     ' tx is embedded in a Like pattern, so any *, ?, # or [ it contains acts as a

@@ -68,7 +68,7 @@ Public Class frmFourier
 				ReDim xDat(nPts - 1)
 				ReDim yDat(nPts - 1)
 				For i = 0 To nPts - 1
-					xDat(i) = .Data(i)
+					xDat(i) = .DataX(i)
 					yDat(i) = .DataY(i)
 				Next i
 			End With

@@ -355,7 +355,7 @@ Partial Friend Class frmMain
         ' Converts degrees to radians, e.g. 30 becomes about 0.5236.
         Dim R As Single = CSng(a * (Math.PI / 180))
 
-        For Each MfA As MfMake In MfCollection.Item(MfPage)
+        For Each MfA As MfMake In MfCollection(MfPage)
             If MfA.Selected And MfA.NoParent Then
                 Dim MnX As Single = MfA.MinX2
                 Dim MxX As Single = MfA.MaxX2
@@ -432,7 +432,7 @@ Partial Friend Class frmMain
 
         Dim MfGrp As New MfPageObj
 
-        For Each MfA As MfMake In MfCollection.Item(MfPage)
+        For Each MfA As MfMake In MfCollection(MfPage)
             With MfA
                 If .Selected And .NoParent Then
                     Dim nMnX As Single = .MinX2
@@ -573,7 +573,7 @@ Partial Friend Class frmMain
 
         StartDeform(bUndoSetPlz)
 
-        For Each MfA As MfMake In MfCollection.Item(MfPage)
+        For Each MfA As MfMake In MfCollection(MfPage)
             If MfA.Selected And MfA.NoParent Then
                 ' The shear is measured from this horizontal line, so shapes on it stay put.
                 Select Case nDeformMode
@@ -617,7 +617,7 @@ Partial Friend Class frmMain
 
         StartDeform(bUndoSetPlz)
 
-        For Each MfA As MfMake In MfCollection.Item(MfPage)
+        For Each MfA As MfMake In MfCollection(MfPage)
             If MfA.Selected And MfA.NoParent Then
                 ' The shear is measured from this vertical line, so shapes on it stay put.
                 Select Case nDeformMode
@@ -689,7 +689,7 @@ Partial Friend Class frmMain
 
         StartDeform(bUndoSetTrapezoid)
 
-        For Each MfA As MfMake In MfCollection.Item(MfPage)
+        For Each MfA As MfMake In MfCollection(MfPage)
             If MfA.Selected And MfA.NoParent Then
                 ClearOperation()
                 ' Each shape is warped within its own bounds whatever the deform mode, as the
@@ -745,7 +745,7 @@ Partial Friend Class frmMain
                 Dim L1 As Single = Y1A - Mc * X0A - Md * Y0A
                 StartDeform(bUndoSetXTransform)
                 ClearOperation()
-                For Each MfA In MfCollection.Item(MfPage)
+                For Each MfA In MfCollection(MfPage)
                     If MfA.Selected And MfA.NoParent Then
                         MfA.FreeTransform(Ma, Mb, L0, Mc, Md, L1)
                         bEditFlag = True

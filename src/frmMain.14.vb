@@ -149,7 +149,7 @@ Partial Friend Class frmMain
                     Dim pm As New MfMake
 
                     With pm
-                        .SetDiagonal(MfActive(nPointIndex) - d, MfActive.get_DataY(nPointIndex) - d, MfActive(nPointIndex) + d, MfActive.get_DataY(nPointIndex) + d)
+                        .SetDiagonal(MfActive(nPointIndex) - d, MfActive.DataY(nPointIndex) - d, MfActive(nPointIndex) + d, MfActive.DataY(nPointIndex) + d)
                         .CalcPoints()
                         .FigType = FigTypeConstants.FIG_FUNDAMENTAL
                         .FundType = "ellipse"

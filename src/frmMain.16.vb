@@ -147,7 +147,7 @@ Partial Friend Class frmMain
         End If
         ' Runs before the loop writes any figure.
         If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
-        For Each Fig In MfCollection.Item(MfPage)
+        For Each Fig In MfCollection(MfPage)
             If Fig.GroupSelected Or Fig.SelectedAnyPart Then
                 Select Case Fig.FigType
                     Case FigTypeConstants.FIG_FUNDAMENTAL
@@ -267,7 +267,7 @@ Partial Friend Class frmMain
         Dim GrpDraw As New MfPageObj
 
         If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
-        For Each Fig In MfCollection.Item(MfPage)
+        For Each Fig In MfCollection(MfPage)
             With Fig
                 If .GroupSelected Or .SelectedAnyPart Then
                     ' The figure's width is checked before the pitch changes. Any figure with
@@ -321,7 +321,7 @@ Partial Friend Class frmMain
             bPitchNoticeShown = frmMsgBox.Checked()
         End If
         If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
-        For Each Fig In MfCollection.Item(MfPage)
+        For Each Fig In MfCollection(MfPage)
             With Fig
                 If .GroupSelected Or .SelectedAnyPart Then
                     ' Mode 0 keeps dashes on the vertices and lets the spacing drift. Mode 1 keeps
@@ -361,7 +361,7 @@ Partial Friend Class frmMain
         ' This separate pass makes SetUndo run at most once, and only if some figure in the next
         ' pass will change.
         If (pubUndoLevel And 2) > 0 Then
-            For Each Fig In MfCollection.Item(MfPage)
+            For Each Fig In MfCollection(MfPage)
                 If Fig.GroupSelected Then
                     If Fig.FigType = FigTypeConstants.FIG_LINE Or Fig.FigType = FigTypeConstants.FIG_CURVE Or Fig.FigType = FigTypeConstants.FIG_FUNC1 Or Fig.FigType = FigTypeConstants.FIG_FUNC2 Then
                         SetUndo(Nothing) 'Just for set the Grp undo flag
@@ -370,7 +370,7 @@ Partial Friend Class frmMain
                 End If
             Next Fig
         End If
-        For Each Fig In MfCollection.Item(MfPage)
+        For Each Fig In MfCollection(MfPage)
             With Fig
                 If .GroupSelected Then
                     If .FigType = FigTypeConstants.FIG_LINE Or .FigType = FigTypeConstants.FIG_CURVE Or .FigType = FigTypeConstants.FIG_FUNC1 Or .FigType = FigTypeConstants.FIG_FUNC2 Then
@@ -471,7 +471,7 @@ Partial Friend Class frmMain
             If intResult = MsgBoxResult.Cancel Then Exit Sub
             If intResult = MsgBoxResult.No Then bMarkerOn = False
         End If
-        For Each Fig In MfCollection.Item(MfPage)
+        For Each Fig In MfCollection(MfPage)
             With Fig
                 If .GroupSelectedDontCare Or .SelectedAnyPart Then
                     ' A marker figure gets the pen only if the user said Yes or it has at most two
@@ -566,7 +566,7 @@ Partial Friend Class frmMain
         GrpBunpu = Nothing
         GrpThreeD = Nothing
         GrpDraw = Nothing
-        For Each Fig In MfCollection.Item(MfPage)
+        For Each Fig In MfCollection(MfPage)
             With Fig
                 If .GroupSelected Or .SelectedAnyPart Then
                     Select Case Fig.FigType

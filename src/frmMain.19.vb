@@ -56,7 +56,7 @@ Partial Friend Class frmMain
 
         ' Only the first selected top-level group is inspected. If it has a FundType, only the
         ' active group is ungrouped. Otherwise every selected top-level group is ungrouped.
-        For Each MfItem In MfCollection.Item(MfPage)
+        For Each MfItem In MfCollection(MfPage)
             With MfItem
                 If .Selected And .MfParent Is Nothing Then  'Selectedグループに対して
                     If .FigType = modMain.FigTypeConstants.FIG_GROUP Then 'グループの場合
@@ -87,7 +87,7 @@ Partial Friend Class frmMain
         Dim MfItem, MfNew As MfMake
         Dim mfq As New MfPageObj
 
-        For Each MfItem In MfCollection.Item(MfPage)
+        For Each MfItem In MfCollection(MfPage)
             With MfItem
                 If .Selected And .NoParent Then
                     ' Any selected plain group with more than one child stops the whole command
@@ -175,7 +175,7 @@ Partial Friend Class frmMain
         '2004/4/4 グラフからの折れ線にて対応
         Dim ndto1 As Integer
 
-        For Each MfItem In MfCollection.Item(MfPage)
+        For Each MfItem In MfCollection(MfPage)
             With MfItem
                 If .Selected And .NoParent Then
                     If .FigType = modMain.FigTypeConstants.FIG_GROUP And .FundType = "" Then
@@ -328,7 +328,7 @@ Partial Friend Class frmMain
         Dim mfq1, mfq2 As New Collection
         Dim MfActiveNext As MfMake
 
-        For Each MfItem In MfCollection.Item(MfPage)
+        For Each MfItem In MfCollection(MfPage)
             With MfItem
                 If .Selected And .NoParent Then  'grouping selected object, except children.
                     If .FigType = modMain.FigTypeConstants.FIG_GROUP Then
@@ -614,7 +614,7 @@ Partial Friend Class frmMain
         End If
 
         Call StartDeform()
-        For Each MfItem In MfCollection.Item(MfPage)
+        For Each MfItem In MfCollection(MfPage)
             With MfItem
                 If .Selected And .NoParent Then 'selected object and independent objects
                     If nDeformMode = modMain.DeformModeConstants.DEFORMMODE_GUIDE Then

@@ -46,7 +46,7 @@ Partial Friend Class frmMain
 		' Only selected top-level objects (NoParent) are flipped. Axis groups among them are
 		' collected so UpdateGraphAxes runs once, after every flip is done.
 		StartDeform()
-		For Each mfg In MfCollection.Item(MfPage)
+		For Each mfg In MfCollection(MfPage)
 			With mfg
 				If .Selected And .NoParent Then
 					If nDeformMode = DeformModeConstants.DEFORMMODE_GUIDE Then

@@ -510,7 +510,7 @@ Partial Friend Class frmMain
         System.Windows.Forms.Application.DoEvents()
         bLessMsg = True
         Dim i As MfMake
-        For Each i In MfCollection.Item(MfPage)
+        For Each i In MfCollection(MfPage)
             ' Only selected top-level axis groups are remapped. The active axis is skipped because
             ' it has already been mapped above.
             If (i.Selected And i.NoParent) AndAlso (i.FigType = FigTypeConstants.FIG_GROUP And i.FundType = "axis") Then
@@ -640,14 +640,14 @@ Partial Friend Class frmMain
         End If
         ClipCollection = New MfPageObj
         FullSelection()
-        For Each MfObj In MfCollection.Item(MfPage)
+        For Each MfObj In MfCollection(MfPage)
             ' Clear every IDKey first so keys left by an earlier copy cannot join this copy's
             ' links to stale clipboard entries.
             MfObj.IDKey = ""
         Next
         '---------- クリップボードコピー処理開始 -------------------
         '----------- コピーを選択された図形から作る -------------------
-        For Each MfObj In MfCollection.Item(MfPage)
+        For Each MfObj In MfCollection(MfPage)
             If MfObj.SelectedRelatives Then
                 If MfObj.IsHead Then
                     ' Starting only at a head and walking MfNext copies each chain exactly once,
@@ -666,7 +666,7 @@ Partial Friend Class frmMain
             End If
         Next MfObj
         '----------- コピーされたリストの関連を調節する -------------------
-        For Each MfObj In MfCollection.Item(MfPage)
+        For Each MfObj In MfCollection(MfPage)
             With MfObj
                 ' Copies are linked to each other through IDKey, not to the originals. Every prev,
                 ' next, parent and child of a copied figure must have been copied in the pass
@@ -733,7 +733,7 @@ Partial Friend Class frmMain
             '-----------------------------------------------------------------------------------
             ' 選択された図形にロックされたオブジェクトが含まれるかを調べる
             '-----------------------------------------------------------------------------------
-            For Each MfObj In MfCollection.Item(MfPage)
+            For Each MfObj In MfCollection(MfPage)
                 With MfObj
                     If .NoParent And .Selected Then
                         ' A top-level selected figure counts as locked only when both position and
@@ -787,7 +787,7 @@ Partial Friend Class frmMain
                 '------------------------------------------------------------
                 ' 選択された親図形を削除する
                 '------------------------------------------------------------
-                For Each MfObj In MfCollection.Item(MfPage)
+                For Each MfObj In MfCollection(MfPage)
                     If MfObj.NoParent And MfObj.SelectedRelatives Then
                         RemoveMfItem(MfObj, True)
                     End If
@@ -795,7 +795,7 @@ Partial Friend Class frmMain
                 '------------------------------------------------------------
                 ' 選択された図形を削除する
                 '------------------------------------------------------------
-                For Each MfObj In MfCollection.Item(MfPage)
+                For Each MfObj In MfCollection(MfPage)
                     If MfObj.SelectedRelatives Then
                         RemoveMfItem(MfObj, True)
                     End If
@@ -805,7 +805,7 @@ Partial Friend Class frmMain
                 '------------------------------------------------------------
                 ' ロックされていない親図形を削除する
                 '------------------------------------------------------------
-                For Each MfObj In MfCollection.Item(MfPage)
+                For Each MfObj In MfCollection(MfPage)
                     If MfObj.NoParent And MfObj.SelectedRelatives Then
                         If MfObj.PosLocked And MfObj.VertexLocked Then
 
@@ -817,7 +817,7 @@ Partial Friend Class frmMain
                 '------------------------------------------------------------
                 ' ロックされていない図形を削除する
                 '------------------------------------------------------------
-                For Each MfObj In MfCollection.Item(MfPage)
+                For Each MfObj In MfCollection(MfPage)
                     If MfObj.SelectedRelatives Then
                         If MfObj.PosLocked And MfObj.VertexLocked Then
 

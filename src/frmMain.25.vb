@@ -68,7 +68,7 @@ Partial Friend Class frmMain
 			Me.Cursor = Cursors.WaitCursor
 			
 			For c = 0 To pubClipPageCount - 1
-				PagePaste(ClipPageCollection.Item(c), c)
+				PagePaste(ClipPageCollection(c), c)
 			Next 
 			
 			Me.Cursor = prevPointer
@@ -98,7 +98,7 @@ Partial Friend Class frmMain
 					strSourceName = aaa.ObjectName
 					If Len(strSourceName) > 0 Then
 						blnSameNameExist = False
-						For Each mf1 In MfCollection.Item(MfPage)
+						For Each mf1 In MfCollection(MfPage)
 							If mf1.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
 								If mf1.FundType = "table" Then
                                     If UCase(strSourceName) = UCase(mf1.ObjectName) Then
@@ -130,7 +130,7 @@ Partial Friend Class frmMain
 				If mf2.FundType = "table" Then
 					If Len(mf2.ObjectName) > 0 Then
 						strObjName = UCase(mf2.ObjectName)
-						For Each mf1 In MfCollection.Item(MfPage)
+						For Each mf1 In MfCollection(MfPage)
 							If mf1.LinkSource = strObjName Then
                                 SourceColl.Add(strObjName)
                                 Exit For
@@ -145,7 +145,7 @@ Partial Friend Class frmMain
 		' This only runs when pasting onto a page other than the copy page. It lists this page's
 		' table names that pasted objects link to.
 		If nCopyPage <> MfPage Then
-			For	Each mf1 In MfCollection.Item(MfPage)
+			For	Each mf1 In MfCollection(MfPage)
 				If mf1.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
 					If mf1.FundType = "table" Then
 						If Len(mf1.ObjectName) > 0 Then
@@ -173,7 +173,7 @@ Partial Friend Class frmMain
                     If Len(mf1.Caption) > 0 And mf1.ChildrenCount = 0 Then
                         Dim bCaptionSizing As Boolean
                         bCaptionSizing = True
-                        For Each mf2 In MfCollection.Item(MfPage)
+                        For Each mf2 In MfCollection(MfPage)
                             If mf2.NoParent And mf2.Selected Then
                                 If mf2.FigType <> FigTypeConstants.FIG_FUNDAMENTAL Or mf2.FundType = "table" Then
                                     bCaptionSizing = False
@@ -188,7 +188,7 @@ Partial Friend Class frmMain
                         
                         If bCaptionSizing Then
                             bCaptionSizing = False
-                            For Each mf2 In MfCollection.Item(MfPage)
+                            For Each mf2 In MfCollection(MfPage)
                                 If mf2.NoParent And mf2.Selected Then
                                     If mf2.Caption <> mf1.Caption Then
                                         bCaptionSizing = True
@@ -202,7 +202,7 @@ Partial Friend Class frmMain
                             Select Case ChooseBox("貼り付け", "文字列の置換(&S)*|基本図形の文字列をクリップボードの内容で置換します。", "基本図形の置換(&R)|基本図形をクリップボードの基本図形と置換します。", "基本図形の貼り付け(&F)|基本図形の位置にクリップボードの基本図形を貼り付けます。", "キャンセル#")
                                 Case 0
                                     SetUndo(CType(Nothing, MfMake))
-                                    For Each mf2 In MfCollection.Item(MfPage)
+                                    For Each mf2 In MfCollection(MfPage)
                                         If mf2.NoParent And mf2.Selected Then
                                             If mf2.Caption <> mf1.Caption Then
                                                 With mf2
@@ -249,7 +249,7 @@ Partial Friend Class frmMain
                                     Exit Sub
                                 Case 1
                                     SetUndo(CType(Nothing, MfMake))
-                                    For Each mf2 In MfCollection.Item(MfPage)
+                                    For Each mf2 In MfCollection(MfPage)
                                         If mf2.NoParent And mf2.Selected Then
                                             mx = mf2.MinX
                                             my = mf2.MinY
@@ -322,7 +322,7 @@ Partial Friend Class frmMain
         ' A clipboard whose first item has COPYSTYLE as both caption and comment holds line
         ' styles, not objects. This branch always exits and never pastes objects.
         If mf1.Caption = "COPYSTYLE" And mf1.CommentStr = "COPYSTYLE" Then
-            For Each mf2 In MfCollection.Item(MfPage)
+            For Each mf2 In MfCollection(MfPage)
                 If mf2.NoParent And mf2.Selected Then
                     If mf2.IsGroupLine Then
                         legendXLabel.Add(mf2, Nothing, Nothing, Nothing)
@@ -384,15 +384,15 @@ Partial Friend Class frmMain
                 Else
                     ' A new page is inserted only when the current page already has objects, so an
                     ' empty page is reused.
-                    If MfCollection.Item(MfPage).Count > 0 Then PageInsert()
+                    If MfCollection(MfPage).Count > 0 Then PageInsert()
                 End If
             Else
                 ' A match in width or in height alone counts as the same page size.
                 If ClipCollection.PageCanvasWidth = CanvasWidth Or ClipCollection.PageCanvasHeight = CanvasHeight Then
-                    If MfCollection.Item(MfPage).Count > 0 Then PageInsert()
+                    If MfCollection(MfPage).Count > 0 Then PageInsert()
                 Else
                     Select Case ChooseBoxEx(Nothing, "キャンバスのサイズと貼り付けるページのサイズが異なります。", "新しいページとして貼り付け(&P)*", "グループ化してガイド線の位置に貼り付け(&G)", "キャンセル#")
-                        Case 0 : If MfCollection.Item(MfPage).Count > 0 Then PageInsert()
+                        Case 0 : If MfCollection(MfPage).Count > 0 Then PageInsert()
                         Case 1 : bBoxSize = True
                         Case Else : Exit Sub
                     End Select
@@ -476,7 +476,7 @@ Partial Friend Class frmMain
                     If sw Then
                         nOffsetNum = 0
                         Dim nOffx As Single, nOffy As Single
-                        For Each mf2 In MfCollection.Item(MfPage)
+                        For Each mf2 In MfCollection(MfPage)
                             If mf2.NoParent Then
                                 If mf2.Selected Then
                                     nOffx = mf2.MinX - clipx1
@@ -519,7 +519,7 @@ Partial Friend Class frmMain
         ' The page contents before the paste are kept only when existing objects link to pasted
         ' tables, because only those objects are updated or unlinked later.
         If SourceColl.Count > 0 Then
-            For Each mf2 In MfCollection.Item(MfPage)
+            For Each mf2 In MfCollection(MfPage)
                 collOld.Add(mf2, Nothing, Nothing, Nothing)
             Next mf2
         End If
@@ -556,7 +556,7 @@ Partial Friend Class frmMain
 
             ' Prev, next, parent and children are set to the new copies looked up by IDKey, not to
             ' the clipboard objects.
-            With MfCollection.Item(MfPage)
+            With MfCollection(MfPage)
                 For Each mf1 In ClipCollection
                     strFromID = mf1.IDKey
                     If Len(strFromID) > 0 Then
@@ -580,10 +580,10 @@ Partial Friend Class frmMain
             ' without a predecessor.
             If dx(nOffset) <> 0 Or dy(nOffset) <> 0 Then
                 For Each mf1 In ClipCollection
-                    MfCollection.Item(MfPage).Item(mf1.IDKey).PosLocked = False
+                    MfCollection(MfPage).Item(mf1.IDKey).PosLocked = False
                 Next mf1
                 For Each mf1 In ClipCollection
-                    If mf1.NoPrev Then MfCollection.Item(MfPage).Item(mf1.IDKey).OffsetData(dx(nOffset), dy(nOffset))
+                    If mf1.NoPrev Then MfCollection(MfPage).Item(mf1.IDKey).OffsetData(dx(nOffset), dy(nOffset))
                 Next mf1
             End If
         Next nOffset
@@ -594,7 +594,7 @@ Partial Friend Class frmMain
             If bBoxSize Then
                 MakeGroup(0, 0, 0, 0, True)
             Else
-                With MfCollection.Item(MfPage)
+                With MfCollection(MfPage)
                     .BackColor = ClipCollection.BackColor
                     .BackColor2 = ClipCollection.BackColor2
                     .Gradation = ClipCollection.Gradation
@@ -688,7 +688,7 @@ Partial Friend Class frmMain
         For Each mf2 In collNew
             If Len(mf2.LinkSource) > 0 Then
                 strSourceName = UCase(mf2.LinkSource)
-                For Each mf1 In MfCollection.Item(MfPage)
+                For Each mf1 In MfCollection(MfPage)
                     If UCase(mf1.ObjectName) = strSourceName Then
                         strSourceName = ""
                         Exit For

@@ -15,15 +15,15 @@ Partial Friend Class frmMain
 		
 		x = frmGradation
 		x.txtPageList.Text = sGetPageList
-		x.colGrad1.Color = MfCollection.Item(MfPage).BackColor
-		GradCond = MfCollection.Item(MfPage).Gradation
+		x.colGrad1.Color = MfCollection(MfPage).BackColor
+		GradCond = MfCollection(MfPage).Gradation
 		If GradCond Then
 			x.chkUseGradation.Checked = True
 			' Gradation packs two values. The ones digit is the option number 1-4 and the tens
 			' digit is the type index. For example, 23 selects optGrad(2) and type index 2. Zero
 			' means no gradation.
 			x.optGrad(GradCond Mod 10 - 1).Checked = True
-			x.colGrad2.Color = MfCollection.Item(MfPage).BackColor2
+			x.colGrad2.Color = MfCollection(MfPage).BackColor2
 			x.cmbType.SelectedIndex = (GradCond \ 10)
 		Else
 			x.chkUseGradation.Checked = False
@@ -48,7 +48,7 @@ Partial Friend Class frmMain
 			BackColor2 = x.colGrad2.Color
 		End If
 		If x.optPageThis.Checked Then
-			With MfCollection.Item(MfPage)
+			With MfCollection(MfPage)
 				.BackColor = BackColor
 				.Gradation = GradType
 				.BackColor2 = BackColor2
@@ -66,7 +66,7 @@ Partial Friend Class frmMain
 				' from 1, while GradIndex starts at 0.
 				If (x.optPageAll.Checked) Or (VB.InStr(sRtn, "," & (GradIndex + 1) & ",") > 0) Then
 					bPageListChanged = False
-					With MfCollection.Item(GradIndex)
+					With MfCollection(GradIndex)
 						' Only pages that really change are written and re-rendered, so thumbnail
 						' work is limited to those pages.
 						If .BackColor <> BackColor Then bPageListChanged = True
@@ -155,8 +155,8 @@ Partial Friend Class frmMain
     Private Sub RevertBy(ByVal RevertPageObj As MfPageObj)
         'ワークシートに依るデータ変換前の原状を復帰する
         If RevertPageObj Is Nothing = False Then
-            MfCollection.Item(MfPage).TerminateObjects()
-            MfCollection.Item(MfPage) = RevertPageObj
+            MfCollection(MfPage).TerminateObjects()
+            MfCollection(MfPage) = RevertPageObj
             Dim kSelect As MfMake
             kSelect = RevertPageObj.Item(RevertPageObj.ActiveObjectKey)
             SetMfActive(kSelect, False)
@@ -203,7 +203,7 @@ Partial Friend Class frmMain
             ' Copying several lines to the clipboard at once. Only selected top-level objects are
             ' counted. A line group adds its child count, and any other selected type cancels this
             ' path.
-            For Each mm In MfCollection.Item(MfPage)
+            For Each mm In MfCollection(MfPage)
                 If mm.Selected = False Then GoTo NextMember10
                 If mm.NoParent = False Then GoTo NextMember10
                 If mm.FigType = FigTypeConstants.FIG_GROUP Then
@@ -301,13 +301,13 @@ NextMember10:
                         ' be restored after output.
                         If AxisAngle = 90 Then
                             '目視に合わせる
-                            RevertPageObj = CopyMfCollection(MfCollection.Item(MfPage), MfActive)
+                            RevertPageObj = CopyMfCollection(MfCollection(MfPage), MfActive)
                             ClearOperation()
                             MfActive.RotateRight(Xmin, Ymin, Ymax)
                             .RotateRight(Xmin, Ymin, Ymax)
                         ElseIf AxisAngle = 270 Then
                             '目視に合わせる
-                            RevertPageObj = CopyMfCollection(MfCollection.Item(MfPage), MfActive)
+                            RevertPageObj = CopyMfCollection(MfCollection(MfPage), MfActive)
                             ClearOperation()
                             MfActive.RotateLeft(Xmin, Ymin, Xmax)
                             .RotateLeft(Xmin, Ymin, Xmax)
@@ -430,7 +430,7 @@ NextMember10:
     Private Function CopyAxis(ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single, ByRef tx1 As TextBox, ByRef tx2 As TextBox, ByRef ty1 As TextBox, ByRef ty2 As TextBox, ByRef chx As System.Windows.Forms.CheckBox, ByRef chy As System.Windows.Forms.CheckBox) As Boolean
         '座標確認後の座標軸から範囲を取り込む
         Dim mc As MfMake
-        For Each mc In MfCollection.Item(MfPage)
+        For Each mc In MfCollection(MfPage)
             ' An axis group matches when all four bounds are within 0.0001 of the given box.
             ' Declining the prompt ends the search, so no other axis is offered and the result
             ' stays False.
@@ -459,7 +459,7 @@ NextMember10:
     Private Function CopyAxis(ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single, ByRef tx1 As XCombo, ByRef tx2 As XCombo, ByRef ty1 As XCombo, ByRef ty2 As XCombo, ByRef chx As System.Windows.Forms.CheckBox, ByRef chy As System.Windows.Forms.CheckBox) As Boolean
         '座標確認後の座標軸から範囲を取り込む
         Dim mc As MfMake
-        For Each mc In MfCollection.Item(MfPage)
+        For Each mc In MfCollection(MfPage)
             If (Math.Abs(mc.MinX - X1) < 0.0001 And Math.Abs(mc.MaxX - X2) < 0.0001) _
                 AndAlso (Math.Abs(mc.MinY - Y1) < 0.0001 And Math.Abs(mc.MaxY - Y2) < 0.0001) _
                 AndAlso (mc.FigType = FigTypeConstants.FIG_GROUP And mc.FundType = "axis") Then
@@ -485,7 +485,7 @@ NextMember10:
     Private Function CopyAxis(ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single, ByRef tx1 As XText, ByRef tx2 As XText, ByRef ty1 As XText, ByRef ty2 As XText, ByRef chx As System.Windows.Forms.CheckBox, ByRef chy As System.Windows.Forms.CheckBox) As Boolean
         '座標確認後の座標軸から範囲を取り込む
         Dim mc As MfMake
-        For Each mc In MfCollection.Item(MfPage)
+        For Each mc In MfCollection(MfPage)
             If (Math.Abs(mc.MinX - X1) < 0.0001 And Math.Abs(mc.MaxX - X2) < 0.0001) _
                 AndAlso (Math.Abs(mc.MinY - Y1) < 0.0001 And Math.Abs(mc.MaxY - Y2) < 0.0001) _
                 AndAlso (mc.FigType = FigTypeConstants.FIG_GROUP And mc.FundType = "axis") Then
@@ -518,7 +518,7 @@ NextMember10:
         End If
         Dim SelCount As Integer
         Dim mc As MfMake
-        For Each mc In MfCollection.Item(MfPage)
+        For Each mc In MfCollection(MfPage)
             ' Only selected top-level objects count toward a multiple selection.
             If (mc.Selected = True) And (mc.NoParent = True) Then SelCount = SelCount + 1
         Next mc

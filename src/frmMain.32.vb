@@ -120,10 +120,10 @@ Partial Friend Class frmMain
                                                 ' interpolation: from (0, 0) to (10, 20) with the
                                                 ' guide at Y = 5, X = 0 + 5 / 20 * 10 = 2.5, which
                                                 ' gives the point (2.5, 5).
-                                                MfTmp3.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                MfTmp3.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                             End If
                                             While True
-                                                MfTmp3.AddData(.Data(i), .DataY(i))
+                                                MfTmp3.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
@@ -133,7 +133,7 @@ Partial Friend Class frmMain
                                                     ' guide and vertex i is strictly below it. The
                                                     ' denominator is again nonzero, and the piece ends
                                                     ' exactly on the guide.
-                                                    MfTmp3.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                    MfTmp3.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                                     Exit While
                                                 End If
                                             End While
@@ -167,16 +167,16 @@ Partial Friend Class frmMain
                                             CopyStyle(MfTmp3, MfTmp)
                                             MfTmp3.FigType = .FigType
                                             If i > 0 Then
-                                                MfTmp3.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                MfTmp3.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                             End If
                                             While True
-                                                MfTmp3.AddData(.Data(i), .DataY(i))
+                                                MfTmp3.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
                                                 End If
                                                 If .DataY(i) < pubGuideY Then
-                                                    MfTmp3.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                    MfTmp3.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                                     Exit While
                                                 End If
                                             End While
@@ -245,10 +245,10 @@ Partial Friend Class frmMain
                                             ' j holds the index of the last endpoint added. When
                                             ' this segment starts there (i = j), its start point
                                             ' is already in the piece and is not added again.
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then
@@ -280,10 +280,10 @@ Partial Friend Class frmMain
                                                 MfTmp3.FigType = FigTypeConstants.FIG_CURVE
                                                 MfTmp3.FundType = "bezier"
                                             End If
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then
@@ -318,16 +318,16 @@ Partial Friend Class frmMain
                                             MfTmp2.FigType = .FigType
                                             MfTmp2.FundType = .FundType
                                             If i > 0 Then
-                                                MfTmp2.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                MfTmp2.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                             End If
                                             While True
-                                                MfTmp2.AddData(.Data(i), .DataY(i))
+                                                MfTmp2.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
                                                 End If
                                                 If .DataY(i) > pubGuideY Then
-                                                    MfTmp2.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                    MfTmp2.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                                     Exit While
                                                 End If
                                             End While
@@ -343,16 +343,16 @@ Partial Friend Class frmMain
                                             MfTmp2.FigType = .FigType
                                             MfTmp2.FundType = .FundType
                                             If i > 0 Then
-                                                MfTmp2.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                MfTmp2.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                             End If
                                             While True
-                                                MfTmp2.AddData(.Data(i), .DataY(i))
+                                                MfTmp2.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
                                                 End If
                                                 If .DataY(i) < pubGuideY Then
-                                                    MfTmp2.AddData(.Data(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.Data(i) - .Data(i - 1)), pubGuideY)
+                                                    MfTmp2.AddData(.DataX(i - 1) + (pubGuideY - .DataY(i - 1)) / (.DataY(i) - .DataY(i - 1)) * (.DataX(i) - .DataX(i - 1)), pubGuideY)
                                                     Exit While
                                                 End If
                                             End While
@@ -390,10 +390,10 @@ Partial Friend Class frmMain
                                                 MfTmp3.FigType = FigTypeConstants.FIG_CURVE
                                                 MfTmp3.FundType = "bezier"
                                             End If
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then
@@ -415,10 +415,10 @@ Partial Friend Class frmMain
                                                 MfTmp3.FigType = FigTypeConstants.FIG_CURVE
                                                 MfTmp3.FundType = "bezier"
                                             End If
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then
@@ -503,24 +503,24 @@ Partial Friend Class frmMain
                                         ' (0, 0) to (20, 10) with the guide at X = 5, Y = 0 + 5 /
                                         ' 20 * 10 = 2.5. On entry the previous vertex is strictly
                                         ' right of the guide, so the X difference is nonzero.
-                                        If .Data(i) <= pubGuideX Then
+                                        If .DataX(i) <= pubGuideX Then
                                             MfTmp3 = New MfMake
                                             CopyStyle(MfTmp3, MfTmp)
                                             MfTmp3.FigType = .FigType
                                             If i > 0 Then
-                                                MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                             End If
                                             While True
-                                                MfTmp3.AddData(.Data(i), .DataY(i))
+                                                MfTmp3.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
                                                 End If
-                                                If .Data(i) > pubGuideX Then
+                                                If .DataX(i) > pubGuideX Then
                                                     ' Leaving the run, vertex i-1 is at or left of the
                                                     ' guide and vertex i is strictly right of it. The
                                                     ' piece therefore ends exactly on the guide.
-                                                    MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                    MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                                     Exit While
                                                 End If
                                             End While
@@ -543,21 +543,21 @@ Partial Friend Class frmMain
                                     Do
                                         ' Right-side pass. A vertex exactly on the guide was
                                         ' already taken by the left pass and is taken again here.
-                                        If .Data(i) >= pubGuideX Then
+                                        If .DataX(i) >= pubGuideX Then
                                             MfTmp3 = New MfMake
                                             CopyStyle(MfTmp3, MfTmp)
                                             MfTmp3.FigType = .FigType
                                             If i > 0 Then
-                                                MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                             End If
                                             While True
-                                                MfTmp3.AddData(.Data(i), .DataY(i))
+                                                MfTmp3.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
                                                 End If
-                                                If .Data(i) < pubGuideX Then
-                                                    MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                If .DataX(i) < pubGuideX Then
+                                                    MfTmp3.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                                     Exit While
                                                 End If
                                             End While
@@ -617,10 +617,10 @@ Partial Friend Class frmMain
                                                 MfTmp3.FigType = FigTypeConstants.FIG_CURVE
                                                 MfTmp3.FundType = "bezier"
                                             End If
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then
@@ -648,10 +648,10 @@ Partial Friend Class frmMain
                                                 MfTmp3.FigType = FigTypeConstants.FIG_CURVE
                                                 MfTmp3.FundType = "bezier"
                                             End If
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then
@@ -678,21 +678,21 @@ Partial Friend Class frmMain
                                     Do
                                         ' Same left-side walk as in the grouping branch, with each
                                         ' run added as a separate shape.
-                                        If .Data(i) <= pubGuideX Then
+                                        If .DataX(i) <= pubGuideX Then
                                             MfTmp2 = New MfMake
                                             CopyStyle(MfTmp2, MfTmp)
                                             MfTmp2.FigType = .FigType
                                             If i > 0 Then
-                                                MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                             End If
                                             While True
-                                                MfTmp2.AddData(.Data(i), .DataY(i))
+                                                MfTmp2.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
                                                 End If
-                                                If .Data(i) > pubGuideX Then
-                                                    MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                If .DataX(i) > pubGuideX Then
+                                                    MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                                     Exit While
                                                 End If
                                             End While
@@ -704,21 +704,21 @@ Partial Friend Class frmMain
                                     Do
                                         ' Right-side walk; on-guide vertices again appear on both
                                         ' sides.
-                                        If .Data(i) >= pubGuideX Then
+                                        If .DataX(i) >= pubGuideX Then
                                             MfTmp2 = New MfMake
                                             CopyStyle(MfTmp2, MfTmp)
                                             MfTmp2.FigType = .FigType
                                             If i > 0 Then
-                                                MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                             End If
                                             While True
-                                                MfTmp2.AddData(.Data(i), .DataY(i))
+                                                MfTmp2.AddData(.DataX(i), .DataY(i))
                                                 i += 1
                                                 If i >= .DataCount Then
                                                     Exit While
                                                 End If
-                                                If .Data(i) < pubGuideX Then
-                                                    MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .Data(i - 1)) / (.Data(i) - .Data(i - 1)) * (.DataY(i) - .DataY(i - 1)))
+                                                If .DataX(i) < pubGuideX Then
+                                                    MfTmp2.AddData(pubGuideX, .DataY(i - 1) + (pubGuideX - .DataX(i - 1)) / (.DataX(i) - .DataX(i - 1)) * (.DataY(i) - .DataY(i - 1)))
                                                     Exit While
                                                 End If
                                             End While
@@ -756,10 +756,10 @@ Partial Friend Class frmMain
                                                 MfTmp3.FigType = FigTypeConstants.FIG_CURVE
                                                 MfTmp3.FundType = "bezier"
                                             End If
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then
@@ -783,10 +783,10 @@ Partial Friend Class frmMain
                                                 MfTmp3.FigType = FigTypeConstants.FIG_CURVE
                                                 MfTmp3.FundType = "bezier"
                                             End If
-                                            If i <> j Then MfTmp3.AddData(.Data(i), .DataY(i))
-                                            MfTmp3.AddData(.Data(i + 1), .DataY(i + 1))
-                                            MfTmp3.AddData(.Data(i + 2), .DataY(i + 2))
-                                            MfTmp3.AddData(.Data(i + 3), .DataY(i + 3))
+                                            If i <> j Then MfTmp3.AddData(.DataX(i), .DataY(i))
+                                            MfTmp3.AddData(.DataX(i + 1), .DataY(i + 1))
+                                            MfTmp3.AddData(.DataX(i + 2), .DataY(i + 2))
+                                            MfTmp3.AddData(.DataX(i + 3), .DataY(i + 3))
                                             j = i + 3
                                         Else
                                             If Not MfTmp3 Is Nothing Then

@@ -135,7 +135,7 @@ Partial Friend Class frmMain
             Exit Sub
         End If
         Dim cSplit As New MfPageObj
-        For Each m As MfMake In MfCollection.Item(MfPage)
+        For Each m As MfMake In MfCollection(MfPage)
             ' Only selected top-level objects are taken. For a group, the line is its first child.
             If m.Selected And m.NoParent Then
                 If m.CanDivide() Then
@@ -428,7 +428,7 @@ Partial Friend Class frmMain
             End If
         End If
         ' Unlike the reference, every qualifying child of a selected group is collected.
-        For Each mo As MfMake In MfCollection.Item(MfPage)
+        For Each mo As MfMake In MfCollection(MfPage)
             If mo.Selected And mo.NoParent Then
                 If mo.FigType = FigTypeConstants.FIG_LINE OrElse mo.FigType = FigTypeConstants.FIG_CURVE Then
                     If (mo.NoPrev And mo.NoNext) = True Then

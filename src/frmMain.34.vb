@@ -28,7 +28,7 @@ Partial Friend Class frmMain
         ClearOperation()
 
         ' ガイド線に向かって延長する要素を選択する
-        For Each MM In MfCollection.Item(MfPage)
+        For Each MM In MfCollection(MfPage)
             ' ClearOperation above starts every Operated flag clear. SetConnectionOperated marks
             ' the connected elements, so each connected group is added only once.
             If MM.Selected And MM.NoParent And Not MM.Operated Then
@@ -99,7 +99,7 @@ Partial Friend Class frmMain
         ' hDCを使用するのは HDC Leak を起こさないようにするため。
         Using _bmp As Graphics = picWork.CreateGraphics
             hDC = CType(_bmp.GetHdc.ToInt32, Int32)
-            For Each MM In MfCollection.Item(MfPage)
+            For Each MM In MfCollection(MfPage)
                 With MM
                     If .SelectedHeadOrTail And .NoParent Then
                         If .FigType = FigTypeConstants.FIG_LINE And Not .Closed Then
@@ -180,7 +180,7 @@ DoneCheckForm:
 
         With MF
             SetUndo()
-            For Each MM In MfCollection.Item(MfPage)
+            For Each MM In MfCollection(MfPage)
                 ' ExtendByRegion changes the line, so it comes last in the AndAlso chain. It runs
                 ' only for selected lines other than MF whose MfNext is Nothing.
                 If MM.SelectedHeadOrTail AndAlso _
@@ -229,7 +229,7 @@ DoneCheckForm:
         ' hDCを使用するのは HDC Leak を起こさないようにするため。
         Using _bmp As Graphics = picWork.CreateGraphics
             hDC = CType(_bmp.GetHdc.ToInt32, Int32)
-            For Each MM In MfCollection.Item(MfPage)
+            For Each MM In MfCollection(MfPage)
                 With MM
                     If .SelectedHeadOrTail And .NoParent Then
                         If .FigType = FigTypeConstants.FIG_LINE And Not .Closed Then
@@ -310,7 +310,7 @@ DoneCheckForm:
 
         With MF
             SetUndo()
-            For Each MM In MfCollection.Item(MfPage)
+            For Each MM In MfCollection(MfPage)
                 ' TrimByRegion changes the line, so it comes last in the AndAlso chain. It runs
                 ' only for selected lines other than MF. Unlike extending, there is no MfNext
                 ' test.

@@ -17,7 +17,7 @@ Partial Friend Class frmMain
 				' Start below any real coordinate so the first selected shape sets tx. With
 				' nothing selected tx keeps this value, but the loop below then changes nothing.
 				tx = - 1.0E+33
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					If MyMf.Selected And MyMf.NoParent Then
 						If MyMf.MaxX2 > tx Then tx = MyMf.MaxX2
 					End If
@@ -68,7 +68,7 @@ Partial Friend Class frmMain
 		
 		ClearOperation()
 		
-		For	Each MyMf In MfCollection.Item(mfPage)
+		For	Each MyMf In MfCollection(mfPage)
 			If MyMf.Selected And MyMf.NoParent Then
 				MyMf.RightAlign(tx)
 				' Set only when at least one shape is changed.
@@ -100,7 +100,7 @@ Partial Friend Class frmMain
 		Select Case nAlignMode
 			Case AlignModeConstants.ALIGNMODE_SELECT 
 				ty = 1.0E+33
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					If MyMf.Selected And MyMf.NoParent Then
 						If MyMf.MinY2 < ty Then ty = MyMf.MinY2
 					End If
@@ -140,7 +140,7 @@ Partial Friend Class frmMain
 		
 		ClearOperation()
 		
-		For	Each MyMf In MfCollection.Item(mfPage)
+		For	Each MyMf In MfCollection(mfPage)
 			If MyMf.Selected And MyMf.NoParent Then
 				MyMf.TopAlign(ty)
 				bEditFlag = True
@@ -170,7 +170,7 @@ Partial Friend Class frmMain
 			Case AlignModeConstants.ALIGNMODE_SELECT 
 				ty = 1.0E+33
 				ty1 = - 1.0E+33
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					If MyMf.Selected And MyMf.NoParent Then
 						If MyMf.MinY2 < ty Then ty = MyMf.MinY2
 						If MyMf.MaxY2 > ty1 Then ty1 = MyMf.MaxY2
@@ -216,7 +216,7 @@ Partial Friend Class frmMain
 		
 		ClearOperation()
 		
-		For	Each MyMf In MfCollection.Item(mfPage)
+		For	Each MyMf In MfCollection(mfPage)
 			If MyMf.Selected And MyMf.NoParent Then
 				MyMf.MiddleAlign(ty)
 				bEditFlag = True
@@ -245,7 +245,7 @@ Partial Friend Class frmMain
 		Select Case nAlignMode
 			Case AlignModeConstants.ALIGNMODE_SELECT 
 				ty = - 1.0E+33
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					If MyMf.Selected And MyMf.NoParent Then
 						If MyMf.MaxY2 > ty Then ty = MyMf.MaxY2
 					End If
@@ -285,7 +285,7 @@ Partial Friend Class frmMain
 		
 		ClearOperation()
 		
-		For	Each MyMf In MfCollection.Item(mfPage)
+		For	Each MyMf In MfCollection(mfPage)
 			If MyMf.Selected And MyMf.NoParent Then
 				MyMf.BottomAlign(ty)
 				bEditFlag = True
@@ -310,7 +310,7 @@ Partial Friend Class frmMain
 		Select Case nAlignMode
 			Case AlignModeConstants.ALIGNMODE_SELECT 
 				wx0 = 0
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					If MyMf.Selected And MyMf.NoParent Then
 						wx = MyMf.MaxX2 - MyMf.MinX2
 						If wx > wx0 Then wx0 = wx
@@ -323,7 +323,7 @@ Partial Friend Class frmMain
 					' them paired around the loop.
 					StartDeform((False))
 					ClearOperation()
-					For	Each MyMf In MfCollection.Item(mfPage)
+					For	Each MyMf In MfCollection(mfPage)
 						If MyMf.Selected And MyMf.NoParent Then
 							MyMf.AlignWidth(wx0)
 							bEditFlag = True
@@ -343,7 +343,7 @@ Partial Friend Class frmMain
 				If wx0 > 0 Then
 					StartDeform((False))
 					ClearOperation()
-					For	Each MyMf In MfCollection.Item(mfPage)
+					For	Each MyMf In MfCollection(mfPage)
 						If MyMf.Selected And MyMf.NoParent Then
 							MyMf.AlignWidth(wx0)
 							bEditFlag = True
@@ -377,7 +377,7 @@ Partial Friend Class frmMain
 				StartDeform((False))
 				ClearOperation()
 				
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					With MyMf
 						If .Selected And .NoParent Then
 							' The guide decides which edge is kept. When the right edge is at
@@ -419,7 +419,7 @@ Partial Friend Class frmMain
 		Select Case nAlignMode
 			Case AlignModeConstants.ALIGNMODE_SELECT 
 				wy = 0
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					If MyMf.Selected And MyMf.NoParent Then
 						wx = MyMf.MaxY2 - MyMf.MinY2
 						If wx > wy Then wy = wx
@@ -428,7 +428,7 @@ Partial Friend Class frmMain
 				If wy > 0 Then
 					StartDeform((False))
 					ClearOperation()
-					For	Each MyMf In MfCollection.Item(mfPage)
+					For	Each MyMf In MfCollection(mfPage)
 						If MyMf.Selected And MyMf.NoParent Then
 							MyMf.AlignHeight(wy)
 							bEditFlag = True
@@ -447,7 +447,7 @@ Partial Friend Class frmMain
 				If wy > 0 Then
 					StartDeform((False))
 					ClearOperation()
-					For	Each MyMf In MfCollection.Item(mfPage)
+					For	Each MyMf In MfCollection(mfPage)
 						If MyMf.Selected And MyMf.NoParent Then
 							MyMf.AlignHeight(wy)
 							bEditFlag = True
@@ -478,7 +478,7 @@ Partial Friend Class frmMain
 				StartDeform((False))
 				ClearOperation()
 				
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					With MyMf
 						If .Selected And .NoParent Then
 							' Same rule vertically: a tie or a nearer MaxY2 keeps MinY2 and calls
@@ -516,7 +516,7 @@ Partial Friend Class frmMain
 			Case AlignModeConstants.ALIGNMODE_SELECT 
 				wx0 = 0
 				wy0 = 0
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					If MyMf.Selected And MyMf.NoParent Then
 						wx = MyMf.MaxX2 - MyMf.MinX2
 						If wx > wx0 Then wx0 = wx
@@ -530,7 +530,7 @@ Partial Friend Class frmMain
 				If (wx0 > 0) And (wy0 > 0) Then
 					StartDeform((False))
 					ClearOperation()
-					For	Each MyMf In MfCollection.Item(mfPage)
+					For	Each MyMf In MfCollection(mfPage)
 						If MyMf.Selected And MyMf.NoParent Then
 							MyMf.AlignSize(wx0, wy0)
 							bEditFlag = True
@@ -552,7 +552,7 @@ Partial Friend Class frmMain
 				If (wx0 > 0) And (wy0 > 0) Then
 					StartDeform((False))
 					ClearOperation()
-					For	Each MyMf In MfCollection.Item(mfPage)
+					For	Each MyMf In MfCollection(mfPage)
 						If MyMf.Selected And MyMf.NoParent Then
 							MyMf.AlignSize(wx0, wy0)
 							bEditFlag = True
@@ -578,7 +578,7 @@ Partial Friend Class frmMain
 				StartDeform((False))
 				ClearOperation()
 				
-				For	Each MyMf In MfCollection.Item(mfPage)
+				For	Each MyMf In MfCollection(mfPage)
 					With MyMf
 						If .Selected And .NoParent Then
 							' Each axis is decided on its own, so the four calls cover the four

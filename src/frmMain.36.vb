@@ -29,7 +29,7 @@ Partial Friend Class frmMain
         Dim MfTmp As MfMake
 
         ' Only items that are selected and have NoParent and NoPrev set are counted and collected.
-        For Each MfTmp In MfCollection.Item(MfPage)
+        For Each MfTmp In MfCollection(MfPage)
             If MfTmp.Selected Then
                 If MfTmp.NoParent Then
                     If MfTmp.NoPrev Then

@@ -151,7 +151,7 @@ Partial Friend Class frmMain
             Call GMsgBox("メタファイルの貼り付けを中止しました。<br>後処理を実行します。", MsgBoxStyle.OkOnly, "", Nothing, 0)
 
             Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-            For Each Mf In MfCollection.Item(MfPage)
+            For Each Mf In MfCollection(MfPage)
                 If Mf.Selected Then Call RemoveMfItem(Mf, False)
             Next Mf
             Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -317,7 +317,7 @@ Partial Friend Class frmMain
         pubRenderScaling = Scale_Renamed
         '===== Determine the range of bitmap and prepare the device context
         pubRenderMetafile = False
-        col1 = MfCollection.Item(MfPage).BackColor
+        col1 = MfCollection(MfPage).BackColor
 
         ' Example: a 100 x 50 box with extend 5 and scale 2 gives (110*2) x (60*2) = 220 x 120
         ' pixels.
@@ -426,7 +426,7 @@ Partial Friend Class frmMain
         mg = Nothing
         ' mg ends as the last selected non-marker object in page order. The new rectangle goes
         ' after it, before the selected objects are removed.
-        For Each Mf In MfCollection.Item(MfPage)
+        For Each Mf In MfCollection(MfPage)
             If Mf.SelectedRelatives() Then
                 If Not Mf.IsLineMarker Then mg = Mf
             End If
@@ -438,7 +438,7 @@ Partial Friend Class frmMain
             Call AddMfItemAfter(Gf, mg)
         End If
 
-        For Each Mf In MfCollection.Item(MfPage)
+        For Each Mf In MfCollection(MfPage)
             If Mf.SelectedRelatives() Then
                 Call RemoveMfItem(Mf, False)
             End If
@@ -449,7 +449,7 @@ Partial Friend Class frmMain
         If x_mode Then
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If GMsgBox("このページの背景色をビットマップの透明色として設定しますか。", MsgBoxStyle.YesNo, "", Nothing, 0) = MsgBoxResult.Yes Then
-                MfActive.TrpColor = MfCollection.Item(MfPage).BackColor
+                MfActive.TrpColor = MfCollection(MfPage).BackColor
                 MfActive.UseTrpColor = True
             End If
         End If

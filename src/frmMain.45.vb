@@ -429,14 +429,14 @@ QuitError:
         Cursor = System.Windows.Forms.Cursors.WaitCursor
 
         'Delete all empty groups
-        For Each OneObj In MfCollection.Item(MfPage)
+        For Each OneObj In MfCollection(MfPage)
             If OneObj.FigType = FigTypeConstants.FIG_GROUP Then
                 If OneObj.ChildrenCount() = 0 Then RemoveMfItem(OneObj, False)
             End If
         Next
 
         MfObj = New MfPageObj
-        For Each OneObj In MfCollection.Item(MfPage)
+        For Each OneObj In MfCollection(MfPage)
             bGo = False
             With OneObj
                 ' An object counts only if its bounds lie wholly beyond one edge; one touching an
@@ -506,7 +506,7 @@ QuitError:
         Cursor = System.Windows.Forms.Cursors.WaitCursor
 
         SetUndo(Nothing)
-        nOld = MfCollection.Item(MfPage).Count()
+        nOld = MfCollection(MfPage).Count()
         MfKids = New MfPageObj
         For Each OneObj In MfObj
             'remove OneObj from group
@@ -550,7 +550,7 @@ QuitError:
                 Next
         End Select
 
-        nNew = MfCollection.Item(MfPage).Count()
+        nNew = MfCollection(MfPage).Count()
         Redraw(False)
         bEditFlag = True
         Cursor = System.Windows.Forms.Cursors.Default
@@ -574,7 +574,7 @@ QuitError:
         ClearOperation()
 
         'delete same
-        With MfCollection.Item(MfPage)
+        With MfCollection(MfPage)
             ' Walks top-level objects from last to first. The first object of each set of equal
             ' ones is kept and the others are queued, so the object latest in collection order
             ' survives.

@@ -260,14 +260,14 @@ ERROR_HANDLER:
                 mr = frmMsgBox.Checked()
             End If
         End If
-        MfCollection.Item(MfPage).Printable = bPrint
+        MfCollection(MfPage).Printable = bPrint
     End Sub
 
     Private Sub MenuThisPagePrintable_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuThisPagePrintable.Click
         pubDialogTitle = "印刷設定"
         On Error Resume Next
         '
-        PrintCheck(MfCollection.Item(MfPage).Printable = False)
+        PrintCheck(MfCollection(MfPage).Printable = False)
         EndMenu()
     End Sub
 
@@ -382,7 +382,7 @@ ERROR_HANDLER:
         Dim sizex As Boolean
         Dim sizey As Boolean
         '
-        For Each mc In MfCollection.Item(MfPage)
+        For Each mc In MfCollection(MfPage)
             If mc.NoParent And mc.Selected And mc.Operated = False Then
                 nSelection += 1
                 With mc
@@ -430,7 +430,7 @@ ERROR_HANDLER:
         MenuAlignHorzEqual.Enabled = nSelection > 2
         MenuAlignVertEqual.Enabled = nSelection > 2
         '
-        MenuAdjustCoord.Enabled = MfCollection.Item(MfPage).Count > 0
+        MenuAdjustCoord.Enabled = MfCollection(MfPage).Count > 0
         If bFlag Then
             Select Case MfActive.FigType
                 Case FigTypeConstants.FIG_LINE, FigTypeConstants.FIG_CIRCLE

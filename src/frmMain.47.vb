@@ -50,7 +50,7 @@ Partial Friend Class frmMain
 					' Only other top-level "draw" groups whose box, axis limits, log flags,
 					' alignment, axis exchange and line style all equal the active plot's are
 					' treated as duplicates of it.
-					For	Each ms In MfCollection.Item(MfPage)
+					For	Each ms In MfCollection(MfPage)
 						If (Not ms Is MfActive) Then
 							If (ms.NoParent) Then
 								If (ms.FigType = FigTypeConstants.FIG_GROUP) Then
@@ -372,9 +372,9 @@ Partial Friend Class frmMain
 		
 		' Counting stops at two, since the menus only test for none, one, or more than one
 		' selected top-level object.
-		b = MfCollection.Item(MfPage).Count > 0
+		b = MfCollection(MfPage).Count > 0
 		If (b) Then
-			For	Each ms In MfCollection.Item(MfPage)
+			For	Each ms In MfCollection(MfPage)
 				If (ms.NoParent) Then
 					If (ms.Selected) Then
 						n = n + 1
@@ -428,7 +428,7 @@ Partial Friend Class frmMain
 		Dim clip As Boolean
 		Dim b As Boolean
 		
-		For	Each ms In MfCollection.Item(MfPage)
+		For	Each ms In MfCollection(MfPage)
 			If (ms.NoParent And ms.Selected) Then
 				n = n + 1
 				If (n > 1) Then Exit For
@@ -510,7 +510,7 @@ Partial Friend Class frmMain
 			
 			' Each flag is only ever turned on, so one qualifying selected object is enough to
 			' enable it.
-			For	Each ms In MfCollection.Item(MfPage)
+			For	Each ms In MfCollection(MfPage)
 				If ms.Selected Then
 					If (ms.NoParent) Then
 						With ms
@@ -540,7 +540,7 @@ Partial Friend Class frmMain
 			Next 
 		End If
 		
-		b = MfCollection.Item(MfPage).Count > 0
+		b = MfCollection(MfPage).Count > 0
 		
 		MenuSetStyles.Enabled = b
 		MenuConvertColors.Enabled = b
@@ -575,7 +575,7 @@ Partial Friend Class frmMain
 		bActive = (Not MfActive Is Nothing)
 		
 		'キャンバス中心
-		For Each ms In MfCollection.Item(MfPage)
+		For Each ms In MfCollection(MfPage)
 			' Only selected top-level objects with NoNext set are tested. Centering is offered if
 			' any of them is off the canvas center on that axis.
 			If ms.Selected And ms.NoParent And ms.NoNext Then
@@ -650,7 +650,7 @@ Partial Friend Class frmMain
 		PopupMenuGuide_Active.Enabled = bActive
 		PopupMenuGuide_Intersect.Enabled = bActive
 		
-		bActive = MfCollection.Item(MfPage).Count > 0
+		bActive = MfCollection(MfPage).Count > 0
 		PopupMenuGuide_Axis.Enabled = bActive
 	End Sub
 	

@@ -209,7 +209,7 @@ Partial Friend Class frmMain
 
         ' i1 ends as the count of the first non-empty page, or 0 if every page is empty.
         For i2 = 0 To MfPageMax
-            i1 = MfCollection.Item(i2).Count
+            i1 = MfCollection(i2).Count
             If 0 < i1 Then Exit For
         Next
         If i1 <= 0 Then Exit Sub '全ページが空である。オブジェクトが存在しない
@@ -239,14 +239,14 @@ Partial Friend Class frmMain
         For i2 = 0 To ec
             StatusBarHelp(String.Format("処理中... {0}ページ", i2 + 1))
             'CalcPoints を呼ぶ前にすべてのオブジェクトのデータをスケーリングしないと正しい座標にならない
-            For Each p In MfCollection.Item(i2)
+            For Each p In MfCollection(i2)
                 With p
                     .ScaleAndOffsetData(r, sp, ofs)
                     .FontSize = r * .FontSize
                     If Not .PicSizeMode = 0 Then .PicSizePercent = .PicSizePercent * r
                 End With
             Next
-            For Each p In MfCollection.Item(i2)
+            For Each p In MfCollection(i2)
                 Call p.CalcPoints(False)
             Next
         Next
@@ -412,7 +412,7 @@ Partial Friend Class frmMain
             w = 50 + 50 * nShowThumbnail
             h = CInt2(CDbl(w * CanvasHeight) / CDbl(CanvasWidth))
             If Not bmpThumbnail(nIndex) Is Nothing Then bmpThumbnail(nIndex).Dispose()
-            bmpThumbnail(nIndex) = MfCollection.Item(nIndex).Thumbnail(w, h, bShowFineThumbnail)
+            bmpThumbnail(nIndex) = MfCollection(nIndex).Thumbnail(w, h, bShowFineThumbnail)
             Return 0
         Catch ex As Exception
             Return 1
@@ -504,7 +504,7 @@ Partial Friend Class frmMain
 
         'First, if data changed since save, give option to save it
         For i = 0 To MfPageMax
-            If 0 < MfCollection.Item(i).Count Then
+            If 0 < MfCollection(i).Count Then
                 bData = True
                 Exit For
             End If
@@ -599,7 +599,7 @@ Partial Friend Class frmMain
         Dim LastY As Single = MfActive.TermY
 
         '直線の始点と重なる直線はその終点に結合
-        With MfCollection.Item(MfPage)
+        With MfCollection(MfPage)
             For i = .Count To 1 Step -1
                 p = .Item(CInt(i))
                 With p

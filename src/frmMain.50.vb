@@ -187,7 +187,7 @@ Partial Friend Class frmMain
                         ' after the loop can tell whether anything was joined.
                         nCount = .DataCount
                         For i = 0 To nCount - 1
-                            mfLine2.AddData(.Data(i), .DataY(i))
+                            mfLine2.AddData(.DataX(i), .DataY(i))
                         Next i
                         .Operated = True
 
@@ -214,7 +214,7 @@ Partial Friend Class frmMain
                                             If bOneLine Then
                                                 nPos = mfLine2.DataCount - 2
                                                 For j = 0 To .DataCount - 1
-                                                    If Abs(Angle(mfLine2.TermX - .Data(j), mfLine2.TermY - .DataY(j), mfLine2(nPos) - .Data(j), mfLine2.DataY(nPos) - .DataY(j))) > 0.001 Then
+                                                    If Abs(Angle(mfLine2.TermX - .DataX(j), mfLine2.TermY - .DataY(j), mfLine2(nPos) - .DataX(j), mfLine2.DataY(nPos) - .DataY(j))) > 0.001 Then
                                                         ' Setting r to the limit rules the candidate out,
                                                         ' because r < nMin can then never hold. With
                                                         ' bOneLine every vertex of the candidate must keep
@@ -238,7 +238,7 @@ Partial Friend Class frmMain
                                                     ' Checked against the chain's first two points (0
                                                     ' and 1), because the candidate would be joined at
                                                     ' the start.
-                                                    If Abs(Angle(mfLine2.StartX - .Data(j), mfLine2.StartY - .DataY(j), mfLine2(1) - .Data(j), mfLine2.DataY(1) - .DataY(j))) > 0.001 Then
+                                                    If Abs(Angle(mfLine2.StartX - .DataX(j), mfLine2.StartY - .DataY(j), mfLine2(1) - .DataX(j), mfLine2.DataY(1) - .DataY(j))) > 0.001 Then
                                                         r = nLimit
                                                         Exit For
                                                     End If
@@ -256,7 +256,7 @@ Partial Friend Class frmMain
                                                 If bOneLine Then
                                                     nPos = mfLine2.DataCount - 2
                                                     For j = 0 To .DataCount - 1
-                                                        If Abs(Angle(mfLine2.TermX - .Data(j), mfLine2.TermY - .DataY(j), mfLine2(nPos) - .Data(j), mfLine2.DataY(nPos) - .DataY(j))) > 0.001 Then
+                                                        If Abs(Angle(mfLine2.TermX - .DataX(j), mfLine2.TermY - .DataY(j), mfLine2(nPos) - .DataX(j), mfLine2.DataY(nPos) - .DataY(j))) > 0.001 Then
                                                             r = nLimit
                                                             Exit For
                                                         End If
@@ -272,7 +272,7 @@ Partial Friend Class frmMain
                                                 r = (.StartX - mfLine2.StartX) ^ 2 + (.StartY - mfLine2.StartY) ^ 2
                                                 If bOneLine Then
                                                     For j = 0 To .DataCount - 1
-                                                        If Abs(Angle(mfLine2.StartX - .Data(j), mfLine2.StartY - .DataY(j), mfLine2(1) - .Data(j), mfLine2.DataY(1) - .DataY(j))) > 0.001 Then
+                                                        If Abs(Angle(mfLine2.StartX - .DataX(j), mfLine2.StartY - .DataY(j), mfLine2(1) - .DataX(j), mfLine2.DataY(1) - .DataY(j))) > 0.001 Then
                                                             r = nLimit
                                                             Exit For
                                                         End If
@@ -297,11 +297,11 @@ Partial Friend Class frmMain
                                         ' both points, so the gap becomes a short segment.
                                         If nType = 0 Then
                                             For i = 1 To .DataCount - 1
-                                                mfLine2.AddData(.Data(i), .DataY(i))
+                                                mfLine2.AddData(.DataX(i), .DataY(i))
                                             Next i
                                         Else
                                             For i = 0 To .DataCount - 1
-                                                mfLine2.AddData(.Data(i), .DataY(i))
+                                                mfLine2.AddData(.DataX(i), .DataY(i))
                                             Next i
                                         End If
                                         .Operated = True
@@ -318,11 +318,11 @@ Partial Friend Class frmMain
                                             ' Inserting at 0 while walking backwards keeps the
                                             ' candidate's own order in front of the chain.
                                             For i = .DataCount - 2 To 0 Step -1
-                                                mfLine2.InsertData(0, .Data(i), .DataY(i))
+                                                mfLine2.InsertData(0, .DataX(i), .DataY(i))
                                             Next i
                                         Else
                                             For i = .DataCount - 1 To 0 Step -1
-                                                mfLine2.InsertData(0, .Data(i), .DataY(i))
+                                                mfLine2.InsertData(0, .DataX(i), .DataY(i))
                                             Next i
                                         End If
                                         .Operated = True
@@ -332,11 +332,11 @@ Partial Friend Class frmMain
                                     With mfComp
                                         If nType = 0 Then
                                             For i = .DataCount - 2 To 0 Step -1
-                                                mfLine2.AddData(.Data(i), .DataY(i))
+                                                mfLine2.AddData(.DataX(i), .DataY(i))
                                             Next i
                                         Else
                                             For i = .DataCount - 1 To 0 Step -1
-                                                mfLine2.AddData(.Data(i), .DataY(i))
+                                                mfLine2.AddData(.DataX(i), .DataY(i))
                                             Next i
                                         End If
                                         .Operated = True
@@ -352,11 +352,11 @@ Partial Friend Class frmMain
                                             mfLine2.StartX = .StartX
                                             mfLine2.StartY = .StartY
                                             For i = 1 To .DataCount - 1
-                                                mfLine2.InsertData(0, .Data(i), .DataY(i))
+                                                mfLine2.InsertData(0, .DataX(i), .DataY(i))
                                             Next i
                                         Else
                                             For i = 0 To .DataCount - 1
-                                                mfLine2.InsertData(0, .Data(i), .DataY(i))
+                                                mfLine2.InsertData(0, .DataX(i), .DataY(i))
                                             Next i
                                         End If
                                         .Operated = True

@@ -16,7 +16,7 @@ Partial Friend Class frmMain
 		Dim MfL As MfPageObj
 		MfL = New MfPageObj
 		
-		For Each MfM In MfCollection.Item(MfPage)
+		For Each MfM In MfCollection(MfPage)
 			With MfM
 				If .Selected And .NoParent Then
 					If .FigType = FigTypeConstants.FIG_LINE Then
@@ -166,7 +166,7 @@ Partial Friend Class frmMain
 		Dim bIsActive As Boolean
 		Dim c As Integer
 		
-		For Each MfM In MfCollection.Item(MfPage)
+		For Each MfM In MfCollection(MfPage)
 			With MfM
 				If .Selected AndAlso .NoParent Then
 					i = i + 1
@@ -184,7 +184,7 @@ Partial Friend Class frmMain
 				' top-level line groups with the same line count, whose lines do not already share
 				' X within 0.1 and have equal point counts.
 				If c > 3 Then
-					For Each MfM In MfCollection.Item(MfPage)
+					For Each MfM In MfCollection(MfPage)
 						If MfM.NoParent Then
 							If MfM.IsGroupLine Then
 								If MfM.ChildrenCount = c Then
@@ -249,7 +249,7 @@ Partial Friend Class frmMain
 		Dim m As Integer
 		Dim XGr As MfMake
 		
-		For Each MfM In MfCollection.Item(MfPage)
+		For Each MfM In MfCollection(MfPage)
 			With MfM
 				If .Selected And .NoParent Then
 					If Not .IsLineOrLineGroup Then
@@ -269,7 +269,7 @@ Partial Friend Class frmMain
 		
 		' Non-line and child objects are deselected here, so the new result and the later removal
 		' touch only MfL.
-		For Each MfM In MfCollection.Item(MfPage)
+		For Each MfM In MfCollection(MfPage)
 			With MfM
 				If .Selected Then
 					If .NoParent And .IsLineOrLineGroup Then

@@ -44,7 +44,7 @@ Partial Friend Class frmMain
 			For Index = 0 To DataNum - 1
 				' Item(Index) is paired with DataY(Index) as the X coordinate. The loop stops at
 				' the first match, so Index keeps the matching vertex.
-				If .Item(Index) = pubGuideX And .DataY(Index) = pubGuideY Then
+				If .DataX(Index) = pubGuideX And .DataY(Index) = pubGuideY Then
 					NoOfVertex = 1
 					Exit For
 				End If
@@ -68,17 +68,17 @@ Partial Friend Class frmMain
 				Case 1
 					'直線オブジェクトの両端
 					If Index = 0 And .MfPrev Is Nothing And .Closed = False Then
-						X1 = .Item(0)
+						X1 = .DataX(0)
 						Y1 = .DataY(0)
-						X2 = .Item(1)
+						X2 = .DataX(1)
 						Y2 = .DataY(1)
 						bVertex = True
 					End If
 					
 					If Index = (DataNum - 1) And .MfNext Is Nothing And .Closed = False Then
-						X1 = .Item(DataNum - 1)
+						X1 = .DataX(DataNum - 1)
 						Y1 = .DataY(DataNum - 1)
-						X2 = .Item(DataNum - 2)
+						X2 = .DataX(DataNum - 2)
 						Y2 = .DataY(DataNum - 2)
 						bVertex = True
 					End If
@@ -105,35 +105,35 @@ Partial Friend Class frmMain
 						'交点の両側の他の頂点を求める
 						If Index = 0 Then
 							If .MfPrev Is Nothing Then
-								X1 = .Item(DataNum - 2) - .Item(0)
+								X1 = .DataX(DataNum - 2) - .DataX(0)
 								Y1 = .DataY(DataNum - 2) - .DataY(0)
-								X2 = .Item(1) - .Item(0)
+								X2 = .DataX(1) - .DataX(0)
 								Y2 = .DataY(1) - .DataY(0)
 							Else
 								mf1 = .MfPrev
-								X1 = mf1.Item(mf1.DataCount - 2) - .Item(0)
+								X1 = mf1.DataX(mf1.DataCount - 2) - .DataX(0)
 								Y1 = mf1.DataY(mf1.DataCount - 2) - .DataY(0)
-								X2 = .Item(1) - .Item(0)
+								X2 = .DataX(1) - .DataX(0)
 								Y2 = .DataY(1) - .DataY(0)
 							End If
 						ElseIf Index = (DataNum - 1) Then 
 							If .MfNext Is Nothing Then
-								X1 = .Item(DataNum - 2) - .Item(DataNum - 1)
+								X1 = .DataX(DataNum - 2) - .DataX(DataNum - 1)
 								Y1 = .DataY(DataNum - 2) - .DataY(DataNum - 1)
-								X2 = .Item(1) - .Item(DataNum - 1)
+								X2 = .DataX(1) - .DataX(DataNum - 1)
 								Y2 = .DataY(1) - .DataY(DataNum - 1)
 							Else
 								mf1 = .MfNext
-								X1 = .Item(DataNum - 2) - .Item(DataNum - 1)
+								X1 = .DataX(DataNum - 2) - .DataX(DataNum - 1)
 								Y1 = .DataY(DataNum - 2) - .DataY(DataNum - 1)
-								X2 = mf1.Item(1) - .Item(DataNum - 1)
+								X2 = mf1.DataX(1) - .DataX(DataNum - 1)
 								Y2 = mf1.DataY(1) - .DataY(DataNum - 1)
 							End If
 						Else
 							'通常交点
-							X1 = .Item(Index - 1) - .Item(Index)
+							X1 = .DataX(Index - 1) - .DataX(Index)
 							Y1 = .DataY(Index - 1) - .DataY(Index)
-							X2 = .Item(Index + 1) - .Item(Index)
+							X2 = .DataX(Index + 1) - .DataX(Index)
 							Y2 = .DataY(Index + 1) - .DataY(Index)
 						End If
 						
@@ -143,9 +143,9 @@ Partial Friend Class frmMain
 						' This is A = 0 below, meaning the bisector is vertical and has no finite
 						' slope.
 						If Len1 * Y2 = Len2 * Y1 Then
-							Pt(0) = .Item(Index)
+							Pt(0) = .DataX(Index)
 							Ps(0) = 0
-							Pt(1) = .Item(Index)
+							Pt(1) = .DataX(Index)
 							Ps(1) = CanvasHeight
 						Else
 							' (B, -A) is the difference of the two unit vectors, scaled by
@@ -160,7 +160,7 @@ Partial Friend Class frmMain
 							Y0 = B * X0 / A
 							
 							Slope = Y0 / X0
-							XCept = .DataY(Index) - Slope * .Item(Index)
+							XCept = .DataY(Index) - Slope * .DataX(Index)
 							If Slope = 0 Then
 								Pt(0) = 0
 								Ps(0) = .DataY(Index)
@@ -175,9 +175,9 @@ Partial Friend Class frmMain
 					' Both vectors start at the midpoint and point in opposite directions, so the
 					' same formula yields the perpendicular of the segment. A = 0 only when the
 					' segment is horizontal.
-					X1 = .Item(Index) - .DataMidX(Index)
+					X1 = .DataX(Index) - .DataMidX(Index)
 					Y1 = .DataY(Index) - .DataMidY(Index)
-					X2 = .Item(Index + 1) - .DataMidX(Index)
+					X2 = .DataX(Index + 1) - .DataMidX(Index)
 					Y2 = .DataY(Index + 1) - .DataMidY(Index)
 					
 					Len1 = Math.Sqrt(X1 * X1 + Y1 * Y1)
@@ -832,7 +832,7 @@ ErrExit:
 			.AddData(CSng(x0 + ex * ra - ey * sr), CSng(y0 + ex * sr + ey * ra))
 			
 			' Repeating the first point closes the fourth segment.
-			.AddData(.Item(0), .DataY(0))
+			.AddData(.DataX(0), .DataY(0))
 			.Closed = True
 			.CalcPoints()
 		End With

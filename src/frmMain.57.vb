@@ -30,7 +30,7 @@ Partial Friend Class frmMain
         Dim lMf2Count As Long           '選択中の基本図形の個数
         Dim m2 As MfMake
         '基本図形の個数を数える
-        For Each mTemp In MfCollection.Item(MfPage)
+        For Each mTemp In MfCollection(MfPage)
             ' Counts only top-level selected fundamental shapes; children of groups are ignored.
             If mTemp.NoParent And mTemp.Selected Then
                 If mTemp.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -60,7 +60,7 @@ Partial Friend Class frmMain
             '****************** 選択オブジェクトが複数の場合 *****************************
         Else
             mmExtract = Nothing
-            For Each mTemp In MfCollection.Item(MfPage)
+            For Each mTemp In MfCollection(MfPage)
                 If mTemp.NoParent And mTemp.Selected Then
                     If mTemp.FundType = "rectarea" Then '矩形領域指定オブジェクトなら
                         ' Exactly one area object and one bitmap object may be selected. A second
@@ -96,7 +96,7 @@ Partial Friend Class frmMain
             Else
                 ' Deselects everything except the area and the bitmap, so that later
                 ' selection-based steps act only on these two.
-                For Each mTemp In MfCollection.Item(MfPage) '領域指定オブジェクトでもビットマップでない
+                For Each mTemp In MfCollection(MfPage) '領域指定オブジェクトでもビットマップでない
                     ' オブジェクトだけが選択されている可能性がある
                     If mTemp.Selected Then
                         If mTemp Is m2 Or mTemp Is mmExtract Then
@@ -401,8 +401,8 @@ Partial Friend Class frmMain
                 For i = 0 To .DataCount - 2
                     ' Data holds X. bHeikou stays True only if X never decreases, and bTatenoKa
                     ' only if X never increases, across every line in the group.
-                    If .Data(i + 1) > .Data(i) Then bTatenoKa = False
-                    If .Data(i + 1) < .Data(i) Then bHeikou = False
+                    If .DataX(i + 1) > .DataX(i) Then bTatenoKa = False
+                    If .DataX(i + 1) < .DataX(i) Then bHeikou = False
                 Next i
             End With
         Next
@@ -432,7 +432,7 @@ Partial Friend Class frmMain
                     ' lies between the two corners, inclusive, whichever way the drag ran. For
                     ' example, ux1 = 10, ux2 = 4 and x = 6 give 4 × -2 = -8, so the vertex is
                     ' inside.
-                    If (ux1 - .Data(i)) * (ux2 - .Data(i)) <= 0 Then
+                    If (ux1 - .DataX(i)) * (ux2 - .DataX(i)) <= 0 Then
                         If (uy1 - .DataY(i)) * (uy2 - .DataY(i)) <= 0 Then
                             k += 1
                         End If
@@ -484,37 +484,37 @@ Partial Friend Class frmMain
                             ' bDelete stays True for a vertex outside the region. In cases 0 to 2
                             ' those vertices are re-added; case 3 re-adds the others.
                             bDelete = True
-                            If (ux1 - mTemp.Data(j)) * (ux2 - mTemp.Data(j)) <= 0 Then
+                            If (ux1 - mTemp.DataX(j)) * (ux2 - mTemp.DataX(j)) <= 0 Then
                                 If (uy1 - mTemp.DataY(j)) * (uy2 - mTemp.DataY(j)) <= 0 Then
                                     bDelete = False
                                 End If
                             End If
-                            If bDelete Then .AddData(mTemp.Data(j), mTemp.DataY(j))
+                            If bDelete Then .AddData(mTemp.DataX(j), mTemp.DataY(j))
                         Next j
                     Case 1
                         k = -1
                         For j = 0 To mTemp.DataCount - 1
                             bDelete = True
-                            If (ux1 - mTemp.Data(j)) * (ux2 - mTemp.Data(j)) <= 0 Then
+                            If (ux1 - mTemp.DataX(j)) * (ux2 - mTemp.DataX(j)) <= 0 Then
                                 If (uy1 - mTemp.DataY(j)) * (uy2 - mTemp.DataY(j)) <= 0 Then
                                     bDelete = False
                                 End If
                             End If
                             If bDelete Then
                                 If k >= 0 Then
-                                    uIpX1 = mTemp.Data(j)
+                                    uIpX1 = mTemp.DataX(j)
                                     uIpY1 = mTemp.DataY(j)
                                     For i = k + 1 To j - 1
                                         ' Y is interpolated by X along the chord between the kept
                                         ' neighbours. For example, kept (0,0) and (10,20) with a
                                         ' removed vertex at x = 4 give y = 8. This is why the
                                         ' option is offered only for lines whose X is monotone.
-                                        .AddData(mTemp.Data(i), _
-                                                uIpY2 + (uIpY1 - uIpY2) * (mTemp.Data(i) - uIpX2) / (uIpX1 - uIpX2))
+                                        .AddData(mTemp.DataX(i), _
+                                                uIpY2 + (uIpY1 - uIpY2) * (mTemp.DataX(i) - uIpX2) / (uIpX1 - uIpX2))
                                     Next i
                                 End If
                                 k = j
-                                uIpX2 = mTemp.Data(j)
+                                uIpX2 = mTemp.DataX(j)
                                 uIpY2 = mTemp.DataY(j)
                                 .AddData(uIpX2, uIpY2)
                             End If
@@ -523,14 +523,14 @@ Partial Friend Class frmMain
                         k = -1
                         For j = 0 To mTemp.DataCount - 1
                             bDelete = True
-                            If (ux1 - mTemp.Data(j)) * (ux2 - mTemp.Data(j)) <= 0 Then
+                            If (ux1 - mTemp.DataX(j)) * (ux2 - mTemp.DataX(j)) <= 0 Then
                                 If (uy1 - mTemp.DataY(j)) * (uy2 - mTemp.DataY(j)) <= 0 Then
                                     bDelete = False
                                 End If
                             End If
                             If bDelete Then
                                 If k >= 0 Then
-                                    uIpX1 = mTemp.Data(j)
+                                    uIpX1 = mTemp.DataX(j)
                                     uIpY1 = mTemp.DataY(j)
                                     For i = k + 1 To j - 1
                                         ' The removed vertices are spaced evenly by index,
@@ -542,7 +542,7 @@ Partial Friend Class frmMain
                                     Next i
                                 End If
                                 k = j
-                                uIpX2 = mTemp.Data(j)
+                                uIpX2 = mTemp.DataX(j)
                                 uIpY2 = mTemp.DataY(j)
                                 .AddData(uIpX2, uIpY2)
                             End If
@@ -550,12 +550,12 @@ Partial Friend Class frmMain
                     Case 3
                         For j = 0 To mTemp.DataCount - 1
                             bDelete = True
-                            If (ux1 - mTemp.Data(j)) * (ux2 - mTemp.Data(j)) <= 0 Then
+                            If (ux1 - mTemp.DataX(j)) * (ux2 - mTemp.DataX(j)) <= 0 Then
                                 If (uy1 - mTemp.DataY(j)) * (uy2 - mTemp.DataY(j)) <= 0 Then
                                     bDelete = False
                                 End If
                             End If
-                            If Not bDelete Then .AddData(mTemp.Data(j), mTemp.DataY(j))
+                            If Not bDelete Then .AddData(mTemp.DataX(j), mTemp.DataY(j))
                         Next j
                 End Select
                 .CalcPoints()
@@ -582,7 +582,7 @@ Partial Friend Class frmMain
                 ' The first four points of the range object are the quadrilateral's corners, in
                 ' the order passed to RectTransform2.
                 For i = 0 To 3
-                    uX(i) = .Data(i)
+                    uX(i) = .DataX(i)
                     uY(i) = .DataY(i)
                 Next
             End With
@@ -724,7 +724,7 @@ Partial Friend Class frmMain
         Dim bFound As Boolean
         mmExtract = Nothing
         With mArea
-            For Each mmTemp In MfCollection.Item(MfPage)
+            For Each mmTemp In MfCollection(MfPage)
                 ' Candidates are top-level, unselected fundamental shapes with a picture whose
                 ' bounds fully contain the area.
                 If mmTemp.NoParent And Not mmTemp.Selected Then
@@ -758,7 +758,7 @@ Partial Friend Class frmMain
         StartMenuF2(sender)
         '領域指定オブジェクトが選ばれているかどうかを調べる
         Dim bRectSelected As Boolean
-        For Each mTemp In MfCollection.Item(MfPage)
+        For Each mTemp In MfCollection(MfPage)
             If mTemp.Selected And mTemp.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                 If mTemp.FundType = "rectarea" Then
                     bRectSelected = True

@@ -164,7 +164,7 @@ label:
         Dim mfTable As MfMake
         ' Only tables on the current page are re-edited, without a dialog, so they take on the new
         ' setting. Tables on other pages are left as they are.
-        For Each mfTable In MfCollection.Item(MfPage)
+        For Each mfTable In MfCollection(MfPage)
 
             '表の時
             If mfTable.FundType = "table" Then
@@ -389,13 +389,13 @@ label:
     Private Sub MenuFullScreen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFullScreen.Click
 
         ' Pages that are not printable, and master pages, cannot be shown full screen.
-        If MfCollection.Item(MfPage).Printable = False Then
+        If MfCollection(MfPage).Printable = False Then
             Call GMsgBox("このページは印刷設定が「印刷しない」になっているので全画面表示できません。" & _
                         "<BR>[ページ]メニューの印刷設定を「印刷する」にするか、他のページに移動してから「全画面表示」を実行してください。", MsgBoxStyle.Information)
             Exit Sub
         End If
 
-        If MfCollection.Item(MfPage).Master Then
+        If MfCollection(MfPage).Master Then
             Call GMsgBox("このページはマスター表示になっているので全画面表示できません。<BR>[ページ]メニューのマスター設定を「マスター表示しない」にするか、他のページに移動してから「全画面表示」を実行してください。", MsgBoxStyle.Information)
             Exit Sub
         End If
@@ -573,7 +573,7 @@ label:
         Dim ww As MfMake
         Dim mptemp As MfMake
         Dim Max1 As Integer
-        For Each ww In MfCollection.Item(MfPage)
+        For Each ww In MfCollection(MfPage)
             If ww.ClickCount > Max1 Then
                 Max1 = ww.ClickCount
             End If
@@ -626,7 +626,7 @@ label:
             ' exists on the previous page.
             If ClickAnimation And 512 Then
                 nVal = 0
-                For Each mptemp In MfCollection.Item(MfPage)
+                For Each mptemp In MfCollection(MfPage)
                     If mptemp.NoParent Then
                         If mptemp.ClickAnimation And 512 Then
                             If mptemp Is MfActive = False Then
@@ -654,7 +654,7 @@ label:
                 End If
 
                 nVal = 0
-                For Each mptemp In MfCollection.Item(MfPage)
+                For Each mptemp In MfCollection(MfPage)
                     If mptemp.NoParent Then
                         If mptemp.Selected Then
                             nVal += 1
@@ -676,7 +676,7 @@ label:
                     AnimObjName = animName
                 End If
                 nVal = 0
-                For Each mptemp In MfCollection.Item(MfPage - 1)
+                For Each mptemp In MfCollection(MfPage - 1)
                     If mptemp.ObjectName = MfActive.ObjectName Then
                         nVal = 1
                         Exit For
@@ -691,7 +691,7 @@ label:
         End If
         Call FullSelection()
         If Index = 0 Then
-            For Each mptemp In MfCollection.Item(MfPage)
+            For Each mptemp In MfCollection(MfPage)
                 If mptemp.SelectedRelatives() Then
                     mptemp.ClickCount = 0
                     mptemp.ClickTiming = 0
@@ -701,7 +701,7 @@ label:
                 End If
             Next mptemp
         ElseIf Index > Max1 Then
-            For Each mptemp In MfCollection.Item(MfPage)
+            For Each mptemp In MfCollection(MfPage)
                 If mptemp.SelectedRelatives() Then
                     mptemp.ClickCount = Max1 + 1
                     mptemp.ClickTiming = ClickTiming
@@ -711,7 +711,7 @@ label:
                 End If
             Next mptemp
         Else
-            For Each mptemp In MfCollection.Item(MfPage)
+            For Each mptemp In MfCollection(MfPage)
                 If mptemp.SelectedRelatives() Then
                     mptemp.ClickCount = Index
                     mptemp.ClickTiming = ClickTiming
@@ -745,7 +745,7 @@ label:
         Dim j As Integer
         Dim Max1 As Integer
         Dim Used() As Integer
-        For Each mptemp As MfMake In MfCollection.Item(MfPage)
+        For Each mptemp As MfMake In MfCollection(MfPage)
             If mptemp.ClickCount > Max1 Then
                 Max1 = mptemp.ClickCount
             End If
@@ -754,13 +754,13 @@ label:
             End If
         Next
         ReDim Used(Max1)
-        For Each mptemp As MfMake In MfCollection.Item(MfPage)
+        For Each mptemp As MfMake In MfCollection(MfPage)
             Used(mptemp.ClickCount) = 1
             Used(mptemp.HideCount) = 1
         Next
         For i = 1 To Max1
             If Used(i) = 0 Then
-                For Each mptemp2 As MfMake In MfCollection.Item(MfPage)
+                For Each mptemp2 As MfMake In MfCollection(MfPage)
                     If mptemp2.ClickCount > i - j Then
                         mptemp2.ClickCount -= 1
                     End If

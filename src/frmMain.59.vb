@@ -202,8 +202,8 @@ Partial Friend Class frmMain
 				' Slope and intercept of the axis y = a*x + b. Vertical axes are handled
 				' above, so Data(1) never equals Data(0) here. Example: axis through (0,1) and
 				' (2,5) gives a = 2, b = 1.
-				a = (.DataY(1) - .DataY(0)) / (.Data(1) - .Data(0))
-				b = .DataY(0) - a * .Data(0)
+				a = (.DataY(1) - .DataY(0)) / (.DataX(1) - .DataX(0))
+				b = .DataY(0) - a * .DataX(0)
 				
 				StartDeform(bUndoSymmetry)
 				For Each uCur In MfCollection(MfPage)

@@ -136,7 +136,7 @@ Partial Friend Class frmMain
                 UseWaitCursor = True
                 For i = i1 To i2
                     StatusBarHelp(CStr(i) & " ページのフォントを変換中...")
-                    For Each tItem In MfCollection.Item(i)
+                    For Each tItem In MfCollection(i)
                         If Len(tItem.Caption) > 0 Then
                             With tItem
                                 NameStr = StrConv(.FontName, vbWide)
@@ -209,7 +209,7 @@ Partial Friend Class frmMain
                 UseWaitCursor = True
                 For i = i1 To i2
                     StatusBarHelp(CStr(i) & " ページのフォントを変換中...")
-                    For Each tItem In MfCollection.Item(i)
+                    For Each tItem In MfCollection(i)
                         With tItem
                             If Len(.Caption) > 0 Then
                                 ' Only items with a caption whose font name equals savFont1

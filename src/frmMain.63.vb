@@ -87,7 +87,7 @@ Partial Friend Class frmMain
         AdjustToGrid(X, Y)
 
         ' Clear the page's selection so only the new shape ends up selected.
-        For Each mf As MfMake In MfCollection.Item(MfPage)
+        For Each mf As MfMake In MfCollection(MfPage)
             mf.Selected = False
         Next
         Dim mfwNew As New MfMake
@@ -260,7 +260,7 @@ Partial Friend Class frmMain
                 ' when several of its members are selected.
                 ClearOperation()
 				
-				For Each mfw In MfCollection.Item(MfPage) '同一頁上のオブジェクト
+				For Each mfw In MfCollection(MfPage) '同一頁上のオブジェクト
 					If mfw.Selected And mfw.NoParent Then
 						If mfw.FigType = FigTypeConstants.FIG_LINE Or mfw.FigType = FigTypeConstants.FIG_CURVE Then
 							cx = mfw.MfHead
@@ -297,7 +297,7 @@ Partial Friend Class frmMain
 			Case 1
                 ClearOperation()
 				
-				For Each mfw In MfCollection.Item(MfPage) '同一頁上のオブジェクト
+				For Each mfw In MfCollection(MfPage) '同一頁上のオブジェクト
 					If mfw.Selected And mfw.NoParent Then
 						If mfw.FigType = FigTypeConstants.FIG_LINE Or mfw.FigType = FigTypeConstants.FIG_CURVE Then
 							cx = mfw.MfHead
@@ -385,7 +385,7 @@ Partial Friend Class frmMain
 			Case 0
                 ClearOperation()
 				
-				For Each mfw In MfCollection.Item(MfPage) '同一頁上のオブジェクト
+				For Each mfw In MfCollection(MfPage) '同一頁上のオブジェクト
 					If mfw.Selected And mfw.NoParent Then
 						If mfw.FigType = FigTypeConstants.FIG_LINE Or mfw.FigType = FigTypeConstants.FIG_CURVE Then
 							cx = mfw.MfTail
@@ -416,7 +416,7 @@ Partial Friend Class frmMain
 			Case 1
                 ClearOperation()
 				
-				For Each mfw In MfCollection.Item(MfPage) '同一頁上のオブジェクト
+				For Each mfw In MfCollection(MfPage) '同一頁上のオブジェクト
 					If mfw.Selected And mfw.NoParent Then
 						If mfw.FigType = FigTypeConstants.FIG_LINE Or mfw.FigType = FigTypeConstants.FIG_CURVE Then
 							cx = mfw.MfTail

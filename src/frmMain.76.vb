@@ -35,7 +35,7 @@ Partial Friend Class frmMain
         fMaxY = objActive.MaxY
         ' Only a top-level axis whose position and size match the group's box is used, and the
         ' first match wins.
-        For Each axisObj In MfCollection.Item(MfPage)
+        For Each axisObj In MfCollection(MfPage)
             If axisObj.NoParent Then
                 If axisObj.FundType = "axis" Then
                     If axisObj.PosSizeMatch(fMinX, fMinY, fMaxX, fMaxY) Then
@@ -155,7 +155,7 @@ ErrorHandler:
         Dim keyX, keyY As Single
         Dim target As MfMake
 
-        For Each obj In MfCollection.Item(MfPage)
+        For Each obj In MfCollection(MfPage)
             If (obj.NoParent And obj.Selected) Then
                 If (obj.FigType = FigTypeConstants.FIG_FUNC1) Or (obj.FigType = FigTypeConstants.FIG_FUNC2) Then
                     If obj.CanCopyParam Then
@@ -390,7 +390,7 @@ ErrorHandler:
         Dim target As MfMake
         Dim sDummy As String
 
-        For Each obj In MfCollection.Item(MfPage)
+        For Each obj In MfCollection(MfPage)
             If (obj.NoParent And obj.Selected) Then
                 If (obj.FigType = FigTypeConstants.FIG_FUNC1) Or (obj.FigType = FigTypeConstants.FIG_FUNC2) Then
                     funcList.Add(obj)
@@ -539,7 +539,7 @@ lblInput:
             Call SetUndo()
             ' The new range goes to every selected top-level function object, not just the active
             ' one.
-            For Each obj In MfCollection.Item(MfPage)
+            For Each obj In MfCollection(MfPage)
                 With obj
                     If (.NoParent And .Selected) Then
                         If (.FigType = FigTypeConstants.FIG_FUNC1 Or .FigType = FigTypeConstants.FIG_FUNC2) Then

@@ -39,7 +39,7 @@ Partial Friend Class frmMain
 		If AnySelection2() <> 2 Then
 			Return
 		End If
-		For Each MTarget In MfCollection.Item(MfPage)
+		For Each MTarget In MfCollection(MfPage)
 			' Only top-level selected shapes are examined. Shapes whose FigType or FundType differ
 			' from MfActive are deselected.
 			If MTarget.NoParent And MTarget.Selected Then
@@ -170,7 +170,7 @@ Partial Friend Class frmMain
 		' next repaint erases them.
 		g = picCanvas.CreateGraphics
 		p = New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(pubGuideColor))
-		For Each MTarget In MfCollection.Item(MfPage)
+		For Each MTarget In MfCollection(MfPage)
 			With MTarget
 				' Selected shapes are the ones being dragged, so they are never aligned against
 				' themselves.
@@ -248,7 +248,7 @@ Partial Friend Class frmMain
 
 		g = picCanvas.CreateGraphics()
 		p = New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(pubGuideColor))
-		For Each MTarget In MfCollection.Item(MfPage)
+		For Each MTarget In MfCollection(MfPage)
 			With MTarget
 				If (.NoParent And .Selected = False) Or MTarget Is MfActive Then
 					If .FundType <> "rectarea" Or MTarget Is MfActive Then
@@ -527,7 +527,7 @@ RETOrG116:
 				y = MfActive.DataY(ptIndex)
 				Dim B As MfMake
 				Dim Axis As MfMake
-				For Each B In MfCollection.Item(MfPage)
+				For Each B In MfCollection(MfPage)
 					With B
 						If .NoParent Then
 							If .FigType = FigTypeConstants.FIG_GROUP And .FundType = "axis" Then

@@ -14,7 +14,7 @@ Partial Friend Class frmMain
 
         ' Matching shapes are collected first. That way an empty result shows the help text and
         ' records no undo step.
-        For Each MF In MfCollection.Item(MfPage)
+        For Each MF In MfCollection(MfPage)
             With MF
                 If .Selected = True And .NoParent = True Then
                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -97,7 +97,7 @@ Partial Friend Class frmMain
         StartDeform(bUndoSetXTransform)
         ClearOperation()
 
-        For Each MF In MfCollection.Item(MfPage)
+        For Each MF In MfCollection(MfPage)
             With MF
                 If .Selected = True And .NoParent = True Then
                     ' Corner k of the source rectangle maps to XTransformX(k), XTransformY(k).
@@ -190,7 +190,7 @@ Partial Friend Class frmMain
 
         ' This first pass only checks whether there is anything to clear. No undo step is recorded
         ' when none of the selected items has a shadow.
-        For Each MF In MfCollection.Item(MfPage)
+        For Each MF In MfCollection(MfPage)
             With MF
                 If .SelectedAnyPart = True And .NoParent = True Then
                     If .DropShadowMode <> 0 Then
@@ -203,7 +203,7 @@ Partial Friend Class frmMain
 
         If Applied = True Then
             SetUndo(Nothing)
-            For Each MF In MfCollection.Item(MfPage)
+            For Each MF In MfCollection(MfPage)
                 With MF
                     If .SelectedAnyPart = True And .NoParent = True Then
                         ' Items with a group frame keep their mode. Only DoGroupFrameClear resets
@@ -223,7 +223,7 @@ Partial Friend Class frmMain
         Dim MF As MfMake
         Dim Applied As Boolean
 
-        For Each MF In MfCollection.Item(MfPage)
+        For Each MF In MfCollection(MfPage)
             With MF
                 If .SelectedAnyPart = True And .NoParent = True Then
                     If .DropShadowFrame <> 0 Then
@@ -236,7 +236,7 @@ Partial Friend Class frmMain
 
         If Applied = True Then
             SetUndo(Nothing)
-            For Each MF In MfCollection.Item(MfPage)
+            For Each MF In MfCollection(MfPage)
                 With MF
                     If .SelectedAnyPart = True And .NoParent = True Then
                         .GroupApply2("DropShadowMode", 0)
@@ -302,7 +302,7 @@ Partial Friend Class frmMain
                 ' at most once in this pass.
                 ClearOperation()
 
-                For Each MF In MfCollection.Item(MfPage)
+                For Each MF In MfCollection(MfPage)
                     With MF
                         If .SelectedAnyPart = True And .NoParent = True Then
                             If .Operated = False Then

@@ -21,7 +21,7 @@ Partial Friend Class frmMain
 		CopyCalcTF = False
 		
 		nFig = 0
-		For Each Fig In MfCollection.Item(MfPage)
+		For Each Fig In MfCollection(MfPage)
 			If Fig.Selected And Fig.NoParent Then
 				If Fig.IsGroupLine() Then
 					If FindAxis(Fig) Is Nothing Then
@@ -634,7 +634,7 @@ DataOK:
 		Dim MfTexts As MfPageObj
 		MfTexts = New MfPageObj
 		Dim Fig As MfMake
-		For Each Fig In MfCollection.Item(MfPage)
+		For Each Fig In MfCollection(MfPage)
 			If Fig.Selected And Fig.NoParent Then
 				
 				' Operated serves as an "already copied" mark. It is cleared here and set as each

@@ -549,7 +549,7 @@ Partial Friend Class frmMain
             With mfg : .Operated = True
                 Nobj = .DataCount
                 For j = 0 To Nobj - 1
-                    If mfg.Data(j) = xmin Then
+                    If mfg.DataX(j) = xmin Then
                         ystart = mfg.DataY(j) : mfg3.AddData(xmin, ystart) : Exit For
                     End If
                 Next
@@ -558,7 +558,7 @@ Partial Friend Class frmMain
             Do
                 '次の頂点
                 j = (j + 1) Mod mfg.DataCount
-                stx = mfg.Data(j) : sty = mfg.DataY(j)
+                stx = mfg.DataX(j) : sty = mfg.DataY(j)
                 If xmin = stx AndAlso ystart = sty Then
                     '1周してきた
                     mfg3.AddData(stx, sty) : Exit Do

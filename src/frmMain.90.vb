@@ -501,7 +501,7 @@ LineExit1:
         End With
 
         ' bgg is added to the page list only if it is not already a top-level item there.
-        For Each cmdd In MfCollection.Item(MfPage)
+        For Each cmdd In MfCollection(MfPage)
             If cmdd Is bgg Then
                 flag = True
                 Exit For
@@ -555,7 +555,7 @@ LineExit1:
 
         '対象となる図、直線オブジェクトのコレクション作成
         mfobjs = New MfPageObj
-        For Each drp In MfCollection.Item(MfPage)
+        For Each drp In MfCollection(MfPage)
             ' Only selected top-level items are used: lines, plus the direct line children of
             ' plain groups (those with an empty FundType).
             If drp.NoParent And drp.Selected Then

@@ -249,7 +249,7 @@ Public Class frmPicShow
             Dim minynew As Integer
             minxnew = 1000000
             minynew = 1000000
-            For Each curMf In MfCollection.Item(Page)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -265,7 +265,7 @@ Public Class frmPicShow
             ' This finds the picture with the smallest MinY among those with the smallest MinX.
             ' When positions are equal, the first in collection order wins because the comparison
             ' is strict.
-            For Each curMf In MfCollection.Item(Page)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -283,7 +283,7 @@ Public Class frmPicShow
             Next
             minxnew = 1000000
             minynew = 1000000
-            For Each curMf In MfCollection.Item(Page)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -299,7 +299,7 @@ Public Class frmPicShow
             ' This is the other candidate: the picture with the smallest MinX among those with the
             ' smallest MinY. The two candidates differ when the leftmost column does not start at
             ' the topmost row, e.g. pictures at (0,50) and (100,0).
-            For Each curMf In MfCollection.Item(Page)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -347,7 +347,7 @@ Public Class frmPicShow
             Dim minynew As Integer
             minxnew = -1000000
             minynew = -1000000
-            For Each curMf In MfCollection.Item(MfPage)
+            For Each curMf In MfCollection(MfPage)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -360,7 +360,7 @@ Public Class frmPicShow
                     End If
                 End With
             Next
-            For Each curMf In MfCollection.Item(MfPage)
+            For Each curMf In MfCollection(MfPage)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -378,7 +378,7 @@ Public Class frmPicShow
             Next
             minxnew = -1000000
             minynew = -1000000
-            For Each curMf In MfCollection.Item(MfPage)
+            For Each curMf In MfCollection(MfPage)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -391,7 +391,7 @@ Public Class frmPicShow
                     End If
                 End With
             Next
-            For Each curMf In MfCollection.Item(MfPage)
+            For Each curMf In MfCollection(MfPage)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -440,7 +440,7 @@ Public Class frmPicShow
             ' Each wrap strictly moves curRangeMinY or curRangeMinX past the previous row or
             ' column. The loop therefore ends after at most one pass per row or column.
             Do
-                For Each curMf In MfCollection.Item(Page)
+                For Each curMf In MfCollection(Page)
                     With curMf
                         If .NoParent = True Then
                             If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -497,7 +497,7 @@ Public Class frmPicShow
                     ' from (100,0) finds nothing in row 0, picks row 50 and then (0,50).
                     If nHorzDir > 0 Then
                         miny = 1000000
-                        For Each curMf In MfCollection.Item(Page)
+                        For Each curMf In MfCollection(Page)
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -518,7 +518,7 @@ Public Class frmPicShow
                         minx = 1000000
                     ElseIf nHorzDir < 0 Then
                         miny = -1000000
-                        For Each curMf In MfCollection.Item(Page)
+                        For Each curMf In MfCollection(Page)
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -541,7 +541,7 @@ Public Class frmPicShow
                     ' starting from its bottom.
                     If nVertDir > 0 Then
                         minx = 1000000
-                        For Each curMf In MfCollection.Item(Page)
+                        For Each curMf In MfCollection(Page)
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -560,7 +560,7 @@ Public Class frmPicShow
                         miny = 1000000
                     ElseIf nVertDir < 0 Then
                         minx = -1000000
-                        For Each curMf In MfCollection.Item(Page)
+                        For Each curMf In MfCollection(Page)
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -619,7 +619,7 @@ Public Class frmPicShow
                 Call GMsgBox("同じ位置にピクチャーは見つかりません。", MsgBoxStyle.OkOnly, "", Nothing, 0)
                 Exit Do
             End If
-            For Each curMf In MfCollection.Item(i)
+            For Each curMf In MfCollection(i)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then

@@ -255,7 +255,7 @@ Partial Public Class frmSheet
                     ' Use a table with the same row and column count as XSheet1. The loop stops at
                     ' one whose MinX and MinY are both within 5 of the active table's. Otherwise
                     ' the last same-size table on the page is used.
-                    For Each m1 In MfCollection.Item(nColMin)
+                    For Each m1 In MfCollection(nColMin)
                         If m1.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                             If m1.FundType = "table" Then
                                 GetTableData(m1, nRow, nCol, Nothing)

@@ -1175,9 +1175,9 @@ Module modDXF
 										' (aa, bb), then adds the 12/22 point, which is kept in
 										' drawing units. Example: with sc 1 and xmin 0, child x
 										' 15, aa 10 and dx2 100 give 105.
-										dx = .Data(il) / sc + xmin - aa
+										dx = .DataX(il) / sc + xmin - aa
 										dy = (canh - .DataY(il)) / sc + ymin - bb
-										.Data(il) = sc * (dx2 + dx - xmin)
+										.DataX(il) = sc * (dx2 + dx - xmin)
 										.DataY(il) = canh - sc * (dy2 + dy - ymin)
 									Next 
 									.CalcPoints()
@@ -2228,9 +2228,9 @@ Module modDXF
 								Dim o As MfMake = dr
 								With o
 									For il = 0 To .DataCount() - 1
-										dx = .Data(il) / sc + xmin - aa
+										dx = .DataX(il) / sc + xmin - aa
 										dy = (canh - .DataY(il)) / sc + ymin - bb
-										.Data(il) = sc * (xl + dx - xmin)
+										.DataX(il) = sc * (xl + dx - xmin)
 										.DataY(il) = canh - sc * (yl + dy - ymin)
 									Next 
 									.CalcPoints()
@@ -3307,7 +3307,7 @@ Module modDXF
 					For ln = 0 To m2.DataCount() - 1
 						
 						'Now Y is uppper coordinate system
-						x = xscale * (m2.Data(ln) / sc + xmin - x0)
+						x = xscale * (m2.DataX(ln) / sc + xmin - x0)
 						y = yscale * ((canh - m2.DataY(ln)) / sc + ymin - y0)
 						
 						' Rotation is applied in Y-up drawing units, so a positive angle turns
@@ -3322,7 +3322,7 @@ Module modDXF
 						
 						' Column il and row it are shifted by the 44 and 45 spacings. With 3
 						' columns and spacing 4, copies sit at tx, tx + 4 and tx + 8.
-						m2.Data(ln) = sc * (tx + movx * (il - 1) + x - xmin)
+						m2.DataX(ln) = sc * (tx + movx * (il - 1) + x - xmin)
 						m2.DataY(ln) = canh - sc * (ty + movy * (it - 1) + y - ymin)
 						
 					Next 

@@ -81,7 +81,7 @@ Partial Module modMain
         ' before buf and buf is removed, so the generated items come first and gg stays where it
         ' was.
         buf = New MfMake
-        If MfCollection.Item(MfPage).Exists(gg.Key) Then
+        If MfCollection(MfPage).Exists(gg.Key) Then
             AddMfItemAfter(buf, gg)
             RemoveMfItem(gg, False)
         Else
@@ -451,10 +451,10 @@ Partial Module modMain
                     CopyStyle(agg, gg)
                     agg.FigType = FigTypeConstants.FIG_GROUP
                     With gg
-                        agg.AddData(.Data(0), .DataY(0))
-                        agg.AddData(.Data(1), .DataY(1))
-                        agg.AddData(.Data(2), .DataY(2))
-                        agg.AddData(.Data(3), .DataY(3))
+                        agg.AddData(.DataX(0), .DataY(0))
+                        agg.AddData(.DataX(1), .DataY(1))
+                        agg.AddData(.DataX(2), .DataY(2))
+                        agg.AddData(.DataX(3), .DataY(3))
                     End With
                     agg.CalcPoints()
                     gg.Children.Add(agg)
@@ -678,7 +678,7 @@ Partial Module modMain
                             If LogY Then
                                 With agg2
                                     For i = 0 To .DataCount - 1
-                                        .Data(i) = xshift + xfact * (Math.Log(.Data(i)) - xminbuf)
+                                        .DataX(i) = xshift + xfact * (Math.Log(.DataX(i)) - xminbuf)
                                         .DataY(i) = yshift + yfact * (Math.Log(.DataY(i)) - yminbuf)
                                     Next
                                     If exchxy Then
@@ -689,7 +689,7 @@ Partial Module modMain
                             Else
                                 With agg2
                                     For i = 0 To .DataCount - 1
-                                        .Data(i) = xshift + xfact * (Math.Log(.Data(i)) - xminbuf)
+                                        .DataX(i) = xshift + xfact * (Math.Log(.DataX(i)) - xminbuf)
                                         .DataY(i) = yshift + yfact * (.DataY(i) - yminbuf)
                                     Next
                                     If exchxy Then
@@ -702,7 +702,7 @@ Partial Module modMain
                             If LogY Then
                                 With agg2
                                     For i = 0 To .DataCount - 1
-                                        .Data(i) = xshift + xfact * (.Data(i) - xminbuf)
+                                        .DataX(i) = xshift + xfact * (.DataX(i) - xminbuf)
                                         .DataY(i) = yshift + yfact * (Math.Log(.DataY(i)) - yminbuf)
                                     Next
                                     If exchxy Then
@@ -713,7 +713,7 @@ Partial Module modMain
                             Else
                                 With agg2
                                     For i = 0 To .DataCount - 1
-                                        .Data(i) = xshift + xfact * (.Data(i) - xminbuf)
+                                        .DataX(i) = xshift + xfact * (.DataX(i) - xminbuf)
                                         .DataY(i) = yshift + yfact * (.DataY(i) - yminbuf)
                                     Next
                                     If exchxy Then
@@ -731,7 +731,7 @@ Partial Module modMain
                         If LogY Then
                             With agg2
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = xshift + xfact * (Math.Log(.Data(i)) - xminbuf)
+                                    .DataX(i) = xshift + xfact * (Math.Log(.DataX(i)) - xminbuf)
                                     .DataY(i) = yshift + yfact * (Math.Log(.DataY(i)) - yminbuf)
                                 Next
                                 If exchxy Then
@@ -742,7 +742,7 @@ Partial Module modMain
                         Else
                             With agg2
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = xshift + xfact * (Math.Log(.Data(i)) - xminbuf)
+                                    .DataX(i) = xshift + xfact * (Math.Log(.DataX(i)) - xminbuf)
                                     .DataY(i) = yshift + yfact * (.DataY(i) - yminbuf)
                                 Next
                                 If exchxy Then
@@ -755,7 +755,7 @@ Partial Module modMain
                         If LogY Then
                             With agg2
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = xshift + xfact * (.Data(i) - xminbuf)
+                                    .DataX(i) = xshift + xfact * (.DataX(i) - xminbuf)
                                     .DataY(i) = yshift + yfact * (Math.Log(.DataY(i)) - yminbuf)
                                 Next
                                 If exchxy Then
@@ -766,7 +766,7 @@ Partial Module modMain
                         Else
                             With agg2
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = xshift + xfact * (.Data(i) - xminbuf)
+                                    .DataX(i) = xshift + xfact * (.DataX(i) - xminbuf)
                                     .DataY(i) = yshift + yfact * (.DataY(i) - yminbuf)
                                 Next
                                 If exchxy Then

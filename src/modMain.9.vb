@@ -469,10 +469,10 @@ Partial Module modMain
                     kakuhan.FigType = FigTypeConstants.FIG_GROUP
 
                     With gg
-                        kakuhan.AddData(.Data(0), .DataY(0))
-                        kakuhan.AddData(.Data(1), .DataY(1))
-                        kakuhan.AddData(.Data(2), .DataY(2))
-                        kakuhan.AddData(.Data(3), .DataY(3))
+                        kakuhan.AddData(.DataX(0), .DataY(0))
+                        kakuhan.AddData(.DataX(1), .DataY(1))
+                        kakuhan.AddData(.DataX(2), .DataY(2))
+                        kakuhan.AddData(.DataX(3), .DataY(3))
                     End With
                     kakuhan.CalcPoints(False)
 
@@ -735,7 +735,7 @@ Partial Module modMain
                         If gy1 Then
                             With ag
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = orgx + scalex * (Log(.Data(i)) - minx)
+                                    .DataX(i) = orgx + scalex * (Log(.DataX(i)) - minx)
                                     'UPGRADE_WARNING: オブジェクト ag.DataY() のデフォルト プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                                     .DataY(i) = orgy + scaley * (Log(.DataY(i)) - miny)
                                 Next
@@ -749,7 +749,7 @@ Partial Module modMain
                             With ag
                                 'UPGRADE_WARNING: オブジェクト ag.Data() のデフォルト プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = orgx + scalex * (Log(.Data(i)) - minx)
+                                    .DataX(i) = orgx + scalex * (Log(.DataX(i)) - minx)
                                     'UPGRADE_WARNING: オブジェクト ag.DataY() のデフォルト プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                                     .DataY(i) = orgy + scaley * (.DataY(i) - miny)
                                 Next
@@ -765,7 +765,7 @@ Partial Module modMain
                             With ag
                                 'UPGRADE_WARNING: オブジェクト ag.Data() のデフォルト プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = orgx + scalex * (.Data(i) - minx)
+                                    .DataX(i) = orgx + scalex * (.DataX(i) - minx)
                                     'UPGRADE_WARNING: オブジェクト ag.DataY() のデフォルト プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                                     .DataY(i) = orgy + scaley * (Log(.DataY(i)) - miny)
                                 Next
@@ -778,7 +778,7 @@ Partial Module modMain
                             With ag
                                 'UPGRADE_WARNING: オブジェクト ag.Data() のデフォルト プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                                 For i = 0 To .DataCount - 1
-                                    .Data(i) = orgx + scalex * (.Data(i) - minx)
+                                    .DataX(i) = orgx + scalex * (.DataX(i) - minx)
                                     'UPGRADE_WARNING: オブジェクト ag.DataY() のデフォルト プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                                     .DataY(i) = orgy + scaley * (.DataY(i) - miny)
                                 Next
