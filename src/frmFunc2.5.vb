@@ -419,10 +419,10 @@ CheckFunctionError:
 							i = InStr(strBuf, "|")
 							If i = 0 Then
 								'---残りすべて
-								.txtParam(nUse).Text = strBuf
+								.txtParamInit(nUse).Text = strBuf
 								Exit Do
 							Else
-								.txtParam(nUse).Text = Microsoft.VisualBasic.Left(strBuf, i - 1)
+								.txtParamInit(nUse).Text = Microsoft.VisualBasic.Left(strBuf, i - 1)
 								strBuf = Mid(strBuf, i + 1)
 							End If
 							nUse = nUse + 1
@@ -451,10 +451,10 @@ CheckFunctionError:
 							i = InStr(strBuf, ":")
 							If i = 0 Then
 								'---残りすべて
-								.txtParam(nUse).Text = strBuf
+								.txtParamInit(nUse).Text = strBuf
 								Exit Do
 							Else
-								.txtParam(nUse).Text = Microsoft.VisualBasic.Left(strBuf, i - 1)
+								.txtParamInit(nUse).Text = Microsoft.VisualBasic.Left(strBuf, i - 1)
 								strBuf = Mid(strBuf, i + 1)
 							End If
 							nUse = nUse + 1
@@ -480,7 +480,7 @@ CheckFunctionError:
 				.txtFunction.Text = sLastFunc 'Function
 				.txtNumParam.Text = sLastNumParam 'Number of Parameters
 				For i = 0 To 9
-					.txtParam(i).Text = sLastParam(i) 'Parameters
+					.txtParamInit(i).Text = sLastParam(i) 'Parameters
 				Next
 				.txtResult.Text = sLastResult
 				.cmdFit.Tag = ""
@@ -516,7 +516,7 @@ CheckFunctionError:
 			sLastFunc = .txtFunction.Text
 			sLastNumParam = .txtNumParam.Text
 			For i = 0 To 9
-				sLastParam(i) = .txtParam(i).Text
+				sLastParam(i) = .txtParamInit(i).Text
 			Next
 			sLastResult = .txtResult.Text
 
@@ -530,7 +530,7 @@ CheckFunctionError:
 			' "(y-ydata)^2" give "NLS2|(y-ydata)^2|2|100|0.1".
 			strBuf = "NLS2|" & Trim(.txtResult.Text) & "|" & Trim(.txtNumParam.Text)
 			For i = 0 To nUse - 1
-				strBuf = strBuf & "|" & .txtParam(i).Text
+				strBuf = strBuf & "|" & .txtParamInit(i).Text
 			Next
 			txtYFunc.Text = strBuf
 

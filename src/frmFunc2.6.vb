@@ -3,6 +3,8 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Friend Class frmFunc2
 	Inherits System.Windows.Forms.Form
+	' er: the user chose not to see the two-rows-or-columns message again.
+	Private er As Boolean
 	
 	''' <summary>
 	''' Returns True when the caller must stop (cancelled or failed). It returns False when

@@ -5,6 +5,10 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Friend Class frmFuncXYZ
 	Inherits System.Windows.Forms.Form
+	' es and et keep the previously checked index of the two data type option groups;
+	' bTypeChange lets a change of plot kind go ahead after the confirmation.
+	Private es, et As Integer
+	Private bTypeChange As Boolean = True
 	Public Sub New()
 		
 		InitializeComponent()
@@ -390,33 +394,33 @@ Partial Friend Class frmFuncXYZ
 				' enables only the colours assigned below. Colours past the count keep their old
 				' values.
 				cmbNumColorMap.Text = "7"
-				Me.colColorMap(0).Color = RGB(128, 0, 0)
-				Me.colColorMap(1).Color = RGB(255, 0, 0)
-				Me.colColorMap(2).Color = RGB(255, 255, 0)
-				Me.colColorMap(3).Color = RGB(0, 255, 0)
-				Me.colColorMap(4).Color = RGB(0, 255, 255)
-				Me.colColorMap(5).Color = RGB(0, 0, 255)
-				Me.colColorMap(6).Color = RGB(0, 0, 128)
+				Me.colMap(0).Color = RGB(128, 0, 0)
+				Me.colMap(1).Color = RGB(255, 0, 0)
+				Me.colMap(2).Color = RGB(255, 255, 0)
+				Me.colMap(3).Color = RGB(0, 255, 0)
+				Me.colMap(4).Color = RGB(0, 255, 255)
+				Me.colMap(5).Color = RGB(0, 0, 255)
+				Me.colMap(6).Color = RGB(0, 0, 128)
 			Case 1
 				cmbNumColorMap.Text = "4"
-				Me.colColorMap(0).Color = RGB(255, 0, 0)
-				Me.colColorMap(1).Color = RGB(255, 255, 0)
-				Me.colColorMap(2).Color = RGB(0, 255, 0)
-				Me.colColorMap(3).Color = RGB(0, 0, 255)
+				Me.colMap(0).Color = RGB(255, 0, 0)
+				Me.colMap(1).Color = RGB(255, 255, 0)
+				Me.colMap(2).Color = RGB(0, 255, 0)
+				Me.colMap(3).Color = RGB(0, 0, 255)
 			Case 2
 				cmbNumColorMap.Text = "2"
-				Me.colColorMap(0).Color = RGB(255, 255, 255)
-				Me.colColorMap(1).Color = RGB(0, 0, 0)
+				Me.colMap(0).Color = RGB(255, 255, 255)
+				Me.colMap(1).Color = RGB(0, 0, 0)
 			Case 3
 				cmbNumColorMap.Text = "2"
-				Me.colColorMap(0).Color = RGB(255, 0, 0)
-				Me.colColorMap(1).Color = RGB(0, 0, 255)
+				Me.colMap(0).Color = RGB(255, 0, 0)
+				Me.colMap(1).Color = RGB(0, 0, 255)
 				
 			Case 4
 				cmbNumColorMap.Text = "3"
-				Me.colColorMap(0).Color = RGB(255, 255, 255)
-				Me.colColorMap(1).Color = RGB(255, 0, 0)
-				Me.colColorMap(2).Color = RGB(0, 0, 0)
+				Me.colMap(0).Color = RGB(255, 255, 255)
+				Me.colMap(1).Color = RGB(255, 0, 0)
+				Me.colMap(2).Color = RGB(0, 0, 0)
 		End Select
 	End Sub
 	
@@ -638,7 +642,7 @@ Partial Friend Class frmFuncXYZ
 			' Item index isel stands for isel + 2 colours, so buttons 0 to isel + 1 are enabled.
 			' Index 0 (2 colours) enables buttons 0 and 1, and index 5 (7 colours) enables all
 			' seven.
-			Me.colColorMap(I).Enabled = (I <= isel + 1)
+			Me.colMap(I).Enabled = (I <= isel + 1)
 		Next 
 	End Sub
 	

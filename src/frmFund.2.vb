@@ -111,6 +111,9 @@ Partial Friend Class frmFund
         End Select
     End Sub
 
+    ' eu: the first load has set up txtCaption; ew: the first paste has raised the bitmap type.
+    Private eu, ew As Boolean
+
     Private Sub frmFund_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This runs on the first load only. txtCaption1 becomes the active box, and txtCaption2 is
         ' moved onto the same spot so the two can be swapped.

@@ -11,6 +11,10 @@ Imports System.Math
 
 Partial Friend Class frmFund
     Inherits System.Windows.Forms.Form
+    ' ez, fa, fb, fe, fg and fi keep the last answer of each bitmap operation's prompt; fj blocks
+    ' nested TextChanged events.
+    Private ez, fa, fb, fe, fg, fi As String
+    Private fj As Boolean
 
 #Region "表示モード初期化処理"
     'ビットマップ変換
@@ -29,7 +33,7 @@ Partial Friend Class frmFund
                 g.Clear(Color.White)
                 ' The bitmap is cleared to white first, so transparent areas of the picture come
                 ' out white.
-                Mf.PictureRender(g.GetHdc.ToInt32, 0, 0, Mf.GetWidth(), Mf.GetHeight(), 1.0, True)
+                Mf.PictureRender(g.GetHdc.ToInt32, 0, 0, Mf.GetWidth(), Mf.GetHeight(), 1.0, True, 0, 0, 0, 0, False, 0, 0, 0, False)
                 ' The HDC is released before the bitmap is handed to ReplaceWith, so the GDI
                 ' drawing is flushed into it.
                 g.ReleaseHdc()
@@ -311,7 +315,7 @@ Partial Friend Class frmFund
                 Case "pagearea"
                     ShowHelp(0, "pagearea")
                 Case Else
-                    ShowHelp()
+                    ShowHelp(0, "")
             End Select
         Else
             ShowHelp(0, hs)

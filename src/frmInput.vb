@@ -83,7 +83,7 @@ Public Class frmInput
             .AddData(Picture1.ClientSize.Width - 10, 0)
             .AddData(Picture1.ClientSize.Width - 10, Picture1.ClientSize.Height)
             .AddData(0, Picture1.ClientSize.Height)
-            .TextAlign = TextAlignConstants.TEXT_XA_XC
+            .TextAlign = TextAlignConstants.TA_HCENTER Or TextAlignConstants.TA_VCENTER
             .WrapMode = MfMake.WrapModeConstants.WRAP_FOLD
             .WrapOption = 1
             .Caption = s

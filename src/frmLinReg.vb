@@ -1105,7 +1105,7 @@ ErrHandler:
             .FigType = FigTypeConstants.FIG_FUNDAMENTAL
             .FundType = "string"
             .WrapMode = MfMake.WrapModeConstants.WRAP_FOLD
-            .TextAlign = TextAlignConstants.VBTOP Or TextAlignConstants.VBCENTER
+            .TextAlign = TextAlignConstants.TA_TOP Or TextAlignConstants.TA_HCENTER
             .FontName = Me.Font.Name
             .FontSize = Me.Font.SizeInPoints
             .Caption = HelpText

@@ -268,7 +268,7 @@ Public Class frmMsgBox
             .CalcPoints(False)
             .FontName = Me.Font.Name
             .FontSize = Me.Font.Size
-            .TextAlign = TextAlignConstants.TEXT_AL_TOP_LEFT
+            .TextAlign = TextAlignConstants.TA_TOP Or TextAlignConstants.TA_LEFT
             .WrapMode = MfMake.WrapModeConstants.WRAP_FOLD
             .WrapOption = 1
             If CheckBoxVisible Then

@@ -33,7 +33,7 @@ Public Class frmPageArea
                 .CalcPoints(False)
                 .WrapMode = MfMake.WrapModeConstants.WRAP_FOLD
                 .WrapOption = 1
-                .TextAlign = (TextAlignConstants.TEXTALIGN_LEFT Or TextAlignConstants.TEXTALIGN_TOP)
+                .TextAlign = (TextAlignConstants.TA_LEFT Or TextAlignConstants.TA_TOP)
             End If
         End With
         '

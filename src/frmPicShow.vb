@@ -253,7 +253,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinX()) < minxnew Then
                                     minxnew = CInt2(.MinX())
                                 End If
@@ -269,7 +269,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinX()) = minxnew Then
                                     If CInt2(.MinY()) < minynew Then
                                         minynew = CInt2(.MinY())
@@ -287,7 +287,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinY()) < minynew Then
                                     minynew = CInt2(.MinY())
                                 End If
@@ -303,7 +303,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinY()) = minynew Then
                                     If CInt2(.MinX()) < minxnew Then
                                         minxnew = CInt2(.MinX())
@@ -351,7 +351,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinX()) > minxnew Then
                                     minxnew = CInt2(.MinX())
                                 End If
@@ -364,7 +364,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinX()) = minxnew Then
                                     If CInt2(.MinY()) > minynew Then
                                         minynew = CInt2(.MinY())
@@ -382,7 +382,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinY()) > minynew Then
                                     minynew = CInt2(.MinY())
                                 End If
@@ -395,7 +395,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 If CInt2(.MinY()) = minynew Then
                                     If CInt2(.MinX()) > minxnew Then
                                         minxnew = CInt2(.MinX())
@@ -444,7 +444,7 @@ Public Class frmPicShow
                     With curMf
                         If .NoParent = True Then
                             If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                                If Len(.PictureName()) > 0 Then
+                                If Len(.PictureName) > 0 Then
                                     If nHorzDir > 0 Then
                                         ' Right stays in the current row. MinY must equal the
                                         ' stored RangeMinY exactly after CInt2, and the nearest
@@ -501,7 +501,7 @@ Public Class frmPicShow
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                                        If Len(.PictureName()) > 0 Then
+                                        If Len(.PictureName) > 0 Then
                                             If CInt2(.MinY()) > curRangeMinY AndAlso CInt2(.MinY()) < miny Then ' 右を探している場合
                                                 miny = CInt2(.MinY())
                                             End If
@@ -522,7 +522,7 @@ Public Class frmPicShow
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                                        If Len(.PictureName()) > 0 Then
+                                        If Len(.PictureName) > 0 Then
                                             If CInt2(.MinY()) < curRangeMinY AndAlso CInt2(.MinY()) > miny Then ' 左を探している場合
                                                 miny = CInt2(.MinY())
                                             End If
@@ -545,7 +545,7 @@ Public Class frmPicShow
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                                        If Len(.PictureName()) > 0 Then
+                                        If Len(.PictureName) > 0 Then
                                             If CInt2(.MinX()) > curRangeMinX AndAlso CInt2(.MinX()) < minx Then ' 下を探している場合
                                                 minx = CInt2(.MinX())
                                             End If
@@ -564,7 +564,7 @@ Public Class frmPicShow
                             With curMf
                                 If .NoParent = True Then
                                     If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                                        If Len(.PictureName()) > 0 Then
+                                        If Len(.PictureName) > 0 Then
                                             If CInt2(.MinX()) < curRangeMinX AndAlso CInt2(.MinX()) > minx Then ' 上を探している場合
                                                 minx = CInt2(.MinX())
                                             End If
@@ -623,7 +623,7 @@ Public Class frmPicShow
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            If Len(.PictureName()) > 0 Then
+                            If Len(.PictureName) > 0 Then
                                 ' A match needs all four bounds equal to the stored range, so a
                                 ' picture moved or resized by any amount on another page is not
                                 ' found.

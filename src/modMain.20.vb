@@ -517,13 +517,13 @@ Partial Module modMain
             Select Case Int(VR)
                 ' At 90 and 270 degrees the height runs along X and the width along Y.
                 Case 90
-                    .MovePoint(1, .X(3) + hGtoL, .DataY(3) + totalWidth, False)
+                    .MovePoint(1, .DataX(3) + hGtoL, .DataY(3) + totalWidth, False)
                 Case 180
-                    .MovePoint(0, .X(2) + totalWidth, .DataY(2) + hGtoL, False)
+                    .MovePoint(0, .DataX(2) + totalWidth, .DataY(2) + hGtoL, False)
                 Case 270
-                    .MovePoint(3, .X(1) + hGtoL, .DataY(1) + totalWidth, False)
+                    .MovePoint(3, .DataX(1) + hGtoL, .DataY(1) + totalWidth, False)
                 Case Else
-                    .MovePoint(2, .X(0) + totalWidth, .DataY(0) + hGtoL, False)
+                    .MovePoint(2, .DataX(0) + totalWidth, .DataY(0) + hGtoL, False)
             End Select
         End With
     End Sub

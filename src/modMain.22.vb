@@ -63,7 +63,7 @@ Partial Module modMain
         NumSet("TRUE", 1)
         NumSet("FALSE", 0)
         NumSet("REVERT", -1)
-        EvalCallback(AddressOf EvalCallbackProc)
+        EvalCallback(EvalCallbackKeep)
 
         ' mfTarget receives the line and fill commands. It is switched only by MARKER.
         Dim mfTarget As MfMake = mfStyle

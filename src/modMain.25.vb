@@ -76,8 +76,8 @@ Partial Module modMain
                 Case 90, 270
                     strx = .GAYData
                     stry = .GAXData
-                    xbeg = .Coord(2)
-                    xend = .Coord(0)
+                    xbeg = .DataX(2)
+                    xend = .DataX(0)
                     strxbeg = .LimY1Str
                     strxend = .LimY2Str
                     If (.GAStyle And 128) = 0 Then
@@ -97,13 +97,13 @@ Partial Module modMain
                     strx = .GAXData
                     stry = .GAYData
                     If (.GAStyle And 128) = 0 Then
-                        xbeg = .Coord(0)
-                        xend = .Coord(2)
+                        xbeg = .DataX(0)
+                        xend = .DataX(2)
                         strxbeg = .LimX1Str
                         strxend = .LimX2Str
                     Else
-                        xbeg = .Coord(2)
-                        xend = .Coord(0)
+                        xbeg = .DataX(2)
+                        xend = .DataX(0)
                         strxbeg = .LimX2Str
                         strxend = .LimX1Str
                     End If
@@ -170,7 +170,7 @@ Partial Module modMain
                             ' the line from (xbeg, yend) to (xbeg + tmsxint, yend - tmsyint). So
                             ' Coord(1) - Coord(0) gives tmsxint and the negated DataY difference
                             ' gives tmsyint.
-                            tmsxint = .Coord(1) - .Coord(0)
+                            tmsxint = .DataX(1) - .DataX(0)
                             tmsyint = -(.DataY(1) - .DataY(0))
                         End With
                         Exit For

@@ -143,11 +143,14 @@ Partial Module modMain
         DSNone = 0
     End Enum
 
-    ''' <summary>A complex number as the evaluator returns it by value.</summary>
+    ''' <summary>
+    ''' A complex number as the evaluator returns it by value. Real and Imag are properties, so
+    ''' callers may also write .Real().
+    ''' </summary>
     <StructLayout(LayoutKind.Sequential)>
     Public Structure Complex
-        Public Real As Double
-        Public Imag As Double
+        Public Property Real As Double
+        Public Property Imag As Double
     End Structure
 
     Public Structure DoubleLong
@@ -186,6 +189,9 @@ Partial Module modMain
     ''' The callback that the command plot hands to the evaluator: PX and PY scale by the
     ''' plot's units (DrawplotCallback).
     ''' </summary>
+    ' The evaluator keeps the callback's pointer, so the delegate stays referenced here.
+    Private ReadOnly EvalCallbackKeep As EvalCallbackDelegate = AddressOf EvalCallbackProc
+
     Public Function EvalCallbackProc(ByRef FuncName As String, ByRef nPara As Short, ByRef x1 As Complex, ByRef X2 As Complex, ByRef x3 As Complex) As Complex
         Return DrawplotCallback(FuncName, nPara, x1, X2, x3)
     End Function

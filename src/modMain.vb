@@ -729,7 +729,7 @@ Partial Module modMain
    End Sub
 
    <DllImport("VbEval.dll", EntryPoint:="EvalErrorText")>
-   Public Function EvalErrorText() As <MarshalAs(UnmanagedType.AnsiBStr)> String
+   Public Function EvalErrorText() As String
    End Function
 
    ''' <summary>

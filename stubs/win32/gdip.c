@@ -1,0 +1,92 @@
+/* gdip.c - part of libwin32.so (stand-in for gdi32): loads libgdiplus (Mono's
+ * System.Drawing backend) to draw with, and exports the five GDI+ flat API
+ * functions that the MONO_CONFIG redirect (stubs/mono) sends here, so that
+ * System.Drawing's Graphics.FromHdc / GetHdc / ReleaseHdc / Image.FromHbitmap /
+ * Bitmap.GetHbitmap meet this library's DCs and bitmaps. */
+#include <dlfcn.h>
+#include <stdio.h>
+#include <stdlib.h>
+#include <string.h>
+#include "win32.h"
+#include "gdip.h"
+#include "shared.h"
+
+#define GDIP_DEF(ret, name, args) name##_t p_##name;
+GDIP_FUNCS(GDIP_DEF)
+
+static int loaded = -1;
+
+int gdip_load(void)
+{
+    if (loaded >= 0) return loaded;
+    void *h = dlopen("libgdiplus.so.0", RTLD_LAZY);
+    if (!h) h = dlopen("libgdiplus.so", RTLD_LAZY);
+    if (!h) { fprintf(stderr, "libwin32: cannot load libgdiplus: %s\n", dlerror()); loaded = 0; return 0; }
+#define GDIP_SYM(ret, name, args) p_##name = (name##_t)dlsym(h, #name);
+    GDIP_FUNCS(GDIP_SYM)
+    struct { uint32_t ver; void *cb; int32_t nothread, nocodecs; } in = { 1, NULL, 0, 0 };
+    uintptr_t token = 0;
+    int (*startup)(uintptr_t *, const void *, void *) = (int (*)(uintptr_t *, const void *, void *))dlsym(h, "GdiplusStartup");
+    if (startup) startup(&token, &in, NULL);
+    loaded = p_GdipCreateBitmapFromScan0 && p_GdipGetImageGraphicsContext ? 1 : 0;
+    return loaded;
+}
+
+/* ---------- the redirected entry points ---------- */
+int w32_dc_graphics_image(W32DC *dc, void **bmp);   /* gdi.c */
+int w32_dc_from_graphics(void *g);                  /* gdi.c */
+void w32_release_graphics_dc(void *g, int hdc);     /* gdi.c */
+int w32_bitmap_from_gpbitmap(void *bmp);            /* gdi.c */
+void *w32_gpbitmap_copy(int hbm);                   /* gdi.c */
+
+/* Graphics.FromHdc: a libgdiplus Graphics drawing straight into the DC's pixels */
+W32_EXPORT int GdipCreateFromHDC(void *hdc, void **g)
+{
+    if (!g || !gdip_load()) return 2;
+    W32DC *dc = w32_dc((int)(intptr_t)hdc);
+    if (!dc) return 2;                          /* InvalidParameter */
+    void *bmp = NULL;
+    if (!w32_dc_graphics_image(dc, &bmp) || !bmp) return 2;
+    int st = p_GdipGetImageGraphicsContext(bmp, g);
+    /* the GpBitmap stays alive with the bitmap (see gdi.c) */
+    return st;
+}
+
+/* Graphics.GetHdc: a DC of ours whose drawing lands on the graphics' image */
+W32_EXPORT int GdipGetDC(void *g, void **hdc)
+{
+    if (!g || !hdc || !gdip_load()) return 2;
+    int h = w32_dc_from_graphics(g);
+    if (!h) return 2;
+    *hdc = (void *)(intptr_t)h;
+    return 0;
+}
+
+W32_EXPORT int GdipReleaseDC(void *g, void *hdc)
+{
+    if (!g) return 2;
+    w32_release_graphics_dc(g, (int)(intptr_t)hdc);
+    return 0;
+}
+
+/* Image.FromHbitmap: a new GpBitmap holding a copy of our bitmap's pixels */
+W32_EXPORT int GdipCreateBitmapFromHBITMAP(void *hbm, void *hpal, void **bmp)
+{
+    (void)hpal;
+    if (!bmp || !gdip_load()) return 2;
+    void *b = w32_gpbitmap_copy((int)(intptr_t)hbm);
+    if (!b) return 2;
+    *bmp = b;
+    return 0;
+}
+
+/* Bitmap.GetHbitmap: a 32 bpp DIB of ours from the GpBitmap (alpha over bk) */
+W32_EXPORT int GdipCreateHBITMAPFromBitmap(void *bmp, void **hbm, uint32_t bk)
+{
+    (void)bk;
+    if (!bmp || !hbm || !gdip_load()) return 2;
+    int h = w32_bitmap_from_gpbitmap(bmp);
+    if (!h) return 2;
+    *hbm = (void *)(intptr_t)h;
+    return 0;
+}

@@ -1,0 +1,43 @@
+Imports System.Threading
+
+''' <summary>
+''' The program's own start: My.MyApplication runs Startup (the evaluator check), creates frmMain
+''' as its main form and runs its Load; the window then shows with its menus.
+''' </summary>
+Public Class StartTests
+
+    <Fact>
+    Public Sub StartShowsTheMainWindowWithItsMenus()
+        Dim menuTexts As New List(Of String)
+        Dim loaded As Boolean
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(
+            Sub()
+                Try
+                    Dim app As New MetafileComposer.My.MyApplication()
+                    AddHandler Application.Idle,
+                        Sub(s, e)
+                            Dim f = Application.OpenForms.OfType(Of MetafileComposer.frmMain)().FirstOrDefault()
+                            If f IsNot Nothing AndAlso f.Visible AndAlso menuTexts.Count = 0 Then
+                                loaded = MetafileComposer.modMain.pubFormLoaded
+                                For Each it As ToolStripItem In f.MenuStrip1.Items
+                                    menuTexts.Add(it.Text)
+                                Next
+                                f.Close()
+                            End If
+                        End Sub
+                    app.Run(New String() {})
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Assert.True(t.Join(TimeSpan.FromMinutes(3)), "the program did not close")
+        Assert.Null(failure)
+        Assert.True(loaded, "Load did not finish")
+        Assert.Equal(12, menuTexts.Count)
+        Assert.StartsWith("ファイル", menuTexts(0))
+    End Sub
+
+End Class
