@@ -78,8 +78,8 @@ Partial Friend Class MfMake
             ' Relies on every hatch style having an enum value no greater than DiagonalCross.
             ' Cross runs both the horizontal and vertical passes, and DiagonalCross runs both
             ' diagonal passes, each with its own pen.
-            Case Is <= FillStyleConstants.DiagonalCross
-                If iStyle = FillStyleConstants.HorizontalLine Or iStyle = FillStyleConstants.Cross Then
+            Case Is <= FillStyleConstants.FSDiagonalCross
+                If iStyle = FillStyleConstants.FSHorizontal Or iStyle = FillStyleConstants.FSCross Then
                     '水平線
                     oldPen = SelectPen(phdc, iWidth, PenStyleConstants.PS_SOLID, Me.FillColor, hPen)
                     If fidEPS <> 0 Then
@@ -147,7 +147,7 @@ Partial Friend Class MfMake
                     Call RestoreObjects(phdc, hPen, oldPen)
                 End If
 
-                If iStyle = FillStyleConstants.VerticalLine Or iStyle = FillStyleConstants.Cross Then
+                If iStyle = FillStyleConstants.FSVertical Or iStyle = FillStyleConstants.FSCross Then
                     '垂直線
                     oldPen = SelectPen(phdc, iWidth, PenStyleConstants.PS_SOLID, Me.FillColor, hPen)
                     If fidEPS <> 0 Then
@@ -205,7 +205,7 @@ Partial Friend Class MfMake
                     Call RestoreObjects(phdc, hPen, oldPen)
                 End If
 
-                If iStyle = FillStyleConstants.UpwardDiagonal Or iStyle = FillStyleConstants.DiagonalCross Then
+                If iStyle = FillStyleConstants.FSRightDiagonal Or iStyle = FillStyleConstants.FSDiagonalCross Then
                     '上へ45°斜線
                     oldPen = SelectPen(phdc, iWidth, PenStyleConstants.PS_SOLID, Me.FillColor, hPen)
                     If fidEPS <> 0 Then
@@ -267,7 +267,7 @@ Partial Friend Class MfMake
                     Call RestoreObjects(phdc, hPen, oldPen)
                 End If
 
-                If iStyle = FillStyleConstants.DownwardDiagonal Or iStyle = FillStyleConstants.DiagonalCross Then
+                If iStyle = FillStyleConstants.FSLeftDiagonal Or iStyle = FillStyleConstants.FSDiagonalCross Then
                     '下へ45°斜線
                     oldPen = SelectPen(phdc, iWidth, PenStyleConstants.PS_SOLID, Me.FillColor, hPen)
                     If fidEPS <> 0 Then
@@ -323,8 +323,8 @@ Partial Friend Class MfMake
                     Call RestoreObjects(phdc, hPen, oldPen)
                 End If
 
-            Case FillStyleConstants.RightGradient, FillStyleConstants.LeftGradient '左右グラデーション
-                If iStyle = FillStyleConstants.RightGradient Then
+            Case FillStyleConstants.FSGradationRight, FillStyleConstants.FSGradationLeft '左右グラデーション
+                If iStyle = FillStyleConstants.FSGradationRight Then
                     col0 = Me.FillColor : col1 = Me.BkColor
                     ' A transparent background replaces BkColor with 0 at that end of the
                     ' gradient. LeftGradient swaps the two ends.
@@ -426,8 +426,8 @@ Partial Friend Class MfMake
                 Next
                 If hPen <> 0 Then Call RestoreObjects(phdc, hPen, oldPen)
 
-            Case FillStyleConstants.DownGradient, FillStyleConstants.UpGradient   '上下グラデーション
-                If iStyle = FillStyleConstants.DownGradient Then
+            Case FillStyleConstants.FSGradationDown, FillStyleConstants.FSGradationUp   '上下グラデーション
+                If iStyle = FillStyleConstants.FSGradationDown Then
                     col0 = Me.FillColor : col1 = Me.BkColor
                     If Me.BkMode = BkModeConstants.BKM_TRANSPARENT Then col1 = 0
                 Else
@@ -506,8 +506,8 @@ Partial Friend Class MfMake
                 Next
                 If hPen <> 0 Then Call RestoreObjects(phdc, hPen, oldPen)
 
-            Case FillStyleConstants.RightDownGradient, FillStyleConstants.LeftUpGradient   '右下グラデーション,左上グラデーション
-                If iStyle = FillStyleConstants.RightDownGradient Then
+            Case FillStyleConstants.FSGradationRightDown, FillStyleConstants.FSGradationLeftUp   '右下グラデーション,左上グラデーション
+                If iStyle = FillStyleConstants.FSGradationRightDown Then
                     col0 = Me.FillColor : col1 = Me.BkColor
                     If Me.BkMode = BkModeConstants.BKM_TRANSPARENT Then col1 = 0
                 Else
@@ -592,8 +592,8 @@ Partial Friend Class MfMake
                 Next
                 If hPen <> 0 Then Call RestoreObjects(phdc, hPen, oldPen)
 
-            Case FillStyleConstants.RightUpGradient, FillStyleConstants.LeftDownGradient   '右上グラデーション,左下グラデーション
-                If iStyle = FillStyleConstants.RightUpGradient Then
+            Case FillStyleConstants.FSGradationRightUp, FillStyleConstants.FSGradationLeftDown   '右上グラデーション,左下グラデーション
+                If iStyle = FillStyleConstants.FSGradationRightUp Then
                     col0 = Me.FillColor : col1 = Me.BkColor
                     If Me.BkMode = BkModeConstants.BKM_TRANSPARENT Then col1 = 0
                 Else
@@ -674,7 +674,7 @@ Partial Friend Class MfMake
                 Next
                 If hPen <> 0 Then Call RestoreObjects(phdc, hPen, oldPen)
 
-            Case FillStyleConstants.LeftRightGradient   '左右対称グラデーション
+            Case FillStyleConstants.FSGradationLeftRight   '左右対称グラデーション
                 col0 = Me.FillColor : col1 = Me.BkColor
                 If Me.BkMode = BkModeConstants.BKM_TRANSPARENT Then col1 = 0
                 If fidEPS <> 0 Then
@@ -751,7 +751,7 @@ Partial Friend Class MfMake
                 Next
                 If hPen <> 0 Then Call RestoreObjects(phdc, hPen, oldPen)
 
-            Case FillStyleConstants.UpDownGradient   '上下対称グラデーション
+            Case FillStyleConstants.FSGradationUpDown   '上下対称グラデーション
                 col0 = Me.FillColor : col1 = Me.BkColor
                 If Me.BkMode = BkModeConstants.BKM_TRANSPARENT Then col1 = 0
                 If fidEPS <> 0 Then
@@ -835,7 +835,7 @@ Partial Friend Class MfMake
                                           Me.FillAlpha,
                                           Me.FillColor, Me.GradationMode)
 
-            Case FillStyleConstants.RectangleGradient
+            Case FillStyleConstants.FSGradationRect
                 '矩形グラデーション
                 If Me.BkMode = BkModeConstants.BKM_TRANSPARENT Then
                     Gdip_GradientFillRectRgn(phdc, hrgn, Me.FillColor, 0, Me.GradationMode)
@@ -843,7 +843,7 @@ Partial Friend Class MfMake
                     Gdip_GradientFillRectRgn(phdc, hrgn, Me.FillColor, Me.BkColor, Me.GradationMode)
                 End If
 
-            Case FillStyleConstants.EllipseGradient
+            Case FillStyleConstants.FSGradationEllipse
                 '楕円グラデーション
                 If Me.BkMode = BkModeConstants.BKM_TRANSPARENT Then
                     Gdip_RadialFillRgn(phdc, hrgn, Me.FillColor, 0, Me.GradationMode)

@@ -39,8 +39,8 @@ Partial Friend Class MfMake
 		If -1 < pitch And pitch < 0 Then pitch = -1
 		fs = FillStyle
 		Select Case fs
-			Case Is <= FillStyleConstants.DiagonalCross
-				If fs = FillStyleConstants.HorizontalLine Or fs = FillStyleConstants.Cross Then
+			Case Is <= FillStyleConstants.FSDiagonalCross
+				If fs = FillStyleConstants.FSHorizontal Or fs = FillStyleConstants.FSCross Then
 					myPen = New Pen(ColorTranslator.FromOle(FillColor), lineWidth)
 					If fidEPS Then PrintLine(fidEPS, "newpath")
 					' A negative pitch walks from the bottom (or right) edge, so the line
@@ -81,7 +81,7 @@ Partial Friend Class MfMake
 					If fidEPS Then EPSDrawLine(lineWidth, 0, FillColor)
 					myPen.Dispose()
 				End If
-				If fs = FillStyleConstants.VerticalLine Or fs = FillStyleConstants.Cross Then
+				If fs = FillStyleConstants.FSVertical Or fs = FillStyleConstants.FSCross Then
 					myPen = New Pen(ColorTranslator.FromOle(FillColor), lineWidth)
 					If fidEPS Then PrintLine(fidEPS, "newpath")
 					If 0 < pitch Then
@@ -116,7 +116,7 @@ Partial Friend Class MfMake
 					If fidEPS Then EPSDrawLine(lineWidth, 0, FillColor)
 					myPen.Dispose()
 				End If
-				If fs = FillStyleConstants.UpwardDiagonal Or fs = FillStyleConstants.DiagonalCross Then
+				If fs = FillStyleConstants.FSRightDiagonal Or fs = FillStyleConstants.FSDiagonalCross Then
 					myPen = New Pen(ColorTranslator.FromOle(FillColor), lineWidth)
 					If fidEPS Then PrintLine(fidEPS, "newpath")
 					' A diagonal that starts up to n columns left of the bounds can still
@@ -155,7 +155,7 @@ Partial Friend Class MfMake
 					If fidEPS Then EPSDrawLine(lineWidth, 0, FillColor)
 					myPen.Dispose()
 				End If
-				If fs = FillStyleConstants.DownwardDiagonal Or fs = FillStyleConstants.DiagonalCross Then
+				If fs = FillStyleConstants.FSLeftDiagonal Or fs = FillStyleConstants.FSDiagonalCross Then
 					myPen = New Pen(ColorTranslator.FromOle(FillColor), lineWidth)
 					If fidEPS Then PrintLine(fidEPS, "newpath")
 					n = Rect(3) - Rect(1) + 1
@@ -193,8 +193,8 @@ Partial Friend Class MfMake
 					If fidEPS Then EPSDrawLine(lineWidth, 0, FillColor)
 					myPen.Dispose()
 				End If
-			Case FillStyleConstants.RightGradient, FillStyleConstants.LeftGradient
-				If fs = FillStyleConstants.RightGradient Then
+			Case FillStyleConstants.FSGradationRight, FillStyleConstants.FSGradationLeft
+				If fs = FillStyleConstants.FSGradationRight Then
 					c1 = FillColor
 					c2 = BkColor
 					' With a transparent background, colour 0 replaces BkColor as the far end
@@ -263,8 +263,8 @@ Partial Friend Class MfMake
 					Next
 				Next
 				If myPen IsNot Nothing Then myPen.Dispose()
-			Case FillStyleConstants.DownGradient, FillStyleConstants.UpGradient
-				If fs = FillStyleConstants.DownGradient Then
+			Case FillStyleConstants.FSGradationDown, FillStyleConstants.FSGradationUp
+				If fs = FillStyleConstants.FSGradationDown Then
 					c1 = FillColor
 					c2 = BkColor
 					If BkMode = BkModeConstants.BKM_TRANSPARENT Then c2 = 0
@@ -324,8 +324,8 @@ Partial Friend Class MfMake
 					Next
 				Next
 				If myPen IsNot Nothing Then myPen.Dispose()
-			Case FillStyleConstants.RightDownGradient, FillStyleConstants.LeftUpGradient
-				If fs = FillStyleConstants.RightDownGradient Then
+			Case FillStyleConstants.FSGradationRightDown, FillStyleConstants.FSGradationLeftUp
+				If fs = FillStyleConstants.FSGradationRightDown Then
 					c1 = FillColor
 					c2 = BkColor
 					If BkMode = BkModeConstants.BKM_TRANSPARENT Then c2 = 0
@@ -389,8 +389,8 @@ Partial Friend Class MfMake
 					Next
 				Next
 				If myPen IsNot Nothing Then myPen.Dispose()
-			Case FillStyleConstants.RightUpGradient, FillStyleConstants.LeftDownGradient
-				If fs = FillStyleConstants.RightUpGradient Then
+			Case FillStyleConstants.FSGradationRightUp, FillStyleConstants.FSGradationLeftDown
+				If fs = FillStyleConstants.FSGradationRightUp Then
 					c1 = FillColor
 					c2 = BkColor
 					If BkMode = BkModeConstants.BKM_TRANSPARENT Then c2 = 0
@@ -454,7 +454,7 @@ Partial Friend Class MfMake
 					Next
 				Next
 				If myPen IsNot Nothing Then myPen.Dispose()
-			Case FillStyleConstants.LeftRightGradient
+			Case FillStyleConstants.FSGradationLeftRight
 				c1 = FillColor
 				c2 = BkColor
 				If BkMode = BkModeConstants.BKM_TRANSPARENT Then c2 = 0
@@ -509,7 +509,7 @@ Partial Friend Class MfMake
 					Next
 				Next
 				If myPen IsNot Nothing Then myPen.Dispose()
-			Case FillStyleConstants.UpDownGradient
+			Case FillStyleConstants.FSGradationUpDown
 				c1 = FillColor
 				c2 = BkColor
 				If BkMode = BkModeConstants.BKM_TRANSPARENT Then c2 = 0
@@ -589,13 +589,13 @@ Partial Friend Class MfMake
 				DeleteObject(hRgn)
 				' The HDC must be released before the Graphics object is used again.
 				g.ReleaseHdc()
-			Case FillStyleConstants.RectangleGradient
+			Case FillStyleConstants.FSGradationRect
 				If BkMode = BkModeConstants.BKM_TRANSPARENT Then
 					Gdip_GradientFillRectRgn(g, gRegion, FillColor, 0, GradationMode)
 				Else
 					Gdip_GradientFillRectRgn(g, gRegion, FillColor, BkColor, GradationMode)
 				End If
-			Case FillStyleConstants.EllipseGradient
+			Case FillStyleConstants.FSGradationEllipse
 				If BkMode = BkModeConstants.BKM_TRANSPARENT Then
 					Gdip_RadialFillRgn(g, gRegion, FillColor, 0, GradationMode)
 				Else

@@ -242,7 +242,7 @@ Partial Friend Class MfMake
                     If m_LineStyle <> LineStyleConstants.Invisible Then
                         Dim pen As New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                         SetGeometricPen(pen)
-                        If m_LineStyle = LineStyleConstants.InsideFrame Then
+                        If m_LineStyle = LineStyleConstants.InsideSolid Then
                             pen.Alignment = PenAlignment.Inset
                         Else
                             ' Relies on the remaining line-style values sharing DashStyle's
@@ -317,7 +317,7 @@ Partial Friend Class MfMake
                         g.SmoothingMode = SmoothingMode.HighQuality
                         Dim pen As New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                         SetGeometricPen(pen)
-                        If m_LineStyle = LineStyleConstants.InsideFrame Then
+                        If m_LineStyle = LineStyleConstants.InsideSolid Then
                             pen.Alignment = PenAlignment.Inset
                         Else
                             pen.DashStyle = CType(m_LineStyle, DashStyle)
@@ -447,7 +447,7 @@ Partial Friend Class MfMake
                         pen = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                     End If
                     SetGeometricPen(pen)
-                    If m_LineStyle = LineStyleConstants.InsideFrame Then
+                    If m_LineStyle = LineStyleConstants.InsideSolid Then
                         pen.Alignment = PenAlignment.Inset
                     Else
                         pen.DashStyle = CType(m_LineStyle, DashStyle)
@@ -480,7 +480,7 @@ Partial Friend Class MfMake
                         pen = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                     End If
                     SetGeometricPen(pen)
-                    If m_LineStyle = LineStyleConstants.InsideFrame Then
+                    If m_LineStyle = LineStyleConstants.InsideSolid Then
                         pen.Alignment = PenAlignment.Inset
                     Else
                         pen.DashStyle = CType(m_LineStyle, DashStyle)

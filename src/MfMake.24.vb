@@ -20,7 +20,7 @@ Partial Friend Class MfMake
         End If
 
         ' No outline with solid fill returns without drawing anything here.
-        If m_LineStyle = modMain.LineStyleConstants.LSNone AndAlso m_FillStyle = modMain.FillStyleConstants.FSSolid Then
+        If m_LineStyle = modMain.LineStyleConstants.Invisible AndAlso m_FillStyle = modMain.FillStyleConstants.FSSolid Then
             Return False
         End If
 
@@ -29,7 +29,7 @@ Partial Friend Class MfMake
         If AllowSWBorder OrElse LineStyle >= BIN100 Then
             ' axisarea and table never go to line rendering. Thin, none and none-dash outlines
             ' stay in shape mode even when the outer test passes.
-            If FundType <> "axisarea" AndAlso FundType <> "table" AndAlso m_LineStyle <> modMain.LineStyleConstants.LSThin AndAlso m_LineStyle <> modMain.LineStyleConstants.LSNone AndAlso m_LineStyle <> modMain.LineStyleConstants.LSNoneDash Then
+            If FundType <> "axisarea" AndAlso FundType <> "table" AndAlso m_LineStyle <> modMain.LineStyleConstants.Solid AndAlso m_LineStyle <> modMain.LineStyleConstants.Invisible AndAlso m_LineStyle <> modMain.LineStyleConstants.InsideSolid Then
                 Return RenderAsLineObject(phdc)
             End If
         End If

@@ -347,7 +347,7 @@ Partial Friend Class MfMake
 
         ic = TextColor
         Dim jc As Integer
-        If m_BkMode = BkModeConstants.OPAQUE Then
+        If m_BkMode = BkModeConstants.BKM_OPAQUE Then
             jc = m_BkColor
         Else
             jc = -1 'NULL_C
@@ -428,10 +428,10 @@ Partial Friend Class MfMake
                 If LineBkColor(i) <> jc Then
                     jc = LineBkColor(i)
                     If jc >= 0 Then
-                        SetBkMode(rc, BkModeConstants.OPAQUE)
+                        SetBkMode(rc, BkModeConstants.BKM_OPAQUE)
                         SetBkColor(rc, jc)
                     Else
-                        SetBkMode(rc, BkModeConstants.TRANSPARENT)
+                        SetBkMode(rc, BkModeConstants.BKM_TRANSPARENT)
                     End If
                 End If
 

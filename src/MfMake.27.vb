@@ -570,7 +570,7 @@ Partial Friend Class MfMake
                     End If
                 Else
                     ' ********
-                    If (Me.ArrowStyle = ArrowStyleConstants.Arrowless) Then
+                    If (Me.ArrowStyle = ArrowStyleConstants.ARROW_NONE) Then
                         If PolylineEx(phdc, pts, ptp, 0, ptn, width, scl) = 0 Then
                             GMsgBox(MsgOverPt(ptn), MsgBoxStyle.Exclamation, "", Nothing, 0)
                             pubErrorOccurred = True : i = zn

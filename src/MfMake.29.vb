@@ -455,7 +455,7 @@ Partial Friend Class MfMake
 					Exit Function
 				ElseIf Caption <> "" Then
 					If (LineStyle = LineStyleConstants.Invisible And FillStyle = FillStyleConstants.FSTransparent And FundType <> "table") Or FundType = "string" Then
-						If WrapMode = WrapModeConstants.WMNone Then
+						If WrapMode = WrapModeConstants.WRAP_NOFOLD Then
 							Hit = HitCaption(X, Y)
 						Else
 							Hit = HitRect(X, Y, True)

@@ -170,12 +170,12 @@ Partial Friend Class MfMake
                     Select Case Me.FillStyle
                         ' Only gradients with a horizontal component swap. Vertical gradients are
                         ' unaffected by a left-right mirror.
-                        Case FillStyleConstants.RightGradient : Me.FillStyle = FillStyleConstants.LeftGradient
-                        Case FillStyleConstants.LeftGradient : Me.FillStyle = FillStyleConstants.RightGradient
-                        Case FillStyleConstants.RightDownGradient : Me.FillStyle = FillStyleConstants.LeftDownGradient
-                        Case FillStyleConstants.LeftDownGradient : Me.FillStyle = FillStyleConstants.RightDownGradient
-                        Case FillStyleConstants.RightUpGradient : Me.FillStyle = FillStyleConstants.LeftUpGradient
-                        Case FillStyleConstants.LeftUpGradient : Me.FillStyle = FillStyleConstants.RightUpGradient
+                        Case FillStyleConstants.FSGradationRight : Me.FillStyle = FillStyleConstants.FSGradationLeft
+                        Case FillStyleConstants.FSGradationLeft : Me.FillStyle = FillStyleConstants.FSGradationRight
+                        Case FillStyleConstants.FSGradationRightDown : Me.FillStyle = FillStyleConstants.FSGradationLeftDown
+                        Case FillStyleConstants.FSGradationLeftDown : Me.FillStyle = FillStyleConstants.FSGradationRightDown
+                        Case FillStyleConstants.FSGradationRightUp : Me.FillStyle = FillStyleConstants.FSGradationLeftUp
+                        Case FillStyleConstants.FSGradationLeftUp : Me.FillStyle = FillStyleConstants.FSGradationRightUp
                     End Select
 
                     '*** Inverse Mode ***
@@ -296,12 +296,12 @@ Partial Friend Class MfMake
                     Select Case Me.FillStyle
                         ' Diagonal gradients keep their left or right side and swap only up and
                         ' down.
-                        Case FillStyleConstants.DownGradient : Me.FillStyle = FillStyleConstants.UpGradient
-                        Case FillStyleConstants.UpGradient : Me.FillStyle = FillStyleConstants.DownGradient
-                        Case FillStyleConstants.RightDownGradient : Me.FillStyle = FillStyleConstants.RightUpGradient
-                        Case FillStyleConstants.RightUpGradient : Me.FillStyle = FillStyleConstants.RightDownGradient
-                        Case FillStyleConstants.LeftDownGradient : Me.FillStyle = FillStyleConstants.LeftUpGradient
-                        Case FillStyleConstants.LeftUpGradient : Me.FillStyle = FillStyleConstants.LeftDownGradient
+                        Case FillStyleConstants.FSGradationDown : Me.FillStyle = FillStyleConstants.FSGradationUp
+                        Case FillStyleConstants.FSGradationUp : Me.FillStyle = FillStyleConstants.FSGradationDown
+                        Case FillStyleConstants.FSGradationRightDown : Me.FillStyle = FillStyleConstants.FSGradationRightUp
+                        Case FillStyleConstants.FSGradationRightUp : Me.FillStyle = FillStyleConstants.FSGradationRightDown
+                        Case FillStyleConstants.FSGradationLeftDown : Me.FillStyle = FillStyleConstants.FSGradationLeftUp
+                        Case FillStyleConstants.FSGradationLeftUp : Me.FillStyle = FillStyleConstants.FSGradationLeftDown
                     End Select
 
                     '*** Inverse Mode ***

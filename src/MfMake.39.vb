@@ -517,37 +517,37 @@ Partial Friend Class MfMake
         Select Case FillStyle
             ' Line hatches swap axis and the two diagonals swap. Directional and corner gradients
             ' step one quarter turn. Styles not listed stay unchanged.
-            Case FillStyleConstants.HorizontalLine
-                FillStyle = FillStyleConstants.VerticalLine
-            Case FillStyleConstants.VerticalLine
-                FillStyle = FillStyleConstants.HorizontalLine
-            Case FillStyleConstants.DownwardDiagonal
-                FillStyle = FillStyleConstants.UpwardDiagonal
-            Case FillStyleConstants.UpwardDiagonal
-                FillStyle = FillStyleConstants.DownwardDiagonal
+            Case FillStyleConstants.FSHorizontal
+                FillStyle = FillStyleConstants.FSVertical
+            Case FillStyleConstants.FSVertical
+                FillStyle = FillStyleConstants.FSHorizontal
+            Case FillStyleConstants.FSLeftDiagonal
+                FillStyle = FillStyleConstants.FSRightDiagonal
+            Case FillStyleConstants.FSRightDiagonal
+                FillStyle = FillStyleConstants.FSLeftDiagonal
 
-            Case FillStyleConstants.RightGradient
-                FillStyle = FillStyleConstants.UpGradient
-            Case FillStyleConstants.UpGradient
-                FillStyle = FillStyleConstants.LeftGradient
-            Case FillStyleConstants.LeftGradient
-                FillStyle = FillStyleConstants.DownGradient
-            Case FillStyleConstants.DownGradient
-                FillStyle = FillStyleConstants.RightGradient
+            Case FillStyleConstants.FSGradationRight
+                FillStyle = FillStyleConstants.FSGradationUp
+            Case FillStyleConstants.FSGradationUp
+                FillStyle = FillStyleConstants.FSGradationLeft
+            Case FillStyleConstants.FSGradationLeft
+                FillStyle = FillStyleConstants.FSGradationDown
+            Case FillStyleConstants.FSGradationDown
+                FillStyle = FillStyleConstants.FSGradationRight
 
-            Case FillStyleConstants.LeftRightGradient
-                FillStyle = FillStyleConstants.UpDownGradient
-            Case FillStyleConstants.UpDownGradient
-                FillStyle = FillStyleConstants.LeftRightGradient
+            Case FillStyleConstants.FSGradationLeftRight
+                FillStyle = FillStyleConstants.FSGradationUpDown
+            Case FillStyleConstants.FSGradationUpDown
+                FillStyle = FillStyleConstants.FSGradationLeftRight
 
-            Case FillStyleConstants.RightDownGradient
-                FillStyle = FillStyleConstants.RightUpGradient
-            Case FillStyleConstants.RightUpGradient
-                FillStyle = FillStyleConstants.LeftUpGradient
-            Case FillStyleConstants.LeftUpGradient
-                FillStyle = FillStyleConstants.LeftDownGradient
-            Case FillStyleConstants.LeftDownGradient
-                FillStyle = FillStyleConstants.RightDownGradient
+            Case FillStyleConstants.FSGradationRightDown
+                FillStyle = FillStyleConstants.FSGradationRightUp
+            Case FillStyleConstants.FSGradationRightUp
+                FillStyle = FillStyleConstants.FSGradationLeftUp
+            Case FillStyleConstants.FSGradationLeftUp
+                FillStyle = FillStyleConstants.FSGradationLeftDown
+            Case FillStyleConstants.FSGradationLeftDown
+                FillStyle = FillStyleConstants.FSGradationRightDown
         End Select
 
         Dim alpha As AlphaStyleConstants

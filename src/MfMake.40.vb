@@ -90,20 +90,20 @@ Partial Friend Class MfMake
 
         End If
         Select Case FillStyle
-            Case FillStyleConstants.HorizontalLine : FillStyle = FillStyleConstants.VerticalLine
-            Case FillStyleConstants.VerticalLine : FillStyle = FillStyleConstants.HorizontalLine
-            Case FillStyleConstants.DownwardDiagonal : FillStyle = FillStyleConstants.UpwardDiagonal
-            Case FillStyleConstants.UpwardDiagonal : FillStyle = FillStyleConstants.DownwardDiagonal
-            Case FillStyleConstants.RightGradient : FillStyle = FillStyleConstants.DownGradient
-            Case FillStyleConstants.DownGradient : FillStyle = FillStyleConstants.LeftGradient
-            Case FillStyleConstants.LeftGradient : FillStyle = FillStyleConstants.UpGradient
-            Case FillStyleConstants.UpGradient : FillStyle = FillStyleConstants.RightGradient
-            Case FillStyleConstants.LeftRightGradient : FillStyle = FillStyleConstants.UpDownGradient
-            Case FillStyleConstants.UpDownGradient : FillStyle = FillStyleConstants.LeftRightGradient
-            Case FillStyleConstants.RightDownGradient : FillStyle = FillStyleConstants.LeftDownGradient
-            Case FillStyleConstants.LeftDownGradient : FillStyle = FillStyleConstants.LeftUpGradient
-            Case FillStyleConstants.LeftUpGradient : FillStyle = FillStyleConstants.RightUpGradient
-            Case FillStyleConstants.RightUpGradient : FillStyle = FillStyleConstants.RightDownGradient
+            Case FillStyleConstants.FSHorizontal : FillStyle = FillStyleConstants.FSVertical
+            Case FillStyleConstants.FSVertical : FillStyle = FillStyleConstants.FSHorizontal
+            Case FillStyleConstants.FSLeftDiagonal : FillStyle = FillStyleConstants.FSRightDiagonal
+            Case FillStyleConstants.FSRightDiagonal : FillStyle = FillStyleConstants.FSLeftDiagonal
+            Case FillStyleConstants.FSGradationRight : FillStyle = FillStyleConstants.FSGradationDown
+            Case FillStyleConstants.FSGradationDown : FillStyle = FillStyleConstants.FSGradationLeft
+            Case FillStyleConstants.FSGradationLeft : FillStyle = FillStyleConstants.FSGradationUp
+            Case FillStyleConstants.FSGradationUp : FillStyle = FillStyleConstants.FSGradationRight
+            Case FillStyleConstants.FSGradationLeftRight : FillStyle = FillStyleConstants.FSGradationUpDown
+            Case FillStyleConstants.FSGradationUpDown : FillStyle = FillStyleConstants.FSGradationLeftRight
+            Case FillStyleConstants.FSGradationRightDown : FillStyle = FillStyleConstants.FSGradationLeftDown
+            Case FillStyleConstants.FSGradationLeftDown : FillStyle = FillStyleConstants.FSGradationLeftUp
+            Case FillStyleConstants.FSGradationLeftUp : FillStyle = FillStyleConstants.FSGradationRightUp
+            Case FillStyleConstants.FSGradationRightUp : FillStyle = FillStyleConstants.FSGradationRightDown
         End Select
         ' The alpha style is stored above the low 16 bits, and the low 16 bits are kept as
         ' they are.
@@ -371,7 +371,7 @@ Partial Friend Class MfMake
             ' Drawing with a thin plain line and no fill makes the recorded path an outline
             ' only.
             .m_LineStyle = 0
-            .m_FillStyle = FillStyleConstants.Transparent
+            .m_FillStyle = FillStyleConstants.FSTransparent
             .m_LineWidth = 1
             Dim tScale As Single = pubRenderScaling
             Dim tMetafile As Boolean = pubRenderMetafile
@@ -558,7 +558,7 @@ Partial Friend Class MfMake
         Dim tCaption As String = Caption
         Dim tEchoNumEchos As Integer = EchoNumEchos
         m_LineStyle = LineStyleConstants.Solid
-        m_FillStyle = FillStyleConstants.Transparent
+        m_FillStyle = FillStyleConstants.FSTransparent
         m_LineWidth = 0
         Caption = ""
         EchoNumEchos = 0

@@ -180,7 +180,7 @@ Partial Friend Class MfMake
             ' together with the fill in one pass; other dash styles go to the ElseIf below, which
             ' fills first and then draws the outline through PolylineEx.
             If Not pubSWDottedLine OrElse LineStyle = LineStyleConstants.Solid _
-                        OrElse LineStyle = LineStyleConstants.Inset _
+                        OrElse LineStyle = LineStyleConstants.InsideSolid _
                         OrElse LineStyle = LineStyleConstants.Invisible Then
                 ' Hatched fills while pubSWFillStyle is on are not drawn with a brush; the Else
                 ' branch clips to the polygon and hands the area to DrawFill.
@@ -245,7 +245,7 @@ Partial Friend Class MfMake
                                         gPen = New System.Drawing.Pen(ColorTranslator.FromOle(LineColor), lw)
                                     End If
                                     SetGeometricPen(gPen)
-                                    If LineStyle = LineStyleConstants.Inset Then
+                                    If LineStyle = LineStyleConstants.InsideSolid Then
                                         gPen.Alignment = PenAlignment.Inset
                                     Else
                                         ' The LineStyle number is used directly as the DashStyle;
@@ -350,7 +350,7 @@ Partial Friend Class MfMake
                                     gPen = New System.Drawing.Pen(ColorTranslator.FromOle(LineColor), lw)
                                 End If
                                 SetGeometricPen(gPen)
-                                If LineStyle = LineStyleConstants.Inset Then
+                                If LineStyle = LineStyleConstants.InsideSolid Then
                                     gPen.Alignment = PenAlignment.Inset
                                 Else
                                     gPen.DashStyle = LineStyle

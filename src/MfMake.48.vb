@@ -314,8 +314,8 @@ Partial Friend Class MfMake
                     p(0, 2) = X1 + ArrowLength * Cos(a) / 2 : p(1, 2) = Y1 + ArrowLength * Sin(a) / 2
                 End If
                 PolygonEx(phdc, p, fx, 3, bs, sc)
-            Case ArrowStyleConstants.ARROW_CIRCLE_A, ArrowStyleConstants.ARROW_CIRCLE_A2
-                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_CIRCLE_A) Then
+            Case ArrowStyleConstants.ARROW_CIRCLE, ArrowStyleConstants.ARROW_CIRCLE2
+                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_CIRCLE) Then
                     ' a is reused as the radius, so the direction angle is gone from here on. The
                     ' radius is a quarter of ArrowLength, plus lw2 / 2 for the wide variant; this
                     ' test uses lw2, not lw.
@@ -326,15 +326,15 @@ Partial Friend Class MfMake
                 ' DrawEllipse takes device integers, so scaling and the render offset are applied
                 ' here. The polygon calls receive sc instead.
                 DrawEllipse(phdc, bs, Sng2Int(sc * (RenderOffsetX + X1 - a)), Sng2Int(sc * (RenderOffsetY + Y1 - a)), Sng2Int(sc * 2 * a), Sng2Int(sc * 2 * a))
-            Case ArrowStyleConstants.ARROW_CIRCLE_B, ArrowStyleConstants.ARROW_CIRCLE_B2
-                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_CIRCLE_B) Then
+            Case ArrowStyleConstants.ARROW_SMALLCIRCLE, ArrowStyleConstants.ARROW_SMALLCIRCLE2
+                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_SMALLCIRCLE) Then
                     a = ArrowLength / 3
                 Else
                     a = ArrowLength / 3 + lw2 / 2
                 End If
                 DrawEllipse(phdc, bs, Sng2Int(sc * (RenderOffsetX + X1 - a)), Sng2Int(sc * (RenderOffsetY + Y1 - a)), Sng2Int(sc * 2 * a), Sng2Int(sc * 2 * a))
-            Case ArrowStyleConstants.ARROW_RHOMB_A, ArrowStyleConstants.ARROW_RHOMB_A2
-                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_RHOMB_A) Then
+            Case ArrowStyleConstants.ARROW_RMBS, ArrowStyleConstants.ARROW_RMBS2
+                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_RMBS) Then
                     ' ph is the half diagonal. The four vertices at 0°, 90°, 180° and 270° from a
                     ' give a square centred on the line end and turned with it.
                     ph = ArrowLength / 3
@@ -350,8 +350,8 @@ Partial Friend Class MfMake
                 p(0, 3) = X1 + ph * Cos(a + 3 * PI / 2)
                 p(1, 3) = Y1 + ph * Sin(a + 3 * PI / 2)
                 PolygonEx(phdc, p, fx, 4, bs, sc)
-            Case ArrowStyleConstants.ARROW_RHOMB_B, ArrowStyleConstants.ARROW_RHOMB_B2
-                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_RHOMB_B) Then
+            Case ArrowStyleConstants.ARROW_SMALLRMBS, ArrowStyleConstants.ARROW_SMALLRMBS2
+                If (lw2 <= 1) Or (Style = ArrowStyleConstants.ARROW_SMALLRMBS) Then
                     ph = ArrowLength / 4
                 Else
                     ph = ArrowLength / 4 + lw2 / 2

@@ -132,7 +132,7 @@ Friend Partial Class MfMake
             ' Centre (dx(0), dy(1)) with signed radii a, b: th = pi/2 gives point 0 and th = 0
             ' gives point 1, so stepping th down runs from point 0 to point 1.
             x0 = dx(0) : y0 = dy(1) : a = dx(1) - dx(0) : b = dy(1) - dy(0)
-            If PointMode = InterpolateConstants.INTERPOLATE_POINTS Then
+            If PointMode = InterpolateConstants.INTP_BYPOINTS Then
                 m = Eval(PointStr).Real
                 If m < 2 Then m = 2
             Else
@@ -177,7 +177,7 @@ Friend Partial Class MfMake
             ' Centre (dx(1), dy(0)): th = 0 gives point 0 and th = pi/2 gives point 1, so this
             ' branch also runs from point 0 to point 1, bulging to the other side.
             x0 = dx(1) : y0 = dy(0) : a = dx(0) - dx(1) : b = dy(0) - dy(1)
-            If PointMode = InterpolateConstants.INTERPOLATE_POINTS Then
+            If PointMode = InterpolateConstants.INTP_BYPOINTS Then
                 m = Eval(PointStr).Real
                 If m < 2 Then m = 2
             Else

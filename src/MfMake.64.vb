@@ -374,15 +374,15 @@ Partial Friend Class MfMake
                                         Case 1
                                             .AddData(x0, y1)
                                             .AddData(x0, yp)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 2
                                             .AddData(x0, y1)
                                             .AddData(x0, ym)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 3
                                             .AddData(x0, ym)
                                             .AddData(x0, yp)
-                                            .ArrowStyle = ArrowStyleConstants.Graphica800_DoubleArrow
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_BOTH
                                     End Select
                                     .CalcPoints((False))
                                     .ArrowLength = Eval(frmErrorBar.txtLength.Text).Real
@@ -414,15 +414,15 @@ Partial Friend Class MfMake
                                         Case 1
                                             .AddData(x0, y1)
                                             .AddData(xp, y1)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 2
                                             .AddData(x0, y1)
                                             .AddData(xm, y1)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 3
                                             .AddData(xm, y1)
                                             .AddData(xp, y1)
-                                            .ArrowStyle = ArrowStyleConstants.Graphica800_DoubleArrow
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_BOTH
                                     End Select
                                     .CalcPoints((False))
                                     .ArrowLength = Eval(frmErrorBar.txtLength.Text).Real
@@ -456,15 +456,15 @@ Partial Friend Class MfMake
                                         Case 1
                                             .AddData(x0, y1)
                                             .AddData(x0, yp)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 2
                                             .AddData(x0, y1)
                                             .AddData(x0, ym)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 3
                                             .AddData(x0, ym)
                                             .AddData(x0, yp)
-                                            .ArrowStyle = ArrowStyleConstants.Graphica800_DoubleArrow
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_BOTH
                                     End Select
                                     .CalcPoints((False))
                                     .ArrowLength = Eval(frmErrorBar.txtLength.Text).Real
@@ -493,15 +493,15 @@ Partial Friend Class MfMake
                                         Case 1
                                             .AddData(x0, y1)
                                             .AddData(xp, y1)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 2
                                             .AddData(x0, y1)
                                             .AddData(xm, y1)
-                                            .ArrowStyle = ArrowStyleConstants.DoubleArrowStyle
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_STOP_END
                                         Case 3
                                             .AddData(xm, y1)
                                             .AddData(xp, y1)
-                                            .ArrowStyle = ArrowStyleConstants.Graphica800_DoubleArrow
+                                            .ArrowStyle = ArrowStyleConstants.ARROW_BOTH
                                     End Select
                                     .CalcPoints((False))
                                     .ArrowLength = Eval(frmErrorBar.txtLength.Text).Real

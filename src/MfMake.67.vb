@@ -60,6 +60,9 @@ Partial Class MfMake
         ARROW_END_MUL = 100
         ARROW_START_MUL = 1
         ARROW_START_END_MUL = 101
+        ' Error bars: a stop bar at the end only (ARROW_STOP * ARROW_END_MUL), or at both ends.
+        ARROW_STOP_END = 600
+        ARROW_BOTH = 606
     End Enum
 
     Public Enum WrapModeConstants

@@ -17,11 +17,37 @@ Public Class TableRow
         End Get
     End Property
 
-    Public ReadOnly Property Cell(ByVal iCol As Integer) As String
+    Public Property Cell(ByVal iCol As Integer) As String
         Get
             Return (s_Cell(iCol))
         End Get
+        Set(ByVal Value As String)
+            s_Cell(iCol) = Value
+        End Set
     End Property
+
+    ''' <summary>
+    ''' Parses Row into as many columns as it has cell tags (LSTR, CSTR or RSTR, counted as
+    ''' GetTableData counts them) and returns a copy of the cell texts; Align, Bold, Italic,
+    ''' Color and DoClip are valid afterwards.
+    ''' </summary>
+    Public Function Cells() As String()
+        Dim n As Integer = 0
+        Dim p As Integer = 0
+        If Row IsNot Nothing Then
+            Do
+                p = Row.IndexOf("STR ", p, StringComparison.Ordinal)
+                If p < 0 Then Exit Do
+                If p >= 2 Then
+                    Dim t As String = Row.Substring(p - 2, 2)
+                    If t = "<L" OrElse t = "<C" OrElse t = "<R" Then n += 1
+                End If
+                p += 4
+            Loop
+        End If
+        PrepareCells(n)
+        Return CType(s_Cell.Clone(), String())
+    End Function
     Public ReadOnly Property Align(ByVal iCol As Integer) As Integer
         Get
             Return (s_Align(iCol))

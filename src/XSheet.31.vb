@@ -385,6 +385,7 @@ Partial Friend Class XSheet
         fnOpntSNA = 100
         fnOpntAP = 101
         fnOpntGain = 102
+        fnOpntDiff = fnOpntGain
     End Enum
 #End Region
 End Class

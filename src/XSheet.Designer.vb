@@ -150,7 +150,7 @@ Partial Class XSheet
     Private Declare Function CreateSolidBrush Lib "gdi32" (ByVal crColor As Integer) As Integer
     Private Declare Function GetSysColor Lib "user32" (ByVal nIndex As Integer) As Integer
     Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As Integer) As Integer
-    Private Declare Function Rectangle Lib "gdi32" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
+    Private Declare Function GdiRectangle Lib "gdi32" Alias "Rectangle" (ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
     Private Declare Function InvertRect Lib "user32" (ByVal hdc As Integer, ByRef lpRect As Integer) As Integer
     Private Declare Function PtInRect Lib "user32" (ByRef lpRect As Integer, ByVal X As Integer, ByVal Y As Integer) As Integer
     Private Declare Function IsRectEmpty Lib "user32" (ByRef lpRect As Integer) As Integer

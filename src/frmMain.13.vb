@@ -598,7 +598,7 @@ Partial Friend Class frmMain
     ''' Items are searched from Count down to 1, so a higher index wins. Backmost items are skipped
     ''' under bNoBackGrid unless they are selected. Returns Nothing when nothing is hit.
     ''' </summary>
-    Private Function GetHitItem(ByVal X As Single, ByVal Y As Single, ByVal bForceHit As Boolean, ByVal bAdd As Boolean) As MfMake
+    Private Function GetHitItem(ByVal X As Single, ByVal Y As Single, ByVal bForceHit As Boolean, Optional ByVal bAdd As Boolean = False) As MfMake
         'bForceHit=False 0=Typical 1=When Copy
         'bAdd=False 
         Dim n As Integer

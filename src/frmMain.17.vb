@@ -550,7 +550,7 @@ Partial Friend Class frmMain
 								Case Else
                                     EditTable(MfEnum, ConvertModeConstants.CONVERT_NODIALOG, 2, 0.0F, 0.0F)
 							End Select
-						ElseIf Not (.IsLineMarker() Or .FundType = "axis") Then
+						ElseIf Not (.IsLineMarker Or .FundType = "axis") Then
 							.TextAlign = (ta Or (.TextAlign And TextAlignConstants.TA_VERT_MASK))
 						End If
 					End If
@@ -599,7 +599,7 @@ Partial Friend Class frmMain
 						If .MfParent.Selected Then
 							If .FundType = "table" Then
 								bMfTable = True
-							ElseIf Not (.IsLineMarker() Or .FundType = "axis") Then
+							ElseIf Not (.IsLineMarker Or .FundType = "axis") Then
 								.TextAlign = (ta Or (.TextAlign And TextAlignConstants.TA_HORZ_MASK))
 							End If
 						End If

@@ -740,8 +740,8 @@ Partial Friend Class frmMain
             LoadCustColors()
             Dim I As Integer
             For I = 0 To 15
-                .Item(I).BackColor = Me.btnColorUser(I).BackColor
-                .ToolTipColor.SetToolTip(.Item(I), ColorTipText(Me.btnColorUser(I).BackColor))
+                .btnColorUser(I).BackColor = Me.btnColorUser(I).BackColor
+                .ToolTipColor.SetToolTip(.btnColorUser(I), ColorTipText(Me.btnColorUser(I).BackColor))
             Next
             .Color = System.Drawing.ColorTranslator.FromOle(LastUsedColor)
             .StartPosition = System.Windows.Forms.FormStartPosition.Manual
@@ -749,7 +749,7 @@ Partial Friend Class frmMain
             ' On Cancel the buttons, the saved colours and the current colour all stay unchanged.
             If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 For I = 0 To 15
-                    Me.btnColorUser(I).BackColor = .Item(I).BackColor
+                    Me.btnColorUser(I).BackColor = .btnColorUser(I).BackColor
                     Me.ToolTipColor.SetToolTip(Me.btnColorUser(I), ColorTipText(Me.btnColorUser(I).BackColor))
                 Next
                 SaveCustColors()

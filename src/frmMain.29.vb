@@ -395,7 +395,7 @@ Partial Friend Class frmMain
                 .txtShiftBlue.Text = mfObj.EchoBlue
                 .chkSizeMode.Checked = (mfObj.EchoSizeMode And 1) <> 0
                 ' EchoLineMode is used directly as an option index, so it must stay in 0..3.
-                .optEchoMode(mfObj.EchoLineMode).Checked = True
+                .optLineMode(mfObj.EchoLineMode).Checked = True
                 .chkBkEcho.Checked = mfObj.EchoBackword
             End If
             ' Any result other than Cancel applies the settings.
@@ -433,16 +433,16 @@ Partial Friend Class frmMain
                                 iMode = iMode + CInt2(2 ^ .cmbAlignY.SelectedIndex) * 8
                             End If
                             mfObj.EchoSizeMode = iMode
-                            If .optEchoMode(0).Checked Then
+                            If .optLineMode(0).Checked Then
                                 mfObj.EchoLineMode = 0
                             End If
-                            If .optEchoMode(1).Checked Then
+                            If .optLineMode(1).Checked Then
                                 mfObj.EchoLineMode = 1
                             End If
-                            If .optEchoMode(2).Checked Then
+                            If .optLineMode(2).Checked Then
                                 mfObj.EchoLineMode = 2
                             End If
-                            If .optEchoMode(3).Checked Then
+                            If .optLineMode(3).Checked Then
                                 mfObj.EchoLineMode = 3
                             End If
                         End If

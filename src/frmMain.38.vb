@@ -87,7 +87,7 @@ Partial Friend Class frmMain
             ' slots past nOrder.
             For i = 0 To 99
                 .SeriesOrder(i) = i
-                .Selected(i) = False
+                .SeriesRemove(i) = False
             Next i
             .SetMaxSeries(nOrder)
 
@@ -100,7 +100,7 @@ Partial Friend Class frmMain
                 ReDim bDelete(nOrder - 1)
                 For i = 0 To nOrder - 1
                     ord(i) = .SeriesOrder(i)
-                    bDelete(i) = .Selected(i)
+                    bDelete(i) = .SeriesRemove(i)
                 Next
 
                 ' Exit For leaves i at the first slot that was moved or marked. If the loop runs

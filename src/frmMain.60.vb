@@ -290,13 +290,13 @@ Partial Friend Class frmMain
 
                         '格子の場合の色設定
                         .cmbNumColorMap.Text = GetParam(SmallStr)
-                        .CTRLcolColorMap(0).Color = CInt2(VB.Val(GetParam(SmallStr)))
-                        .CTRLcolColorMap(1).Color = CInt2(VB.Val(GetParam(SmallStr)))
-                        .CTRLcolColorMap(2).Color = CInt2(VB.Val(GetParam(SmallStr)))
-                        .CTRLcolColorMap(3).Color = CInt2(VB.Val(GetParam(SmallStr)))
-                        .CTRLcolColorMap(4).Color = CInt2(VB.Val(GetParam(SmallStr)))
-                        .CTRLcolColorMap(5).Color = CInt2(VB.Val(GetParam(SmallStr)))
-                        .CTRLcolColorMap(6).Color = CInt2(VB.Val(GetParam(SmallStr)))
+                        .colMap(0).Color = CInt2(VB.Val(GetParam(SmallStr)))
+                        .colMap(1).Color = CInt2(VB.Val(GetParam(SmallStr)))
+                        .colMap(2).Color = CInt2(VB.Val(GetParam(SmallStr)))
+                        .colMap(3).Color = CInt2(VB.Val(GetParam(SmallStr)))
+                        .colMap(4).Color = CInt2(VB.Val(GetParam(SmallStr)))
+                        .colMap(5).Color = CInt2(VB.Val(GetParam(SmallStr)))
+                        .colMap(6).Color = CInt2(VB.Val(GetParam(SmallStr)))
                         If VB.Val(GetParam(SmallStr)) = 0# Then
                             .chkUseZ.Checked = False
                         Else
@@ -562,7 +562,7 @@ Partial Friend Class frmMain
 
                     ColorMapStr = ""
                     For i = 0 To 6
-                        ColorMapStr = ColorMapStr & "|" & .CTRLcolColorMap(i).Color
+                        ColorMapStr = ColorMapStr & "|" & .colMap(i).Color
                     Next
 
                     ' ColorMapStr starts with '|', so at 601 it is appended straight after

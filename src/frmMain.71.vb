@@ -205,7 +205,7 @@ Partial Friend Class frmMain
 
                     ' The result type default is index 0. The log cases below switch it to 6, 12
                     ' or 10 to match the model named in the hint shown.
-                    .optParamResultType(0).Checked = True
+                    .optEquation(0).Checked = True
 
                     If bLogY Then
                         If bLogX Then
@@ -214,14 +214,14 @@ Partial Friend Class frmMain
                                 Call GMsgBox("X軸とY軸が対数目盛りのとき、y = b*x^a で近似すると<BR>log10(y) = a*log10(x) + log10(b) となるので、<BR>傾きは a、y切片はlog10(b) で得られます。", MsgBoxStyle.Information, "", Nothing, 0)
                                 bNoConfLogXY = frmMsgBox.Checked
                             End If
-                            .optParamResultType(6).Checked = True
+                            .optEquation(6).Checked = True
                         Else
                             If Not bNoConfLogY Then
                                 frmMsgBox.SetFeedback()
                                 Call GMsgBox("Y軸が対数目盛りのとき、y = b*10^(a*x) で近似すると<BR>log10(y) = a*x + log10(b) となるので、<BR>傾きは a、y切片はlog10(b) で得られます。", MsgBoxStyle.Information, "", Nothing, 0)
                                 bNoConfLogY = frmMsgBox.Checked
                             End If
-                            .optParamResultType(12).Checked = True
+                            .optEquation(12).Checked = True
                         End If
                     Else
                         If bLogX Then
@@ -230,7 +230,7 @@ Partial Friend Class frmMain
                                 Call GMsgBox("X軸が対数目盛りのとき、y = a*log10(x) + b で近似すると<BR>傾きは a、y切片は b になります。", MsgBoxStyle.Information, "", Nothing, 0)
                                 bNoConfLogX = frmMsgBox.Checked
                             End If
-                            .optParamResultType(10).Checked = True
+                            .optEquation(10).Checked = True
                         End If
                     End If
 
@@ -413,7 +413,7 @@ Partial Friend Class frmMain
                         ' text box.
                         Dim sXFunc As String = "NLS2|" & Trim(frmLeastSq.txtResult.Text) & "|" & Trim(frmLeastSq.txtNumParam.Text)
                         For i = 0 To nParamCount - 1
-                            sXFunc = sXFunc & "|" & frmLeastSq.txtParam(i).Text
+                            sXFunc = sXFunc & "|" & frmLeastSq.txtParamInit(i).Text
                         Next i
                         .YFuncStr = (sXFunc)
                         Dim ss3 As String = frmLeastSq.p_YMinYMax()

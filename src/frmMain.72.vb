@@ -700,7 +700,7 @@ Partial Friend Class frmMain
 
         FigTypeTask(FigTypeConstants.FIG_POINTER)
 
-        b = MfCollection(MfPage()).Count() > 0      'ページ内の総オブジェクト数
+        b = MfCollection(MfPage).Count() > 0      'ページ内の総オブジェクト数
         bp = MfActive IsNot Nothing              '対象オブジェクト数
 
         ' Whole-page exports need an object on the current page. Object exports need an active

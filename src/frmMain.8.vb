@@ -606,7 +606,7 @@ Partial Friend Class frmMain
                 If .FigType = FigTypeConstants.FIG_GROUP Then
                     ' The grid snap and AlignPoint run in a different order depending on the
                     ' modifier keys and isotropy, which changes which adjustment is applied last.
-                    If .Isotropic() Then
+                    If .Isotropic Then
                         AdjustToGrid(X, Y)
                         .AlignPoint(nPointIndex, X, Y)
                     Else

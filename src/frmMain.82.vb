@@ -106,7 +106,7 @@ Partial Friend Class frmMain
                 ' 10 ^. For example, limits 1..1000 become 0..3, and a point halfway across gives
                 ' 10 ^ 1.5, about 31.6.
                 fLeft = .MinX() : fRight = .MaxX()
-                dfLeft = Eval(.LimX1Str()).Real : dfRight = Eval(.LimX2Str()).Real
+                dfLeft = Eval(.LimX1Str).Real : dfRight = Eval(.LimX2Str).Real
                 bLogX = .LogX
                 If bLogX Then
                     dfLeft = Log(dfLeft) / Log(10)
@@ -120,7 +120,7 @@ Partial Friend Class frmMain
                 ' example, with fBottom 500, fTop 100 and limits 0..10, DataY 300 gives 0 + (300 -
                 ' 500) * 10 / (100 - 500) = 5.
                 fTop = .MinY() : fBottom = .MaxY()
-                dfBottom = Eval(.LimY1Str()).Real : dfTop = Eval(.LimY2Str()).Real
+                dfBottom = Eval(.LimY1Str).Real : dfTop = Eval(.LimY2Str).Real
                 bLogY = .LogY
                 If bLogY Then
                     dfBottom = Log(dfBottom) / Log(10)

@@ -179,8 +179,8 @@ Partial Friend Class frmMain
             If bgwidth < 0 Or bgcirc < 0 Or bgstyle < 0 Or bg3d < 0 Then
                 bgwidth = -1
                 For i = 0 To 2
-                    .Item(i).Checked = False
-                    .Item(i).Enabled = False
+                    .optType(i).Checked = False
+                    .optType(i).Enabled = False
                 Next i
                 .chkNegative.CheckState = CheckState.Indeterminate
                 .chkNegative.Enabled = False
@@ -192,8 +192,8 @@ Partial Friend Class frmMain
                 .chk3D.Enabled = False
             Else
                 For i = 0 To 2
-                    .Item(i).Checked = (bgwidth And 3) = i
-                    .Item(i).Enabled = True
+                    .optType(i).Checked = (bgwidth And 3) = i
+                    .optType(i).Enabled = True
                 Next i
                 ' chkNegative shows bit 128, and chkCircle shows bit 256.
                 .chkNegative.Checked = (bgcirc = 128)
@@ -264,7 +264,7 @@ Partial Friend Class frmMain
 
                 If bgwidth >= 0 Then
                     For i = 0 To 2
-                        If .Item(i).Checked Then j = i
+                        If .optType(i).Checked Then j = i
                     Next i
                     If j <> bgwidth Then
                         bgwidth = j

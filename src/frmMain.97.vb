@@ -36,6 +36,8 @@ Partial Friend Class frmMain
         CONVERT_NEW_FROMAO
         '// 出力フォーマットダイアログを表示してインポートする(CONVERT_NEW_FROMAO時に使用)
         CONVERT_SHOWFORMAT
+        '// 新しい座標軸を作成する前に呼び出す
+        CONVERT_BEFORECALLSUB
     End Enum
     '// シェイプの構造体
     Private Structure SHAPE

@@ -76,7 +76,7 @@ Partial Friend Class frmMain
 	Private Sub frmMain_Activated(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Me.Activated
 		' The flag is cleared after one call, so AlphaHide runs once per set, not on every
 		' activation.
-		If bAlphaHide Then AlphaHide(Me.Handle.ToInt32, False) : bAlphaHide = False
+		If bAlphaHide Then modMain.AlphaHide(Me.Handle.ToInt32, False) : bAlphaHide = False
 	End Sub
 
 	Private Sub frmMain_DragDrop(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop

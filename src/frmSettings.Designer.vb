@@ -154,7 +154,7 @@ Partial Class frmSettings
         Me.chkNoUpdatePos.Name = "chkNoUpdatePos"
         Me.chkNoUpdatePos.Size = New System.Drawing.Size(310, 18)
         Me.chkNoUpdatePos.TabIndex = 8
-        Me.chkNoUpdatePos.Text = "ダイアログの位置を記憶しない"
+        Me.chkNoUpdatePos.Text = "ページを移動したときに表示位置を保つ"
         Me.chkNoUpdatePos.UseVisualStyleBackColor = True
         '
         'chkNoBackGrid
@@ -164,7 +164,7 @@ Partial Class frmSettings
         Me.chkNoBackGrid.Name = "chkNoBackGrid"
         Me.chkNoBackGrid.Size = New System.Drawing.Size(310, 18)
         Me.chkNoBackGrid.TabIndex = 9
-        Me.chkNoBackGrid.Text = "背景にグリッドを表示しない"
+        Me.chkNoBackGrid.Text = "最背面のオブジェクトをクリックで選択しない"
         Me.chkNoBackGrid.UseVisualStyleBackColor = True
         '
         'chkUndoMove

@@ -7,6 +7,8 @@ Imports System.Text
 
 Partial Public Class frmSheet
     Inherits System.Windows.Forms.Form
+    ' sw turns True at the end of the first activation (see frmSheet_Activated).
+    Private sw As Boolean
 #Region "Form Frame"
     Private Sub frmSheet_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' The message is cleared before it is shown, so it appears only once even if showing the

@@ -384,7 +384,7 @@ Partial Public Class frmSheet
 			.txtNumBins.Text = v(2)
 			.chkInclude.Checked = Val(v(3)) = 1
 			.chkInclusive.Checked = Val(v(4)) = 1
-			.optOutSide(CInt2(Val(v(5)))).Checked = True
+			.optHist(CInt2(Val(v(5)))).Checked = True
 			i = .ShowDialog()
 			If i <> System.Windows.Forms.DialogResult.OK Then
 				Exit Sub
@@ -395,7 +395,7 @@ Partial Public Class frmSheet
 			v(3) = CCheck2(.chkInclude.Checked)
 			v(4) = CCheck2(.chkInclusive.Checked)
 			For iv = 0 To 2
-				If .optOutSide(iv).Checked = True Then
+				If .optHist(iv).Checked = True Then
 					v(5) = CStr(iv)
 				End If
 			Next iv

@@ -3,6 +3,13 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Public Class frmSheet
 	Inherits System.Windows.Forms.Form
+	' te is the last choice of the sort-range box in DoSort, offered again next time. tg is
+	' the last 0-based key column of a row sort. ti is the foreground window handle last seen
+	' by Timer1. tj is the last column separator typed for "copy with separator".
+	Private te As Integer
+	Private tg As Integer
+	Private ti As Integer
+	Private tj As String
 	
     Private Sub MenuCopyToPages_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuCopyToPages.Click
         Dim c As Integer
@@ -724,6 +731,7 @@ ErrorHandler:
 		' For example, "=,;" separates with "=" and ends each line with ";".
 		s = GInputBox(Nothing, "列の区切り文字列を入力してください。カンマで区切って各行末に追加する文字列を指定できます。<BR 2>＜例＞<BR>,<LTEXT 5>カンマ区切りでコピー<BR>=,;<LTEXT 5>イコールで区切って行末にセミコロンを追加", "", tj, ",", "", False)
 		If VB.Len(s) = 0 Then Exit Sub
+		tj = s
 		XSheet1.CopyDelim(s)
 	End Sub
 	

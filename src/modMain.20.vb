@@ -442,6 +442,8 @@ Partial Module modMain
             Dim xValue(nRsMenu - 1) As String
             ' Rows are built concurrently, each into its own slot, so Join keeps the row order.
             ' ColCellEqu must tolerate parallel calls.
+            Dim xsRows As XSheet = xsht
+            Dim ColCellEqu As Func(Of Integer, String) = Function(row) TableRowMarkup(xsRows, row, cellText, colWidth, nCols, cellMargin, If(row = 0, hdrRatio, 1.0F))
             Parallel.For(0, nRsMenu, Sub(row) xValue(row) = ColCellEqu(row))
             xline.Append(Join(xValue, ""))
 

@@ -255,6 +255,26 @@ W32_EXPORT int Polyline(int hdc, const W32POINT *pts, int n)
     return shape(dc, gp_poly(pts, n, 0, 1), 0);
 }
 
+W32_EXPORT int PolylineTo(int hdc, const W32POINT *pts, int n)
+{
+    DCGET
+    if (!pts || n < 1) return 0;
+    if (dc->meta) return meta_PolylineTo(dc, pts, n);
+    if (dc->path.active) {
+        for (int i = 0; i < n; i++) path_add(dc, pts[i].x, pts[i].y, 2);
+        dc->s.cur = pts[n - 1];
+        return 1;
+    }
+    W32POINT *p = malloc(sizeof *p * (size_t)(n + 1));
+    if (!p) return 0;
+    p[0] = dc->s.cur;
+    memcpy(p + 1, pts, sizeof *p * (size_t)n);
+    dc->s.cur = pts[n - 1];
+    int ok = shape(dc, gp_poly(p, n + 1, 0, 1), 0);
+    free(p);
+    return ok;
+}
+
 W32_EXPORT int Polygon(int hdc, const W32POINT *pts, int n)
 {
     DCGET

@@ -193,6 +193,7 @@ W32_EXPORT int DeleteDC(int hdc)
     W32DC *dc = w32_dc(hdc);
     if (!dc) return 0;
     if (dc->gp_graphics) return 1;   /* owned by a Graphics: GdipReleaseDC frees it */
+    if (dc->meta) meta_dc_deleted(dc);   /* recording DC dropped without Close* */
     free_dc(dc);
     return 1;
 }
@@ -510,6 +511,7 @@ W32_EXPORT int DeleteObject(int h)
     int t = w32_type(h);
     if (!t) return 0;
     if (is_stock(h)) return 1;
+    if (t == W32_ENHMETAFILE || t == W32_METAFILE) return meta_delete_handle(h);
     void *p = w32_get(h, t);
     switch (t) {
     case W32_BITMAP: w32_delete_bitmap(p); break;

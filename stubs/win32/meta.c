@@ -599,11 +599,24 @@ W32_EXPORT int CloseMetaFile(int hdc)
 /* drawing hooks                                                       */
 #define EMF (!r->wmf)
 
+/* points that all fit 16 bits go into the ...16 record variant, as Windows does */
+static int fits16(const W32POINT *p, int n)
+{
+    for (int i = 0; i < n; i++)
+        if (p[i].x < -32768 || p[i].x > 32767 || p[i].y < -32768 || p[i].y > 32767) return 0;
+    return 1;
+}
+static void put_pts(Rec *r, const W32POINT *p, int n, int short16)
+{
+    if (!short16) { put(r, p, 8 * (size_t)n); return; }
+    for (int i = 0; i < n; i++) { put16(r, (uint16_t)p[i].x); put16(r, (uint16_t)p[i].y); }
+}
 static void emf_poly(Rec *r, uint32_t type, const W32POINT *p, int n)
 {
-    size_t at = emr_begin(r, type);
+    int s16 = fits16(p, n);   /* POLYBEZIER 2..POLYLINETO 6 -> POLYBEZIER16 85..POLYLINETO16 89 */
+    size_t at = emr_begin(r, s16 ? type + 83 : type);
     W32RECT b = lbox(p, n);
-    put(r, &b, 16); put32(r, n); put(r, p, 8 * (size_t)n);
+    put(r, &b, 16); put32(r, n); put_pts(r, p, n, s16);
     emr_end(r, at);
 }
 static void wmf_poly(W32DC *dc, uint16_t fn, const W32POINT *p, int n)
@@ -691,10 +704,11 @@ static int polypoly(W32DC *dc, uint32_t type, const W32POINT *p, const int32_t *
     for (int i = 0; i < np; i++) total += cnt[i];
     bound_pts(dc, p, total);
     if (EMF) {
-        size_t at = emr_begin(r, type);
+        int s16 = fits16(p, total);   /* POLYPOLYLINE 7 / POLYPOLYGON 8 -> 90 / 91 */
+        size_t at = emr_begin(r, s16 ? type + 83 : type);
         W32RECT b = lbox(p, total);
         put(r, &b, 16); put32(r, np); put32(r, total);
-        put(r, cnt, 4 * (size_t)np); put(r, p, 8 * (size_t)total);
+        put(r, cnt, 4 * (size_t)np); put_pts(r, p, total, s16);
         emr_end(r, at);
     } else if (type == 8) {
         size_t at = wmr_begin(r, 0x0538);
