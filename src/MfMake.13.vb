@@ -21,7 +21,7 @@ Partial Class MfMake
             ' character.
             Call GetCurrentPositionEx2(hdc_ref, pr)
             ptprev = CInt(pr(0))
-            TextOutW(hdc_ref, 0, 0, ChrW(uni), 1)
+            modMain.TextOutW(hdc_ref, 0, 0, ChrW(uni), 1)
 
             Call GetCurrentPositionEx2(hdc_ref, pr)
             ' There is no wrap when the character began at x = 0, so a character wider than tw
@@ -51,7 +51,7 @@ Partial Class MfMake
                     pr(1) = BrBase - fontfactor * FontBaseline / 100 + dxdy
                 End If
                 Call MoveToEx2(hdc_ref, nIndent, pr(1))
-                TextOutW(hdc_ref, 0, 0, ChrW(uni), 1)
+                modMain.TextOutW(hdc_ref, 0, 0, ChrW(uni), 1)
                 sctl.AddStr(nIndent, pr(1), "", uni, fk, False)
             End If
         End If

@@ -437,9 +437,9 @@ Partial Friend Class MfMake
 
                 If (ca >= 0) AndAlso (ca < 256) Then
                     id = ca
-                    TextOutNum(rc, si, sh, id, 1)
+                    modMain.TextOutNum(rc, si, sh, id, 1)
                 Else
-                    TextOut(rc, si, sh, st, lstrlen(st))
+                    modMain.TextOut(rc, si, sh, st, lstrlen(st))
                 End If
 
             Next i

@@ -338,7 +338,7 @@ Partial Friend Class MfMake
                                         ' With TA_UPDATECP the 0,0 arguments are ignored. pt(0)
                                         ' afterwards is the right edge of the word on the current
                                         ' line.
-                                        TextOut(measureDC, 0, 0, word, lstrlen(word))
+                                        modMain.TextOut(measureDC, 0, 0, word, lstrlen(word))
                                         GetCurrentPositionEx2(measureDC, pt)
                                         ' A word stays on the current line when it ends within
                                         ' wrapWidth, when wrapping is off, or when it began at x =
@@ -465,7 +465,7 @@ Partial Friend Class MfMake
                                             ' A lone space that caused the break is dropped
                                             ' instead of starting the new line.
                                             If word <> " " Then
-                                                TextOut(measureDC, 0, 0, word, lstrlen(word))
+                                                modMain.TextOut(measureDC, 0, 0, word, lstrlen(word))
                                                 lineBuf.AddString(word)
                                             End If
                                         End If
@@ -478,7 +478,7 @@ Partial Friend Class MfMake
                                 If Len(tagName) <> 0 Then
                                     GetCurrentPositionEx2(measureDC, pt)
                                     prevX = pt(0)
-                                    TextOut(measureDC, 0, 0, tagName, lstrlen(tagName))
+                                    modMain.TextOut(measureDC, 0, 0, tagName, lstrlen(tagName))
                                     GetCurrentPositionEx2(measureDC, pt)
 
                                     ' Characters in noBreakChars never start a line. They stay on
@@ -591,7 +591,7 @@ Partial Friend Class MfMake
                                         lineStartX = indentX
                                         lineStartY = pt(1)
 
-                                        TextOut(measureDC, 0, 0, tagName, lstrlen(tagName))
+                                        modMain.TextOut(measureDC, 0, 0, tagName, lstrlen(tagName))
                                         lineBuf.AddString(tagName)
                                     End If
                                 End If
@@ -681,7 +681,7 @@ Partial Friend Class MfMake
                             End If
                             sctl.AddStr(0, 0, "<_>", 0, lineScale, False)
                             ' Advances the measuring pen by the width of one space.
-                            TextOut(measureDC, 0, 0, " ", 1)
+                            modMain.TextOut(measureDC, 0, 0, " ", 1)
                         End If
                     Case "0"        'アスキー文字
                         If tagName Like "0X*" Then
@@ -694,7 +694,7 @@ Partial Friend Class MfMake
                                 bytes(0) = CByte(Val("&H" & Mid(tagName, 3)))
                                 GetCurrentPositionEx2(measureDC, pt)
                                 prevX = pt(0)
-                                TextOutNum(measureDC, 0, 0, bytes(0), 1)
+                                modMain.TextOutNum(measureDC, 0, 0, bytes(0), 1)
                                 GetCurrentPositionEx2(measureDC, pt)
                                 If (prevX = 0) Or (pt(0) <= wrapWidth) Or Not bWrap Then
                                     sctl.AddStr(prevX, pt(1), Nothing, bytes(0), lineScale, False)
@@ -713,7 +713,7 @@ Partial Friend Class MfMake
                                         pt(1) = CInt(lineY - fontfactor * FontBaseline / 100 + yOffset)
                                     End If
                                     MoveToEx2(measureDC, indentX, pt(1))
-                                    TextOutNum(measureDC, 0, 0, bytes(0), 1)
+                                    modMain.TextOutNum(measureDC, 0, 0, bytes(0), 1)
                                     sctl.AddStr(indentX, pt(1), Nothing, bytes(0), lineScale, False)
                                 End If
                             End If
@@ -726,7 +726,7 @@ Partial Friend Class MfMake
                                 uniCode = CInt(Val("&H" & Mid(tagName, 3)))
                                 GetCurrentPositionEx2(measureDC, pt)
                                 prevX = pt(0)
-                                TextOutW(measureDC, 0, 0, ChrW(uniCode), 1)
+                                modMain.TextOutW(measureDC, 0, 0, ChrW(uniCode), 1)
                                 GetCurrentPositionEx2(measureDC, pt)
                                 If (prevX = 0) Or (pt(0) <= wrapWidth) Or Not bWrap Then
                                     sctl.AddStr(prevX, pt(1), Nothing, uniCode, lineScale, False)
@@ -744,7 +744,7 @@ Partial Friend Class MfMake
                                         pt(1) = CInt(lineY - fontfactor * FontBaseline / 100 + yOffset)
                                     End If
                                     MoveToEx2(measureDC, indentX, pt(1))
-                                    TextOutW(measureDC, 0, 0, ChrW(uniCode), 1)
+                                    modMain.TextOutW(measureDC, 0, 0, ChrW(uniCode), 1)
                                     sctl.AddStr(indentX, pt(1), Nothing, uniCode, lineScale, False)
                                 End If
                             End If

@@ -131,7 +131,7 @@ Partial Friend Class frmFund
             Next
         End If
     End Sub
-    Private Sub PopupMenuTag_Colors_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PopupMenuTag_Red.Click, PopupMenuTag_Green.Click, PopupMenuTag_Blue.Click, PopupMenuTag_Yellow.Click, PopupMenuTag_Gray.Click, PopupMenuTag_Black.Click, PopupMenuTag_White.Click, PopupMenuTag_Cyan.Click, PopupMenuTag_Magenta.Click, PopupMenuTag_LGreen.Click, PopupMenuTag_LGray.Click, PopupMenuTag_DGray.Click, PopupMenuTag_ColorTag.Click
+    Private Sub PopupMenuTag_Colors_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PopupMenuTag_Red.Click, PopupMenuTag_Green.Click, PopupMenuTag_Blue.Click, PopupMenuTag_Yellow.Click, PopupMenuTag_Gray.Click, PopupMenuTag_Black.Click, PopupMenuTag_White.Click, PopupMenuTag_Cyan.Click, PopupMenuTag_Magenta.Click, PopupMenuTag_LGreen.Click, PopupMenuTag_LGray.Click, PopupMenuTag_DGray.Click, PopupMenuTag_ColorTag.Click, PopupMenuTag_ColorEnd.Click
 
         MenuColorsTask(CType(sender, ToolStripMenuItem), HTMLStr, cmdTag)
         ' The task sets HTMLStr to the text to insert; if it comes back empty, nothing is pasted

@@ -1177,8 +1177,21 @@ cmdOK_Click_Error:
 		p_YMinYMax = ConcatStr(stry, ConcatStr(strYMax, strYMean))
 
 	End Function
-	Private Sub MenuOpenNote_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub MenuOpenNote_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuOpenNote.Click
 		txtFunction.F2Edit()
+	End Sub
+
+	' The designer's items name the built-in entries of FitFunctions by the start of their names
+	' (the list that Load fills replaces them); the entry is loaded as DoContextMenu_Click does.
+	Private Sub MenuSetBuiltIn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuSetSigmoid.Click, MenuSetTwoLines.Click, MenuMAR.Click
+		Dim s As String = DirectCast(sender, ToolStripItem).Text
+		Dim sItem As String
+		For Each sItem In FitFunctions
+			If InStr(sItem, "|") > 0 AndAlso sItem.StartsWith(s, StringComparison.OrdinalIgnoreCase) Then
+				DoContextMenu_Click(New ToolStripMenuItem(VB.Left(sItem, InStr(sItem, "|") - 1)), e)
+				Exit For
+			End If
+		Next
 	End Sub
 
 	Private Sub CopyParams()

@@ -6,8 +6,8 @@ Partial Friend Class frmMain
 
         Dim ls As Integer = MfA.LineStyle
         ' The user-defined line style has no menu entry and is shown as the normal style.
-        If ls = LineStyleConstants.LSUserLine Then '隠しデータ
-            ls = LineStyleConstants.LSNormal
+        If ls = LineStyleConstants.Invisible Then '隠しデータ
+            ls = LineStyleConstants.Solid
         End If
         ' Item 5 is skipped. Styles 100-105 are separate entries.
         For i As Integer = 0 To 6

@@ -425,13 +425,14 @@ Partial Friend Class frmMain
 	Private Sub MenuVertexExtend_Horz_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuVertexExtend_Horz.Click
 		pubDialogTitle = GetMenuName(eventSender)
 		On Error Resume Next
-		DoMenuVertexExtend(0)
+		' DoMenuMoveToGuide extends the selected ends: 0 to the horizontal guide, 1 to the vertical.
+		DoMenuMoveToGuide(0)
 		EndMenu()
 	End Sub
 	Private Sub MenuVertexExtend_Vert_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuVertexExtend_Vert.Click
 		pubDialogTitle = GetMenuName(eventSender)
 		On Error Resume Next
-		DoMenuVertexExtend(1)
+		DoMenuMoveToGuide(1)
 		EndMenu()
 	End Sub
 	Private Sub MenuVertexExtend_ByLength_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuVertexExtend_ByLength.Click

@@ -247,12 +247,12 @@ Partial Friend Class frmMain
                 ' TextAlign holds a horizontal part and a vertical part. The masks separate them
                 ' so exactly one item from each group can be checked.
                 Me.PMenuTextAlign_Left.Checked = (.TextAlign And TextAlignConstants.TA_HORZ_MASK) = TextAlignConstants.TA_LEFT
-                Me.PMenuTextAlign_Center.Checked = (.TextAlign And TextAlignConstants.TA_HORZ_MASK) = TextAlignConstants.TA_HORZ_CENTER
+                Me.PMenuTextAlign_Center.Checked = (.TextAlign And TextAlignConstants.TA_HORZ_MASK) = TextAlignConstants.TA_HCENTER
                 Me.PMenuTextAlign_Right.Checked = (.TextAlign And TextAlignConstants.TA_HORZ_MASK) = TextAlignConstants.TA_RIGHT
                 Me.PMenuTextAlign_Both.Checked = (.TextAlign And TextAlignConstants.TA_HORZ_MASK) = TextAlignConstants.TA_BOTH
 
                 Me.PMenuTextAlign_Top.Checked = (.TextAlign And TextAlignConstants.TA_VERT_MASK) = TextAlignConstants.TA_TOP
-                Me.PMenuTextAlign_Middle.Checked = (.TextAlign And TextAlignConstants.TA_VERT_MASK) = TextAlignConstants.TA_VERT_CENTER
+                Me.PMenuTextAlign_Middle.Checked = (.TextAlign And TextAlignConstants.TA_VERT_MASK) = TextAlignConstants.TA_VCENTER
                 Me.PMenuTextAlign_Bottom.Checked = (.TextAlign And TextAlignConstants.TA_VERT_MASK) = TextAlignConstants.TA_BOTTOM
             Else
                 Me.PMenuTextAlign_Bar.Visible = False

@@ -191,7 +191,7 @@ Partial Friend Class frmMain
         ' that kind was found.
         If Not GrpBunpu Is Nothing Then
             For Each Fig In GrpBunpu
-                UpdateBunpuGraph(Fig)
+                UpdateBunpuGraph(Fig, False)
             Next Fig
         End If
         If Not GrpThreeD Is Nothing Then
@@ -605,7 +605,7 @@ Partial Friend Class frmMain
         UpdateDrawPlots(GrpDraw)
         If Not GrpBunpu Is Nothing Then
             For Each Fig In GrpBunpu
-                UpdateBunpuGraph(Fig)
+                UpdateBunpuGraph(Fig, False)
             Next Fig
         End If
         If Not GrpThreeD Is Nothing Then

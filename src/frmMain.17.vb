@@ -23,7 +23,7 @@ Partial Friend Class frmMain
 		Static SWMsgShown As Boolean
 		Dim NewAlpha As Integer
 
-        If pubSWFillStyle AndAlso fs >= FillStyleConstants.HorizontalLine AndAlso fs <= FillStyleConstants.DiagonalCross Then
+        If pubSWFillStyle AndAlso fs >= FillStyleConstants.FSHorizontal AndAlso fs <= FillStyleConstants.FSDiagonalCross Then
             With MfTemplate
                 ' A negative pitch counts by its absolute value, so a width of 6 with a pitch of
                 ' -4 still warns. The warning does not block the change; the hatch style is
@@ -57,7 +57,7 @@ Partial Friend Class frmMain
                 End If
             End With
         End If
-        If fs >= FillStyleConstants.RightGradient AndAlso Not pubSWFillStyle AndAlso Not SWMsgShown Then
+        If fs >= FillStyleConstants.FSGradationRight AndAlso Not pubSWFillStyle AndAlso Not SWMsgShown Then
             frmMsgBox.SetFeedback()
             GMsgBox("グラデーションまたは半透明の塗りつぶしを有効にするには[設定]メニューの[メタファイルのオプション]→[拡張スタイルで塗りつぶす]をチェックしてください。", MsgBoxStyle.Information, "", Nothing, 0)
             SWMsgShown = frmMsgBox.Checked()
@@ -144,67 +144,67 @@ Partial Friend Class frmMain
 	End Sub
 
 	Private Sub PopupMenuFillHorizontal_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillHorizontal.Click
-        LetFillStyle(FillStyleConstants.HorizontalLine)
+        LetFillStyle(FillStyleConstants.FSHorizontal)
 	End Sub
 
 	Private Sub PopupMenuFillVertical_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillVertical.Click
-        LetFillStyle(FillStyleConstants.VerticalLine)
+        LetFillStyle(FillStyleConstants.FSVertical)
 	End Sub
 
 	Private Sub PopupMenuFillRightDiagonal_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillRightDiagonal.Click
-        LetFillStyle(FillStyleConstants.UpwardDiagonal)
+        LetFillStyle(FillStyleConstants.FSRightDiagonal)
 	End Sub
 
 	Private Sub PopupMenuFillLeftDiagonal_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillLeftDiagonal.Click
-        LetFillStyle(FillStyleConstants.DownwardDiagonal)
+        LetFillStyle(FillStyleConstants.FSLeftDiagonal)
 	End Sub
 
 	Private Sub PopupMenuFillCross_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillCross.Click
-        LetFillStyle(FillStyleConstants.Cross)
+        LetFillStyle(FillStyleConstants.FSCross)
 	End Sub
 
 	Private Sub PopupMenuFillDiagonalCross_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillDiagonalCross.Click
-        LetFillStyle(FillStyleConstants.DiagonalCross)
+        LetFillStyle(FillStyleConstants.FSDiagonalCross)
 	End Sub
 
 	Private Sub PopupMenuFillGradationRight_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationRight.Click
-        LetFillStyle(FillStyleConstants.RightGradient)
+        LetFillStyle(FillStyleConstants.FSGradationRight)
 	End Sub
 
 	Private Sub PopupMenuFillGradationLeft_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationLeft.Click
-        LetFillStyle(FillStyleConstants.LeftGradient)
+        LetFillStyle(FillStyleConstants.FSGradationLeft)
 	End Sub
 
 	Private Sub PopupMenuFillGradationDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationDown.Click
-        LetFillStyle(FillStyleConstants.DownGradient)
+        LetFillStyle(FillStyleConstants.FSGradationDown)
 	End Sub
 
 	Private Sub PopupMenuFillGradationUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationUp.Click
-        LetFillStyle(FillStyleConstants.UpGradient)
+        LetFillStyle(FillStyleConstants.FSGradationUp)
 	End Sub
 
 	Private Sub PopupMenuFillGradationRightDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationRightDown.Click
-        LetFillStyle(FillStyleConstants.RightDownGradient)
+        LetFillStyle(FillStyleConstants.FSGradationRightDown)
 	End Sub
 
 	Private Sub PopupMenuFillGradationRightUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationRightUp.Click
-        LetFillStyle(FillStyleConstants.RightUpGradient)
+        LetFillStyle(FillStyleConstants.FSGradationRightUp)
 	End Sub
 
 	Private Sub PopupMenuFillGradationLeftDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationLeftDown.Click
-        LetFillStyle(FillStyleConstants.LeftDownGradient)
+        LetFillStyle(FillStyleConstants.FSGradationLeftDown)
 	End Sub
 
 	Private Sub PopupMenuFillGradationLeftUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationLeftUp.Click
-        LetFillStyle(FillStyleConstants.LeftUpGradient)
+        LetFillStyle(FillStyleConstants.FSGradationLeftUp)
 	End Sub
 
 	Private Sub PopupMenuFillGradationLeftRight_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationLeftRight.Click
-        LetFillStyle(FillStyleConstants.LeftRightGradient)
+        LetFillStyle(FillStyleConstants.FSGradationLeftRight)
 	End Sub
 
 	Private Sub PopupMenuFillGradationUpDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuFillGradationUpDown.Click
-        LetFillStyle(FillStyleConstants.UpDownGradient)
+        LetFillStyle(FillStyleConstants.FSGradationUpDown)
 	End Sub
 #End Region
 
@@ -255,7 +255,7 @@ Partial Friend Class frmMain
 
 		' Asymmetric modes only show on left-right or up-down gradients. The user is told, but the
 		' mode is still stored on every selected shape.
-		If Not MfActive Is Nothing AndAlso nMode >= GradationConstants.Asymmetric1 AndAlso Not (MfActive.FillStyle = FillStyleConstants.LeftRightGradient Or MfActive.FillStyle = FillStyleConstants.UpDownGradient) Then
+		If Not MfActive Is Nothing AndAlso nMode >= GradationConstants.Asymmetric1 AndAlso Not (MfActive.FillStyle = FillStyleConstants.FSGradationLeftRight Or MfActive.FillStyle = FillStyleConstants.FSGradationUpDown) Then
 			frmMsgBox.SetHtmlHelp("fillstyle#gradationmode")
 			GMsgBox("非対象グラデーションは「左右グラデーション」または「上下グラデーション」の塗りつぶしスタイルを選択したときのみ効果が現れます。", MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxHelp, "", Nothing, 0)
 		End If

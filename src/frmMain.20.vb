@@ -199,7 +199,7 @@ Partial Friend Class frmMain
 					mfc = New MfMake
 					mfg.CopyObject(mfc)
 					mfc.LineStyle = LineStyleConstants.Solid
-					mfc.ConvertToLine()
+					mfc.ConvertToLine(False)
 				Else
 					mfc = mfg
 				End If
@@ -220,7 +220,7 @@ Partial Friend Class frmMain
 				mfc = New MfMake
 				MfActive.CopyObject(mfc)
 				mfc.LineStyle = LineStyleConstants.Solid
-				mfc.ConvertToLine()
+				mfc.ConvertToLine(False)
 			Else
 				mfc = MfActive
 			End If

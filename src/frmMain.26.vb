@@ -243,7 +243,7 @@ Partial Friend Class frmMain
         nCopyPage = MfPage
         nPastePage = -1
 
-        CopyMfItem()
+        CopyMfItem(1)
         ' The clipboard link is set only when CopyMfItem produced objects.
         If ClipCollection.Count() > 0 Then
             Call ClipboardSetLink(Me, LinkInfo)
@@ -498,7 +498,7 @@ Partial Friend Class frmMain
             With MF
                 .FigType = FigTypeConstants.FIG_FUNDAMENTAL
                 .FundType = "string"
-                .TextAlign = TextAlignConstants.Center Or TextAlignConstants.Middle
+                .TextAlign = TextAlignConstants.TA_HCENTER Or TextAlignConstants.TA_VCENTER
                 If Index = 0 Then
                     .Caption = "新しいページ"
                 Else

@@ -83,11 +83,11 @@ Partial Friend Class frmMain
                             MfTmp.CopyGroup(MfTmp2)
                             AddGroupAfter(MfTmp2, MfTmp)
                             '上のオブジェクト
-                            MfTmp.BottomTrimPoints(pubGuideY, 0)
+                            MfTmp.BottomTrimPoints(pubGuideY, 0, pubGuideX, 0)
                             'もし可能なら、オープン曲線をクローズします。
                             MfTmp.CloseIfNecessary()
                             '下のオブジェクト
-                            MfTmp2.TopTrimPoints(pubGuideY, 0)
+                            MfTmp2.TopTrimPoints(pubGuideY, 0, pubGuideX, 0)
                             'もし可能なら、オープン曲線をクローズします。
                             MfTmp2.CloseIfNecessary()
                         Next
@@ -479,11 +479,11 @@ Partial Friend Class frmMain
                             MfTmp.CopyGroup(MfTmp2)
                             AddGroupAfter(MfTmp2, MfTmp)
                             '左側のオブジェクト
-                            MfTmp.LeftTrimPoints(pubGuideX, 0)
+                            MfTmp.LeftTrimPoints(pubGuideX, 0, pubGuideY, 0)
                             'もし可能なら、オープン曲線をクローズします。
                             MfTmp.CloseIfNecessary()
                             '右側のオブジェクト
-                            MfTmp2.RightTrimPoints(pubGuideX, 0)
+                            MfTmp2.RightTrimPoints(pubGuideX, 0, pubGuideY, 0)
                             'もし可能なら、オープン曲線をクローズします。
                             MfTmp2.CloseIfNecessary()
                         Next

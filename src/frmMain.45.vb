@@ -317,7 +317,7 @@ QuitError:
                 With .m
 
                     .FigType = FigTypeConstants.FIG_FUNDAMENTAL
-                    .TextAlign = TextAlignConstants.XCenter Or TextAlignConstants.YCenter
+                    .TextAlign = TextAlignConstants.TA_HCENTER Or TextAlignConstants.TA_VCENTER
                     .AddData(0, 0)
                     .AddData(100, 0)
                     .AddData(100, 100)

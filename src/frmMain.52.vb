@@ -536,15 +536,15 @@ Partial Friend Class frmMain
 							Case 0
 								.AddData(x(i), y(i))
 								.ForceAddData(x(i), y(i) - dY1(i))
-								.ArrowStyle = MfMake.ArrowStyleConstants.ArrowStyleA
+								.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 							Case 1
 								.AddData(x(i), y(i))
 								.ForceAddData(x(i), y(i) + dY1(i))
-								.ArrowStyle = MfMake.ArrowStyleConstants.ArrowStyleA
+								.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 							Case 2
 								.AddData(x(i), y(i) - dY1(i))
 								.ForceAddData(x(i), y(i) + dY1(i))
-								.ArrowStyle = MfMake.ArrowStyleConstants.ArrowStyleC
+								.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
 						End Select
 						.CalcPoints(False)
 						.ArrowLength = ErrLen
@@ -569,15 +569,15 @@ Partial Friend Class frmMain
 							Case 0
 								.AddData(x(i), y(i))
 								.ForceAddData(x(i) + dX1(i), y(i))
-								.ArrowStyle = MfMake.ArrowStyleConstants.ArrowStyleA
+								.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 							Case 1
 								.AddData(x(i), y(i))
 								.ForceAddData(x(i) - dX1(i), y(i))
-								.ArrowStyle = MfMake.ArrowStyleConstants.ArrowStyleA
+								.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 							Case 2
 								.AddData(x(i) - dX1(i), y(i))
 								.ForceAddData(x(i) + dX1(i), y(i))
-								.ArrowStyle = MfMake.ArrowStyleConstants.ArrowStyleC
+								.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
 						End Select
 						.CalcPoints(False)
 						.ArrowLength = ErrLen

@@ -401,7 +401,7 @@ Partial Friend Class frmMain
             If Not bSelLine Then
                 For Each MfIndex In MfCollection(MfPage)
                     If MfIndex.Selected And MfIndex.NoParent Then
-                        MfIndex.ConvertToLine()
+                        MfIndex.ConvertToLine(False)
                     End If
                 Next
             End If
@@ -473,7 +473,7 @@ Partial Friend Class frmMain
         If Eval(MfTangent.PointStr).Real < 3000.0# Then
             MfTangent.PointStr = "3000"
         End If
-        MfTangent.ConvertToLine()
+        MfTangent.ConvertToLine(False)
 
         If nMode = 0 Then
             '垂直線

@@ -45,7 +45,7 @@ Partial Friend Class frmMain
 
         MinX = MfActive.MinX
         MinY = MfActive.MinY
-        vPos = Narrow(GInputBox(Me, "オブジェクトの左上座標をピクセル単位で入力してください。", , MinX & ", " & MinY))
+        vPos = Narrow(GInputBox(Nothing, "オブジェクトの左上座標をピクセル単位で入力してください。", , MinX & ", " & MinY))
 
         If Len(vPos) = 0 Then Exit Sub
 
@@ -221,7 +221,7 @@ Partial Friend Class frmMain
         If (Line1.FigType = FigTypeConstants.FIG_CURVE) Or (Line1.FigType = FigTypeConstants.FIG_FUNC1) Or (Line1.FigType = FigTypeConstants.FIG_FUNC2) Then
             LineTemp = New MfMake
             Line1.CopyObject(LineTemp)
-            LineTemp.ConvertToLine()
+            LineTemp.ConvertToLine(False)
             If (LineTemp.FigType = FigTypeConstants.FIG_LINE) Then
                 Line1 = LineTemp
             ElseIf (LineTemp.ChildrenCount() = 1) Then
@@ -234,7 +234,7 @@ Partial Friend Class frmMain
         If (Line2.FigType = FigTypeConstants.FIG_CURVE) Or (Line2.FigType = FigTypeConstants.FIG_FUNC1) Or (Line2.FigType = FigTypeConstants.FIG_FUNC2) Then
             LineTemp = New MfMake
             Line2.CopyObject(LineTemp)
-            LineTemp.ConvertToLine()
+            LineTemp.ConvertToLine(False)
             If (LineTemp.FigType = FigTypeConstants.FIG_LINE) Then
                 Line2 = LineTemp
             ElseIf (LineTemp.ChildrenCount() = 1) Then
@@ -697,7 +697,7 @@ Continue_LineX_Right2:
         Dim NewY As Single
         Dim Mf As MfMake
 
-        vPos = Narrow(GInputBox(Me, _
+        vPos = Narrow(GInputBox(Nothing, _
                                 "キャンバスにおけるガイド線の位置をテキストボックスに表示しています。" _
                               & "<BR>ガイド線の位置を設定するときは、X座標とY座標をカンマで区切って入力してください。" _
                               & "<BR 2>＜例＞" _

@@ -413,7 +413,7 @@ Partial Friend Class frmMain
                 ' cancel. The same pattern holds for bxOpeq2 to bxOpeq5.
                 If Not bxOpeq Then
                     bx_code = 0
-                    bxOx = ChooseBoxExCheck("データの貼り付け", "貼り付けるデータが2行2列です。", , bx_code, _
+                    bxOx = ChooseBoxExCheck("データの貼り付け", "貼り付けるデータが2行2列です。", "", bx_code, _
                                              t2 & "第1列→Xデータ, 第2列→Yデータ", _
                                              u2 & "第1行→Xデータ, 第2行→Yデータ", "キャンセル#")
                     If bxOx < 0 Or bxOx > 1 Then Exit Sub
@@ -453,7 +453,7 @@ Partial Friend Class frmMain
                 ' points, with X from column 1 and Y from column 4.
                 If Not bxOpeq2 Then
                     bx_code = 0
-                    bxOx2 = ChooseBoxExCheck("データの貼り付け", "選択されたグループは直線オブジェクトを1つしか含んでいないので、貼り付けるデータの系列数が過剰です。" & vbCrLf & "最初の系列と最後の系列を使ってデータを貼り付けることが可能です。", , bx_code, _
+                    bxOx2 = ChooseBoxExCheck("データの貼り付け", "選択されたグループは直線オブジェクトを1つしか含んでいないので、貼り付けるデータの系列数が過剰です。" & vbCrLf & "最初の系列と最後の系列を使ってデータを貼り付けることが可能です。", "", bx_code, _
                                              t2 & "第1列→Xデータ, 最終列→Yデータ", _
                                              u2 & "第1行→Xデータ, 最終行→Yデータ", "キャンセル#")
                     If bxOx2 < 0 Or bxOx2 > 1 Then Exit Sub
@@ -497,7 +497,7 @@ Partial Friend Class frmMain
         If nd1 = ns And nop = ns And ns = Mfk.DataCount Then
             If Not bxOpeq3 Then
                 bx_code = 0
-                bxOx3 = ChooseBoxExCheck("データの貼り付け", t1, , bx_code, _
+                bxOx3 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
                                          t2 & "列データ→Yデータ", _
                                          u2 & "行データ→Yデータ", "キャンセル#")
                 If bxOx3 < 0 Or bxOx3 > 1 Then Exit Sub
@@ -507,7 +507,7 @@ Partial Friend Class frmMain
         ElseIf nd1 = ns + 1 And nop = ns + 1 Then
             If Not bxOpeq4 Then
                 bx_code = 0
-                bxOx4 = ChooseBoxExCheck("データの貼り付け", t1, , bx_code, _
+                bxOx4 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
                                          t2 & "第1列→Xデータ, 第2列以降→Yデータ", _
                                          u2 & "第1行→Xデータ, 第2行以降→Yデータ", "キャンセル#")
                 If bxOx4 < 0 Or bxOx4 > 1 Then Exit Sub
@@ -517,7 +517,7 @@ Partial Friend Class frmMain
         ElseIf nd1 = 2 * ns And nop = 2 * ns Then
             If Not bxOpeq5 Then
                 bx_code = 0
-                bxOx5 = ChooseBoxExCheck("データの貼り付け", t1, , bx_code, _
+                bxOx5 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
                                          t2 & "奇数列→Xデータ, 偶数列→Yデータ", _
                                          u2 & "奇数行→Xデータ, 偶数行→Yデータ", "キャンセル#")
                 If bxOx5 < 0 Or bxOx5 > 1 Then Exit Sub

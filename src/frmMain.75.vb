@@ -688,11 +688,11 @@ EndSub:
 #End Region
 
     Private Sub PopupMenuFillGradationRect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PopupMenuFillGradationRect.Click
-        LetFillStyle(FillStyleConstants.RectangleGradient)
+        LetFillStyle(FillStyleConstants.FSGradationRect)
     End Sub
 
     Private Sub PopupMenuFillGradationEllipse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PopupMenuFillGradationEllipse.Click
-        LetFillStyle(FillStyleConstants.EllipseGradient)
+        LetFillStyle(FillStyleConstants.FSGradationEllipse)
     End Sub
 
     Private Sub PopupMenuFillAlpha_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PopupMenuFillAlpha.Click

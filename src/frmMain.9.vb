@@ -181,7 +181,7 @@ Partial Friend Class frmMain
                                     .AddData(X, Y)
                                     .AddData(MoveX, Y)
                                     .CalcPoints()
-                                    .TextAlign = TextAlignConstants.ALGN_H_CENTER Or TextAlignConstants.ALGN_V_CENTER
+                                    .TextAlign = TextAlignConstants.TA_HCENTER Or TextAlignConstants.TA_VCENTER
                                 End With
                                 ' The previous active object is kept so that cancelling EditTable
                                 ' restores it, and the unadded table never stays active.

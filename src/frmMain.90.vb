@@ -647,7 +647,7 @@ LineExit1:
                     ' overwritten before it is read.
                     If i > 0 Then
                         For ic = 0 To nadd - 1
-                            .X(ic) = .X(i + ic)
+                            .DataX(ic) = .DataX(i + ic)
                             .DataY(ic) = .DataY(i + ic)
                         Next ic
                     End If

@@ -1405,7 +1405,7 @@ Public Class frmSeries
                 .LineWidth = sData(i).ErrorBarLWidth
                 ' ArrowLength carries ErrorBarSize, and cmdPaste_Click reads it back from there.
                 .ArrowLength = sData(i).ErrorBarSize
-                .ArrowStyle = MfMake.ArrowStyleConstants.ArrowEnd Or MfMake.ArrowStyleConstants.ArrowDual Or MfMake.ArrowStyleConstants.ArrowLength Or MfMake.ArrowStyleConstants.ArrowHead
+                .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
                 Call .AddData(20, 50 + 20 * i - 5)
                 Call .AddData(20, 50 + 20 * i + 5)
                 Call .CalcPoints(False)

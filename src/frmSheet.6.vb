@@ -673,7 +673,7 @@ A_END:
     End Function
 
     '表示->条件付き書式
-    Private Sub MenuStyleView_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuStyleView.Click
+    Private Sub MenuStyleView_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuStyleView.Click, MenuColors_List.Click
         Dim s As String
         Dim nStyle As Integer, i As Integer, i1 As Integer, i2 As Integer
         Dim j1 As Integer, j2 As Integer

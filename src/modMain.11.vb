@@ -271,16 +271,16 @@ Partial Module modMain
                 ElseIf .DataCount() = 2 Then
                     If .StartX = .TermX Then
                         '垂直横棒
-                        If .ArrowStyle = MfMake.ArrowStyleConstants.Both_Bar Then
+                        If .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH Then
                             nStyle = nStyle Or &H3
-                        ElseIf .ArrowStyle = MfMake.ArrowStyleConstants.arw_Terminal Then
+                        ElseIf .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END Then
                             If .StartY > .TermY Then nStyle = nStyle Or &H1 Else nStyle = nStyle Or &H2
                         End If
                     ElseIf .StartY = .TermY Then
                         '水平横棒
-                        If .ArrowStyle = MfMake.ArrowStyleConstants.Both_Bar Then
+                        If .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH Then
                             nStyle = nStyle Or &HC
-                        ElseIf .ArrowStyle = MfMake.ArrowStyleConstants.arw_Terminal Then
+                        ElseIf .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END Then
                             If .StartX > .TermX Then nStyle = nStyle Or &H4 Else nStyle = nStyle Or &H8
                         End If
                     End If
@@ -407,7 +407,7 @@ Partial Module modMain
                                 ' 14 centred on 10.
                                 .DataY(0) = 2 * .DataY(0) - .DataY(1)
                                 .CalcPoints(False)
-                                .ArrowStyle = MfMake.ArrowStyleConstants.Both_Bar
+                                .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
                             End If
                         End If
                     End With
@@ -427,7 +427,7 @@ Partial Module modMain
                                 End If
                                 .DataY(0) = 0.5 * (.DataY(0) + .DataY(1))
                                 .CalcPoints(False)
-                                .ArrowStyle = MfMake.ArrowStyleConstants.arw_Terminal
+                                .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
                             End If
                         End If
                     End With
@@ -447,7 +447,7 @@ Partial Module modMain
                                 End If
                                 .DataY(0) = 0.5 * (.DataY(0) + .DataY(1))
                                 .CalcPoints(False)
-                                .ArrowStyle = MfMake.ArrowStyleConstants.arw_Terminal
+                                .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
                             End If
                         End If
                     End With
@@ -475,7 +475,7 @@ Partial Module modMain
                             If .DataY(0) = .DataY(1) Then
                                 .DataX(0) = 2 * .DataX(0) - .DataX(1)
                                 .CalcPoints(False)
-                                .ArrowStyle = MfMake.ArrowStyleConstants.Both_Bar
+                                .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
                             End If
                         End If
                     End With
@@ -492,7 +492,7 @@ Partial Module modMain
                                 End If
                                 .DataX(0) = 0.5 * (.DataX(0) + .DataX(1))
                                 .CalcPoints(False)
-                                .ArrowStyle = MfMake.ArrowStyleConstants.arw_Terminal
+                                .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
                             End If
                         End If
                     End With
@@ -509,7 +509,7 @@ Partial Module modMain
                                 End If
                                 .DataX(0) = 0.5 * (.DataX(0) + .DataX(1))
                                 .CalcPoints(False)
-                                .ArrowStyle = MfMake.ArrowStyleConstants.arw_Terminal
+                                .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
                             End If
                         End If
                     End With

@@ -313,9 +313,9 @@ Partial Module modMain
                 If dArrow > 0 Then
                     .ArrowLength = dArrow
                     If bRelateU Then
-                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_SEDGES Or MfMake.ArrowStyleConstants.ARROW_FILLED Or MfMake.ArrowStyleConstants.ARROW_BOTH
+                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_TRIANGLE * MfMake.ArrowStyleConstants.ARROW_START_END_MUL
                     Else
-                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_SEDGES Or MfMake.ArrowStyleConstants.ARROW_FILLED Or MfMake.ArrowStyleConstants.ARROW_BEGIN
+                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_TRIANGLE * MfMake.ArrowStyleConstants.ARROW_START_MUL
                     End If
                 End If
 
@@ -339,9 +339,9 @@ Partial Module modMain
                 If dArrow > 0 Then
                     .ArrowLength = dArrow
                     If bRelateV Then
-                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_SEDGES Or MfMake.ArrowStyleConstants.ARROW_FILLED Or MfMake.ArrowStyleConstants.ARROW_BOTH
+                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_TRIANGLE * MfMake.ArrowStyleConstants.ARROW_START_END_MUL
                     Else
-                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_SEDGES Or MfMake.ArrowStyleConstants.ARROW_FILLED Or MfMake.ArrowStyleConstants.ARROW_BEGIN
+                        .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_TRIANGLE * MfMake.ArrowStyleConstants.ARROW_START_MUL
                     End If
                 End If
 

@@ -262,6 +262,7 @@ W32_EXPORT int SelectObject(int hdc, int h)
 W32_EXPORT int GetObjectType(int h)
 {
     int t = w32_type(h);
+    if (!t) t = meta_alias_type(h);   /* a Metafile.GetHenhmetafile value (meta.c) */
     return t;
 }
 
@@ -509,7 +510,7 @@ W32_EXPORT int CreateFontIndirectA(const W32LOGFONTA *lf)
 W32_EXPORT int DeleteObject(int h)
 {
     int t = w32_type(h);
-    if (!t) return 0;
+    if (!t) return meta_delete_handle(h);   /* 0 unless a Metafile.GetHenhmetafile value */
     if (is_stock(h)) return 1;
     if (t == W32_ENHMETAFILE || t == W32_METAFILE) return meta_delete_handle(h);
     void *p = w32_get(h, t);

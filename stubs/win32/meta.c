@@ -8,6 +8,7 @@
  * Written from the callers in src/ (MFDraw.vb, MfPicture.vb, StdPictureCreator.vb,
  * modEnumMf.vb, modScaleRec.vb, frmMain.41/43.vb).
  */
+#define _GNU_SOURCE   /* process_vm_readv */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -16,6 +17,8 @@
 #include <dlfcn.h>
 #include <iconv.h>
 #include <stdarg.h>
+#include <sys/uio.h>
+#include "gdip.h"
 #include "meta.h"
 #include "shared.h"
 #include "util.h"
@@ -94,9 +97,18 @@ static int mf_new(int type, const void *data, size_t len)
     m->len = len;
     return w32_alloc(type, m);
 }
-static MetaFileObj *mf_get(int h, int type) { return w32_get(h, type); }
+static int gp_alias_real(int h, int drop);   /* below: Metafile.GetHenhmetafile values */
+static void gp_note_hi(const void *p);
+static int readable(const void *p, size_t n);
+static MetaFileObj *mf_get(int h, int type)
+{
+    MetaFileObj *m = w32_get(h, type);
+    if (!m && h && !w32_type(h)) { int r = gp_alias_real(h, 0); if (r) m = w32_get(r, type); }
+    return m;
+}
 static void mf_free(int h, int type)
 {
+    if (h && !w32_type(h)) { int r = gp_alias_real(h, 1); if (r) h = r; }
     MetaFileObj *m = mf_get(h, type);
     if (!m) return;
     lowfree(m->data, m->len ? m->len : 4);
@@ -106,6 +118,7 @@ static void mf_free(int h, int type)
 int meta_delete_handle(int h)
 {
     int t = w32_type(h);
+    if (!t && h) { int r = gp_alias_real(h, 1); if (r) { h = r; t = w32_type(h); } }
     if (t != W32_ENHMETAFILE && t != W32_METAFILE) return 0;
     mf_free(h, t);
     return 1;
@@ -285,7 +298,7 @@ static int to_ansi(const uint16_t *s, int n, int charset, char *out, int max)
 {
     char u8[4096];
     int len = utf16_to_8(s, n, u8, sizeof u8);
-    iconv_t cd = iconv_open(charset == 128 ? "CP932" : "WINDOWS-1252", "UTF-8");
+    iconv_t cd = iconv_open(charset == 128 || charset == 1 ? "CP932" : "WINDOWS-1252", "UTF-8");
     if (cd == (iconv_t)-1) { int k = len < max ? len : max; memcpy(out, u8, k); return k; }
     char *in = u8, *o = out;
     size_t il = len, ol = max;
@@ -302,7 +315,7 @@ static int to_ansi(const uint16_t *s, int n, int charset, char *out, int max)
 static int from_ansi(const char *s, int n, int charset, uint16_t *out, int max)
 {
     char u8[4096];
-    iconv_t cd = iconv_open("UTF-8", charset == 128 ? "CP932" : "WINDOWS-1252");
+    iconv_t cd = iconv_open("UTF-8", charset == 128 || charset == 1 ? "CP932" : "WINDOWS-1252");
     if (cd == (iconv_t)-1) return utf8_to_16(s, n, out, max);
     char *in = (char *)s, *o = u8;
     size_t il = n, ol = sizeof u8 - 1;
@@ -1396,6 +1409,7 @@ static int gp_from_bytes(const void *a, size_t an, const void *b, size_t bn, voi
         for (i = 0; tmpl[i]; i++) w[i] = (unsigned char)tmpl[i];
         w[i] = 0;
         st = GM.FromFile(w, out);
+        if (st == 0) gp_note_hi(*out);
     }
     unlink(tmpl);
     return st;
@@ -1444,11 +1458,60 @@ W32_EXPORT int GdipGetHemfFromMetafile(void *metafile, intptr_t *hemf)
         for (int k = off + 40; k < off + 400; k += (int)sizeof(void *)) {
             const unsigned char *d = *(const unsigned char **)(o + k);
             int len = *(const int *)(o + k + sizeof(void *));
-            if ((uintptr_t)d < 4096 || len <= 0 || len > (1 << 30)) continue;
+            if ((uintptr_t)d < 4096 || len <= 0 || len > (1 << 30) || !readable(d, len < 88 ? (size_t)len : 88)) continue;
             if (type >= 3 && *(const uint32_t *)d == 1 && *(const uint32_t *)(d + 40) == 0x464D4520) {
                 uint32_t nb = *(const uint32_t *)(d + 48);
                 *hemf = mf_new(W32_ENHMETAFILE, d, nb && nb <= (uint32_t)len ? nb : (uint32_t)len);
                 return 0;
+            }
+            if ((type == 1 || type == 2) && len >= 18) {   /* a WMF: an HMETAFILE of ours */
+                int hw = wmf_from_bytes(d, (size_t)len);
+                if (hw) { *hemf = hw; return 0; }
+            }
+            /* libgdiplus keeps only the records after the file's header: rebuild it */
+            if ((type == 1 || type == 2) && *(const uint16_t *)(d + 4) != 0 && readable(d, (size_t)len)) {
+                const unsigned char *mh = hdr + 40;             /* METAHEADER copy */
+                if (*(const uint16_t *)(mh + 2) != 9) continue;
+                unsigned char *b = malloc(18 + (size_t)len);
+                memcpy(b, mh, 18); memcpy(b + 18, d, (size_t)len);
+                uint32_t words = (uint32_t)((18 + len) / 2);
+                memcpy(b + 6, &words, 4);
+                *(uint16_t *)b = 1;
+                int hw = wmf_from_bytes(b, 18 + (size_t)len);
+                free(b);
+                if (hw) { *hemf = hw; return 0; }
+            }
+            if (type >= 3 && readable(d, (size_t)len)) {
+                const unsigned char *eh = hdr + 40;             /* ENHMETAHEADER copy (88 bytes) */
+                if (*(const uint32_t *)(eh + 40) != 0x464D4520) continue;
+                for (int o = 0; o <= 32 && o < len; o += 4) {   /* where the records start */
+                    size_t q = (size_t)o; int nrec = 0, eof = 0;
+                    while (q + 8 <= (size_t)len) {
+                        uint32_t t = *(const uint32_t *)(d + q), sz = *(const uint32_t *)(d + q + 4);
+                        if (t < 2 || t > 122 || sz < 8 || (sz & 3) || q + sz > (size_t)len + 20) break;
+                        nrec++; q += sz;
+                        if (t == 14) { eof = 1; break; }
+                    }
+                    if (nrec < 1 || (!eof && q + 8 <= (size_t)len) || q > (size_t)len + 20) continue;
+                    size_t body = q > (size_t)len ? (size_t)len : q;
+                    while (body >= 8 && body > (size_t)o) {   /* drop a cut-off last record */
+                        size_t r = (size_t)o; size_t last = r;
+                        while (r < body) { last = r; r += *(const uint32_t *)(d + r + 4); }
+                        if (r == body) break;
+                        body = last;
+                    }
+                    size_t n = 88 + (body - (size_t)o) + (eof && q <= (size_t)len ? 0 : 20);
+                    unsigned char *b = calloc(1, n);
+                    memcpy(b, eh, 88);
+                    memcpy(b + 88, d + o, body - (size_t)o);
+                    if (!(eof && q <= (size_t)len)) { uint32_t e[5] = {14, 20, 0, 16, 20}; memcpy(b + n - 20, e, 20); }
+                    uint32_t v88 = 88, vn = (uint32_t)n, z = 0;
+                    memcpy(b + 4, &v88, 4); memcpy(b + 48, &vn, 4);
+                    memcpy(b + 60, &z, 4); memcpy(b + 64, &z, 4); memcpy(b + 68, &z, 4);   /* no description, palette */
+                    *hemf = mf_new(W32_ENHMETAFILE, b, n);
+                    free(b);
+                    return 0;
+                }
             }
         }
         break;
@@ -1767,4 +1830,407 @@ W32_EXPORT int PlayEnhMetaFileRecord(int hdc, int32_t *ht, const unsigned char *
     play_record(p, rec);
     p->hdc = save;
     return 1;
+}
+
+/* ------------------------------------------------------------------ */
+/* WMF playback: EnumMetaFile / PlayMetaFileRecord, and the EMF<->WMF   */
+/* conversions GetWinMetaFileBits / SetWinMetaFileBits.                 */
+/* WMF records (MS-WMF): DWORD size in words, WORD function, then WORD  */
+/* parameters, most of them stored last-argument-first.  Records are    */
+/* applied to the DC directly (mapping records change its mapping).     */
+extern int SetMapMode(int, int) WEAK;
+extern int SetWindowOrgEx(int, int, int, W32POINT *) WEAK;
+extern int SetWindowExtEx(int, int, int, W32SIZE *) WEAK;
+extern int SetViewportOrgEx(int, int, int, W32POINT *) WEAK;
+extern int SetViewportExtEx(int, int, int, W32SIZE *) WEAK;
+extern int SetTextCharacterExtra(int, int) WEAK;
+extern int PatBlt(int, int, int, int, int, uint32_t) WEAK;
+
+#define WMF_TABLE_MAGIC 0x464D5750u   /* marks a Play made here, for PlayMetaFileRecord */
+
+static int wmf_placeholder(void)   /* fills a table slot for an object we don't make (palette, region) */
+{
+    int32_t lb[3] = {1, 0, 0};     /* BS_NULL brush: harmless if selected */
+    return CreateBrushIndirect ? CreateBrushIndirect(lb) : 0;
+}
+static int wmf_new_slot(Play *p, int h)   /* WMF objects take the lowest free slot */
+{
+    for (int i = 0; i < p->n; i++) if (!p->table[i]) { p->table[i] = h; return i; }
+    if (h && DeleteObject) DeleteObject(h);
+    return -1;
+}
+static void wmf_text(Play *p, int x, int y, uint32_t opts, const W32RECT *rc, const char *s, int n, const int16_t *dx16)
+{
+    if (!ExtTextOutW || n <= 0) return;
+    W32DC *dc = w32_dc(p->hdc);
+    W32Font *f = dc ? w32_get(dc->s.font, W32_FONT) : NULL;
+    uint16_t *w = malloc(sizeof(uint16_t) * (size_t)(n + 1));
+    int m = from_ansi(s, n, f ? f->lf.lfCharSet : 1, w, n);
+    int32_t *dx = NULL;
+    if (dx16 && m == n) {   /* one advance per byte = per character */
+        dx = malloc(sizeof(int32_t) * (size_t)n);
+        for (int i = 0; i < n; i++) dx[i] = dx16[i];
+    }
+    ExtTextOutW(p->hdc, x, y, opts, rc, w, m, dx);
+    free(dx); free(w);
+}
+/* a DIB inside a WMF record: BITMAPINFO, then the bits */
+static void wmf_dib(Play *p, int xd, int yd, int wd, int hd, int xs, int ys, int ws, int hs, const unsigned char *bmi, const unsigned char *end, uint32_t rop)
+{
+    if (end - bmi < 40) return;
+    int hsz = *(const int32_t *)bmi, bpp = *(const uint16_t *)(bmi + 14), comp = *(const int32_t *)(bmi + 16);
+    int clr = *(const int32_t *)(bmi + 32);
+    if (bpp <= 8 && !clr) clr = 1 << bpp;
+    if (bpp > 8) clr = 0;
+    const unsigned char *bits = bmi + hsz + 4 * clr + (comp == 3 ? 12 : 0);
+    if (bits >= end) return;
+    play_dib(p, xd, yd, wd, hd, xs, ys, ws, hs, bmi, bits, rop);
+}
+
+static int wmf_play_record(Play *p, const unsigned char *rec)
+{
+    uint32_t size = *(const uint32_t *)rec;          /* words */
+    uint16_t fn = *(const uint16_t *)(rec + 4);
+    const int16_t *W = (const int16_t *)(rec + 6);    /* parameters */
+    const unsigned char *end = rec + 2 * (size_t)size;
+    int np = size >= 3 ? (int)size - 3 : 0;
+    int hdc = p->hdc;
+#define NEED(k) if (np < (k)) break
+    int objrec = fn == 0x02FA || fn == 0x02FB || fn == 0x02FC || fn == 0x00F7 || fn == 0x01F9 ||
+                 fn == 0x0142 || fn == 0x06FF || fn == 0x01F0;   /* object table records */
+    if (!hdc && !objrec) return 1;
+    switch (fn) {
+    case 0x0000: break;                                                        /* EOF */
+    case 0x001E: if (SaveDC) SaveDC(hdc); break;
+    case 0x0127: NEED(1); if (RestoreDC) RestoreDC(hdc, W[0]); break;
+    case 0x0102: NEED(1); if (SetBkMode) SetBkMode(hdc, W[0]); break;
+    case 0x0103: NEED(1); if (SetMapMode) SetMapMode(hdc, W[0]); break;
+    case 0x0104: NEED(1); if (SetROP2) SetROP2(hdc, W[0]); break;
+    case 0x0106: NEED(1); if (SetPolyFillMode) SetPolyFillMode(hdc, W[0]); break;
+    case 0x0107: NEED(1); if (SetStretchBltMode) SetStretchBltMode(hdc, W[0]); break;
+    case 0x0108: NEED(1); if (SetTextCharacterExtra) SetTextCharacterExtra(hdc, W[0]); break;
+    case 0x012E: NEED(1); if (SetTextAlign) SetTextAlign(hdc, (uint16_t)W[0]); break;
+    case 0x0201: NEED(2); if (SetBkColor) SetBkColor(hdc, *(const uint32_t *)W); break;
+    case 0x0209: NEED(2); if (SetTextColor) SetTextColor(hdc, *(const uint32_t *)W); break;
+    case 0x020B: NEED(2); if (SetWindowOrgEx) SetWindowOrgEx(hdc, W[1], W[0], NULL); break;
+    case 0x020C: NEED(2); if (SetWindowExtEx) SetWindowExtEx(hdc, W[1], W[0], NULL); break;
+    case 0x020D: NEED(2); if (SetViewportOrgEx) SetViewportOrgEx(hdc, W[1], W[0], NULL); break;
+    case 0x020E: NEED(2); if (SetViewportExtEx) SetViewportExtEx(hdc, W[1], W[0], NULL); break;
+    case 0x020F: case 0x0211: {                                                /* OFFSETWINDOWORG / OFFSETVIEWPORTORG */
+        NEED(2);
+        W32DC *dc = w32_dc(hdc);
+        if (!dc) break;
+        if (fn == 0x020F && SetWindowOrgEx) SetWindowOrgEx(hdc, dc->s.win_org.x + W[1], dc->s.win_org.y + W[0], NULL);
+        if (fn == 0x0211 && SetViewportOrgEx) SetViewportOrgEx(hdc, dc->s.vp_org.x + W[1], dc->s.vp_org.y + W[0], NULL);
+        break; }
+    case 0x0213: NEED(2); if (LineTo) LineTo(hdc, W[1], W[0]); break;
+    case 0x0214: NEED(2); if (MoveToEx) MoveToEx(hdc, W[1], W[0], NULL); break;
+    case 0x0416: NEED(4); if (IntersectClipRect) IntersectClipRect(hdc, W[3], W[2], W[1], W[0]); break;
+    case 0x0418: NEED(4); if (Ellipse) Ellipse(hdc, W[3], W[2], W[1], W[0]); break;
+    case 0x041B: NEED(4); if (Rectangle) Rectangle(hdc, W[3], W[2], W[1], W[0]); break;
+    case 0x041F: NEED(4); if (SetPixelV) SetPixelV(hdc, W[3], W[2], *(const uint32_t *)W); break;
+    case 0x061C: NEED(6); if (RoundRect) RoundRect(hdc, W[5], W[4], W[3], W[2], W[1], W[0]); break;
+    case 0x061D: NEED(6); if (PatBlt) PatBlt(hdc, W[5], W[4], W[3], W[2], *(const uint32_t *)W); break;
+    case 0x0817: case 0x081A: case 0x0830: {
+        NEED(8);
+        int (*f)(int, int, int, int, int, int, int, int, int) = fn == 0x0817 ? Arc : fn == 0x081A ? Pie : Chord;
+        if (f) f(hdc, W[7], W[6], W[5], W[4], W[3], W[2], W[1], W[0]);
+        break; }
+    case 0x0324: case 0x0325: {                                                /* POLYGON / POLYLINE */
+        NEED(1);
+        int n = (uint16_t)W[0];
+        if (np < 1 + 2 * n || n < 1) break;
+        W32POINT *pt = malloc(sizeof(W32POINT) * (size_t)n);
+        for (int i = 0; i < n; i++) { pt[i].x = W[1 + 2 * i]; pt[i].y = W[2 + 2 * i]; }
+        if (fn == 0x0324 && Polygon) Polygon(hdc, pt, n);
+        if (fn == 0x0325 && Polyline) Polyline(hdc, pt, n);
+        free(pt);
+        break; }
+    case 0x0538: {                                                             /* POLYPOLYGON */
+        NEED(1);
+        int npoly = (uint16_t)W[0], total = 0;
+        if (np < 1 + npoly) break;
+        int32_t *cnt = malloc(sizeof(int32_t) * (size_t)(npoly + 1));
+        for (int i = 0; i < npoly; i++) { cnt[i] = (uint16_t)W[1 + i]; total += cnt[i]; }
+        if (np >= 1 + npoly + 2 * total && total > 0 && PolyPolygon) {
+            W32POINT *pt = malloc(sizeof(W32POINT) * (size_t)total);
+            const int16_t *q = W + 1 + npoly;
+            for (int i = 0; i < total; i++) { pt[i].x = q[2 * i]; pt[i].y = q[2 * i + 1]; }
+            PolyPolygon(hdc, pt, cnt, npoly);
+            free(pt);
+        }
+        free(cnt);
+        break; }
+    case 0x0521: {                                                             /* TEXTOUT: count, string, y, x */
+        NEED(1);
+        int n = (uint16_t)W[0], sw = (n + 1) / 2;
+        if (np < 1 + sw + 2) break;
+        wmf_text(p, W[1 + sw + 1], W[1 + sw], 0, NULL, (const char *)(W + 1), n, NULL);
+        break; }
+    case 0x0A32: {                                                             /* EXTTEXTOUT: y, x, count, options, [rect], string, [dx] */
+        NEED(4);
+        int n = (uint16_t)W[2], opts = (uint16_t)W[3], k = 4;
+        W32RECT rc, *prc = NULL;
+        if (opts & 6) { NEED(8); rc.left = W[4]; rc.top = W[5]; rc.right = W[6]; rc.bottom = W[7]; prc = &rc; k = 8; }
+        int sw = (n + 1) / 2;
+        if (np < k + sw) break;
+        const int16_t *dx = np >= k + sw + n ? W + k + sw : NULL;
+        wmf_text(p, W[1], W[0], (uint32_t)opts, prc, (const char *)(W + k), n, dx);
+        break; }
+    case 0x0940: {                                                             /* DIBBITBLT */
+        NEED(8);
+        uint32_t rop = *(const uint32_t *)W;
+        if (np == 9) { if (PatBlt) PatBlt(hdc, W[8], W[7], W[6], W[5], rop); break; }   /* no bitmap */
+        wmf_dib(p, W[7], W[6], W[5], W[4], W[3], W[2], W[5], W[4], (const unsigned char *)(W + 8), end, rop);
+        break; }
+    case 0x0B41: {                                                             /* DIBSTRETCHBLT */
+        NEED(10);
+        uint32_t rop = *(const uint32_t *)W;
+        if (np == 11) { if (PatBlt) PatBlt(hdc, W[10], W[9], W[8], W[7], rop); break; }
+        wmf_dib(p, W[9], W[8], W[7], W[6], W[5], W[4], W[3], W[2], (const unsigned char *)(W + 10), end, rop);
+        break; }
+    case 0x0F43: {                                                             /* STRETCHDIB */
+        NEED(11);
+        uint32_t rop = *(const uint32_t *)W;
+        wmf_dib(p, W[10], W[9], W[8], W[7], W[6], W[5], W[4], W[3], (const unsigned char *)(W + 11), end, rop);
+        break; }
+    case 0x012D: {                                                             /* SELECTOBJECT */
+        NEED(1);
+        int i = (uint16_t)W[0];
+        if (i < p->n && p->table[i] && SelectObject) SelectObject(hdc, p->table[i]);
+        break; }
+    case 0x012C: {                                                             /* SELECTCLIPREGION */
+        NEED(1);
+        if (SelectClipRgn) SelectClipRgn(hdc, 0);   /* regions are not rebuilt: clipping is dropped */
+        break; }
+    case 0x01F0: NEED(1); play_delete(p, (uint16_t)W[0]); break;               /* DELETEOBJECT */
+    case 0x02FA: {                                                             /* CREATEPENINDIRECT: style, width.x, width.y, color */
+        NEED(5);
+        wmf_new_slot(p, CreatePen ? CreatePen((uint16_t)W[0], W[1], *(const uint32_t *)(W + 3)) : 0);
+        break; }
+    case 0x02FC: {                                                             /* CREATEBRUSHINDIRECT: style, color, hatch */
+        NEED(4);
+        int32_t lb[3] = {(uint16_t)W[0], (int32_t)*(const uint32_t *)(W + 1), (uint16_t)W[3]};
+        if (lb[0] == 3) lb[0] = 0;   /* a pattern without its bitmap: solid */
+        wmf_new_slot(p, CreateBrushIndirect ? CreateBrushIndirect(lb) : 0);
+        break; }
+    case 0x02FB: {                                                             /* CREATEFONTINDIRECT (16-bit LOGFONT) */
+        NEED(9);
+        W32LOGFONTA lf;
+        memset(&lf, 0, sizeof lf);
+        lf.lfHeight = W[0]; lf.lfWidth = W[1]; lf.lfEscapement = W[2]; lf.lfOrientation = W[3]; lf.lfWeight = W[4];
+        memcpy(&lf.lfItalic, W + 5, 8);
+        int fb = 2 * (np - 9);
+        char face[64];
+        memset(face, 0, sizeof face);
+        if (fb > 0) memcpy(face, W + 9, fb < 32 ? fb : 32);
+        uint16_t wf[33];
+        int m = from_ansi(face, (int)strnlen(face, 32), lf.lfCharSet, wf, 32);
+        utf16_to_8(wf, m, lf.lfFaceName, 32);
+        wmf_new_slot(p, CreateFontIndirectA ? CreateFontIndirectA(&lf) : 0);
+        break; }
+    case 0x00F7: case 0x01F9: case 0x0142: case 0x06FF:                         /* palette, pattern brushes, region */
+        wmf_new_slot(p, wmf_placeholder());
+        break;
+    default: break;   /* palettes, escapes and the rest: nothing to draw */
+    }
+#undef NEED
+    return 1;
+}
+
+static Play *wmf_play_begin(int hdc, const unsigned char *data)
+{
+    int nobj = *(const uint16_t *)(data + 10);
+    Play *p = lowalloc(sizeof(Play) + sizeof(int32_t) * (size_t)(nobj + 1));
+    p->hdc = hdc;
+    p->n = nobj;
+    p->pen = (int)WMF_TABLE_MAGIC;
+    if (hdc && SaveDC) SaveDC(hdc);
+    return p;
+}
+static void wmf_play_end(Play *p)
+{
+    if (p->hdc && w32_dc(p->hdc) && RestoreDC) RestoreDC(p->hdc, -1);
+    for (int i = 0; i < p->n; i++) if (p->table[i] && DeleteObject) DeleteObject(p->table[i]);
+    lowfree(p, sizeof(Play) + sizeof(int32_t) * (size_t)(p->n + 1));
+}
+typedef int (*WmfProc)(intptr_t hdc, intptr_t ht, intptr_t rec, int nobj, intptr_t data);
+/* calls proc with each record (in the metafile's own memory, so a proc may
+ * change it, as on Windows) until it returns 0 */
+static int wmf_enum(int hdc, int hmf, WmfProc proc, intptr_t data)
+{
+    MetaFileObj *m = mf_get(hmf, W32_METAFILE);
+    if (!m || m->len < 18) return 0;
+    int ok = w32_dc(hdc) != NULL;
+    Play *p = wmf_play_begin(ok ? hdc : 0, m->data);
+    int ret = 1;
+    size_t off = 2 * (size_t)*(const uint16_t *)(m->data + 2);   /* header size in words */
+    while (off + 6 <= m->len) {
+        uint32_t sz = *(const uint32_t *)(m->data + off);
+        if (sz < 3 || off + 2 * (size_t)sz > m->len) break;
+        const unsigned char *rec = m->data + off;
+        uint16_t fn = *(const uint16_t *)(rec + 4);
+        if (proc) {
+            if (!proc(hdc, (intptr_t)(uintptr_t)p->table, (intptr_t)(uintptr_t)rec, p->n, data)) { ret = 0; break; }
+        } else wmf_play_record(p, rec);
+        if (fn == 0) break;
+        off += 2 * (size_t)sz;
+    }
+    wmf_play_end(p);
+    return ret;
+}
+W32_EXPORT int EnumMetaFile(int hdc, int hmf, WmfProc proc, intptr_t data)
+{
+    if (!proc) return 0;
+    return wmf_enum(hdc, hmf, proc, data);
+}
+W32_EXPORT int PlayMetaFileRecord(int hdc, int32_t *ht, const unsigned char *rec, int n)
+{
+    ht = P((uintptr_t)ht); rec = P((uintptr_t)rec);
+    (void)n;
+    if (!ht || !rec) return 0;
+    Play *p = (Play *)((char *)ht - offsetof(Play, table));
+    if (p->pen != (int)WMF_TABLE_MAGIC) return 0;   /* only tables EnumMetaFile handed out */
+    int save = p->hdc;
+    p->hdc = w32_dc(hdc) ? hdc : 0;
+    wmf_play_record(p, rec);
+    p->hdc = save;
+    return 1;
+}
+
+/* EMF -> WMF bytes: the EMF is played onto a WMF recording DC whose window is
+ * the picture's frame in MM_ANISOTROPIC units of 0.01 mm (MM_HIMETRIC-like),
+ * as Windows does for MM_ANISOTROPIC; other map modes get device pixels. */
+W32_EXPORT uint32_t GetWinMetaFileBits(int hemf, uint32_t n, unsigned char *buf, int mapmode, int hdcRef)
+{
+    MetaFileObj *m = mf_get(hemf, W32_ENHMETAFILE);
+    buf = P((uintptr_t)buf);
+    (void)hdcRef;
+    if (!m || m->len < 88) return 0;
+    const int32_t *h = (const int32_t *)m->data;
+    W32RECT b = {h[2], h[3], h[4], h[5]};           /* bounds, device pixels */
+    if (b.right < b.left || b.bottom < b.top) { b.left = b.top = 0; b.right = b.bottom = 1; }
+    int hdc = CreateMetaFileA(NULL);
+    if (!hdc) return 0;
+    if (mapmode == 8 || mapmode == 7) {
+        double kx = h[20] * 100.0 / (h[18] ? h[18] : 1), ky = h[21] * 100.0 / (h[19] ? h[19] : 1);   /* .01 mm per pixel */
+        if (SetMapMode) SetMapMode(hdc, mapmode);
+        if (SetWindowOrgEx) SetWindowOrgEx(hdc, (int)lround(b.left * kx), (int)lround(b.top * ky), NULL);
+        if (SetWindowExtEx) SetWindowExtEx(hdc, (int)lround((b.right - b.left + 1) * kx), (int)lround((b.bottom - b.top + 1) * ky), NULL);
+        W32RECT rc = {(int)lround(b.left * kx), (int)lround(b.top * ky), (int)lround((b.right + 1) * kx), (int)lround((b.bottom + 1) * ky)};
+        PlayEnhMetaFile(hdc, hemf, &rc);
+    } else {
+        if (SetWindowOrgEx) SetWindowOrgEx(hdc, b.left, b.top, NULL);
+        if (SetWindowExtEx) SetWindowExtEx(hdc, b.right - b.left + 1, b.bottom - b.top + 1, NULL);
+        W32RECT rc = {b.left, b.top, b.right + 1, b.bottom + 1};
+        PlayEnhMetaFile(hdc, hemf, &rc);
+    }
+    int hw = CloseMetaFile(hdc);
+    MetaFileObj *w = mf_get(hw, W32_METAFILE);
+    uint32_t len = w ? (uint32_t)w->len : 0;
+    if (w && buf && n) {
+        if (n < len) len = 0; else memcpy(buf, w->data, len);
+    }
+    if (hw) mf_free(hw, W32_METAFILE);
+    return len;
+}
+
+/* WMF bytes -> EMF handle: the WMF is played onto an EMF recording DC.  With
+ * METAFILEPICT {mm, xExt, yExt, hMF} in MM_ANISOTROPIC/ISOTROPIC the picture
+ * frame is xExt x yExt (0.01 mm) and the WMF's window maps onto it. */
+W32_EXPORT int SetWinMetaFileBits(uint32_t n, const unsigned char *buf, int hdcRef, const int32_t *mfp)
+{
+    buf = P((uintptr_t)buf); mfp = P((uintptr_t)mfp);
+    if (!buf) return 0;
+    int hw = wmf_from_bytes(buf, n);
+    if (!hw) return 0;
+    MetaFileObj *w = mf_get(hw, W32_METAFILE);
+    /* the WMF's own window, to size the frame when none is given */
+    int wox = 0, woy = 0, wex = 0, wey = 0;
+    for (size_t off = 18; off + 6 <= w->len; ) {
+        uint32_t sz = *(const uint32_t *)(w->data + off);
+        uint16_t fn = *(const uint16_t *)(w->data + off + 4);
+        const int16_t *W = (const int16_t *)(w->data + off + 6);
+        if (sz < 3 || off + 2 * (size_t)sz > w->len || fn == 0) break;
+        if (fn == 0x020B && sz >= 5 && !wex) { woy = W[0]; wox = W[1]; }
+        if (fn == 0x020C && sz >= 5 && !wex) { wey = W[0]; wex = W[1]; }
+        off += 2 * (size_t)sz;
+    }
+    int mm = mfp ? mfp[0] : 8;
+    double fx = 0, fy = 0;
+    if (mfp && (mm == 7 || mm == 8) && mfp[1] > 0 && mfp[2] > 0) { fx = mfp[1]; fy = mfp[2]; }
+    else if (wex && wey) { fx = fabs(wex) * 2540.0 / 96; fy = fabs(wey) * 2540.0 / 96; }   /* one unit a pixel */
+    else { fx = 32000; fy = 32000; }
+    W32RECT frame = {0, 0, (int)lround(fx), (int)lround(fy)};
+    int hdc = CreateEnhMetaFileA(hdcRef, NULL, &frame, NULL);
+    if (!hdc) { mf_free(hw, W32_METAFILE); return 0; }
+    int pw = (int)lround(fx * 96 / 2540), ph = (int)lround(fy * 96 / 2540);
+    if (SetMapMode) SetMapMode(hdc, 8);
+    if (SetViewportOrgEx) SetViewportOrgEx(hdc, 0, 0, NULL);
+    if (SetViewportExtEx) SetViewportExtEx(hdc, pw > 0 ? pw : 1, ph > 0 ? ph : 1, NULL);
+    if (SetWindowOrgEx) SetWindowOrgEx(hdc, wox, woy, NULL);
+    if (SetWindowExtEx) SetWindowExtEx(hdc, wex ? wex : (pw > 0 ? pw : 1), wey ? wey : (ph > 0 ? ph : 1), NULL);
+    wmf_enum(hdc, hw, NULL, 0);
+    mf_free(hw, W32_METAFILE);
+    return CloseEnhMetaFile(hdc);
+}
+
+/* ------------------------------------------------------------------ */
+/* Metafile.GetHenhmetafile under Mono gives the GpMetafile pointer of  */
+/* libgdiplus itself, cut to 32 bits by the VB code's ToInt32.  Such a  */
+/* value, when it is no handle of ours, is taken back to the object: the */
+/* upper half is one of the heap's (noted from the objects made here or */
+/* from a fresh allocation), the memory is checked readable without     */
+/* touching it, libgdiplus must call it a metafile image, and its bytes */
+/* become a metafile handle of ours that stands for that value.         */
+typedef struct { int key, real; } GpAlias;
+static GpAlias gp_alias[256];
+static int n_alias;
+static uint32_t gp_hi[32];
+static int n_hi;
+static void gp_note_hi(const void *p)
+{
+    uint32_t hi = (uint32_t)((uint64_t)(uintptr_t)p >> 32);
+    for (int i = 0; i < n_hi; i++) if (gp_hi[i] == hi) return;
+    if (n_hi < 32) gp_hi[n_hi++] = hi;
+}
+static int readable(const void *p, size_t n)
+{
+    static char sink[4096];
+    if (n > sizeof sink) n = sizeof sink;
+    struct iovec l = {sink, n}, r = {(void *)p, n};
+    return process_vm_readv(getpid(), &l, 1, &r, 1, 0) == (ssize_t)n;
+}
+static int gp_alias_real(int h, int drop)
+{
+    for (int i = 0; i < n_alias; i++) {
+        if (gp_alias[i].key != h) continue;
+        int r = gp_alias[i].real;
+        if (drop) gp_alias[i] = gp_alias[--n_alias];
+        int t = w32_type(r);
+        return t == W32_ENHMETAFILE || t == W32_METAFILE ? r : 0;
+    }
+    if (drop || !gdip_load() || !p_GdipGetImageType || sizeof(void *) < 8) return 0;
+    void *probe_small = malloc(64), *probe_big = malloc(1 << 20);
+    gp_note_hi(probe_small); gp_note_hi(probe_big);
+    free(probe_small); free(probe_big);
+    gp_note_hi((void *)(uintptr_t)0);
+    for (int i = 0; i < n_hi; i++) {
+        void *obj = (void *)(uintptr_t)(((uint64_t)gp_hi[i] << 32) | (uint32_t)h);
+        if ((uintptr_t)obj < 65536 || ((uintptr_t)obj & 7) || !readable(obj, 2448)) continue;
+        int type = 0;
+        if (p_GdipGetImageType(obj, &type) != 0 || type != 2) continue;   /* ImageTypeMetafile */
+        intptr_t real = 0;
+        if (GdipGetHemfFromMetafile(obj, &real) != 0 || !real) continue;
+        if (n_alias == 256) { mf_free(gp_alias[0].real, w32_type(gp_alias[0].real)); gp_alias[0] = gp_alias[--n_alias]; }
+        gp_alias[n_alias].key = h; gp_alias[n_alias].real = (int)real; n_alias++;
+        return (int)real;
+    }
+    return 0;
+}
+/* GetObjectType for such a value (0 when it is none) */
+int meta_alias_type(int h)
+{
+    int r = h ? gp_alias_real(h, 0) : 0;
+    return r ? w32_type(r) : 0;
 }

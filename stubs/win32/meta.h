@@ -112,4 +112,5 @@ int meta_SetGraphicsMode(W32DC *dc, int mode);
 /* lifetime notifications (optional, see note 3) */
 void meta_dc_deleted(W32DC *dc);
 int  meta_delete_handle(int h);   /* 1 if h was a metafile handle and is freed */
+int  meta_alias_type(int h);      /* GetObjectType of a Metafile.GetHenhmetafile value, else 0 */
 #endif
