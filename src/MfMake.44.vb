@@ -348,7 +348,7 @@ Partial Friend Class MfMake 'Figure Make
         Dim k, kk As Integer
         Dim Area2 As Double
 
-        If FigType = FIG_LINE Then
+        If FigType = FigTypeConstants.FIG_LINE Then
             Area2 = 0.0#
             For k = 0 To dn - 2
                 ' Shoelace sum over consecutive points, without the closing last-to-first term.

@@ -363,7 +363,7 @@ Partial Friend Class MfMake
 
         SheetFrm.MenuModify.Visible = False
         SheetFrm.MenuProcess.Visible = False
-        CenterAlign(SheetFrm, DLG_VERTPOS.DVP_Center)
+        modMain.CenterAlign(SheetFrm, DLG_VERTPOS.DVP_Center)
 
         If bOK Then
             Select Case ModMain.ChooseBox("", "編集する(&E)*|ワークシート上での変更が図形に反映されます。", "編集しない(&N)|ワークシート上での変更は図形に反映されません。", "キャンセル#")

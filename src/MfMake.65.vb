@@ -181,9 +181,9 @@ Partial Friend Class MfMake
                                         If DataIsNumber Then
                                             s = CStr(i)
                                         Else
-                                            s = .get_CellTextEx(iy + i, ix, True)
+                                            s = .CellTextEx(iy + i, ix, True)
                                         End If
-                                        t = .get_CellTextEx(ky + i, kx, True)
+                                        t = .CellTextEx(ky + i, kx, True)
                                         ' Only rows where both cells are numeric are kept. dn
                                         ' counts those rows, so it can be less than n.
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
@@ -208,9 +208,9 @@ Partial Friend Class MfMake
                                         If DataIsNumber Then
                                             s = CStr(i)
                                         Else
-                                            s = .get_CellTextEx(iy + i, ix, True)
+                                            s = .CellTextEx(iy + i, ix, True)
                                         End If
-                                        t = .get_CellTextEx(ky + i, kx, True)
+                                        t = .CellTextEx(ky + i, kx, True)
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
                                             If IsLogX Then
                                                 dx(dn) = CSng(XSlope)
@@ -246,9 +246,9 @@ Partial Friend Class MfMake
                                         If DataIsNumber Then
                                             s = CStr(i)
                                         Else
-                                            s = .get_CellTextEx(iy + i, ix, True)
+                                            s = .CellTextEx(iy + i, ix, True)
                                         End If
-                                        t = .get_CellTextEx(ky + i, kx, True)
+                                        t = .CellTextEx(ky + i, kx, True)
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
                                             dx(dn) = DataToAxis(CSng(s), dx1, dx2, RealX1, RealX2, LogX)
                                             ' The vertical bounds go in as dy2, dy1, the reverse
@@ -278,9 +278,9 @@ Partial Friend Class MfMake
                                         If DataIsNumber Then
                                             s = CStr(i)
                                         Else
-                                            s = .get_CellTextEx(iy, ix + i, True)
+                                            s = .CellTextEx(iy, ix + i, True)
                                         End If
-                                        t = .get_CellTextEx(ky, kx + i, True)
+                                        t = .CellTextEx(ky, kx + i, True)
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
                                             m8.AddData(CSng(Val(s)), dx(i))
                                             m9.AddData(CSng(Val(t)), dy(i))
@@ -300,9 +300,9 @@ Partial Friend Class MfMake
                                         If DataIsNumber Then
                                             s = CStr(i)
                                         Else
-                                            s = .get_CellTextEx(iy, ix + i, True)
+                                            s = .CellTextEx(iy, ix + i, True)
                                         End If
-                                        t = .get_CellTextEx(ky, kx + i, True)
+                                        t = .CellTextEx(ky, kx + i, True)
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
                                             If IsLogX Then
                                                 dx(dn) = CSng(XSlope)
@@ -334,9 +334,9 @@ Partial Friend Class MfMake
                                         If DataIsNumber Then
                                             s = CStr(i)
                                         Else
-                                            s = .get_CellTextEx(iy, ix + i, True)
+                                            s = .CellTextEx(iy, ix + i, True)
                                         End If
-                                        t = .get_CellTextEx(ky, kx + i, True)
+                                        t = .CellTextEx(ky, kx + i, True)
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
                                             dx(dn) = DataToAxis(CSng(s), dx1, dx2, RealX1, RealX2, LogX)
                                             dy(dn) = DataToAxis(CSng(t), dy2, dy1, RealY1, RealY2, LogY)

@@ -2164,7 +2164,7 @@ Partial Friend Class MfMake
                             If nTimerStart <> 0 Then
                                 ' The minutes are whole; the seconds are cut to tens and taken
                                 ' modulo 60. 135 seconds give 2 and 10.
-                                elapsed = CInt(Timer - nTimerStart)
+                                elapsed = CInt(DateAndTime.Timer - nTimerStart)
                                 sbf.AddString(CStr(elapsed \ 60) & ":" & Strings.Right(CStr(BIN100 + 10 * (elapsed \ 10) Mod 60), 2))
                             Else
                                 sbf.AddString("TIMER")

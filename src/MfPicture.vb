@@ -885,7 +885,7 @@ ErrorReturn:
                     If AlphaInverse = 0 Then
                         n = TransparentBlt(phdc, x1new, y1new, nWidth, nHeight, hdcimg, 0, 0, nWidth, nHeight, TransparentColor)
                     ElseIf AlphaInverse <= 255 Then
-                        n = TransparentAlpha(phdc, x1new, y1new, nWidth, nHeight, hdcimg, 0, 0, TransparentColor, 65536 * (255 - AlphaInverse))
+                        TransparentAlpha(phdc, x1new, y1new, nWidth, nHeight, hdcimg, 0, 0, TransparentColor, 65536 * (255 - AlphaInverse))
                     Else
                         n = TransparentAlphaEx(phdc, x1new, y1new, nWidth, nHeight, hdcimg, 0, 0, TransparentColor, AlphaInverse)
                     End If

@@ -36,10 +36,24 @@ Partial Friend Class frmMain
         Return False
     End Function
 
-    ' ページ内のすべての最上位オブジェクトを選択する（nPage のページ）
-    Private Sub FullSelectionInPage(ByVal nPage As Integer)
-        For Each m As MfMake In MfCollection(nPage)
-            m.Selected = m.NoParent
+    ' FullSelection と同じく、選択された図形の連結（MfHead から MfNext）全体に
+    ' SelectedHeadOrTail を付ける（ページ p について）
+    Private Sub FullSelectionInPage(ByVal p As MfPageObj)
+        For Each m As MfMake In p
+            m.Operated = False
+            m.SelectedHeadOrTail = False
+        Next m
+        For Each m As MfMake In p
+            If m.Selected Then
+                Dim h As MfMake = m.MfHead
+                If Not h.Operated Then
+                    h.Operated = True
+                    Do While h IsNot Nothing
+                        h.SelectedHeadOrTail = True
+                        h = h.MfNext
+                    Loop
+                End If
+            End If
         Next m
     End Sub
 
@@ -215,6 +229,12 @@ Partial Friend Class frmMain
             s = s & CStr(nPage + 1) & ","
         End If
         sGetPageList = s.Trim(","c)
+    End Sub
+
+    ' ページの一覧を空にする（ページを削除・移動してページ番号が変わったとき）
+    Public Sub ClearPageList()
+        sGetPageList = ""
+        ShowThumbnailPages()
     End Sub
 
     Private Sub PageListDelete(ByVal nPage As Integer)

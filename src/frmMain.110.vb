@@ -583,15 +583,18 @@ Partial Friend Class frmMain
 		If MfActive IsNot Nothing Then b = MfActive.CanAlignPoints()
 		' The top/bottom items need the horizontal guide, the left/right items the vertical one;
 		' both come with the guide display.
-		MenuEnable(CType(eventSender, ToolStripMenuItem), b And pubGuideShow)
+		Dim it As ToolStripItem
+		For Each it In CType(eventSender, ToolStripMenuItem).DropDownItems
+			it.Enabled = b And pubGuideShow
+		Next
 	End Sub
 	Private Sub MenuVertexSub_DropDownClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuVertexAlign.DropDownClosed, MenuVertexRemove.DropDownClosed, MenuVertexTrim.DropDownClosed, MenuVertexDivide.DropDownClosed, MenuVertexDivideByNum.DropDownClosed, MenuVertexExtractByNum.DropDownClosed, MenuVertexStart.DropDownClosed, MenuVertexEnd.DropDownClosed, MenuVertexExtend.DropDownClosed
 		ReEnableDropDown(CType(eventSender, ToolStripMenuItem))
 	End Sub
 	Private Sub MenuVertexDivide_DropDownOpening(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuVertexDivide.DropDownOpening
 		If MfActive Is Nothing Or Not pubGuideShow Then
-			MenuEnable(MenuVertexDivide, False)
-			MenuVertexDivide.Enabled = True
+			MenuVertexDivide_UpDown.Enabled = False
+			MenuVertexDivide_LeftRight.Enabled = False
 			Exit Sub
 		End If
 		MenuVertexDivide_UpDown.Enabled = MfActive.CanDivGuideUpDown

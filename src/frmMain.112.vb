@@ -415,9 +415,15 @@ Partial Friend Class frmMain
 		End If
 	End Sub
 	Private Sub MenuShowHideCount_DropDownClosed(ByVal sender As Object, ByVal e As EventArgs) Handles MenuShowCount.DropDownClosed, MenuHideCount.DropDownClosed
+		' The drop-down closes before the clicked item raises Click, so the added items are taken
+		' off only after the pending events have run.
 		Dim m As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
+		Me.BeginInvoke(New MethodInvoker(Sub() RemoveCountItems(m)))
+	End Sub
+	Private Sub RemoveCountItems(ByVal m As ToolStripMenuItem)
 		Dim bShow As Boolean = (m Is MenuShowCount)
-		' Removed after the click has been handled (Closed follows the item's Click).
+		' The drop-down may have been opened again meanwhile; its items stay then.
+		If m.DropDown.Visible Then Exit Sub
 		Do While m.DropDownItems.Count > 1
 			Dim it As ToolStripItem = m.DropDownItems.Item(m.DropDownItems.Count - 1)
 			If bShow Then

@@ -102,7 +102,7 @@ Partial Friend Class frmMain
 					' The low two bits of BGStyle pick the style option (0 to 3); bit 128 is
 					' negative, 256 circle and 512 3D. For example, 641 = 512 + 128 + 1 selects
 					' option 1 with negative and 3D checked.
-					.Item(MfActive.BGStyle And 3).Checked = True
+					.optType(MfActive.BGStyle And 3).Checked = True
 					.chkNegative.Checked = ((MfActive.BGStyle And 128) <> 0)
 					.chkCircle.Checked = ((MfActive.BGStyle And 256) <> 0)
 					.Zukei = MfActive.BGZukei

@@ -172,6 +172,28 @@ Partial Friend Class frmMain
         picCanvasHwnd = picCanvas.Handle.ToInt32()
         picHomeHwnd = picHome.Handle.ToInt32()
         If picThumbnail IsNot Nothing Then picThumbnailHwnd = picThumbnail.Handle.ToInt32()
+        ' ヘッダー／フッターの一覧の項目（1〜20、Tag が番号）。OpenCollection と SaveCollection が使う
+        For iHF As Integer = 1 To UBound(MenuHeaderFooters)
+            If MenuHeaderFooters(iHF) Is Nothing Then
+                MenuHeaderFooters(iHF) = New ToolStripMenuItem With {.Name = "MenuHeaderFooters_" & iHF, .Text = "", .Visible = False, .Tag = iHF}
+                AddHandler MenuHeaderFooters(iHF).Click, AddressOf MenuEditHeader_Click
+                MenuHeader.DropDownItems.Add(MenuHeaderFooters(iHF))
+            End If
+        Next iHF
+
+        ' トップレベルのメニューがすべて見えるように、ウインドウの幅を広げる（画面に収まらなければ折り返す）
+        Dim nMenuWidth As Integer = MenuStrip1.Padding.Horizontal
+        For Each it As ToolStripItem In MenuStrip1.Items
+            If it.Visible OrElse it.Available Then nMenuWidth += it.GetPreferredSize(Size.Empty).Width + it.Margin.Horizontal
+        Next it
+        If nMenuWidth > MenuStrip1.ClientSize.Width AndAlso Me.WindowState = FormWindowState.Normal Then
+            Dim nMax As Integer = Screen.FromControl(Me).WorkingArea.Width
+            Me.Width = Math.Min(nMax, Me.Width + nMenuWidth - MenuStrip1.ClientSize.Width + 8)
+        End If
+        If nMenuWidth > MenuStrip1.ClientSize.Width Then MenuStrip1.LayoutStyle = ToolStripLayoutStyle.Flow
+
+        ' ステータスバーの更新（FormClosing で止める）
+        Timer1.Enabled = True
         pubFormLoaded = True
 
         ' コマンドライン（.mfx の関連付け、MOVE_POSITION x y、FILE_NAME_R 読み取り専用）

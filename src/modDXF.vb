@@ -2011,7 +2011,7 @@ Module modDXF
 					' With fewer than two points, nothing is drawn and the object is discarded.
 					If m.DataCount() >= 2 Then
 						With m
-							If .Closed() Then .AddData(.StartX, .StartY)
+							If .Closed Then .AddData(.StartX, .StartY)
 							.CalcPoints()
 							If colr < C_BYLAYER Then
 								.LineColor = DXFColor(colr)
@@ -2095,7 +2095,7 @@ Module modDXF
 				Case 0
 					If m.DataCount() >= 2 Then
 						With m
-							If .Closed() Then .AddData(.StartX, .StartY)
+							If .Closed Then .AddData(.StartX, .StartY)
 							.CalcPoints()
 							If colr < C_BYLAYER Then
 								.LineColor = DXFColor(colr)
@@ -2868,7 +2868,7 @@ Module modDXF
 					
 					'サイズの設定
 					'*******************************
-					If Len(m.Caption()) > 0 Then
+					If Len(m.Caption) > 0 Then
 						With m
 							If bTextScaling AndAlso mx <> 1 Then
 								.Caption = "<FWIDTH " & CInt2(100 * mx) & ">" & .Caption
@@ -3300,7 +3300,7 @@ Module modDXF
 					' rotation below act on every point.
 					If m2.FigType = FigTypeConstants.FIG_FUNC2 Then
 						
-						m2.ConvertToLine()
+						m2.ConvertToLine(False)
 						
 					End If
 					

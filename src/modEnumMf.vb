@@ -244,7 +244,7 @@ Module modEnumMf
 
     Public Sub InitMetaFileProc()
         EmfPasteCanceled = False
-        TextAln = TextAlignConstants.TA_CENTER
+        TextAln = TextAlignConstants.TA_HCENTER
         TextCol = 0
         UpdateCP = False
         BkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
