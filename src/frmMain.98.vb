@@ -217,7 +217,7 @@ Partial Friend Class frmMain
 
     ' コマンドラインの引数を処理する
     Private Sub OpenCommandLine()
-        Dim args() As String = Environment.GetCommandLineArgs()
+        Dim args() As String = New String() {""}.Concat(My.Application.CommandLineArgs).ToArray()
         Dim sFile As String = ""
         Dim bReadOnly As Boolean = False
         Dim i As Integer = 1

@@ -14,7 +14,12 @@ Public Class StartTests
         Dim t As New Thread(
             Sub()
                 Try
-                    Dim app As New MetafileComposer.My.MyApplication()
+                    Dim app = MetafileComposer.My.MyProject.Application
+                    AddHandler app.UnhandledException,
+                        Sub(s, e)
+                            failure = e.Exception
+                            e.ExitApplication = True
+                        End Sub
                     AddHandler Application.Idle,
                         Sub(s, e)
                             Dim f = Application.OpenForms.OfType(Of MetafileComposer.frmMain)().FirstOrDefault()
@@ -26,6 +31,9 @@ Public Class StartTests
                                 f.Close()
                             End If
                         End Sub
+                    ' Mono's Run ignores its argument and reads the test host's own command line, so
+                    ' the program is given an empty one as Run does on .NET.
+                    GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New ObjectModel.ReadOnlyCollection(Of String)(New String() {}))
                     app.Run(New String() {})
                 Catch ex As Exception
                     failure = ex
