@@ -82,6 +82,11 @@ Partial Friend Class frmMain
         pubScaleDPI = CInt2(RegGet(pKey2, "ScaleDPI", "0"))
         pubWorkDir = RegGet(pKey2, "WorkDir", "")
         If Len(pubWorkDir) = 0 OrElse Not IO.Directory.Exists(pubWorkDir) Then pubWorkDir = IO.Path.GetTempPath()
+        ' 作業ファイル（.mfd の絵の読み書き、メタファイルの受け渡し）は作業ディレクトリに置く
+        If Strings.Right(pubWorkDir, 1) <> "\" AndAlso Strings.Right(pubWorkDir, 1) <> IO.Path.DirectorySeparatorChar Then pubWorkDir &= IO.Path.DirectorySeparatorChar
+        MF_TEMPX = pubWorkDir & "mf_temp.mfx"
+        MF_TEMPD = pubWorkDir & "mf_temp.mfd"
+        MF_TEMPB = pubWorkDir & "mf_temp.bin"
         CoordFmtStr = RegGet(pKey2, "CoordFmtStr", "0")
         bWhiteHandle = CBool(RegGet(pKey2, "WhiteHandle", "False"))
         bShowActiveName = CBool(RegGet(pKey2, "ActiveName", "False"))
@@ -158,6 +163,8 @@ Partial Friend Class frmMain
 
         ' キャンバスの準備（キャンバスのサイズは ReSizeCanvas だけが設定する）
         ZoomCanvas = 1
+        ' 出力（メタファイル・印刷）の倍率
+        FineScaling = 1
         Dim cw As Integer = CInt2(RegGet(pKey2, "CanvasW", "640"))
         Dim ch As Integer = CInt2(RegGet(pKey2, "CanvasH", "480"))
         If cw <= 0 Or ch <= 0 Then cw = 640 : ch = 480

@@ -259,6 +259,22 @@ W32_EXPORT int SelectObject(int hdc, int h)
     return old;
 }
 
+/* GetCurrentObject: the object of kind OBJ_PEN 1, OBJ_BRUSH 2, OBJ_PAL 5, OBJ_FONT 6 or
+   OBJ_BITMAP 7 selected into the DC. */
+W32_EXPORT int GetCurrentObject(int hdc, int type)
+{
+    W32DC *dc = w32_dc(hdc);
+    if (!dc) return 0;
+    switch (type) {
+    case 1: return dc->s.pen;
+    case 2: return dc->s.brush;
+    case 5: return dc->s.palette;
+    case 6: return dc->s.font;
+    case 7: return dc->s.bitmap;
+    }
+    return 0;
+}
+
 W32_EXPORT int GetObjectType(int h)
 {
     int t = w32_type(h);

@@ -2079,6 +2079,10 @@ static int wmf_enum(int hdc, int hmf, WmfProc proc, intptr_t data)
     wmf_play_end(p);
     return ret;
 }
+W32_EXPORT int PlayMetaFile(int hdc, int hmf)
+{
+    return w32_dc(hdc) ? wmf_enum(hdc, hmf, NULL, 0) : 0;
+}
 W32_EXPORT int EnumMetaFile(int hdc, int hmf, WmfProc proc, intptr_t data)
 {
     if (!proc) return 0;
