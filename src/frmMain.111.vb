@@ -403,13 +403,13 @@ Partial Friend Class frmMain
 				cMf.EndDrawToFile(sTmp, CInt2(sngWidth * nCopyWidth), CInt2(sngHeight * nCopyHeight))
 				Using im As New System.Drawing.Imaging.Metafile(sTmp)
 					Dim w As Integer = Math.Max(1, nCopyWidth), h As Integer = Math.Max(1, nCopyHeight)
-					Using bm As New Bitmap(w, h)
-						Using g As Graphics = Graphics.FromImage(bm)
-							g.Clear(Color.White)
-							g.DrawImage(im, 0, 0, w, h)
-						End Using
-						Clipboard.SetImage(bm)
+					' The clipboard keeps the bitmap itself (Mono hands it out later), so it is not disposed.
+					Dim bm As New Bitmap(w, h)
+					Using g As Graphics = Graphics.FromImage(bm)
+						g.Clear(Color.White)
+						g.DrawImage(im, 0, 0, w, h)
 					End Using
+					Clipboard.SetImage(bm)
 				End Using
 				Try
 					Kill(sTmp)

@@ -71,7 +71,7 @@ Partial Friend Class frmMain
 
         If srcIndex = dstIndex Then Exit Sub
 
-        bmpT = bmpThumbnail(srcIndex)
+        If nShowThumbnail > 0 Then bmpT = bmpThumbnail(srcIndex)
         mfpT = MfCollection(srcIndex)
 
         ' sGetPageList holds 1-based page numbers, while srcIndex and dstIndex are zero-based.

@@ -211,9 +211,9 @@ Partial Friend Class frmMain
 					MenuSave.Enabled = True : MenuSave.PerformClick()
                     ' If the save left the document still marked as edited, the close is cancelled
                     ' so nothing is lost.
-                    If bEditFlag Then eventArgs.Cancel = True : Exit Sub
+                    If bEditFlag Then bFormUnloading = False : eventArgs.Cancel = True : Exit Sub
                 Case MsgBoxResult.Cancel
-                    eventArgs.Cancel = True : Exit Sub
+                    bFormUnloading = False : eventArgs.Cancel = True : Exit Sub
             End Select
 		End If
 		'UPGRADE_WARNING: UseWaitCursor の設定は、新しい動作を生成します。

@@ -253,8 +253,8 @@ Public Class frmMsgBox
 
         If Not bLoaded Then
             ' SetString may run before the form is shown. Load captures the layout baselines used
-            ' below, so it is raised here first.
-            OnLoad(New System.EventArgs)
+            ' below, so its handler runs here first (raising Load early would list the form as open under Mono, and the dialog would disable itself).
+            frmMsgBox_Load(Me, New System.EventArgs)
         End If
         On Error Resume Next
         ' CRLF is replaced before the lone CR so that each line break becomes one tag, not two.

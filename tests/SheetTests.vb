@@ -1,0 +1,62 @@
+Imports MetafileComposer
+
+''' <summary>
+''' The worksheet (frmSheet with its XSheet grid): opened from the main menu, it takes typed
+''' numbers and formulas and computes them, with its multiple-comparison functions.
+''' </summary>
+<Collection("program")>
+Public Class SheetTests
+    Private ReadOnly p As ProgramFixture
+
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+    End Sub
+
+    ''' <summary>Opens the worksheet from the main menu and enters the rows into its cells from R1C1 on.</summary>
+    Private Function Sheet(ParamArray rows()() As String) As XSheet
+        Return p.Run(Function()
+                         p.Main.MenuWorkSheet.PerformClick()
+                         Dim sh = CType(p.Field("frmDataSheet"), frmSheet), x = sh.XSheet1
+                         Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+                         sh.MenuModes_1.PerformClick()
+                         x.Clear(100, 10, False)
+                         For i = 0 To rows.Length - 1
+                             For j = 0 To rows(i).Length - 1
+                                 x.CellText(i, j) = rows(i)(j)
+                             Next
+                         Next
+                         x.UpdateSheet()
+                         Return x
+                     End Function)
+    End Function
+
+    <Fact>
+    Public Sub WorksheetComputesTypedNumbersAndAFormula()
+        Dim x = Sheet({"2", "3", "=R1C1*R1C2+sqr(16)"})
+        Assert.Equal(0, Stuck)
+        Assert.Equal("10", p.Run(Function() x.CellTextEx(0, 2, True)))
+    End Sub
+
+    ''' <summary>
+    ''' Three groups of five with the same spread (pooled MSE 2.5, error df 12): group means are
+    ''' placed at the published critical values, so the p-values are the tables' levels. Tukey
+    ''' (studentized range, k=3, df=12): q 3.773 at 0.05, 5.046 at 0.01, q = diff / sqrt(MSE/5).
+    ''' Dunnett (two-sided, 2 treatments vs control, df=12): 2.50 at 0.05, 3.39 at 0.01,
+    ''' t = diff / sqrt(MSE*2/5) = diff.
+    ''' </summary>
+    <Fact>
+    Public Sub TukeyAndDunnettGiveTheTablesPValues()
+        Dim d = Math.Sqrt(2.5 / 5)
+        Dim rows = Enumerable.Range(0, 5).Select(Function(i) (New Double() {0, 3.773 * d, 5.046 * d, 0, 0, 2.5, 3.39}).Select(Function(m, j) If(j = 3, "", CStr(8 + i + m))).ToArray()).
+            Concat({({"=tukey(R1C1:R5C3)"}), ({""}), ({""}), ({"=dunnett(R1C5:R5C7)"})}).ToArray()
+        Dim x = Sheet(rows)
+        ' Each table fills a 3x3 block of cells from its formula's cell; row 1 is group 1's.
+        Dim tukey = p.Run(Function() {x.CellTextEx(5, 1, True), x.CellTextEx(5, 2, True)})
+        Dim dunnett = p.Run(Function() {x.CellTextEx(8, 1, True), x.CellTextEx(8, 2, True)})
+        Assert.Equal(0, Stuck)
+        Assert.Equal(0.05, Val(tukey(0)), 3)
+        Assert.Equal(0.01, Val(tukey(1)), 3)
+        Assert.Equal(0.05, Val(dunnett(0)), 2)
+        Assert.Equal(0.01, Val(dunnett(1)), 2)
+    End Sub
+End Class
