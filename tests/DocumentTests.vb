@@ -59,7 +59,7 @@ Public Class DocumentTests
         NewDocument(p)
         p.CallPrivate("MFXFileOpen", mfx)
         Assert.Equal(kinds0, Kinds(p))
-        Dim f = Figures(p)
+        Dim f = Figures(p).Where(Function(m) m.NoParent).ToList()
         Assert.Equal("Hello", f(2).Caption)
         Assert.Equal(2, f(3).ChildrenCount())
         Dim pic = p.Run(Function() CType(MfPicCollection(f(4).PictureName), MfPicture))
@@ -77,6 +77,7 @@ Public Class DocumentTests
         p.Run(Sub() pubOutEMF = True)
         ' EMF: " EMF" signature, then records (type, size): polylines, rectangle, ellipse, text, picture
         Assert.Equal(&H464D4520, BitConverter.ToInt32(emf, 40))
+        Assert.True(BitConverter.ToInt32(emf, 16) >= 400 AndAlso BitConverter.ToInt32(emf, 20) >= 300, "bounds")
         Dim types As New List(Of Integer), o = 0
         Do While o < emf.Length
             types.Add(BitConverter.ToInt32(emf, o))

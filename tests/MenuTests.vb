@@ -6,6 +6,7 @@ Imports MetafileComposer
 ''' </summary>
 <Collection("program")>
 Public Class MenuTests
+    Implements IDisposable
     Private ReadOnly p As ProgramFixture
 
     Public Sub New(ByVal p As ProgramFixture)
@@ -14,6 +15,11 @@ Public Class MenuTests
                   p.Main.bEditFlag = False
                   p.Main.MenuNew.PerformClick()
               End Sub)
+    End Sub
+
+    ' The tests that follow in other classes start with an empty clipboard.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        p.Run(Sub() Clipboard.Clear())
     End Sub
 
     ' A figure put on the current page as the program's own code adds one (AddMfItem).

@@ -1,0 +1,92 @@
+Imports System.Text.RegularExpressions
+Imports MetafileComposer
+
+''' <summary>
+''' Spell check of the page's captions (Word.Application stand-in with Hunspell en_US) and the
+''' fits of frmFunc2 on clipboard data: linear regression (frmLinReg) and non-linear least
+''' squares (frmLeastSq).
+''' </summary>
+<Collection("program")>
+Public Class FitSpellTests
+    Private ReadOnly p As ProgramFixture
+
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+    End Sub
+
+    <Fact>
+    Public Sub SpellCheckOffersTheSuggestionAndCorrectsTheCaption()
+        NewDocument(p)
+        DrawShape(p, "string", "This is a wrold", New Rectangle(40, 40, 200, 40))
+        Dim word As String = Nothing, offered As String() = Nothing
+        Answer(Of frmSpellCheck)(p, Sub(d)
+                                        word = d.txtWord.Text
+                                        offered = d.ListBox1.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
+                                        d.ListBox1.SelectedItem = "world"
+                                        d.cmdCorrect.PerformClick()
+                                    End Sub)
+        Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+        ' A user dictionary named as the user sets it (beside the program), removed afterwards.
+        Dim dic = pubSpellCheckDic
+        pubSpellCheckDic = "FitSpellTests.dic"
+        Menu(p, "MenuSpellCheck_ThisPage")
+        pubSpellCheckDic = dic
+        IO.File.Delete(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FitSpellTests.dic"))
+        Assert.Equal(0, Stuck)
+        Assert.Equal("wrold", word)
+        Assert.Contains("world", offered)
+        Assert.Equal("This is a world", Figures(p).Last().Caption)
+    End Sub
+
+    ''' <summary>
+    ''' Puts the data on the clipboard, opens frmFunc2 with the Function tool and runs the fit
+    ''' menu item, whose dialog is answered by reply; gives back frmFunc2's comment.
+    ''' </summary>
+    Private Function Fit(Of TDlg As Form)(ByVal data As String, ByVal item As Func(Of frmFunc2, ToolStripMenuItem), ByVal reply As Action(Of TDlg)) As String
+        Dim comment As String = Nothing
+        p.Run(Sub() Clipboard.SetText(data))
+        p.Answer(Of frmFunc2)(Sub(d)
+                                  Answer(Of TDlg)(p, reply)
+                                  item(d).PerformClick()
+                                  comment = d.txtComment.Text
+                                  d.cmdCancel.PerformClick()
+                              End Sub)
+        NewDocument(p)
+        Menu(p, "MenuToolFunc1")
+        Drag(p, 100, 100, 300, 200)
+        Return comment
+    End Function
+
+    Private Shared Function Param(ByVal comment As String, ByVal name As String) As Double
+        Return Val(Regex.Match(comment, "(?m)^" & name & " = (\S+)").Groups(1).Value)
+    End Function
+
+    <Fact>
+    Public Sub LinearRegressionRecoversSlopeAndIntercept()
+        Dim data = String.Join(vbCrLf, Enumerable.Range(0, 6).Select(Function(x) x & vbTab & (2 * x + 1)))
+        Dim c = Fit(Of frmLinReg)(data, Function(d) d.PopupMenuLeastSquare, Sub(d)
+                                                                              d.optEquation_0.Checked = True
+                                                                              d.cmdOK.PerformClick()
+                                                                          End Sub)
+        Assert.Equal(0, Stuck)
+        Assert.Equal(2.0, Param(c, "a"), 5)
+        Assert.Equal(1.0, Param(c, "b"), 5)
+    End Sub
+
+    <Fact>
+    Public Sub NonlinearFitRecoversTheExponentialsParameters()
+        Dim data = String.Join(vbCrLf, Enumerable.Range(0, 9).Select(Function(i) (i / 2) & vbTab & (3 * Math.Exp(0.4 * i / 2))))
+        Dim c = Fit(Of frmLeastSq)(data, Function(d) d.PopupMenuNonlinearLS, Sub(d)
+                                                                               d.txtFunction.Text = "y = P1*exp(P2*x)"
+                                                                               d.txtNumParam.Text = "2"
+                                                                               d.txtParamInit(0).Text = "1"
+                                                                               d.txtParamInit(1).Text = "0.1"
+                                                                               d.txtResult.Text = "(y-ydata)^2"
+                                                                               d.cmdFit.PerformClick()
+                                                                               d.cmdOK.PerformClick()
+                                                                           End Sub)
+        Assert.Equal(0, Stuck)
+        Assert.Equal(3.0, Param(c, "P1"), 3)
+        Assert.Equal(0.4, Param(c, "P2"), 3)
+    End Sub
+End Class
