@@ -487,4 +487,9 @@ Public Class frmInput
         End If
     End Sub
 
+    ' Mono disables every open form, hidden ones too, while another dialog is modal, so a box
+    ' shown from such a dialog is enabled again when it shows.
+    Private Sub frmInput_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Visible Then Enabled = True
+    End Sub
 End Class

@@ -37,7 +37,7 @@ Partial Friend Class frmMain
         '// 出力フォーマットダイアログを表示してインポートする(CONVERT_NEW_FROMAO時に使用)
         CONVERT_SHOWFORMAT
         '// 新しい座標軸を作成する前に呼び出す
-        CONVERT_BEFORECALLSUB
+        CONVERT_BEFORECALLSUB = CONVERT_NEW
     End Enum
     '// シェイプの構造体
     Private Structure SHAPE

@@ -366,4 +366,9 @@ Public Class frmMsgBox
         If TopMost Then TopMost = False
     End Sub
 
+    ' Mono disables every open form, hidden ones too, while another dialog is modal, so a box
+    ' shown from such a dialog is enabled again when it shows.
+    Private Sub frmMsgBox_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Visible Then Enabled = True
+    End Sub
 End Class

@@ -39,6 +39,34 @@ Public Class FitSpellTests
     End Sub
 
     ''' <summary>
+    ''' A word added to the user dictionary is saved, read back by the next check and found there
+    ''' also capitalised, so only the other unknown word is asked.
+    ''' </summary>
+    <Fact>
+    Public Sub AWordAddedToTheUserDictionaryIsNotAskedAgain()
+        NewDocument(p)
+        DrawShape(p, "string", "wrold", New Rectangle(40, 40, 200, 40))
+        Dim asked As New List(Of String)
+        Dim check = Sub(reply As Action(Of frmSpellCheck))
+                        Answer(Of frmSpellCheck)(p, Sub(d)
+                                                        asked.Add(d.txtWord.Text)
+                                                        reply(d)
+                                                    End Sub)
+                        Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+                        Menu(p, "MenuSpellCheck_ThisPage")
+                    End Sub
+        Dim dic = pubSpellCheckDic
+        pubSpellCheckDic = "FitSpellTests.dic"
+        check(Sub(d) d.cmdAddDictionary.PerformClick())
+        DrawShape(p, "string", "Wrold teh", New Rectangle(40, 100, 200, 40))
+        check(Sub(d) d.cmdIgnore.PerformClick())
+        pubSpellCheckDic = dic
+        IO.File.Delete(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FitSpellTests.dic"))
+        Assert.Equal(0, Stuck)
+        Assert.Equal({"wrold", "teh"}, asked)
+    End Sub
+
+    ''' <summary>
     ''' Puts the data on the clipboard, opens frmFunc2 with the Function tool and runs the fit
     ''' menu item, whose dialog is answered by reply; gives back frmFunc2's comment.
     ''' </summary>

@@ -17,9 +17,13 @@ Public Class MenuTests
               End Sub)
     End Sub
 
-    ' The tests that follow in other classes start with an empty clipboard.
+    ' The tests that follow in other classes start with an empty clipboard: Mono's and the one
+    ' the Windows API stand-in keeps for the metafile formats.
     Public Sub Dispose() Implements IDisposable.Dispose
-        p.Run(Sub() Clipboard.Clear())
+        p.Run(Sub()
+                  Clipboard.Clear()
+                  modMain.OpenClipboard(0) : modMain.EmptyClipboard() : modMain.CloseClipboard()
+              End Sub)
     End Sub
 
     ' A figure put on the current page as the program's own code adds one (AddMfItem).
