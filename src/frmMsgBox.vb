@@ -96,8 +96,9 @@ Public Class frmMsgBox
 
     Private Sub frmMsgBox_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        'Form　が閉じようとしているとき
-        If e.CloseReason = CloseReason.UserClosing Then
+        'Form　が閉じようとしているとき（ボタンで閉じたときは Tag が設定済み。Mono はボタンによる
+        ' DialogResult の設定でも UserClosing を渡す）
+        If e.CloseReason = CloseReason.UserClosing AndAlso CStr(Me.Tag) = "" Then
             ReturnOK = False
             ReturnYes = False
             ReturnNo = False

@@ -17,7 +17,8 @@ Public Class SheetTests
         Return p.Run(Function()
                          p.Main.MenuWorkSheet.PerformClick()
                          Dim sh = CType(p.Field("frmDataSheet"), frmSheet), x = sh.XSheet1
-                         x.SetTableMode()
+                         Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+                         sh.MenuModes_1.PerformClick()
                          x.Clear(100, 10, False)
                          For i = 0 To rows.Length - 1
                              For j = 0 To rows(i).Length - 1
