@@ -43,6 +43,8 @@ Public Class frmBitmap
     End Sub
 
     Private Sub frmBitmap_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        '---最初の表示: ダイアログの値で背景ピクチャーを描画
+        frmMain.BkBmpRedraw()
     End Sub
 
 #Region " 各種のハンドラー"

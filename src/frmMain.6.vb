@@ -457,9 +457,9 @@ Partial Friend Class frmMain
                 Dim zg As MfMake = MfItem.Children(1)
                 z = New MfMake()
                 If zg.ChildrenCount > 0 Then
-                    z.CopyGroup(z)
+                    zg.CopyGroup(z)
                 Else
-                    z.CopyObject(z, False, False)
+                    zg.CopyObject(z, False, False)
                 End If
                 mfitm.Children.Add(z, Nothing, Nothing, Nothing)
                 z.MfParent = mfitm

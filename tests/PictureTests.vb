@@ -1,0 +1,78 @@
+Imports MetafileComposer
+
+''' <summary>
+''' Pictures: a PNG on a shape (shown, rotated by the bitmap operations, cropped) and a picture
+''' loaded as the page background.
+''' </summary>
+<Collection("program")>
+Public Class PictureTests
+    Private ReadOnly p As ProgramFixture
+    Private ReadOnly png As String = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-pictests.png")
+
+    ''' <summary>A new document and a 40 x 40 PNG in quarters: red, blue over green, yellow.</summary>
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+        NewDocument(p)
+        Using bm As New Bitmap(40, 40)
+            Using g = Graphics.FromImage(bm)
+                g.Clear(Color.Yellow)
+                g.FillRectangle(Brushes.Red, 0, 0, 20, 20)
+                g.FillRectangle(Brushes.Blue, 20, 0, 20, 20)
+                g.FillRectangle(Brushes.Lime, 0, 20, 20, 20)
+            End Using
+            bm.Save(png, Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
+    Private Function Canvas(ByVal x As Integer, ByVal y As Integer) As Integer
+        Return p.Run(Function() CType(p.Main.picCanvas.Image, Bitmap).GetPixel(x, y).ToArgb())
+    End Function
+
+    Private Sub Choose(ByVal index As Integer)
+        p.Answer(Of frmChoose)(Sub(d) CType(d.Controls("cmd" & index), Button).PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ShapePictureShowsAndRotates()
+        Assert.True(CBool(p.CallPrivate("DropOnCanvas", png, 300.0F, 200.0F)))
+        Assert.Equal({Color.Red.ToArgb(), Color.Blue.ToArgb()}, {Canvas(325, 225), Canvas(375, 225)})
+        ' the shape's dialog, picture menu: bitmap operations, free rotation by 90 degrees
+        Choose(2)
+        p.Answer(Of frmInput)(Sub(d)
+                                  d.txtInput.Text = "90"
+                                  d.cmdOK.PerformClick()
+                              End Sub)
+        p.Answer(Of frmFund)(Sub(d)
+                                 d.MenuBitmapConvert.PerformClick()
+                                 d.cmdOK.PerformClick()
+                             End Sub)
+        Menu(p, "MenuConvert")
+        Assert.Equal({Color.Lime.ToArgb(), Color.Red.ToArgb(), Color.Blue.ToArgb()}, {Canvas(325, 225), Canvas(375, 225), Canvas(375, 275)})
+    End Sub
+
+    <Fact>
+    Public Sub CutBitmapKeepsTheDraggedPart()
+        Assert.True(CBool(p.CallPrivate("DropOnCanvas", png, 300.0F, 200.0F)))
+        Choose(0)
+        Menu(p, "MenuCutBitmap")
+        ' drag over the blue quarter, then delete the source
+        Choose(0)
+        Drag(p, 350, 200, 400, 250)
+        Dim f = Figures(p)
+        Assert.Equal(1, f.Count)
+        Dim pic = p.Run(Function() CType(CType(MfPicCollection(f(0).PictureName), MfPicture).Picture, Bitmap).Clone())
+        Assert.Equal({20, 20}, {pic.Width, pic.Height})
+        Assert.Equal(Color.Blue.ToArgb(), pic.GetPixel(10, 10).ToArgb())
+        Assert.Equal({Color.Blue.ToArgb(), Color.White.ToArgb()}, {Canvas(375, 225), Canvas(325, 225)})
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundPictureShowsBehindFigures()
+        DrawShape(p, "rect", "", New Rectangle(10, 10, 100, 100))
+        AnswerFile(p, p.Main.OpenFileDialog1, png, 3)
+        p.Answer(Of frmBitmap)(Sub(d) d.Close())
+        Menu(p, "MenuBkgPicture_Load")
+        Assert.Equal(Color.Blue.ToArgb(), Canvas(30, 5))
+        Assert.True(Color.FromArgb(Canvas(30, 10)).GetBrightness() < 0.3, "the rectangle's edge over the picture")
+    End Sub
+End Class
