@@ -126,8 +126,7 @@ Partial Friend Class frmMain
 	Private Sub MenuPageListClear_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuPageListClear.Click, PopupMenuClearPageList.Click
 		pubDialogTitle = GetMenuName(eventSender)
 		On Error Resume Next
-		sGetPageList = ""
-		ShowThumbnailPages()
+		ClearPageList()
 		EndMenu()
 	End Sub
 

@@ -23,9 +23,7 @@ Partial Friend Class frmMain
     Private Const SWP_NOMOVE As Integer = &H2
     Private Const VK_LBUTTON As Integer = &H1
     Private Const BS_SOLID As Integer = 0
-    Private Const CF_ENHMETAFILE As Integer = 14
     Private Const COLOR_BLACK As Integer = 0
-    Private Const vbBlack As Integer = 0
     Private Const vbMsgBoxHelpButton As Integer = MsgBoxStyle.MsgBoxHelp
 
     Private Enum PENSTYLE
