@@ -4,9 +4,10 @@ Option Explicit On
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
-    ' 移動の対象：選択オブジェクト、なければアクティブオブジェクト
+    ' 移動の対象：選択オブジェクト、なければアクティブオブジェクト（FullSelection で選択の連結全体に印を付ける）
     Private Function GetSelected() As MfPageObj
         Dim p As New MfPageObj
+        FullSelection()
         For Each m As MfMake In MfCollection(MfPage)
             If m.NoParent AndAlso m.Selected Then p.Add(m, Nothing, Nothing, Nothing)
         Next m
@@ -14,9 +15,9 @@ Partial Friend Class frmMain
         Return p
     End Function
 
-    ' 選択されているオブジェクトの数（アクティブオブジェクトだけでも 1）
+    ' 選択の有無：0 なし、1 一つ（アクティブオブジェクトだけでも 1）、2 複数
     Private Function AnySelection2() As Integer
-        Return GetSelected().Count
+        Return Math.Min(GetSelected().Count, 2)
     End Function
 
     ' 選択もアクティブオブジェクトもないときはメッセージを出して True を返す

@@ -165,7 +165,8 @@ Partial Friend Class frmMain
 #End Region
 
 #Region "選択"
-    ' 選択しているオブジェクトから、[種類を指定して選択解除] でチェックを外した種類を選択解除する
+    ' 選択しているオブジェクトを [種類を指定して選択解除] の種類と条件で絞り込み、
+    ' 選択・コピー・削除・他を削除（条件に合わないものを削除）を行う
     Private Sub DoMenuPickup()
         Dim sel As MfPageObj = GetSelected()
         If sel.Count = 0 Then MsgNoActiveObject(0) : Exit Sub
@@ -177,7 +178,7 @@ Partial Friend Class frmMain
             CenterAlign(frmPickup, DLG_VERTPOS.DVP_Center)
             If .ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             For Each m As MfMake In sel
-                m.Selected = .IsChecked(m.GetName, Len(m.Caption) > 0)
+                m.Selected = (.IsChecked(m.GetName, Len(m.Caption) > 0) AndAlso PickupMatch(m)) <> .optLeave.Checked
             Next m
         End With
         If MfActive IsNot Nothing AndAlso Not MfActive.Selected Then
@@ -187,8 +188,32 @@ Partial Friend Class frmMain
             Next m
             SetMfActive(mNew)
         End If
+        If frmPickup.optCopy.Checked Then
+            DoMenuCopy()
+        ElseIf frmPickup.optDelete.Checked OrElse frmPickup.optLeave.Checked Then
+            DoMenuDelete()
+        ElseIf frmPickup.chkMenuKey.Checked AndAlso Len(Trim(frmPickup.cmbKey.Text)) > 0 Then
+            SendKeys.Send(UCase(Trim(frmPickup.cmbKey.Text)))
+        End If
         Redraw(False)
     End Sub
+
+    ' frmPickup の線の色・文字の色・線の幅・線の種類の条件（0 適用しない、1 この値だけ、2 この値以外）を
+    ' AND または OR で合わせる。適用する条件がなければ True
+    Private Function PickupMatch(ByVal m As MfMake) As Boolean
+        With frmPickup
+            Dim nMode() As Integer = {.cmbLineColor.SelectedIndex, .cmbTextColor.SelectedIndex, .cmbLineWidth.SelectedIndex, .cmbLineStyle.SelectedIndex}
+            Dim bSame() As Boolean = {m.LineColor = .colLineColor.Color, m.TextColor = .colTextColor.Color, m.LineWidth = CSng(Val(.txtLineWidth.Text)), m.LineStyle = CType(.imcStyle.SelectedItem, LineStyleConstants)}
+            Dim nUsed As Integer = 0, nHit As Integer = 0
+            For i As Integer = 0 To 3
+                If nMode(i) > 0 Then
+                    nUsed += 1
+                    If bSame(i) = (nMode(i) = 1) Then nHit += 1
+                End If
+            Next i
+            Return nUsed = 0 OrElse If(.optAND.Checked, nHit = nUsed, nHit > 0)
+        End With
+    End Function
 #End Region
 
 #Region "ページの合成"

@@ -460,6 +460,8 @@ Partial Friend Class frmMain
 			If Not CanPasteFromClipboard() Then Exit Sub
 			SetUndo(mfFund)
 			ClearSelection()
+			' With no active object the paste adds the clipboard's objects rather than one per selected object.
+			SetMfActive(Nothing, True)
 			DoMenuPaste()
 			' The pasted top-level objects (selected by the paste) become children of the text.
 			Dim col As New MfPageObj

@@ -121,14 +121,13 @@ Partial Friend Class frmMain
                                 End With
                                 frmFund.chkImmediate.Visible = False
                                 bCreate = FundData()
-                                ' And binds no tighter than AndAlso, so these terms evaluate left
-                                ' to right. LineStyle is tested as a Boolean, so any nonzero style
-                                ' counts as not solid. The prompt covers only shapes with no
-                                ' caption and both sides at most 40 units.
+                                ' LineStyle is tested as a Boolean, so any nonzero style counts as
+                                ' not solid. The prompt covers only shapes with no caption and both
+                                ' sides at most 40 units.
                                 If bCreate AndAlso
                                    Math.Abs(MoveX - X) <= 40 AndAlso
                                    Math.Abs(MoveY - Y) <= 40 AndAlso
-                                   Len(MfActive.Caption) = 0 And MfActive.LineStyle Then
+                                   Len(MfActive.Caption) = 0 AndAlso MfActive.LineStyle Then
                                     If GMsgBox("輪郭線のスタイルが実線ではありません。<BR>実線にしますか。", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                                         MfActive.LineStyle = LineStyleConstants.Solid
                                     End If

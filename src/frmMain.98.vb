@@ -87,6 +87,10 @@ Partial Friend Class frmMain
         MF_TEMPX = pubWorkDir & "mf_temp.mfx"
         MF_TEMPD = pubWorkDir & "mf_temp.mfd"
         MF_TEMPB = pubWorkDir & "mf_temp.bin"
+        ' クリップボードのリンク（DDE のサービス名|トピック名）。別のインスタンスはこれで貼り付けのデータを要求する
+        Dim sTopic As String = CStr(Process.GetCurrentProcess().Id)
+        LinkInfo = "ﾒﾀﾌｧｲﾙ ｺﾝﾎﾟｰｻﾞ|" & sTopic
+        Call DdeInit("ﾒﾀﾌｧｲﾙ ｺﾝﾎﾟｰｻﾞ", sTopic)
         CoordFmtStr = RegGet(pKey2, "CoordFmtStr", "0")
         bWhiteHandle = CBool(RegGet(pKey2, "WhiteHandle", "False"))
         bShowActiveName = CBool(RegGet(pKey2, "ActiveName", "False"))
