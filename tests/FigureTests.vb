@@ -130,9 +130,9 @@ Public Class FigureTests
 
     <Fact>
     Public Sub CopyPasteAndCut()
-        ' Copy puts the figures on the stand-in's clipboard, beside which Mono keeps its own:
-        ' text left there by an earlier test would be pasted instead.
-        p.Run(Sub() Clipboard.SetDataObject(New DataObject()))
+        ' Copy puts the figures and the program's link on the stand-in's clipboard, beside which
+        ' Mono keeps its own: older text left there must not be pasted instead.
+        p.Run(Sub() Clipboard.SetText("older text"))
         DrawFive(p)
         Click(p, 150, 40)
         Menu(p, "MenuCopy")

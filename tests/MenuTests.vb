@@ -106,7 +106,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub PageListAddsDeletesAndClears()
+    Public Sub PageListAndCopyFromSeveralPages()
         p.Run(Sub() p.Main.MenuPageListAdd.PerformClick())
         Assert.Equal("1", p.Run(Function() p.Main.sGetPageList))
         p.Run(Sub() p.Main.MenuPageListDelete.PerformClick())
@@ -116,6 +116,16 @@ Public Class MenuTests
                   p.Main.MenuPageListClear.PerformClick()
               End Sub)
         Assert.Equal("", p.Run(Function() p.Main.sGetPageList))
+        ' the same line on pages 1 and 2 (the active one), copied from both and pasted on page 3
+        p.Run(Sub() Add(10, 10, 50, 20))
+        Click(p.Main.MenuNewPage)
+        p.Run(Sub() p.Main.SetMfActive(Add(10, 10, 50, 20), False))
+        p.Answer(Of frmMultiCopy)(Sub(d) d.cmdOK.PerformClick())
+        Click(p.Main.MenuMultiCopy)
+        Click(p.Main.MenuNewPage)
+        p.Run(Sub() Clipboard.SetText("older text"))
+        Click(p.Main.MenuPaste)
+        Assert.Equal({2, 2}, p.Run(Function() {MfPage, MfCollection(MfPage).Cast(Of MfMake)().Count(Function(m) m.FigType = FigTypeConstants.FIG_LINE)}))
     End Sub
 
     ' Two selected lines, the second one active.
