@@ -24,11 +24,16 @@ Partial Class frmDisplay
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.timFade = New System.Windows.Forms.Timer(Me.components)
+        Me.timTimeKeeper = New System.Windows.Forms.Timer(Me.components)
         Me.SuspendLayout()
         '
         'timFade
         '
         Me.timFade.Interval = 30
+        '
+        'timTimeKeeper
+        '
+        Me.timTimeKeeper.Interval = 1000
         '
         'frmDisplay
         '
@@ -49,4 +54,5 @@ Partial Class frmDisplay
 
     End Sub
     Friend WithEvents timFade As System.Windows.Forms.Timer
+    Friend WithEvents timTimeKeeper As System.Windows.Forms.Timer
 End Class

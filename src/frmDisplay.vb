@@ -1,14 +1,20 @@
 ''' <summary>
 ''' 全画面表示。印刷するページ（マスターページ以外）を順にモニター全体に表示する。
-''' クリック・→・Space・PageDown で次のページ、←・BackSpace・PageUp で前のページ、Esc で終了。
-''' ページの FlipMode が 0 以外ならフェードで切り替える。
+''' クリック・→・Space・PageDown で次の段階（図形の ClickCount/HideCount）、最後の段階の次は
+''' 次のページ、←・BackSpace・PageUp で前のページ、Esc で終了。
+''' ページの FlipMode（[スライド切り替え効果] メニューの順）の効果で切り替える。
+''' ポインタ（pubPointer）、画面への合わせ方（pubPanelFit）、計時バー（pubTimeKeeper…）は設定に従う。
 ''' </summary>
 Public Class frmDisplay
 
     Private nPageShown As Integer
+    Private nClick As Integer    ' ページ内のキー押下回数
+    Private bMore As Boolean     ' この後のキー押下で表示・消去する図形があるか
     Private bmpPage As Bitmap
     Private bmpPrev As Bitmap
-    Private nFade As Integer ' 0～255：フェードの進み具合（255 で完了）
+    Private nFade As Integer ' 0～255：切り替え効果の進み具合（255 で完了）
+    Private nFlip As Integer ' 切り替え効果（FlipMode）
+    Private dtStart As Date  ' 計時の開始
 
     ''' <summary>
     ''' 表示先のモニターの範囲（左, 上, 右, 下）を設定する。bOverlap が 0 以外なら
@@ -41,11 +47,19 @@ Public Class frmDisplay
 
     Private Sub frmDisplay_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
         nPageShown = MfPage
+        nClick = 0
+        ' ポインタ：0 既定, 1 レッド（カーソルを隠して赤い点を描く）, 2 指
+        Me.Cursor = If(pubPointer = 2, Cursors.Hand, Cursors.Default)
+        If pubPointer = 1 Then Cursor.Hide()
+        dtStart = Now
+        timTimeKeeper.Enabled = (pubTimeKeeper > 0)
         ShowPage(nPageShown, False)
     End Sub
 
     Private Sub frmDisplay_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
         timFade.Enabled = False
+        timTimeKeeper.Enabled = False
+        If pubPointer = 1 Then Cursor.Show()
         If bmpPage IsNot Nothing Then bmpPage.Dispose() : bmpPage = Nothing
         If bmpPrev IsNot Nothing Then bmpPrev.Dispose() : bmpPrev = Nothing
     End Sub
@@ -59,22 +73,22 @@ Public Class frmDisplay
     Private Sub ShowPage(ByVal p As Integer, ByVal bEffect As Boolean)
         Dim w As Integer = ClientSize.Width, h As Integer = ClientSize.Height
         If w <= 0 Or h <= 0 Or CanvasWidth <= 0 Then Exit Sub
-        ' キャンバスの縦横比を保って画面に合わせる
-        Dim r As Double = Math.Min(w / CanvasWidth, h / CanvasHeight)
-        Dim pw As Integer = CInt2(CanvasWidth * r), ph As Integer = CInt2(CanvasHeight * r)
+        ' キャンバスの縦横比を保って（pubPanelFit 0）、または画面いっぱいに（1）合わせる
+        Dim rx As Double = w / CanvasWidth, ry As Double = h / CanvasHeight
+        If pubPanelFit = 0 Then rx = Math.Min(rx, ry) : ry = rx
+        Dim pw As Integer = CInt2(CanvasWidth * rx), ph As Integer = CInt2(CanvasHeight * ry)
         If bmpPrev IsNot Nothing Then bmpPrev.Dispose()
         bmpPrev = bmpPage
         bmpPage = New Bitmap(w, h)
         Using g As Graphics = Graphics.FromImage(bmpPage)
             g.Clear(Color.Black)
-            Dim pg As Bitmap = MfCollection(p).Thumbnail(pw, ph, True)
-            If pg IsNot Nothing Then
+            Using pg As Bitmap = RenderPage(p, Math.Max(rx, ry))
                 g.DrawImage(pg, (w - pw) \ 2, (h - ph) \ 2, pw, ph)
-                pg.Dispose()
-            End If
+            End Using
         End Using
         nPageShown = p
-        If bEffect AndAlso bmpPrev IsNot Nothing AndAlso MfCollection(p).FlipMode <> 0 Then
+        nFlip = MfCollection(p).FlipMode
+        If bEffect AndAlso bmpPrev IsNot Nothing AndAlso nFlip <> 0 Then
             nFade = 0
             timFade.Enabled = True
         Else
@@ -83,7 +97,30 @@ Public Class frmDisplay
         Invalidate()
     End Sub
 
+    ' ページ p をキー押下 nClick 回目の状態で r 倍に描く（背景とマスターページも出力と同じに描く）
+    Private Function RenderPage(ByVal p As Integer, ByVal r As Double) As Bitmap
+        Dim bm As New Bitmap(Math.Max(1, CInt2(CanvasWidth * r)), Math.Max(1, CInt2(CanvasHeight * r)))
+        Dim nPage As Integer = MfPage
+        MfPage = p
+        Using g As Graphics = Graphics.FromImage(bm)
+            g.Clear(Color.White)
+            Dim hdc As IntPtr = g.GetHdc()
+            BackgroundPaint(hdc.ToInt32, MfCollection(p), 0, 0, bm.Width, bm.Height)
+            bMore = frmMain.DrawBmSub(hdc.ToInt32, 0, CSng(r), nClick)
+            g.ReleaseHdc(hdc)
+        End Using
+        MfPage = nPage
+        Return bm
+    End Function
+
     Private Sub MoveBy(ByVal d As Integer)
+        ' 次のキー押下で表示・消去する図形があれば、同じページの次の段階を描く
+        If d > 0 AndAlso bMore Then
+            nClick += 1
+            ShowPage(nPageShown, False)
+            Exit Sub
+        End If
+        nClick = 0
         Dim p As Integer = nPageShown + d
         Do While p >= 0 AndAlso p <= MfPageMax AndAlso Not IsShowable(p)
             p += d
@@ -102,18 +139,133 @@ Public Class frmDisplay
         Invalidate()
     End Sub
 
+    Private Sub timTimeKeeper_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timTimeKeeper.Tick
+        Invalidate()
+    End Sub
+
     Private Sub frmDisplay_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles MyBase.Paint
         If bmpPage Is Nothing Then Exit Sub
         If nFade < 255 AndAlso bmpPrev IsNot Nothing Then
-            e.Graphics.DrawImageUnscaled(bmpPrev, 0, 0)
-            Dim cm As New Imaging.ColorMatrix With {.Matrix33 = nFade / 255.0!}
-            Using ia As New Imaging.ImageAttributes
-                ia.SetColorMatrix(cm)
-                e.Graphics.DrawImage(bmpPage, New Rectangle(0, 0, bmpPage.Width, bmpPage.Height), 0, 0, bmpPage.Width, bmpPage.Height, GraphicsUnit.Pixel, ia)
-            End Using
+            DrawFlip(e.Graphics, nFade / 255.0!)
         Else
             e.Graphics.DrawImageUnscaled(bmpPage, 0, 0)
         End If
+        If pubTimeKeeper > 0 Then DrawTimeKeeper(e.Graphics)
+        If pubPointer = 1 Then
+            Dim pt As Point = PointToClient(MousePosition)
+            e.Graphics.FillEllipse(Brushes.Red, pt.X - 6, pt.Y - 6, 12, 12)
+        End If
+    End Sub
+
+    ' 切り替え効果の途中の画面を描く（t：0～1 の進み具合）。効果の番号は [スライド切り替え効果] メニューの順
+    Private Sub DrawFlip(ByVal g As Graphics, ByVal t As Single)
+        Dim w As Integer = bmpPage.Width, h As Integer = bmpPage.Height
+        Dim x As Integer = CInt2(w * t), y As Integer = CInt2(h * t)
+        Dim i As Integer
+        g.DrawImageUnscaled(bmpPrev, 0, 0)
+        Select Case nFlip
+            Case 1 ' スライドイン：新しいページが右から入る
+                g.DrawImageUnscaled(bmpPage, w - x, 0)
+            Case 2 ' プッシュ：新しいページが前のページを左へ押し出す
+                g.DrawImageUnscaled(bmpPrev, -x, 0)
+                g.DrawImageUnscaled(bmpPage, w - x, 0)
+            Case 3 ' 右ワイプ：左から右へ現れる
+                DrawPart(g, 0, 0, x, h)
+            Case 4 ' 左ワイプ：右から左へ現れる
+                DrawPart(g, w - x, 0, x, h)
+            Case 5 ' 左右ワイプ：左右の端から中央へ
+                DrawPart(g, 0, 0, x \ 2, h)
+                DrawPart(g, w - x \ 2, 0, x \ 2, h)
+            Case 6 ' 上下ワイプ：上下の端から中央へ
+                DrawPart(g, 0, 0, w, y \ 2)
+                DrawPart(g, 0, h - y \ 2, w, y \ 2)
+            Case 7 ' ボックスワイプ：中央の四角形が広がる
+                DrawPart(g, (w - x) \ 2, (h - y) \ 2, x, y)
+            Case 8 ' サークルワイプ：中央の円が広がる
+                Dim r As Single = CSng(Math.Sqrt(w * w + h * h) / 2 * t)
+                Using br As New TextureBrush(bmpPage)
+                    g.FillEllipse(br, w / 2.0! - r, h / 2.0! - r, 2 * r, 2 * r)
+                End Using
+            Case 9 ' 左右スプリット：前のページが中央で割れて左右に開く
+                g.DrawImageUnscaled(bmpPage, 0, 0)
+                g.DrawImage(bmpPrev, New Rectangle(-x \ 2, 0, w \ 2, h), New Rectangle(0, 0, w \ 2, h), GraphicsUnit.Pixel)
+                g.DrawImage(bmpPrev, New Rectangle(w \ 2 + x \ 2, 0, w - w \ 2, h), New Rectangle(w \ 2, 0, w - w \ 2, h), GraphicsUnit.Pixel)
+            Case 10 ' 上下スプリット：前のページが中央で割れて上下に開く
+                g.DrawImageUnscaled(bmpPage, 0, 0)
+                g.DrawImage(bmpPrev, New Rectangle(0, -y \ 2, w, h \ 2), New Rectangle(0, 0, w, h \ 2), GraphicsUnit.Pixel)
+                g.DrawImage(bmpPrev, New Rectangle(0, h \ 2 + y \ 2, w, h - h \ 2), New Rectangle(0, h \ 2, w, h - h \ 2), GraphicsUnit.Pixel)
+            Case 11 ' 縦ストライプ：10 本の縦の帯がそれぞれ左から右へ現れる
+                For i = 0 To 9
+                    DrawPart(g, w * i \ 10, 0, CInt2(w * t / 10) + 1, h)
+                Next
+            Case 12 ' 横ストライプ：10 本の横の帯がそれぞれ上から下へ現れる
+                For i = 0 To 9
+                    DrawPart(g, 0, h * i \ 10, w, CInt2(h * t / 10) + 1)
+                Next
+            Case 13 ' キューブ：立方体が回るように、前のページが左へ縮み新しいページが右から広がる
+                g.Clear(Color.Black)
+                g.DrawImage(bmpPrev, 0, 0, w - x, h)
+                g.DrawImage(bmpPage, w - x, 0, x, h)
+            Case 14 ' フォールダウン：前のページが下へ落ちる
+                g.DrawImageUnscaled(bmpPage, 0, 0)
+                g.DrawImageUnscaled(bmpPrev, 0, CInt2(h * t * t))
+            Case 15, 16 ' ブラックターン・ホワイトターン：黒（白）に変わってから新しいページが現れる
+                If t >= 0.5 Then g.DrawImageUnscaled(bmpPage, 0, 0)
+                Using br As New SolidBrush(Color.FromArgb(CInt2(255 * (1 - Math.Abs(2 * t - 1))), If(nFlip = 15, Color.Black, Color.White)))
+                    g.FillRectangle(br, 0, 0, w, h)
+                End Using
+            Case 17 ' ズームブレンド：新しいページが中央から大きくなりながら現れる
+                DrawBlend(g, bmpPage, New Rectangle((w - x) \ 2, (h - y) \ 2, x, y), t)
+            Case 18 ' ズームブラー：前のページがぼやけながら大きくなって消える
+                g.DrawImageUnscaled(bmpPage, 0, 0)
+                For i = 1 To 3
+                    Dim zw As Integer = CInt2(w * (1 + t * i / 3)), zh As Integer = CInt2(h * (1 + t * i / 3))
+                    DrawBlend(g, bmpPrev, New Rectangle((w - zw) \ 2, (h - zh) \ 2, zw, zh), (1 - t) / 2)
+                Next
+            Case 19 ' スライドブレンド：新しいページが右から滑りながら現れる
+                DrawBlend(g, bmpPage, New Rectangle((w - x) \ 2, 0, w, h), t)
+            Case 20 ' スライドブラー：前のページがぼやけながら左へ滑って消える
+                g.DrawImageUnscaled(bmpPage, 0, 0)
+                For i = 1 To 3
+                    DrawBlend(g, bmpPrev, New Rectangle(-x * i \ 3, 0, w, h), (1 - t) / 2)
+                Next
+            Case Else ' アルファブレンド
+                DrawBlend(g, bmpPage, New Rectangle(0, 0, w, h), t)
+        End Select
+    End Sub
+
+    ' 新しいページの (x, y, w, h) の部分を同じ位置に描く
+    Private Sub DrawPart(ByVal g As Graphics, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
+        Dim rc As New Rectangle(x, y, w, h)
+        g.DrawImage(bmpPage, rc, rc, GraphicsUnit.Pixel)
+    End Sub
+
+    ' bm 全体を rc に不透明度 a（0～1）で描く
+    Private Sub DrawBlend(ByVal g As Graphics, ByVal bm As Bitmap, ByVal rc As Rectangle, ByVal a As Single)
+        Dim cm As New Imaging.ColorMatrix With {.Matrix33 = a}
+        Using ia As New Imaging.ImageAttributes
+            ia.SetColorMatrix(cm)
+            g.DrawImage(bm, rc, 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, ia)
+        End Using
+    End Sub
+
+    ' 計時バー：pubTimeKeeperPos の隅に計時用文字を 20 個並べ、経過した時間の分を経過時間の色で、
+    ' 時間（pubTimeKeeper 分）が来たら全部を計時終了の色で描く。pubTimeKeeperDir が 1 なら右から伸ばす
+    Private Sub DrawTimeKeeper(ByVal g As Graphics)
+        Const N As Integer = 20
+        Dim el As Double = (Now - dtStart).TotalSeconds / (pubTimeKeeper * 60)
+        Dim nDone As Integer = CInt2(Math.Min(N, Math.Floor(el * N)))
+        Dim cw As Integer = Font.Height + 4
+        Dim x0 As Integer = If(pubTimeKeeperPos Mod 2 = 0, 0, ClientSize.Width - N * cw)
+        Dim y0 As Integer = If(pubTimeKeeperPos < 2, 0, ClientSize.Height - cw)
+        Using br As New SolidBrush(ColorTranslator.FromOle(pubTimeKeeperBkColor))
+            g.FillRectangle(br, x0, y0, N * cw, cw)
+        End Using
+        For i As Integer = 0 To N - 1
+            Dim bDone As Boolean = If(pubTimeKeeperDir = 0, i < nDone, i >= N - nDone)
+            Dim c As Integer = If(el >= 1, pubTimeKeeperStrCol3, If(bDone, pubTimeKeeperStrCol2, pubTimeKeeperStrCol1))
+            TextRenderer.DrawText(g, pubTimeKeeperStr, Font, New Rectangle(x0 + i * cw, y0, cw, cw), ColorTranslator.FromOle(c), TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        Next
     End Sub
 
     Private Sub frmDisplay_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
@@ -125,8 +277,12 @@ Public Class frmDisplay
             Case Keys.Left, Keys.Up, Keys.Back, Keys.PageUp
                 MoveBy(-1)
             Case Keys.Home
-                nPageShown = -1 : MoveBy(1)
+                nPageShown = -1 : bMore = False : MoveBy(1)
         End Select
+    End Sub
+
+    Private Sub frmDisplay_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseMove
+        If pubPointer = 1 Then Invalidate()
     End Sub
 
     Private Sub frmDisplay_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseUp

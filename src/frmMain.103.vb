@@ -141,7 +141,7 @@ Partial Friend Class frmMain
         Return DrawBmSub(hdc, Index, vScale, nClickPrint)
     End Function
 
-    Private Function DrawBmSub(ByVal hdc As Integer, ByVal Index As Integer, ByVal vScale As Single, ByVal nClick As Integer) As Boolean
+    Friend Function DrawBmSub(ByVal hdc As Integer, ByVal Index As Integer, ByVal vScale As Single, ByVal nClick As Integer) As Boolean
         Dim sSave As Single = pubRenderScaling
         Dim bMeta As Boolean = pubRenderMetafile
         pubRenderScaling = vScale

@@ -235,6 +235,8 @@ Partial Friend Class frmMain
             Dim ii As Integer = Nothing
             Dim iWidth As Integer = (50 + 50 * nShowThumbnail)
             Dim iHeight As Integer = CInt2((iWidth * CanvasHeight) / CanvasWidth)
+            ' Pages added while thumbnails were hidden have no slot yet.
+            If UBound(bmpThumbnail) < MfPageMax Then ReDim Preserve bmpThumbnail(MfPageMax)
             For ii = 0 To MfPageMax
                 StatusBarHelp("サムネイル作成中... " & CStr(ii + 1) & "ページ")
                 My.Application.DoEvents()
