@@ -172,7 +172,7 @@ Partial Class MfMake
             End If
         Else
             ' 隣接点と重なる場合、変数を削除する
-            If nIndex > 0 AndAlso X = dx(nIndex - 1) And Y = dy(nIndex - 1) Then
+            If nIndex > 0 AndAlso X = dx(nIndex - 1) AndAlso Y = dy(nIndex - 1) Then
                 ' With only two vertices nothing is removed, but bMerged still gets set. The move
                 ' is therefore dropped and the vertex keeps its old position.
                 If dn > 2 Then
@@ -183,7 +183,7 @@ Partial Class MfMake
                 End If
                 bMerged = True
             End If
-            If nIndex < dn - 1 AndAlso X = dx(nIndex + 1) And Y = dy(nIndex + 1) Then
+            If nIndex < dn - 1 AndAlso X = dx(nIndex + 1) AndAlso Y = dy(nIndex + 1) Then
                 If dn > 2 Then
                     For i As Integer = nIndex To dn - 2
                         dx(i) = dx(i + 1) : dy(i) = dy(i + 1)

@@ -62,11 +62,13 @@ Partial Friend Class MfMake
         CaptionHeight = sctl.GetMaxH() / sc
         If phdc = 0 Then Exit Sub
         sctl.StartPlay()
+        Dim oldTextColor As Integer = SetTextColor(phdc, TextColor)
         If useGdi Then
             TextOutEx2(phdc, Caption & "<", FontSize, sc, bWrap)
         Else
             GTextOutEx2(phdc, Caption & "<", FontSize, sc, bWrap)
         End If
+        SetTextColor(phdc, oldTextColor)
     End Sub
 
     ''' <summary>

@@ -365,9 +365,11 @@ DataLack:
 		NumSet("G", ((c \ &H100) And &HFF) / 255.0#)
 		NumSet("B", ((c \ &H10000) And &HFF) / 255.0#)
 		Dim r As Double = Eval(fr).Real
+		If ShowError(EvalError(), "変換後の赤の輝度") Then Throw New ArgumentException(fr)
 		Dim g As Double = Eval(fg).Real
+		If ShowError(EvalError(), "変換後の緑の輝度") Then Throw New ArgumentException(fg)
 		Dim b As Double = Eval(fb).Real
-		If EvalError() Then Return c
+		If ShowError(EvalError(), "変換後の青の輝度") Then Throw New ArgumentException(fb)
 		Return RGB(CInt2(Limit(r, 0, 1) * 255), CInt2(Limit(g, 0, 1) * 255), CInt2(Limit(b, 0, 1) * 255))
 	End Function
 

@@ -208,8 +208,10 @@ Partial Module modMain
         Return CInt(v)
     End Function
 
-    ''' <summary>A colour written as a number (decimal or &amp;H hex) back to its RGB value.</summary>
+    ''' <summary>A colour written as a number (decimal or &amp;H hex) or as "red,green,blue" back to its RGB value.</summary>
     Public Function DecodeRGB(ByVal s As String) As Integer
+        Dim v() As String = Split(Trim(s), ",")
+        If UBound(v) = 2 Then Return RGB(CInt2(Val(v(0))), CInt2(Val(v(1))), CInt2(Val(v(2))))
         Return CInt2(Val(Trim(s)))
     End Function
 
