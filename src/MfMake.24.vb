@@ -19,11 +19,6 @@ Partial Friend Class MfMake
             Return False
         End If
 
-        ' No outline with solid fill returns without drawing anything here.
-        If m_LineStyle = modMain.LineStyleConstants.Invisible AndAlso m_FillStyle = modMain.FillStyleConstants.FSSolid Then
-            Return False
-        End If
-
         ' Only with the SW border allowed or a line style at BIN100 or above is line rendering
         ' considered. Otherwise the shape path below draws the outline.
         If AllowSWBorder OrElse LineStyle >= BIN100 Then

@@ -92,7 +92,7 @@ Partial Friend Class MfMake 'Figure Make
                                     If FillStyle <> 8 Then
                                         If FillStyle = 0 Then
                                             ba = New SolidBrush(ColorTranslator.FromOle(FillColor))
-                                        Else
+                                        ElseIf FillStyle <> FillStyleConstants.FSTransparent Then
                                             ' Fill style minus 2 is the HatchStyle, so style 2
                                             ' maps to hatch 0. The hatch is drawn in FillColor
                                             ' over BkColor.

@@ -95,6 +95,7 @@ Partial Friend Class frmMain
     Private Sub OffsetObjects(ByVal p As MfPageObj, ByVal dx As Single, ByVal dy As Single)
         If dx = 0 And dy = 0 Then Exit Sub
         SetUndo(Nothing)
+        ClearOperation()
         For Each m As MfMake In p
             m.OffsetData(dx, dy)
             m.CalcPoints(False)
@@ -153,7 +154,10 @@ Partial Friend Class frmMain
         If Not SelectionBounds(p, x1, y1, x2, y2) Then MsgNoActiveObject(0) : Exit Sub
         If Not pubGuideShow Then NeedGuide() : Exit Sub
         Dim px, py As Single
-        If Index >= 11 And Index <= 19 Then
+        If (Index = 17 Or Index = 13) AndAlso MfActive IsNot Nothing AndAlso MfActive.FigType < FigTypeConstants.FIG_QSPLINE Then
+            ' 直線・曲線では 7 が始点、3 が終点
+            px = If(Index = 17, MfActive.StartX, MfActive.TermX) : py = If(Index = 17, MfActive.StartY, MfActive.TermY)
+        ElseIf Index >= 11 And Index <= 19 Then
             Dim k As Integer = Index - 11
             Select Case k Mod 3
                 Case 0 : px = x1

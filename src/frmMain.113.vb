@@ -320,6 +320,7 @@ Partial Friend Class frmMain
 		' the block goes back.
 		Dim anchor As MfMake = Nothing
 		Dim bPast As Boolean = False
+		FullSelection()
 		For Each m As MfMake In MfCollection(MfPage)
 			If m Is sel.First Then
 				bPast = True
