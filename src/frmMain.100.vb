@@ -170,6 +170,9 @@ Partial Friend Class frmMain
                 Case 1 : py = (y1 + y2) / 2
                 Case Else : py = y1
             End Select
+            ' 上端・下端は水平ガイド線に、左端・右端は垂直ガイド線にだけ合わせる
+            If k = 1 Or k = 7 Then px = pubGuideX
+            If k = 3 Or k = 5 Then py = pubGuideY
         ElseIf (Index = 3 Or Index = 4) AndAlso MfActive IsNot Nothing Then
             Dim n As Integer = MfActive.DataCount()
             If n <= 0 Then Exit Sub
