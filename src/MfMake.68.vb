@@ -73,7 +73,7 @@ Partial Friend Class MfMake
     ''' Draws the open polyline pts(.., istart) to pts(.., iend - 1) (figure units) on phdc with
     ''' this figure's pen: width lw (device units), line style, colour, geometric pen and line
     ''' alpha, scaled by sc and moved by the render offset. A positive DropShadowMode puts the
-    ''' shadow of the line under it, a negative one over it. The EPS output gets the same path.
+    ''' shadow of the line under it, a negative one over it. The EPS and PowerPoint outputs get the same path.
     ''' Returns 1 when drawn (or nothing to draw) and 0 when the device refused the points.
     ''' </summary>
     Private Function PolylineEx(ByVal phdc As Integer, ByRef pts(,) As Single, ByRef ptp() As Byte, ByVal istart As Integer, ByVal iend As Integer, ByVal lw As Single, ByVal sc As Single) As Integer
@@ -94,6 +94,14 @@ Partial Friend Class MfMake
             DropShadowPolylineBorder(phdc, pt, n, sc, lw, DropShadowMode, DropShadowWidth, DropShadowColor, DropShadowDistance, DropShadowAngle)
         End If
         If hRgnDropShadowGroup <> 0 Then Return 1
+        If outPPT Then
+            Dim ptPPT(n - 1, 1) As Single
+            For i = 0 To n - 1
+                ptPPT(i, 0) = gp(i).X
+                ptPPT(i, 1) = gp(i).Y
+            Next i
+            SetPPTLineStyle(outPPTSlide.Shapes.AddPolyline(ptPPT), lw, LineStyle, LineColor, BkColor, CInt(LinePitch))
+        End If
 
         Dim ret As Integer = 1
         If pubInConvertToLine OrElse pubRenderMetafile OrElse Not pubOutEMF Then

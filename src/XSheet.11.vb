@@ -303,15 +303,15 @@ Errcal:
                     ' Only entered cells (de non-zero) are averaged. A group with no entered cell
                     ' in a column becomes an empty cell holding 0.
                     If de(j, myStart + iLine) = 0 Then Continue For
-                    tmp += dv(j, myStart + iLine)
+                    tmp += If(bTextMode, Val(CellEval(dt(j, myStart + iLine), j, myStart + iLine, 0)), dv(j, myStart + iLine))
                     Cnt += 1
                 Next iLine
                 If Cnt <> 0 Then
                     de(j, i) = 1
-                    dv(j, i) = tmp / Cnt
+                    If bTextMode Then dt(j, i) = CStr(CSng(tmp / Cnt)) Else dv(j, i) = tmp / Cnt
                 Else
                     de(j, i) = 0
-                    dv(j, i) = 0
+                    If bTextMode Then dt(j, i) = Nothing Else dv(j, i) = 0
                 End If
             Next j
             myStart = myStart + r
@@ -395,8 +395,7 @@ E0:
                 For iLoc2 = 1 To nArgs(iLoc)
                     'ひとつずらしコピー
                     For j = 0 To nColCount - 1
-                        de(j, iDispCnt) = de(j, nNotObjCount)
-                        dv(j, iDispCnt) = dv(j, nNotObjCount)
+                        CopyCellDown(j, nNotObjCount, iDispCnt)
                     Next j
                     nNotObjCount += 1
                     iDispCnt += 1
@@ -583,6 +582,15 @@ ErrExtract:
 
     End Function
 
+    ' Copies cell (c, src) onto (c, dst) with every array of the sheet's mode: the value in numeric
+    ' mode, the text and alignment in text mode, and the styles too in worksheet (table) mode.
+    Private Sub CopyCellDown(ByVal c As Integer, ByVal src As Integer, ByVal dst As Integer)
+        de(c, dst) = de(c, src)
+        If Not bTextMode Then dv(c, dst) = dv(c, src) : Exit Sub
+        dt(c, dst) = dt(c, src) : dAlign(c, dst) = dAlign(c, src)
+        If bTableMode Then dBold(c, dst) = dBold(c, src) : dItalic(c, dst) = dItalic(c, src) : dColor(c, dst) = dColor(c, src) : dFormat(c, dst) = dFormat(c, src)
+    End Sub
+
     '選択範囲のみ表示する
     Public Sub SelData(ByVal s As String)
         ' s holds 1-based inclusive row numbers as "first,last", or "first" alone to keep
@@ -617,15 +625,14 @@ ErrExtract:
         '書き直し
         For iLine = 0 To iEnd - iStart
             For Col = 0 To nColCount - 1
-                de(Col, iLine) = de(Col, iLine + iStart - 1)
-                dv(Col, iLine) = dv(Col, iLine + iStart - 1)
+                CopyCellDown(Col, iLine + iStart - 1, iLine)
             Next Col
         Next iLine
         ' After the loop, iLine equals iEnd - iStart + 1, which is the first row to clear.
         For Col = 0 To nColCount - 1
             For i = iLine To nRowCount - 1
                 de(Col, i) = 0
-                dv(Col, i) = 0
+                If bTextMode Then dt(Col, i) = Nothing Else dv(Col, i) = 0
             Next i
         Next Col
         RowCount = iEnd - iStart + 1

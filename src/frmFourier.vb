@@ -183,7 +183,7 @@ Public Class frmFourier
 			rePhase(nHar) = Math.Atan2(tA, ti)
 			reAvail(nHar) = True
 		Next nHar
-		If nPts Mod 2 = 0 Then
+		If nPts = 2 * nCoef Then
 			reGain(nCoef) /= 2
 		End If
 

@@ -316,6 +316,19 @@ Partial Friend Class frmMain
             .DataWidth = x2 - x1
             .DataHeight = y2 - y1
             If .ShowDialog(Me) = DialogResult.OK Then
+                ' Without an X series (one column, or the first series not taken as X), slot 0
+                ' gets the point index 0, 1, 2 ... as X, as frmFile.CheckMinMax ranges it.
+                If Not .chkXYPlot.Checked Or UBound(ptsTemp, 1) = 0 Then
+                    Dim pts(UBound(ptsTemp, 1) + 1, UBound(ptsTemp, 2)) As Single
+                    Dim pte(UBound(ptsTemp, 1) + 1, UBound(ptsTemp, 2)) As Short
+                    For j As Integer = 0 To UBound(ptsTemp, 2)
+                        pts(0, j) = j : pte(0, j) = 1
+                        For i As Integer = 0 To UBound(ptsTemp, 1)
+                            pts(i + 1, j) = ptsTemp(i, j) : pte(i + 1, j) = pteTemp(i, j)
+                        Next i
+                    Next j
+                    ptsTemp = pts : pteTemp = pte
+                End If
                 AddLineObjects(x1, y1, x2, y2)
                 .DialogResult = DialogResult.OK
             End If

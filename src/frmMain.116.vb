@@ -74,7 +74,7 @@ Partial Friend Class frmMain
 			Dim d As MfMake = m.Children(1)
 			Dim n As Integer = d.DataCount
 			Dim j As Integer
-			Dim xm, ym, sxx, sxy, syy As Double
+			Dim xm As Double = 0, ym As Double = 0, sxx As Double = 0, sxy As Double = 0, syy As Double = 0
 			For j = 0 To n - 1
 				xm += d(j) : ym += d.DataY(j)
 			Next j
@@ -89,7 +89,7 @@ Partial Friend Class frmMain
 			Dim a As Double = ym - b * xm
 			Dim mAfter As MfMake = m
 			If Index <= 1 Then
-				Dim sres As Double
+				Dim sres As Double = 0
 				For j = 0 To n - 1
 					sres += (d.DataY(j) - (a + b * d(j))) ^ 2
 				Next j

@@ -370,6 +370,7 @@ NextMember10:
                             End If
                     End Select
             End Select
+            Exit Sub
         ElseIf MfActive.FigType = FigTypeConstants.FIG_FUNC1 Or _
         MfActive.FigType = FigTypeConstants.FIG_FUNC2 Then
             Dim mf As MfMake

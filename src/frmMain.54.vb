@@ -211,7 +211,7 @@ Partial Friend Class frmMain
 		'キャンバス内に入っている座標を得る
 		If bVertical = True Then
 			' Collects where the line crosses the canvas edges: left (x = 0), right, top (y = 0)
-			' and bottom, in that order.
+			' and bottom, in that order. A corner is taken as a left or right crossing only.
 			If 0 <= XCept And XCept <= CanvasHeight Then
 				Pt(IndexCount) = 0
 				Ps(IndexCount) = XCept
@@ -227,7 +227,7 @@ Partial Friend Class frmMain
 				End If
 			End If
 			X0 = -XCept / Slope
-			If 0 <= X0 And X0 <= CanvasWidth Then
+			If 0 < X0 And X0 < CanvasWidth Then
 				If IndexCount <= 1 Then
 					Pt(IndexCount) = X0
 					Ps(IndexCount) = 0
@@ -235,7 +235,7 @@ Partial Friend Class frmMain
 				End If
 			End If
 			X0 = (CanvasHeight - XCept) / Slope
-			If 0 <= X0 And X0 <= CanvasWidth Then
+			If 0 < X0 And X0 < CanvasWidth Then
 				If IndexCount <= 1 Then
 					Pt(IndexCount) = X0
 					Ps(IndexCount) = CanvasHeight

@@ -1,4 +1,4 @@
-Option Strict Off
+﻿Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
@@ -268,8 +268,7 @@ Partial Friend Class frmMain
 					LimY1StrNew = CStr(CSng(Scale_Y * Eval(LimY1Str).Real))
 					LimY2StrNew = CStr(CSng(Scale_Y * Eval(LimY2Str).Real))
 					LogYNew = LogY
-					' Only the second limits are written back to the object. The first limits are
-					' computed only as the new values handed to GraphAxisMapping.
+					.LimX1Str = LimX1StrNew : .LimY1Str = LimY1StrNew
 					.LimX2Str = LimX2StrNew : .LimY2Str = LimY2StrNew
 					'目盛りもスケーリングするとき
 					If bScaleT Then

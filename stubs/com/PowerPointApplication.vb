@@ -15,8 +15,9 @@ Namespace ComHosts
     <ProgId("PowerPoint.Application")>
     Public Class PowerPointApplication
 
-        ' One presentation is open in every instance, so the export has somewhere to go.
-        Private m_Presentation As New PptPresentation()
+        ' PowerPoint runs once on a machine: every CreateObject gets the same application with
+        ' its one open presentation, so the export has somewhere to go.
+        Private Shared m_Presentation As New PptPresentation()
 
         Public ReadOnly Property ActivePresentation As PptPresentation
             Get

@@ -1,0 +1,318 @@
+Imports System.Text.RegularExpressions
+Imports MetafileComposer
+
+''' <summary>
+''' Graphs, data and statistics (issue 20): the 3-D plot, axis scaling, reading, pasting and
+''' saving line data, Fourier series, the bisector, regression bands, the worksheet's row
+''' commands and the PowerPoint export, each from its menu item, checked against a hand
+''' calculation.
+''' </summary>
+<Collection("program")>
+Public Class GraphTests
+    Private ReadOnly p As ProgramFixture
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-graphtests")
+
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+        IO.Directory.CreateDirectory(dir)
+        NewDocument(p)
+    End Sub
+
+    ''' <summary>A line through the points, put on the page and made active.</summary>
+    Private Function AddLine(ParamArray xy() As Single) As MfMake
+        Return p.Run(Function()
+                         Dim m As New MfMake With {.FigType = FigTypeConstants.FIG_LINE}
+                         For i = 0 To xy.Length - 1 Step 2
+                             m.AddData(xy(i), xy(i + 1))
+                         Next
+                         m.CalcPoints(False)
+                         AddMfItem(m)
+                         m.Selected = True
+                         p.Main.SetMfActive(m, False)
+                         Return m
+                     End Function)
+    End Function
+
+    Private Function Points(ByVal m As MfMake) As String
+        Return p.Run(Function() String.Join(" ", Enumerable.Range(0, m.DataCount).Select(Function(i) Math.Round(m.DataX(i), 1) & "," & Math.Round(m.DataY(i), 1))))
+    End Function
+
+    ''' <summary>Answers the input box (text or drop-down) with v.</summary>
+    Private Sub AnswerInput(ByVal v As String)
+        p.Answer(Of frmInput)(Sub(d)
+                                  d.txtInput.Text = v
+                                  d.cmbInput.Text = v
+                                  d.cmdOK.PerformClick()
+                              End Sub)
+    End Sub
+
+    ''' <summary>Reads data with the data tool over (100,100)-(300,300); frmFile answered by setup.</summary>
+    Private Function ReadData(ByVal menuName As String, ByVal setup As Action(Of frmFile), Optional ByVal columns As Boolean = False) As MfMake
+        ' Data of several columns asks for the reading direction: columns as series.
+        If columns Then p.Answer(Of frmChoose)(Sub(d) d.Controls.OfType(Of Button)().First().PerformClick())
+        p.Answer(Of frmFile)(Sub(d)
+                                 setup(d)
+                                 d.cmdOK.PerformClick()
+                             End Sub)
+        Menu(p, menuName)
+        Drag(p, 100, 100, 300, 300)
+        Menu(p, "MenuToolPointer")
+        Return Figures(p).Last(Function(m) m.NoParent)
+    End Function
+
+    Private Function Lines(ByVal g As MfMake) As List(Of MfMake)
+        Return p.Run(Function() g.Children.Cast(Of MfMake)().Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).ToList())
+    End Function
+
+    ''' <summary>One column pasted is plotted against the point number 0, 1, 2 over the dragged box.</summary>
+    <Fact>
+    Public Sub PastedColumnIsPlottedAgainstThePointNumber()
+        p.Run(Sub() Clipboard.SetText("1" & vbCrLf & "4" & vbCrLf & "9" & vbCrLf))
+        Dim g = ReadData("MenuData_Paste", Sub(d) d.chkUserAxis.Checked = False)
+        ' X 0..2 -> 100..300, Y 1..9 -> 300..100
+        Assert.Equal("100,300 200,225 300,100", Points(Lines(g).Single()))
+    End Sub
+
+    ''' <summary>Two columns read from a file with "first series is X" off: two series against 0, 1, 2.</summary>
+    <Fact>
+    Public Sub FileColumnsWithoutXArePlottedAgainstThePointNumber()
+        Dim file = IO.Path.Combine(dir, "two.txt")
+        IO.File.WriteAllText(file, "2" & vbTab & "0" & vbCrLf & "4" & vbTab & "8" & vbCrLf & "6" & vbTab & "4" & vbCrLf)
+        AnswerFile(p, p.Main.OpenFileDialog1, file)
+        Dim g = ReadData("MenuData_Load", Sub(d)
+                                              d.chkXYPlot.Checked = False
+                                              d.chkUserAxis.Checked = False
+                                          End Sub, True)
+        ' X 0..2 -> 100..300, Y 0..8 -> 300..100 for both series
+        Assert.Equal({"100,250 200,200 300,150", "100,300 200,100 300,200"}, Lines(g).Select(Function(m) Points(m)).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' A line group saved as .txt with the axis 0..2 / 1..9 given for it holds the axis values
+    ''' only, and no canvas-pixel question follows.
+    ''' </summary>
+    <Fact>
+    Public Sub GroupDataSavedWithItsAxisHoldsTheAxisValues()
+        p.Run(Sub() Clipboard.SetText("0" & vbTab & "1" & vbCrLf & "1" & vbTab & "4" & vbCrLf & "2" & vbTab & "9" & vbCrLf))
+        Dim g = ReadData("MenuData_Paste", Sub(d)
+                                               d.chkXYPlot.Checked = True
+                                               d.chkUserAxis.Checked = False
+                                           End Sub, True)
+        p.Run(Sub()
+                  ClearSelection()
+                  g.Selected = True
+                  p.Main.SetMfActive(g, False)
+              End Sub)
+        Dim file = IO.Path.Combine(dir, "group.txt")
+        IO.File.Delete(file)
+        AnswerFile(p, p.Main.SaveFileDialog1, file)
+        p.Answer(Of frmChoose)(Sub(d) d.Controls.OfType(Of Button)().ElementAt(1).PerformClick())
+        p.Answer(Of frmSetAxis)(Sub(d)
+                                    d.txtLimX1.Text = "0" : d.txtLimX2.Text = "2"
+                                    d.txtLimY1.Text = "1" : d.txtLimY2.Text = "9"
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        ' A pixel-output question, if asked, is answered OK so that it shows in the file.
+        Dim asked = False
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each m In Application.OpenForms.OfType(Of frmMsgBox)().Where(Function(f) f.Visible).ToList()
+                                    asked = True
+                                    m.cmdOK.PerformClick()
+                                Next
+                            End Sub
+        p.Run(Sub() tm.Start())
+        Menu(p, "MenuData_Save")
+        p.Run(Sub() tm.Dispose())
+        Assert.False(asked)
+        Dim rows = IO.File.ReadAllLines(file).Where(Function(r) r.Length > 0).Select(Function(r) String.Join(",", r.Split(ControlChars.Tab).Select(Function(v) Math.Round(Val(v), 3)))).ToArray()
+        Assert.Equal({"0,1", "1,4", "2,9"}, rows.Skip(rows.Length - 3).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' An axis -5..5 both ways over (100,100)-(300,300) with the data (0,0) and (5,5) read onto it
+    ''' (its scale taken), scaled by 2: the axis becomes -10..10 and (5,5) moves from the corner
+    ''' (300,100) to (250,150), where 5 now is; (0,0) stays in the centre.
+    ''' </summary>
+    <Fact>
+    Public Sub AxisScaledByTwoKeepsTheDataOnItsLabels()
+        p.Run(Sub() p.Main.MenuToolAxis.PerformClick())
+        p.Answer(Of frmAxis)(Sub(d)
+                                 d.txtXMin.Text = "-5" : d.txtXMax.Text = "5"
+                                 d.txtYMin.Text = "-5" : d.txtYMax.Text = "5"
+                                 d.cmdOK.PerformClick()
+                             End Sub)
+        Drag(p, 100, 100, 300, 300)
+        Dim ax = Active(p)
+        p.Run(Sub() Clipboard.SetText("0" & vbTab & "0" & vbCrLf & "5" & vbTab & "5" & vbCrLf))
+        Answer(Of frmMsgBox)(p, Sub(m) m.cmdYes.PerformClick())
+        Dim g = ReadData("MenuData_Paste", (Sub(d) d.chkXYPlot.Checked = True), True)
+        Assert.Equal("200,200 300,100", Points(Lines(g).Single()))
+        p.Run(Sub()
+                  ClearSelection()
+                  ax.Selected = True
+                  p.Main.SetMfActive(ax, False)
+              End Sub)
+        AnswerInput("2")
+        Answer(Of frmMsgBox)(p, Sub(m) m.cmdYes.PerformClick())
+        Menu(p, "MenuGAScale")
+        Assert.Equal(0, Stuck)
+        Assert.Equal({"-10", "10", "-10", "10"}, p.Run(Function() {ax.LimX1Str, ax.LimX2Str, ax.LimY1Str, ax.LimY2Str}))
+        Assert.Equal("200,200 250,150", Points(Lines(g).Single()))
+    End Sub
+
+    ''' <summary>
+    ''' 20 points of 2 sin θ + 0.5 sin 3θ: the one-sided gains (half the amplitudes) of
+    ''' harmonics 1..3 are 1, 0 and 0.25.
+    ''' </summary>
+    <Fact>
+    Public Sub FourierGainsOfThreeHarmonics()
+        Dim xy As New List(Of Single)
+        For i = 0 To 19
+            Dim t = 2 * Math.PI * i / 20
+            xy.Add(20 + 10 * i) : xy.Add(CSng(200 + 2 * Math.Sin(t) + 0.5 * Math.Sin(3 * t)))
+        Next
+        AddLine(xy.ToArray())
+        p.Answer(Of frmFourier)(Sub(d)
+                                    d.optFrequency.Checked = True
+                                    d.txtNumHarmonics.Text = "3"
+                                    d.chkGain.Checked = True
+                                    d.chkPhase.Checked = False
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        Menu(p, "MenuFourier")
+        Dim gains = p.Run(Function() Clipboard.GetText()).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(v) Val(v)).ToArray()
+        Assert.Equal(3, gains.Length)
+        Assert.Equal(1.0, gains(0), 3)
+        Assert.Equal(0.0, gains(1), 3)
+        Assert.Equal(0.25, gains(2), 3)
+    End Sub
+
+    ''' <summary>
+    ''' The right angle (100,200)-(200,200)-(200,100) has the bisector y = x, which leaves the
+    ''' canvas at its corner (0,0) and at the bottom edge (h,h).
+    ''' </summary>
+    <Fact>
+    Public Sub BisectorThroughACanvasCornerCrossesTheCanvas()
+        AddLine(100, 200, 200, 200, 200, 100)
+        p.Run(Sub()
+                  pubGuideShow = True : pubGuideX = 200 : pubGuideY = 200
+              End Sub)
+        ' the hint on trimming that follows
+        Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+        Menu(p, "MenuBisector")
+        p.Run(Sub() pubGuideShow = False)
+        Assert.Equal(0, Stuck)
+        Dim h = p.Run(Function() Math.Min(CanvasWidth, CanvasHeight))
+        Assert.Equal("0,0 " & h & "," & h, Points(Figures(p).Last()))
+    End Sub
+
+    ''' <summary>
+    ''' Two straight-line fits of x = 0..6 (mean 3, Sxx 28, n 7) selected together: each band is
+    ''' a ± t(0.025, 5)·s·sqrt(1/7 + (X - 3)²/28) about its own line. Hand calculation:
+    ''' y1 = 1 3 4 7 9 11 13 gives a = 0.75, b = 2.0357, SSres = 0.8214, t·s = 2.5706·0.4053 = 1.0419;
+    ''' y2 = 2 2 5 5 8 8 11 gives a = 1.3571, b = 1.5, SSres = 3.8571, t·s = 2.5706·0.8783 = 2.2578.
+    ''' </summary>
+    <Fact>
+    Public Sub BothRegressionFitsGetTheirOwnConfidenceBands()
+        Dim ys = {New Single() {1, 3, 4, 7, 9, 11, 13}, New Single() {2, 2, 5, 5, 8, 8, 11}}
+        p.Run(Sub()
+                  For Each y In ys
+                      Dim d As New MfMake With {.FigType = FigTypeConstants.FIG_DATASOURCE}
+                      For x = 0 To 6
+                          d.AddData(x, y(x))
+                      Next
+                      Dim f As New MfMake With {.FigType = FigTypeConstants.FIG_FUNC1}
+                      f.SetDiagonal(100, 100, 300, 300, False)
+                      f.MinStr = "0" : f.MaxStr = "6" : f.PointStr = "50" : f.XFuncStr = "X"
+                      f.LimX1Str = "0" : f.LimX2Str = "6" : f.LimY1Str = "0" : f.LimY2Str = "15"
+                      f.FuncRange()
+                      f.CalcPoints(False)
+                      AddMfItem(d)
+                      d.MfParent = f
+                      f.Children.Add(d, Nothing, Nothing, Nothing)
+                      AddMfItem(f)
+                      f.Selected = True
+                  Next
+              End Sub)
+        Menu(p, "MenuConfInt_1")
+        Dim bands = Figures(p).Where(Function(m) m.NoParent AndAlso m.FigType = FigTypeConstants.FIG_FUNC1 AndAlso m.LineStyle = LineStyleConstants.Dash).Select(Function(m) m.XFuncStr).ToList()
+        Assert.Equal(4, bands.Count)
+        Dim expect = {New Double() {0.75, 2.0357, 1.0419}, New Double() {1.3571, 1.5, 2.2578}}
+        For k = 0 To 1
+            Dim m = Regex.Match(bands(2 * k), "^\((.+)\)\+\((.+)\)\*X\+(.+)\*sqrt\((.+)\+\(X-\((.+)\)\)\^2/(.+)\)$")
+            Assert.True(m.Success, bands(2 * k))
+            Dim v = Enumerable.Range(1, 6).Select(Function(i) Val(m.Groups(i).Value)).ToArray()
+            Assert.Equal(expect(k)(0), v(0), 3)
+            Assert.Equal(expect(k)(1), v(1), 3)
+            Assert.Equal(expect(k)(2), v(2), 3)
+            Assert.Equal(1 / 7, v(3), 6)
+            Assert.Equal(3.0, v(4), 6)
+            Assert.Equal(28.0, v(5), 6)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' In worksheet (table) mode, rows 1..6 resampled by 2 give 1.5 3.5 5.5; thinning "1,-1"
+    ''' keeps 1.5 and 5.5; cutting out from row 2 leaves 5.5.
+    ''' </summary>
+    <Fact>
+    Public Sub WorksheetModeResamplesThinsAndCutsOutRows()
+        Dim sh As frmSheet = Nothing, x As XSheet = Nothing
+        p.Run(Sub()
+                  p.Main.MenuWorkSheet.PerformClick()
+                  sh = CType(p.Field("frmDataSheet"), frmSheet)
+                  x = sh.XSheet1
+                  Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+                  sh.MenuModes_1.PerformClick()
+                  x.Clear(6, 2, False)
+                  For i = 0 To 5
+                      x.CellText(i, 0) = CStr(i + 1)
+                  Next
+                  x.UpdateSheet()
+              End Sub)
+        Dim col = Function() p.Run(Function() String.Join(" ", Enumerable.Range(0, x.RowCount).Select(Function(r) x.CellTextEx(r, 0, True))))
+        AnswerInput("2")
+        p.Run(Sub() sh.MenuResampling.PerformClick())
+        Assert.Equal("1.5 3.5 5.5", col())
+        AnswerInput("1,-1")
+        p.Run(Sub() sh.MenuCulling.PerformClick())
+        Assert.Equal("1.5 5.5", col())
+        AnswerInput("2")
+        p.Run(Sub() sh.MenuSelData.PerformClick())
+        Assert.Equal("5.5", col())
+        Assert.True(p.Run(Function() x.TableMode))
+    End Sub
+
+    ''' <summary>
+    ''' A line (20,40)-(120,90) exported to PowerPoint reaches the new slide as a polyline
+    ''' scaled by the slide's fit of the canvas.
+    ''' </summary>
+    <Fact>
+    Public Sub PowerPointExportReceivesTheLine()
+        DrawLine(p, "MenuToolLine", New Point(20, 40), New Point(120, 90))
+        Menu(p, "MenuToolPointer")
+        Dim pres = New ComHosts.PowerPointApplication().ActivePresentation
+        Dim n0 = pres.Slides.Count
+        p.Answer(Of frmChoose)(Sub(d) d.Controls.OfType(Of Button)().ElementAt(1).PerformClick())
+        Menu(p, "MenuExportToPowerPoint")
+        Assert.Equal(n0 + 1, pres.Slides.Count)
+        Dim fl = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim items = Function(o As Object) CType(o.GetType().GetField("m_Items", fl).GetValue(o), IList)
+        Dim slide = items(pres.Slides)(n0)
+        Dim shape = items(CType(slide, ComHosts.PptSlide).Shapes).Cast(Of ComHosts.PptShape)().Single()
+        Dim sc = p.Run(Function() Math.Min(960.0F / CanvasWidth, 540.0F / CanvasHeight))
+        Assert.Equal("Freeform", shape.GetType().GetField("m_Kind", fl).GetValue(shape))
+        Assert.Equal({20 * sc, 40 * sc, 100 * sc, 50 * sc}, {shape.Left, shape.Top, shape.Width, shape.Height}.Select(Function(v) CSng(Math.Round(v, 1))).ToArray(), New RoundedComparer())
+    End Sub
+
+    Private Class RoundedComparer
+        Implements IEqualityComparer(Of Single)
+        Public Overloads Function Equals(ByVal a As Single, ByVal b As Single) As Boolean Implements IEqualityComparer(Of Single).Equals
+            Return Math.Abs(a - b) < 1.5
+        End Function
+        Public Overloads Function GetHashCode(ByVal a As Single) As Integer Implements IEqualityComparer(Of Single).GetHashCode
+            Return 0
+        End Function
+    End Class
+End Class
