@@ -508,6 +508,7 @@ Partial Friend Class frmMain
                             .CalcPoints(False)
                             .Selected = True
                         End With
+                        AddMfItem(MfActive)
                     End If
                     '関数定義・パラメタ文字列
                     MfActive.MinStr = .txtMin.Text & "|" & .txtMin2.Text & "|" & .txtMinT.Text

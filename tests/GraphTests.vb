@@ -46,6 +46,22 @@ Public Class GraphTests
                               End Sub)
     End Sub
 
+    ''' <summary>Runs act; message boxes shown meanwhile are answered OK and counted.</summary>
+    Private Function Told(ByVal act As Action) As Integer
+        Dim n = 0
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each m In Application.OpenForms.OfType(Of frmMsgBox)().Where(Function(f) f.Visible).ToList()
+                                    n += 1
+                                    m.cmdOK.PerformClick()
+                                Next
+                            End Sub
+        p.Run(Sub() tm.Start())
+        act()
+        p.Run(Sub() tm.Dispose())
+        Return n
+    End Function
+
     ''' <summary>Reads data with the data tool over (100,100)-(300,300); frmFile answered by setup.</summary>
     Private Function ReadData(ByVal menuName As String, ByVal setup As Action(Of frmFile), Optional ByVal columns As Boolean = False) As MfMake
         ' Data of several columns asks for the reading direction: columns as series.
@@ -63,6 +79,47 @@ Public Class GraphTests
     Private Function Lines(ByVal g As MfMake) As List(Of MfMake)
         Return p.Run(Function() g.Children.Cast(Of MfMake)().Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).ToList())
     End Function
+
+    ''' <summary>
+    ''' z = x*y on -1..1 with a 3 x 3 mesh, drawn as a surface seen from above (azimuth 0,
+    ''' elevation 90) over (60,60)-(300,240): the cube's top face fills 180 x 180 about (180,150),
+    ''' so the facet of x -1..0, y -1..0 is (90,240)-(180,150); its mean z is 0.25, which the
+    ''' black-to-white colour map (z -1..1) paints grey 255·(0.25+1)/2 = 159. The plot is on the
+    ''' page with its tick labels.
+    ''' </summary>
+    <Fact>
+    Public Sub ThreeDPlotDrawsTheSurfaceItsDialogAsks()
+        p.Run(Sub() p.Main.MenuTool3Dplot.PerformClick())
+        p.Answer(Of frmFuncXYZ)(Sub(d)
+                                    d.optDataType(0).Checked = True
+                                    d.chkUseData.Checked = False
+                                    d.txtXFunc.Text = "x*y"
+                                    d.txtMin.Text = "-1" : d.txtMax.Text = "1" : d.txtMin2.Text = "-1" : d.txtMax2.Text = "1"
+                                    d.txtNumLines.Text = "3" : d.txtNumLines2.Text = "3"
+                                    d.txtAzimuth.Text = "0" : d.txtElevation.Text = "90" : d.txtZoom.Text = "0"
+                                    d.cmbPlotStyle.SelectedIndex = 1
+                                    d.chkFillColor.Checked = False
+                                    d.chkUserAxis.Checked = False
+                                    d.chkUseZ.Checked = False
+                                    d.cmbNumColorMap.Text = "2"
+                                    d.colMap(0).Color = 0 : d.colMap(1).Color = &HFFFFFF
+                                    d.chkMainAxis.Checked = True
+                                    d.chkTickStrX.Checked = True
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        Drag(p, 60, 60, 300, 240)
+        Menu(p, "MenuToolPointer")
+        Dim g = Figures(p).Single(Function(m) m.NoParent)
+        Assert.Equal("threed", g.FundType)
+        Dim kids = p.Run(Function() g.Children.Cast(Of MfMake)().ToList())
+        Assert.True(p.Run(Function() kids.All(Function(c) MfCollection(MfPage).Exists(c.Key))))
+        Dim facets = kids.Where(Function(c) c.FigType = FigTypeConstants.FIG_LINE AndAlso c.FillStyle = FillStyleConstants.FSSolid).ToList()
+        Assert.Equal(4, facets.Count)
+        Dim f = facets.Single(Function(c) Points(c).StartsWith("90,240 "))
+        Assert.Equal("90,240 180,240 180,150 90,150 90,240", Points(f))
+        Assert.Equal(RGB(159, 159, 159), f.FillColor)
+        Assert.Equal({"-1", "0", "1"}, kids.Where(Function(c) c.FundType = "string").Select(Function(c) c.Caption).Take(3).ToArray())
+    End Sub
 
     ''' <summary>One column pasted is plotted against the point number 0, 1, 2 over the dragged box.</summary>
     <Fact>
@@ -113,18 +170,7 @@ Public Class GraphTests
                                     d.cmdOK.PerformClick()
                                 End Sub)
         ' A pixel-output question, if asked, is answered OK so that it shows in the file.
-        Dim asked = False
-        Dim tm As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each m In Application.OpenForms.OfType(Of frmMsgBox)().Where(Function(f) f.Visible).ToList()
-                                    asked = True
-                                    m.cmdOK.PerformClick()
-                                Next
-                            End Sub
-        p.Run(Sub() tm.Start())
-        Menu(p, "MenuData_Save")
-        p.Run(Sub() tm.Dispose())
-        Assert.False(asked)
+        Assert.Equal(0, Told(Sub() Menu(p, "MenuData_Save")))
         Dim rows = IO.File.ReadAllLines(file).Where(Function(r) r.Length > 0).Select(Function(r) String.Join(",", r.Split(ControlChars.Tab).Select(Function(v) Math.Round(Val(v), 3)))).ToArray()
         Assert.Equal({"0,1", "1,4", "2,9"}, rows.Skip(rows.Length - 3).ToArray())
     End Sub
@@ -272,14 +318,15 @@ Public Class GraphTests
                   x.UpdateSheet()
               End Sub)
         Dim col = Function() p.Run(Function() String.Join(" ", Enumerable.Range(0, x.RowCount).Select(Function(r) x.CellTextEx(r, 0, True))))
+        ' a failing command tells its error in a message box, answered and counted
         AnswerInput("2")
-        p.Run(Sub() sh.MenuResampling.PerformClick())
+        Assert.Equal(0, Told(Sub() p.Run(Sub() sh.MenuResampling.PerformClick())))
         Assert.Equal("1.5 3.5 5.5", col())
         AnswerInput("1,-1")
-        p.Run(Sub() sh.MenuCulling.PerformClick())
+        Assert.Equal(0, Told(Sub() p.Run(Sub() sh.MenuCulling.PerformClick())))
         Assert.Equal("1.5 5.5", col())
         AnswerInput("2")
-        p.Run(Sub() sh.MenuSelData.PerformClick())
+        Assert.Equal(0, Told(Sub() p.Run(Sub() sh.MenuSelData.PerformClick())))
         Assert.Equal("5.5", col())
         Assert.True(p.Run(Function() x.TableMode))
     End Sub
