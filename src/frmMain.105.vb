@@ -809,8 +809,8 @@ Partial Friend Class frmMain
             Next c
             AddSegs(us, subCol, subW, subSty, Unit)
         End If
-        ' 主軸線と目盛り、目盛り文字列：X 軸は手前の下の辺、Y 軸は横の下の辺、Z 軸は手前の縦の辺
-        Dim axes()() As Double = {New Double() {0, -yf, zf}, New Double() {-xf, 0, zf}, New Double() {-xf, -yf, 0}}
+        ' 主軸線と目盛り、目盛り文字列：X 軸は手前の下の辺、Y 軸は横の下の辺、Z 軸はその奥の縦の辺
+        Dim axes()() As Double = {New Double() {0, -yf, zf}, New Double() {-xf, 0, zf}, New Double() {-xf, yf, 0}}
         Dim fmts() As String = Split(g.CommentStr, "|")
         Dim align As Integer = CInt2(Num(lp, 57, 0))
         For k As Integer = 0 To 2
