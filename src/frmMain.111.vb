@@ -373,8 +373,8 @@ Partial Friend Class frmMain
 
 	''' <summary>
 	''' Draws the canvas (0), the selected objects (1) or the marked rectangle area (2) into a
-	''' metafile the way DoMenuSaveMf does, and puts it on the clipboard; with bBitmap the metafile
-	''' is played into a bitmap of its size, which goes to the clipboard instead.
+	''' metafile the way DoMenuSaveMf does, and puts it on the clipboard; with bBitmap the same range
+	''' is drawn into a bitmap of its size the way DoMenuSaveBm draws, which goes to the clipboard instead.
 	''' </summary>
 	Private Sub DoMenuCopyPicture(ByVal Index As Integer, ByVal bBitmap As Boolean)
 		Dim cMf As MFDraw = New MFDraw
@@ -398,22 +398,20 @@ Partial Friend Class frmMain
 			If Not bBitmap Then
 				cMf.EndDrawToClipboard(CInt2(sngWidth * nCopyWidth), CInt2(sngHeight * nCopyHeight))
 			Else
-				Dim sTmp As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "mfcopy" & CStr(Environment.TickCount) & ".emf")
-				cMf.EndDrawToFile(sTmp, CInt2(sngWidth * nCopyWidth), CInt2(sngHeight * nCopyHeight))
-				Using im As New System.Drawing.Imaging.Metafile(sTmp)
-					Dim w As Integer = Math.Max(1, nCopyWidth), h As Integer = Math.Max(1, nCopyHeight)
-					' The clipboard keeps the bitmap itself (Mono hands it out later), so it is not disposed.
-					Dim bm As New Bitmap(w, h)
-					Using g As Graphics = Graphics.FromImage(bm)
-						g.Clear(Color.White)
-						g.DrawImage(im, 0, 0, w, h)
-					End Using
-					Clipboard.SetImage(bm)
-				End Using
-				Try
-					Kill(sTmp)
-				Catch ex As Exception
-				End Try
+				' The recording is only closed: the bitmap is drawn as the bitmap export draws it,
+				' the figures straight into a white bitmap's DC.
+				cMf.DeleteMetafileHandle(cMf.EndDrawToHandle())
+				Dim w As Integer = Math.Max(1, nCopyWidth), h As Integer = Math.Max(1, nCopyHeight)
+				Dim hdcBm As Integer = CreateCompatibleDC(0)
+				Dim hBm As Integer = StdPictureCreator.CreateBitmap24(w, h)
+				Dim hOld As Integer = SelectObject(hdcBm, hBm)
+				BitBlt(hdcBm, 0, 0, w, h, 0, 0, 0, &HFF0062)
+				DrawBm(hdcBm, Index, 1)
+				SelectObject(hdcBm, hOld)
+				DeleteDC(hdcBm)
+				' The clipboard keeps the bitmap itself (Mono hands it out later), so it is not disposed.
+				Clipboard.SetImage(Image.FromHbitmap(New IntPtr(hBm)))
+				DeleteObject(hBm)
 			End If
 		Finally
 			pubRenderMetafile = False

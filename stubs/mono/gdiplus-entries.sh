@@ -5,7 +5,7 @@
 src="$1"; lib="$2"
 entries=""
 for f in GdipCreateFromHDC GdipGetDC GdipReleaseDC GdipCreateBitmapFromHBITMAP GdipCreateHBITMAPFromBitmap \
-         GdipCreateMetafileFromEmf GdipCreateMetafileFromWmf GdipGetHemfFromMetafile; do
+         GdipCreateMetafileFromEmf GdipCreateMetafileFromWmf GdipGetHemfFromMetafile GdipCreateFont GdipDeleteFont; do
   entries="$entries\\
 \\t\\t<dllentry dll=\"$lib\" name=\"$f\" target=\"$f\"/>"
 done

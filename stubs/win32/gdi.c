@@ -1,8 +1,8 @@
 /* gdi.c - part of libwin32.so, the stand-in for gdi32 (and msimg32): device
  * contexts, pens, brushes, fonts, bitmaps and DIB sections with real pixels,
- * regions, clipping, blits (BitBlt, StretchBlt, PatBlt, AlphaBlend,
- * TransparentBlt, GradientFill), GetDIBits/SetDIBits, and the helpers behind
- * the GDI+ redirect (gdip.c). Drawing itself is in draw.c. */
+ * regions, clipping, blits (BitBlt, StretchBlt - averaging in HALFTONE mode -,
+ * PatBlt, AlphaBlend, TransparentBlt, GradientFill), GetDIBits/SetDIBits, and
+ * the helpers behind the GDI+ redirect (gdip.c). Drawing itself is in draw.c. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -570,9 +570,12 @@ static int put_bitmap_info(W32Bitmap *b, int size, unsigned char *out)
     return n;
 }
 
+int w32_gpfont_logfont(int h, int size, unsigned char *out);   /* gdip.c: Font.ToHfont values */
+
 static int get_object(int h, int size, unsigned char *out)
 {
     int t = w32_type(h);
+    if (!t) return w32_gpfont_logfont(h, size, out);
     void *p = w32_get(h, t);
     if (!p) return 0;
     switch (t) {
@@ -829,6 +832,27 @@ static uint32_t brush_px(W32DC *dc)
     return b ? cref_to_px(b->color) : 0xffffff;
 }
 
+/* SetStretchBltMode HALFTONE (4) when shrinking: the mean of the source pixels that destination
+   pixel i of n covers, along each axis */
+static void span(int s0, int sw, int i, int n, int *lo, int *hi)
+{
+    int a = s0 + (int)((long)i * sw / n), b = s0 + (int)((long)(i + 1) * sw / n);
+    *lo = a < b ? a : b; *hi = a < b ? b : a;
+    if (*hi == *lo) { if (sw < 0) (*lo)--; else (*hi)++; }
+}
+
+static uint32_t box_mean(W32Bitmap *b, int sx, int sw, int i, int n, int sy, int sh, int j, int m)
+{
+    int x0, x1, y0, y1;
+    uint32_t sum[4] = {0, 0, 0, 0}, cnt = 0, v = 0;
+    span(sx, sw, i, n, &x0, &x1); span(sy, sh, j, m, &y0, &y1);
+    for (int y = y0 < 0 ? 0 : y0; y < y1 && y < b->height; y++)
+        for (int x = x0 < 0 ? 0 : x0; x < x1 && x < b->width; x++, cnt++)
+            for (int k = 0; k < 4; k++) sum[k] += (bm_get(b, x, y) >> (8 * k)) & 255;
+    for (int k = 0; k < 4 && cnt; k++) v |= (sum[k] / cnt) << (8 * k);
+    return v;
+}
+
 /* general stretch with rop; src may be NULL (pattern-only rops) */
 static int do_blt(W32DC *d, int x, int y, int w, int h, W32DC *s, int sx, int sy, int sw, int sh,
                   uint32_t rop, int mode, uint32_t param)
@@ -860,7 +884,8 @@ static int do_blt(W32DC *d, int x, int y, int w, int h, W32DC *s, int sx, int sy
                 if (ssw < 0) px = ssx + (int)((long)i * ssw / adw) - 1;
                 if (ssh < 0) py = ssy + (int)((long)j * ssh / adh) - 1;
                 if (px < 0 || py < 0 || px >= sb->width || py >= sb->height) continue;
-                uint32_t v = bm_get(sb, px, py);
+                uint32_t v = d->s.stretch_mode == 4 && !mode && !mono_src && (abs(ssw) > adw || abs(ssh) > adh)
+                    ? box_mean(sb, ssx, ssw, i, adw, ssy, ssh, j, adh) : bm_get(sb, px, py);
                 Sa = v >> 24; S = v & 0xffffff;
                 if (mono_src && !mono_dst) S = (S & 0xffffff) ? bg : fg;
                 else if (!mono_src && mono_dst) S = (S == sbk) ? 0xffffff : 0;

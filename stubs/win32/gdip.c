@@ -2,7 +2,8 @@
  * System.Drawing backend) to draw with, and exports the five GDI+ flat API
  * functions that the MONO_CONFIG redirect (stubs/mono) sends here, so that
  * System.Drawing's Graphics.FromHdc / GetHdc / ReleaseHdc / Image.FromHbitmap /
- * Bitmap.GetHbitmap meet this library's DCs and bitmaps. */
+ * Bitmap.GetHbitmap meet this library's DCs and bitmaps; GdipCreateFont and
+ * GdipDeleteFont note Mono's fonts so that GetObjectA knows Font.ToHfont's value. */
 #include <dlfcn.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -89,4 +90,51 @@ W32_EXPORT int GdipCreateHBITMAPFromBitmap(void *bmp, void **hbm, uint32_t bk)
     if (!h) return 2;
     *hbm = (void *)(intptr_t)h;
     return 0;
+}
+
+/* Font.ToHfont under Mono gives the GpFont pointer, cut to 32 bits by the VB
+   code's ToInt32: Mono's fonts are noted here (in the state both copies of the
+   library share) and GetObjectA answers such a value with the font's LOGFONTA */
+W32_EXPORT int GdipCreateFont(void *fam, float size, int style, int unit, void **font)
+{
+    if (!gdip_load()) return 18;
+    int st = p_GdipCreateFont(fam, size, style, unit, font);
+    if (st || !font) return st;
+    W32Shared *g = W32G;
+    pthread_mutex_lock(&g->lock);
+    if (g->ngpfonts == g->capgpfonts) g->gpfonts = realloc(g->gpfonts, (g->capgpfonts = g->capgpfonts * 2 + 64) * sizeof(void *));
+    g->gpfonts[g->ngpfonts++] = *font;
+    pthread_mutex_unlock(&g->lock);
+    return st;
+}
+
+W32_EXPORT int GdipDeleteFont(void *font)
+{
+    if (!gdip_load()) return 18;
+    W32Shared *g = W32G;
+    pthread_mutex_lock(&g->lock);
+    for (int i = g->ngpfonts - 1; i >= 0; i--)
+        if (g->gpfonts[i] == font) { g->gpfonts[i] = g->gpfonts[--g->ngpfonts]; break; }
+    pthread_mutex_unlock(&g->lock);
+    return p_GdipDeleteFont(font);
+}
+
+int w32_gpfont_logfont(int h, int size, unsigned char *out)
+{
+    static void *bmp, *gr;
+    W32LOGFONTA lf;
+    int n = 0;
+    if (!gdip_load() || !p_GdipGetLogFontA) return 0;
+    pthread_mutex_lock(&W32G->lock);
+    if (!gr && p_GdipCreateBitmapFromScan0(1, 1, 0, 0x26200A, NULL, &bmp) == 0) p_GdipGetImageGraphicsContext(bmp, &gr);
+    for (int i = W32G->ngpfonts - 1; i >= 0 && gr; i--) {
+        if ((uint32_t)(uintptr_t)W32G->gpfonts[i] != (uint32_t)h) continue;
+        if (p_GdipGetLogFontA(W32G->gpfonts[i], gr, &lf) == 0) n = sizeof lf;
+        break;
+    }
+    pthread_mutex_unlock(&W32G->lock);
+    if (!n || !out) return n;
+    if (size < n) n = size;
+    memcpy(out, &lf, (size_t)n);
+    return n;
 }

@@ -62,6 +62,7 @@ typedef struct { uint32_t Width, Height; int32_t Stride; int32_t PixelFormat; vo
  X(int, GdipDeleteFontFamily, (void *fam)) \
  X(int, GdipCreateFont, (void *fam, float size, int style, int unit, void **font)) \
  X(int, GdipDeleteFont, (void *font)) \
+ X(int, GdipGetLogFontA, (void *font, void *g, void *lf)) \
  X(int, GdipGetCellAscent, (void *fam, int style, uint16_t *v)) \
  X(int, GdipGetCellDescent, (void *fam, int style, uint16_t *v)) \
  X(int, GdipGetEmHeight, (void *fam, int style, uint16_t *v)) \

@@ -1518,6 +1518,8 @@ W32_EXPORT int GdipGetHemfFromMetafile(void *metafile, intptr_t *hemf)
     }
     return 6;   /* NotImplemented (e.g. a WMF inside) */
 }
+/* called below by this name: the exported one binds to libgdiplus's own once that is RTLD_GLOBAL */
+static int own_GdipGetHemfFromMetafile(void *metafile, intptr_t *hemf) __attribute__((alias("GdipGetHemfFromMetafile")));
 
 /* ------------------------------------------------------------------ */
 /* EMF playback through this library's own drawing entry points        */
@@ -2225,7 +2227,17 @@ static int gp_alias_real(int h, int drop)
         int type = 0;
         if (p_GdipGetImageType(obj, &type) != 0 || type != 2) continue;   /* ImageTypeMetafile */
         intptr_t real = 0;
-        if (GdipGetHemfFromMetafile(obj, &real) != 0 || !real) continue;
+        if (own_GdipGetHemfFromMetafile(obj, &real) != 0 || !real) continue;
+        if (w32_type((int)real) == W32_METAFILE) {   /* GDI+ gives an EMF for a WMF too, framed as the picture's size */
+            MetaFileObj *w = w32_get((int)real, W32_METAFILE);
+            unsigned char hdr[256] = {0};
+            GM.GetHeader(obj, hdr);
+            float *dpi = (float *)(hdr + 16); int32_t *wh = (int32_t *)(hdr + 32);
+            int32_t mfp[4] = {8, dpi[0] > 0 ? (int32_t)lround(wh[0] * 2540.0 / dpi[0]) : 0, dpi[1] > 0 ? (int32_t)lround(wh[1] * 2540.0 / dpi[1]) : 0, 0};
+            int e = SetWinMetaFileBits((uint32_t)w->len, w->data, 0, mfp);
+            mf_free((int)real, W32_METAFILE);
+            if (!(real = e)) continue;
+        }
         if (n_alias == 256) { mf_free(gp_alias[0].real, w32_type(gp_alias[0].real)); gp_alias[0] = gp_alias[--n_alias]; }
         gp_alias[n_alias].key = h; gp_alias[n_alias].real = (int)real; n_alias++;
         return (int)real;

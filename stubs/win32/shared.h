@@ -21,6 +21,7 @@ typedef struct W32Shared {
     W32Prop *props;
     char *atoms[1024];                  /* GlobalAddAtom: atom = 0xC000 + index */
     char *formats[256];                 /* RegisterClipboardFormat: 0xC100 + index */
+    void **gpfonts; int ngpfonts, capgpfonts;   /* Mono's fonts (GdipCreateFont), for GetObjectA */
 } W32Shared;
 
 extern W32Shared *W32G;

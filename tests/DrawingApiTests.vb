@@ -1,0 +1,131 @@
+Imports MetafileComposer
+
+''' <summary>
+''' Jobs that lean on the Windows API's drawing side (issue 17): the font-size list, importing an
+''' EMF/WMF as figures, Copy as bitmap and pasting a background picture from the clipboard.
+''' </summary>
+<Collection("program")>
+Public Class DrawingApiTests
+    Implements IDisposable
+    Private ReadOnly p As ProgramFixture
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-drawingapitests")
+
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        NewDocument(p)
+    End Sub
+
+    ' The tests that follow start with an empty clipboard, as after MenuTests.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        p.Run(Sub()
+                  Clipboard.Clear()
+                  modMain.OpenClipboard(0) : modMain.EmptyClipboard() : modMain.CloseClipboard()
+              End Sub)
+    End Sub
+
+    ''' <summary>Answers the next open-file dialog that a handler makes for itself (no field holds it).</summary>
+    Private Sub AnswerOwnFile(ByVal path As String)
+        Dim fl = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        p.Run(Sub()
+                  Dim tm As New System.Windows.Forms.Timer With {.Interval = 100}
+                  AddHandler tm.Tick,
+                      Sub(s, e)
+                          Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso TypeOf x.GetType().GetField("owner", fl)?.GetValue(x) Is FileDialog)
+                          If f Is Nothing Then Exit Sub
+                          tm.Stop()
+                          tm.Dispose()
+                          Dim dlg = f.GetType().GetField("owner", fl).GetValue(f)
+                          CType(GetType(FileDialog).GetField("fileNameComboBox", fl).GetValue(dlg), ComboBox).Text = path
+                          CType(GetType(FileDialog).GetField("openSaveButton", fl).GetValue(dlg), Button).PerformClick()
+                      End Sub
+                  tm.Start()
+              End Sub)
+    End Sub
+
+    ''' <summary>Closes the next of these forms that shows.</summary>
+    Private Sub CloseNextOf(ParamArray types() As Type)
+        p.Run(Sub()
+                  Dim tm As New System.Windows.Forms.Timer With {.Interval = 100}
+                  AddHandler tm.Tick,
+                      Sub(s, e)
+                          Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso types.Contains(x.GetType()))
+                          If f Is Nothing Then Exit Sub
+                          tm.Stop()
+                          tm.Dispose()
+                          f.Close()
+                      End Sub
+                  tm.Start()
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FontSizeListHasTheSizes()
+        p.Run(Sub() p.Main.btnFontSize.PerformClick())
+        Dim items = p.Run(Function() p.Main.lbFontSize.Items.Cast(Of Object)().Select(Function(x) CStr(x)).ToList())
+        p.Run(Sub() p.Main.lbFontSize.Hide())
+        ' at 96 dpi one pixel of height is 0.75 point: 1, 1.5, 2, 3, ... 72, then the typed size
+        Assert.Equal({"1", "1.5", "2", "3"}, items.Take(4))
+        Assert.Subset(New HashSet(Of String)(items), New HashSet(Of String)({"9", "10.5", "12", "72"}))
+        Assert.Equal(">72 ...", items.Last())
+    End Sub
+
+    <Fact>
+    Public Sub ImportedMetafilesGiveFigures()
+        DrawLine(p, "MenuToolLine", New Point(20, 20), New Point(120, 40))
+        Menu(p, "MenuToolPointer")
+        For Each ext In {".emf", ".wmf"}
+            Dim file = IO.Path.Combine(dir, "line" & ext)
+            p.Run(Sub() pubOutEMF = ext = ".emf")
+            AnswerFile(p, p.Main.SaveFileDialog1, file)
+            Menu(p, "MenuSaveMetafile_Canvas")
+        Next
+        p.Run(Sub() pubOutEMF = True)
+        NewDocument(p)
+        AnswerOwnFile(IO.Path.Combine(dir, "line.emf"))
+        Menu(p, "MenuLoadMetafile")
+        Dim f = Figures(p)
+        Assert.Equal("6", Kinds(p))
+        Dim line = f.Single(Function(m) m.FigType = FigTypeConstants.FIG_LINE)
+        Assert.Equal("20,20 120,40", p.Run(Function() line.StartX & "," & line.StartY & " " & line.TermX & "," & line.TermY))
+        ' the WMF's placeable header gives its size: the line comes back at that scale
+        AnswerOwnFile(IO.Path.Combine(dir, "line.wmf"))
+        Menu(p, "MenuLoadMetafile")
+        Assert.Equal("6 6", Kinds(p))
+        Assert.Equal(2, Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Count())
+    End Sub
+
+    <Fact>
+    Public Sub CopyAsBitmapGivesTheDrawing()
+        DrawShape(p, "rect", "", New Rectangle(100, 100, 200, 100))
+        Menu(p, "MenuToolPointer")
+        Menu(p, "MenuCopyBitmap_Canvas")
+        Using bm = CType(p.Run(Function() MetafileComposer.My.MyProject.Computer.Clipboard.GetImage()), Bitmap)
+            Assert.Equal(New Size(640, 480), bm.Size)
+            Assert.True(bm.GetPixel(100, 150).GetBrightness() < 0.3, "the rectangle's edge")
+            Assert.Equal({Color.White.ToArgb(), Color.White.ToArgb()}, {bm.GetPixel(50, 150).ToArgb(), bm.GetPixel(200, 150).ToArgb()})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PastedBackgroundPictureShows()
+        ' a 40 x 40 picture in quarters (red, blue over green, yellow) put on the clipboard
+        p.Run(Sub()
+                  Dim bm As New Bitmap(40, 40)
+                  Using g = Graphics.FromImage(bm)
+                      g.Clear(Color.Yellow)
+                      g.FillRectangle(Brushes.Red, 0, 0, 20, 20)
+                      g.FillRectangle(Brushes.Blue, 20, 0, 20, 20)
+                      g.FillRectangle(Brushes.Lime, 0, 20, 20, 20)
+                  End Using
+                  Clipboard.SetImage(bm)
+              End Sub)
+        ' the position dialog follows a good paste, a message a failed one
+        CloseNextOf(GetType(frmBitmap), GetType(frmMsgBox))
+        Menu(p, "MenuBkgPicture_Paste")
+        Dim px = p.Run(Function() {5, 30}.Select(Function(x) CType(p.Main.picCanvas.Image, Bitmap).GetPixel(x, 5).ToArgb()).ToArray())
+        Menu(p, "MenuBkgPicture_Clear")
+        Assert.Equal({Color.Red.ToArgb(), Color.Blue.ToArgb()}, px)
+    End Sub
+End Class
