@@ -118,6 +118,10 @@ Public Class GeometryJobTests
         ' ellipse on the segment as an axis touching the horizontal guide: other half-axis 100
         Dim e = Added("MenuDrawEllipseHorzGuide", -1)
         Assert.Equal({220.0F, 40.0F, 400.0F, 240.0F}, p.Run(Function() {e.MinX, e.MinY, e.MaxX, e.MaxY}))
+        ' and on the vertical segment x = 220 touching the vertical guide x = 320
+        SelectOnly(Line(220, 300, 220, 400))
+        e = Added("MenuDrawEllipseVertGuide", -1)
+        Assert.Equal({120.0F, 300.0F, 320.0F, 400.0F}, p.Run(Function() {e.MinX, e.MinY, e.MaxX, e.MaxY}))
     End Sub
 
     <Fact>
@@ -130,6 +134,9 @@ Public Class GeometryJobTests
         Assert.Equal("100,100,141,141", Box(Added("MenuDrawInnerCircle")))
         SelectOnly(t)
         Assert.Equal("90,80,191,181", Box(Added("MenuDrawOuterCircle")))
+        ' nine-point circle: centre halfway from the circumcentre to the orthocentre (100,100), r 25
+        SelectOnly(t)
+        Assert.Equal("95,90,146,141", Box(Added("MenuDrawNinePoints")))
         ' centroid (380/3, 120): a median from each vertex
         SelectOnly(t)
         Dim before = Figures(p)
@@ -216,6 +223,14 @@ Public Class GeometryJobTests
         Click(p, 350, 200)
         Click(p, 500, 200)
         Assert.Equal("500,100 350,100 350,200 500,200", Pts(s))
+        ' with four points the top-right corner goes to the fourth click
+        Ok()
+        Menu(p, "MenuFreeTransform4")
+        Click(p, 350, 100)
+        Click(p, 350, 200)
+        Click(p, 500, 200)
+        Click(p, 450, 100)
+        Assert.Equal("450,100 350,100 350,200 500,200", Pts(s))
     End Sub
 
     <Fact>
