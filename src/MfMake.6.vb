@@ -261,7 +261,7 @@ Partial Friend Class MfMake
                     EPSFontUsed(2, 0) = True
                 End If
             Case "Symbol"
-                w = "Symbol"
+                w = "Symbol-MfComp"
                 EPSFontUsed(3, 0) = True
             Case "ＭＳ明朝"
                 w = "MS-Mincho"

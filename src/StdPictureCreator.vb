@@ -491,6 +491,9 @@ Friend Module StdPictureCreator
 						FileClose(fn)
 
 						bSuccess = True
+					Case FileName Like "*.BMP"
+						pic.Save(SaveName, System.Drawing.Imaging.ImageFormat.Bmp)
+						bSuccess = (Err.Number = 0)
 					Case Else
 						pic.Save(SaveName)
 						bSuccess = (Err.Number = 0)

@@ -71,10 +71,10 @@ Public Class frmFileCombine
         ' A path already set before loading is kept.
         If Len(txtPath.Text) = 0 Then
             If Len(pubCommonFileName) > 0 Then
-                Dim nPos As Integer = InStrRev(pubCommonFileName, "\")
+                Dim nPos As Integer = InStrRev(pubCommonFileName, IO.Path.DirectorySeparatorChar)
                 If nPos > 0 Then
-                    ' Drops the trailing backslash, e.g. "C:\a\b.mfx" gives "C:\a". A name without
-                    ' a backslash falls back to the current directory.
+                    ' Drops the trailing separator, e.g. "C:\a\b.mfx" gives "C:\a". A name without
+                    ' a separator falls back to the current directory.
                     txtPath.Text = Strings.Left(pubCommonFileName, nPos - 1)
                     Exit Sub
                 End If

@@ -31,16 +31,11 @@ Public Class frmFileFind
     Dim PosStart As Integer
     Dim Path As String
     strLine = CStr(ListBox1.SelectedItem)
-    PosStart = InStrRev(strLine, ":\")
-    ' List items read "name @ folder"; the folder is cut from the drive letter before the last
-    ' ":\". Example: "a.mfx @ C:\doc" gives PosStart 10, Path "C:\doc", name "a.mfx".
-    Path = Mid(strLine, PosStart - 1)
-    strLine = VB.Left(strLine, PosStart)
+    ' List items read "name @ folder". Example: "a.mfx @ /home/doc" gives PosStart 6, Path
+    ' "/home/doc", name "a.mfx".
     PosStart = InStr(strLine, " @ ")
+    Path = Mid(strLine, PosStart + 3)
     strLine = VB.Left(strLine, PosStart - 1)
-    If VB.Right(Path, 1) <> "\" Then
-      Path = Path & "\"
-    End If
 
     Select Case ChooseBox("ファイルを開く", _
                         "現在のメタファイルコンポーザに読み込む(&O)*", _
@@ -49,10 +44,10 @@ Public Class frmFileFind
 
       Case 0
         ' Hiding rather than closing keeps the form and its Tag alive.
-        Me.Tag = Path & strLine
+        Me.Tag = IO.Path.Combine(Path, strLine)
         Hide()
       Case 1
-        RunExeWithDoc(Application.ExecutablePath, Path & strLine, vbNormalFocus)
+        RunExeWithDoc(Application.ExecutablePath, IO.Path.Combine(Path, strLine), vbNormalFocus)
     End Select
   End Sub
 

@@ -839,7 +839,7 @@ Err_GetFileExAllData:
             If (bmpPage Is Nothing) = False Then
                 If Not PreviewDrawing Then
                     If PreviewSelIndex >= 0 Then
-                        frmMain.timFolderView.Tag = Folder0() + "\" + bmpPage(PreviewSelIndex).fname
+                        frmMain.timFolderView.Tag = IO.Path.Combine(Folder0(), bmpPage(PreviewSelIndex).fname)
                         frmMain.timFolderView.Enabled = True
                         Me.Close()
                     End If
@@ -1062,11 +1062,11 @@ Err_GetFileExAllData:
             ' starts a new instance with the file, and anything else does nothing.
             Select Case ChooseBox("ファイルを開く", New Object() {"現在のメタファイルコンポーザに読み込む(&C)*", "新しくメタファイルコンポーザを起動して開く(&N)", "キャンセル#"})
                 Case 0
-                    frmMain.timFolderView.Tag = Folder0() + "\" + bmpPage(PreviewSelIndex).fname
+                    frmMain.timFolderView.Tag = IO.Path.Combine(Folder0(), bmpPage(PreviewSelIndex).fname)
                     frmMain.timFolderView.Enabled = True
                     Me.Close()
                 Case 1
-                    RunExeWithDoc(System.Windows.Forms.Application.ExecutablePath, Folder0() + "\" + bmpPage(PreviewSelIndex).fname, 1)
+                    RunExeWithDoc(System.Windows.Forms.Application.ExecutablePath, IO.Path.Combine(Folder0(), bmpPage(PreviewSelIndex).fname), 1)
             End Select
         End If
     End Sub

@@ -166,8 +166,10 @@ Partial Friend Class frmMain
         PrintLine(fidEPS, "%%LanguageLevel: 2")
     End Sub
 
-    ' 図形の描画が使うフォント名（Times-MfComp など）を ISO Latin-1 で定義し直す
+    ' 図形の描画が使うフォント名（Times-MfComp など）を、フォントセットの設定（EpsFont、既定は
+    ' bases）のフォントから ISO Latin-1 で定義し直す
     Private Sub EPSMfCompEncoding()
+        Dim keys(,) As String = {{"tr", "tb", "ti", "tbi"}, {"ar", "ab", "ai", "abi"}, {"cr", "cb", "ci", "cbi"}}
         Dim bases(,) As String = {
             {"Times-Roman", "Times-Bold", "Times-Italic", "Times-BoldItalic"},
             {"Helvetica", "Helvetica-Bold", "Helvetica-Oblique", "Helvetica-BoldOblique"},
@@ -184,9 +186,10 @@ Partial Friend Class frmMain
         PrintLine(fidEPS, "} bind def")
         For f As Integer = 0 To 2
             For st As Integer = 0 To 3
-                PrintLine(fidEPS, "/" & names(f) & styles(st) & " /" & bases(f, st) & " MfCompReencode")
+                PrintLine(fidEPS, "/" & names(f) & styles(st) & " /" & GetSetting(REG_APP, "EpsFont", keys(f, st), bases(f, st)) & " MfCompReencode")
             Next st
         Next f
+        PrintLine(fidEPS, "/Symbol-MfComp /" & GetSetting(REG_APP, "EpsFont", "sym", "Symbol") & " findfont definefont pop")
         PrintLine(fidEPS, "%%EndProlog")
     End Sub
 #End Region

@@ -48,6 +48,7 @@ ContinueOpen:
 		Dim Dependent, Independent, Child As Integer
 		Dim PictureBackColor As Integer
 		Dim ImgFile As String
+		Dim TextFile As String
 		Dim dt1, dt2 As Date
 		Dim PrevCanvasWidth, PrevCanvasHeight As Integer
 		Dim TmpCanvasWidth, TmpCanvasHeight As Integer
@@ -174,7 +175,11 @@ ContinueOpen:
 			StdPictureCreator.LoadPicErrorMode = 2
 			
 			FileNo = FreeFile()
-			FileOpen(FileNo, pubCommonFileName, OpenMode.Input, OpenAccess.Read)
+			' The save writes Shift-JIS, but Mono's FileOpen reads text as UTF-8 only, so the text
+			' is read from a UTF-8 copy, which the Finally block deletes.
+			TextFile = Path.GetTempFileName()
+			File.WriteAllText(TextFile, File.ReadAllText(pubCommonFileName, EncodingShiftJIS()))
+			FileOpen(FileNo, TextFile, OpenMode.Input, OpenAccess.Read)
 			' PicOpen stays 0 when there is no .mfd file. HASMFDFILE relies on that to detect the
 			' missing file, and LoadObject receives it.
 			If File.Exists(ImgFile) = True Then
@@ -220,7 +225,7 @@ ContinueOpen:
 							FileClose(PicOpen)
 						End If
 						FileNo = FreeFile()
-						FileOpen(FileNo, pubCommonFileName, OpenMode.Input, OpenAccess.Read)
+						FileOpen(FileNo, TextFile, OpenMode.Input, OpenAccess.Read)
 						
 						For i = 1 To 5
 							If EOF(FileNo) = True Then Exit For
@@ -838,6 +843,7 @@ CloseFile:
 			' Handles already closed were set to 0, so only those still open are closed here.
 			If FileNo Then FileClose(FileNo)
 			If PicOpen Then FileClose(PicOpen)
+			If Len(TextFile) Then File.Delete(TextFile)
 			
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			Call StatusBarHelp("")
@@ -845,6 +851,7 @@ CloseFile:
 			' This runs on every exit, including early Exit Sub, so the picture error mode and the
 			' flags are always restored.
 			StdPictureCreator.LoadPicErrorMode = 0
+			bFileOpening = False
 			bFileOpening2 = False
 			bEditFlag = False
 			If bOpenF8On Then  ' F8を押して読み込みモードになっているならば

@@ -484,7 +484,7 @@ Partial Friend Class frmMain
     Private Function AppFile(ByVal f As String) As String
         Dim pth As String = My.Application.Info.DirectoryPath
         ' Add a separator only when the folder path lacks one.
-        If Strings.Right(pth, 1) <> "\" Then pth = pth & "\"
+        If Strings.Right(pth, 1) <> IO.Path.DirectorySeparatorChar Then pth = pth & IO.Path.DirectorySeparatorChar
         Return pth & f
     End Function
     Private Sub DoSetSpellCheck()

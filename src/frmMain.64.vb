@@ -47,8 +47,8 @@ Partial Friend Class frmMain
         End If
 
         myDic = pubSpellCheckDic
-        ' A name with no backslash is resolved through AppFile.
-        If InStr(myDic, "\") = 0 Then
+        ' A name with no path separator is resolved through AppFile.
+        If InStr(myDic, IO.Path.DirectorySeparatorChar) = 0 Then
             myDic = AppFile(myDic)
         End If
 

@@ -587,7 +587,7 @@ Partial Friend Class frmMain
         If Len(pubCommonFileName) > 0 Then
             ' The folder is shown without its trailing backslash except at a drive root, so
             ' "C:\a.mfx" gives "C:\" and "C:\dir\a.mfx" gives "C:\dir".
-            i = InStrRev(pubCommonFileName, "\")
+            i = InStrRev(pubCommonFileName, IO.Path.DirectorySeparatorChar)
             ' A bare file name is taken as relative to the current directory.
             If i = 0 Then
                 s = FileIO.FileSystem.CurrentDirectory

@@ -353,9 +353,9 @@ Partial Friend Class frmMain
         Dim sb As StringBuilder
 
         OutFilename = pubSpellCheckDic
-        ' A bare file name is resolved with AppFile; a name containing a backslash is used as
+        ' A bare file name is resolved with AppFile; a name containing a path separator is used as
         ' given.
-        If InStr(OutFilename, "\") = 0 Then OutFilename = AppFile(OutFilename)
+        If InStr(OutFilename, IO.Path.DirectorySeparatorChar) = 0 Then OutFilename = AppFile(OutFilename)
 
         sb = New StringBuilder
         Ifn = FreeFile()

@@ -89,9 +89,9 @@ Partial Friend Class frmMain
 				Call MFXFileOpen(fname)
 				Exit Sub
 			ElseIf Strings.Right(fname, 4).ToUpper = ".MFD" Then
-				Dim i As Integer = InStrRev(fname, "\")
+				Dim i As Integer = InStrRev(fname, IO.Path.DirectorySeparatorChar)
 				Dim pPath, pName As String
-				' A name with no backslash is taken to be relative to the current directory.
+				' A name with no separator is taken to be relative to the current directory.
 				If i = 0 Then
 					pPath = My.Computer.FileSystem.CurrentDirectory
 					pName = fname

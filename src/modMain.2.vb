@@ -598,9 +598,9 @@ Partial Module modMain
         If String.IsNullOrEmpty(fname) Then
             Return ""
         End If
-        ' LastIndexOf returns -1 with no backslash, so p is 0 and the whole name is returned.
-        ' "C:\a\b.mfc" gives "b.mfc", and a trailing backslash gives "".
-        Dim p As Integer = fname.LastIndexOf("\", StringComparison.Ordinal) + 1
+        ' LastIndexOf returns -1 with no path separator, so p is 0 and the whole name is returned.
+        ' "C:\a\b.mfc" gives "b.mfc", and a trailing separator gives "".
+        Dim p As Integer = fname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1
         If p Then
             Return fname.Substring(p)
         Else
