@@ -215,7 +215,7 @@ Public Class frmFileFind
     ' Filled only when empty, so a folder kept from an earlier showing stays.
     If Len(txtPath.Text) = 0 Then
       If Len(pubCommonFileName) > 0 Then
-        i = InStrRev(pubCommonFileName, "\")
+        i = InStrRev(pubCommonFileName, IO.Path.DirectorySeparatorChar)
         If i > 0 Then
           txtPath.Text = VB.Left(pubCommonFileName, i - 1)
           Exit Sub

@@ -47,8 +47,9 @@ Public Class DocumentTests
     <Fact>
     Public Sub SaveAndReopenKeepsEveryKind()
         DrawAll()
+        DrawShape(p, "string", "Hello 保存", New Rectangle(250, 300, 120, 40))
         Dim kinds0 = Kinds(p)
-        Assert.Equal("1 2 3string 6 3rect", kinds0)
+        Assert.Equal("1 2 3string 6 3rect 3string", kinds0)
         Dim mfx = IO.Path.Combine(dir, "doc.mfx")
         p.Run(Sub()
                   pubCommonFileName = mfx
@@ -61,6 +62,7 @@ Public Class DocumentTests
         Assert.Equal(kinds0, Kinds(p))
         Dim f = Figures(p).Where(Function(m) m.NoParent).ToList()
         Assert.Equal("Hello", f(2).Caption)
+        Assert.Equal("Hello 保存", f(5).Caption)
         Assert.Equal(2, f(3).ChildrenCount())
         Dim pic = p.Run(Function() CType(MfPicCollection(f(4).PictureName), MfPicture))
         Assert.True(pic.IsBitmap)
@@ -100,10 +102,11 @@ Public Class DocumentTests
     <Fact>
     Public Sub BitmapExportsHoldTheDrawing()
         DrawAll()
-        For Each kind In {New With {.Index = 2, .Ext = ".png"}, New With {.Index = 3, .Ext = ".jpg"}}
+        For Each kind In {New With {.Index = 1, .Ext = ".bmp"}, New With {.Index = 2, .Ext = ".png"}, New With {.Index = 3, .Ext = ".jpg"}}
             p.Answer(Of frmOutSize)(Sub(d) d.cmdOK.PerformClick())
             If kind.Ext = ".jpg" Then p.Answer(Of frmInput)(Sub(d) d.cmdOK.PerformClick())
             Dim file = Export("MenuSaveBitmap_Canvas", IO.Path.Combine(dir, "out"), kind.Index) & kind.Ext
+            If kind.Ext = ".bmp" Then Assert.Equal("BM", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file), 0, 2))
             Using bm As New Bitmap(file)
                 Dim s = bm.Width / 640.0
                 Assert.Equal(480.0, bm.Height / s, 1)

@@ -39,8 +39,9 @@ Public Class FitSpellTests
     End Sub
 
     ''' <summary>
-    ''' A word added to the user dictionary is saved, read back by the next check and found there
-    ''' also capitalised, so only the other unknown word is asked.
+    ''' A word added to the user dictionary (given with its full path on this system) is saved,
+    ''' read back by the next check and found there also capitalised, so only the other unknown
+    ''' word is asked.
     ''' </summary>
     <Fact>
     Public Sub AWordAddedToTheUserDictionaryIsNotAskedAgain()
@@ -55,15 +56,18 @@ Public Class FitSpellTests
                         Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
                         Menu(p, "MenuSpellCheck_ThisPage")
                     End Sub
-        Dim dic = pubSpellCheckDic
-        pubSpellCheckDic = "FitSpellTests.dic"
+        Dim dic = pubSpellCheckDic, userDic = IO.Path.Combine(IO.Path.GetTempPath(), "FitSpellTests.dic")
+        IO.File.Delete(userDic)
+        pubSpellCheckDic = userDic
         check(Sub(d) d.cmdAddDictionary.PerformClick())
         DrawShape(p, "string", "Wrold teh", New Rectangle(40, 100, 200, 40))
         check(Sub(d) d.cmdIgnore.PerformClick())
         pubSpellCheckDic = dic
-        IO.File.Delete(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FitSpellTests.dic"))
+        Dim words = IO.File.ReadAllLines(userDic)
+        IO.File.Delete(userDic)
         Assert.Equal(0, Stuck)
         Assert.Equal({"wrold", "teh"}, asked)
+        Assert.Contains("wrold", words)
     End Sub
 
     ''' <summary>

@@ -90,11 +90,23 @@ Public Class VertexTests
     <Fact>
     Public Sub EpsOfCanvasHoldsTheFigures()
         DrawFive(p)
+        DrawShape(p, "string", "<Times>Roman", New Rectangle(250, 100, 100, 40))
+        Menu(p, "MenuToolPointer")
+        ' the font set names the font that the Times text is drawn with (put back afterwards)
+        Dim setTimes = Sub(name As String)
+                           p.Answer(Of frmFontSet)(Sub(d)
+                                                       d.txtTimesRoman.Text = name
+                                                       d.cmdOK.PerformClick()
+                                                   End Sub)
+                           Menu(p, "MenuSaveEPS_FontSet")
+                       End Sub
+        setTimes("NimbusRoman-Regular")
         p.Answer(Of frmMsgBox)(Sub(d) d.cmdOK.PerformClick())
         p.Answer(Of frmOutSize)(Sub(d) d.cmdOK.PerformClick())
         Dim eps = IO.Path.Combine(dir, "c.eps")
         AnswerFile(p, p.Main.SaveFileDialog1, eps)
         Menu(p, "MenuSaveEPS_Canvas")
+        setTimes("Times-Roman")
         Dim ps = IO.File.ReadAllText(eps)
         Assert.StartsWith("%!PS-Adobe-3.0 EPSF-3.0", ps)
         ' the line from (20,20) to (120,40), at the output scale with y upwards, and the text
@@ -103,5 +115,7 @@ Public Class VertexTests
         Assert.Equal(480 * f, CInt(box.Groups(2).Value))
         Assert.Contains($"newpath{vbLf}{20 * f} {460 * f} moveto{vbLf}{120 * f} {440 * f} lineto", ps.Replace(vbCr, ""))
         Assert.Contains("(Hello) show", ps)
+        Assert.Contains("/Times-MfComp /NimbusRoman-Regular MfCompReencode", ps)
+        Assert.Matches("/Times-MfComp findfont[^/]*\(Roman\) show", ps)
     End Sub
 End Class

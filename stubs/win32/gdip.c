@@ -39,12 +39,14 @@ void w32_release_graphics_dc(void *g, int hdc);     /* gdi.c */
 int w32_bitmap_from_gpbitmap(void *bmp);            /* gdi.c */
 void *w32_gpbitmap_copy(int hbm);                   /* gdi.c */
 
-/* Graphics.FromHdc: a libgdiplus Graphics drawing straight into the DC's pixels */
+/* Graphics.FromHdc: a libgdiplus Graphics drawing straight into the DC's pixels; a handle
+ * that is not one of our DCs (Mono's printing passes libgdiplus's PostScript context) goes
+ * to libgdiplus's own GdipCreateFromHDC */
 W32_EXPORT int GdipCreateFromHDC(void *hdc, void **g)
 {
     if (!g || !gdip_load()) return 2;
-    W32DC *dc = w32_dc((int)(intptr_t)hdc);
-    if (!dc) return 2;                          /* InvalidParameter */
+    W32DC *dc = (uintptr_t)hdc <= INT32_MAX ? w32_dc((int)(intptr_t)hdc) : NULL;
+    if (!dc) return p_GdipCreateFromHDC ? p_GdipCreateFromHDC(hdc, g) : 2;
     void *bmp = NULL;
     if (!w32_dc_graphics_image(dc, &bmp) || !bmp) return 2;
     int st = p_GdipGetImageGraphicsContext(bmp, g);

@@ -1,0 +1,134 @@
+Imports System.Text.RegularExpressions
+Imports MetafileComposer
+
+''' <summary>
+''' Files on this system: Open after a damaged file and a dropped .mfd, the document properties,
+''' opening a hit of the file search, and printing to the CUPS PDF printer (tests/setup-printer.sh).
+''' </summary>
+<Collection("program")>
+Public Class FileTests
+    Private ReadOnly p As ProgramFixture
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-filetests")
+
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+    End Sub
+
+    ''' <summary>A text box saved as name in dir (MenuSave), then a new document.</summary>
+    Private Function SaveText(ByVal name As String, ByVal text As String) As String
+        NewDocument(p)
+        DrawShape(p, "string", text, New Rectangle(40, 40, 200, 40))
+        Dim mfx = IO.Path.Combine(dir, name)
+        p.Run(Sub()
+                  pubCommonFileName = mfx
+                  p.Main.MenuSave.PerformClick()
+              End Sub)
+        NewDocument(p)
+        Return mfx
+    End Function
+
+    ''' <summary>The text that a GMsgBox shows (the caption of its text figure).</summary>
+    Private Shared Function MsgText(ByVal m As frmMsgBox) As String
+        Return CType(GetType(frmMsgBox).GetField("m", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m), MfMake).Caption
+    End Function
+
+    Private Function Captions() As String
+        Return String.Join("|", Figures(p).Select(Function(m) m.Caption))
+    End Function
+
+    <Fact>
+    Public Sub OpenWorksAfterADamagedFileAndADroppedMfdOpensItsMfx()
+        Dim good = SaveText("good.mfx", "Hello 保存")
+        Dim bad = IO.Path.Combine(dir, "bad.mfx")
+        IO.File.WriteAllText(bad, "not" & vbLf & "a" & vbLf & "document" & vbLf & "at" & vbLf & "all" & vbLf)
+        Dim message As String = Nothing
+        Answer(Of frmMsgBox)(p, Sub(m)
+                                    message = MsgText(m)
+                                    m.cmdOK.PerformClick()
+                                End Sub)
+        AnswerFile(p, p.Main.OpenFileDialog1, bad)
+        Menu(p, "MenuOpen")
+        AnswerFile(p, p.Main.OpenFileDialog1, good)
+        Menu(p, "MenuOpen")
+        Assert.Equal(0, Stuck)
+        Assert.Contains("壊れているか", message)
+        Assert.Equal("Hello 保存", Captions())
+        ' a dropped .mfd opens the .mfx beside it
+        IO.File.WriteAllBytes(IO.Path.ChangeExtension(good, ".mfd"), {})
+        NewDocument(p)
+        Dim data As New DataObject("FileNameW", New String() {IO.Path.ChangeExtension(good, ".mfd")})
+        p.CallPrivate("frmMain_DragDrop", p.Main, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Equal(good, p.Run(Function() pubCommonFileName))
+        Assert.Equal("Hello 保存", Captions())
+    End Sub
+
+    <Fact>
+    Public Sub PropertiesShowTheFileNameAndFolder()
+        Dim mfx = SaveText("prop.mfx", "x")
+        p.CallPrivate("MFXFileOpen", mfx)
+        Dim message As String = Nothing
+        Answer(Of frmMsgBox)(p, Sub(m)
+                                    message = MsgText(m)
+                                    m.cmdOK.PerformClick()
+                                End Sub)
+        Menu(p, "MenuProperty")
+        Assert.Equal(0, Stuck)
+        Assert.StartsWith("ファイル名:<LTEXT 14>prop.mfx<BR>場所:<LTEXT 14>" & dir & "<BR>", message)
+    End Sub
+
+    <Fact>
+    Public Sub FileSearchHitOpensTheFile()
+        Dim mfx = SaveText("found.mfx", "needle 保存")
+        p.Answer(Of frmFileFind)(Sub(d)
+                                     d.txtPath.Text = dir
+                                     d.txtName.Text = "*"
+                                     d.txtWord.Text = "needle"
+                                     Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+                                     d.cmdFindStart.PerformClick()
+                                     d.ListBox1.SelectedIndex = 0
+                                     p.Answer(Of frmChoose)(Sub(c) CType(c.Controls("cmd0"), Button).PerformClick())
+                                     d.cmdFileOpen.PerformClick()
+                                 End Sub)
+        Menu(p, "MenuFindText")
+        Assert.Equal(0, Stuck)
+        Assert.Equal(mfx, p.Run(Function() pubCommonFileName))
+        Assert.Equal("needle 保存", Captions())
+    End Sub
+
+    ''' <summary>cups-pdf's output folder for this user: the Out line of its configuration.</summary>
+    Private Shared Function PdfFolder() As String
+        Dim home = IO.File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = Environment.UserName)(5)
+        Dim out = IO.File.ReadAllLines("/etc/cups/cups-pdf.conf").First(Function(l) l.StartsWith("Out ")).Substring(4).Trim()
+        Return out.Replace("${HOME}", home).Replace("${USER}", Environment.UserName)
+    End Function
+
+    <Fact>
+    Public Sub PrintOfTwoPagesMakesATwoPagePdf()
+        NewDocument(p)
+        DrawShape(p, "rect", "", New Rectangle(40, 40, 200, 100))
+        Menu(p, "MenuNewPage")
+        DrawShape(p, "ellipse", "", New Rectangle(40, 40, 200, 100))
+        Menu(p, "MenuToolPointer")
+        Dim folder = PdfFolder()
+        Dim before = If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder, "*.pdf"), New String() {})
+        ' Xvfb has no window manager to activate the dialog, so its activation (which lists the
+        ' printers) is raised as a desktop raises it.
+        p.Answer(Of frmPrint)(Sub(d)
+                                  GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {EventArgs.Empty})
+                                  d.optPages_0.Checked = True
+                                  d.cmdOK.PerformClick()
+                              End Sub)
+        Menu(p, "MenuPrint")
+        ' CUPS prints in the background: wait for the new PDF to be complete
+        Dim pdf As String = Nothing
+        For i = 1 To 120
+            Threading.Thread.Sleep(500)
+            pdf = If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder, "*.pdf").Except(before).FirstOrDefault(), Nothing)
+            If pdf IsNot Nothing AndAlso IO.File.ReadAllText(pdf).TrimEnd().EndsWith("%%EOF") Then Exit For
+        Next
+        Assert.NotNull(pdf)
+        Assert.Equal(2, Regex.Matches(IO.File.ReadAllText(pdf), "/Type\s*/Page[^s]").Count)
+    End Sub
+End Class
