@@ -1,8 +1,9 @@
 /* user.c - part of libwin32.so: stands for user32 - rectangle helpers, system
  * metrics and colours of a plain 96-dpi 1920x1080 screen, scroll bar info kept
  * per window and bar, the clipboard kept in the process, window properties,
- * screen DCs (GetDC/ReleaseDC), DrawEdge/ScrollDC on DC pixels; window messages,
- * DDE (no server is there), menus, carets, cursors answer as a machine without them. */
+ * screen DCs (GetDC/ReleaseDC), DrawEdge/ScrollDC on DC pixels; DDE (no server is
+ * there), menus, carets, cursors and the window calls that window.c does not serve
+ * answer as a machine without them. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -319,8 +320,8 @@ W32_EXPORT int CopyImage(int h, int type, int cx, int cy, int flags)
     return w32_alloc(W32_BITMAP, d);
 }
 
-/* ---------- windows, input, menus, carets, cursors: nothing of that here ---------- */
-W32_EXPORT int SendMessageA(int hwnd, int msg, intptr_t wp, intptr_t lp) { (void)hwnd; (void)msg; (void)wp; (void)lp; return 0; }
+/* ---------- windows, input, menus, carets, cursors: nothing of that here (window.c
+ * delivers text-box messages, window texts, the window list and the foreground) ---------- */
 W32_EXPORT int SendMessage(int hwnd, int msg, intptr_t wp, intptr_t lp) { (void)hwnd; (void)msg; (void)wp; (void)lp; return 0; }
 W32_EXPORT int SendMessageW(int hwnd, int msg, intptr_t wp, intptr_t lp) { (void)hwnd; (void)msg; (void)wp; (void)lp; return 0; }
 W32_EXPORT void ClientToScreen(int hwnd, W32POINT *p) { (void)hwnd; (void)p; }
@@ -340,17 +341,11 @@ W32_EXPORT int ShowWindow(int hwnd, int cmd) { (void)hwnd; (void)cmd; return 0; 
 W32_EXPORT int IsIconic(int hwnd) { (void)hwnd; return 0; }
 W32_EXPORT int IsWindowVisible(int hwnd) { return hwnd != 0; }
 W32_EXPORT int SetWindowPos(int hwnd, int after, int x, int y, int w, int h, int flags) { (void)hwnd; (void)after; (void)x; (void)y; (void)w; (void)h; (void)flags; return 1; }
-W32_EXPORT int GetWindow(int hwnd, int cmd) { (void)hwnd; (void)cmd; return 0; }
 W32_EXPORT int GetWindowLongA(int hwnd, int idx) { (void)hwnd; (void)idx; return 0; }
 W32_EXPORT int SetWindowLongA(int hwnd, int idx, int v) { (void)hwnd; (void)idx; (void)v; return 0; }
-W32_EXPORT int GetWindowTextA(int hwnd, char *buf, int n) { (void)hwnd; if (buf && n > 0) buf[0] = 0; return 0; }
-W32_EXPORT int GetWindowTextLengthA(int hwnd) { (void)hwnd; return 0; }
 W32_EXPORT int GetClassNameA(intptr_t hwnd, char *buf, int n) { (void)hwnd; if (buf && n > 0) buf[0] = 0; return 0; }
 W32_EXPORT int FindWindowExA(int parent, int after, intptr_t cls, const char *name) { (void)parent; (void)after; (void)cls; (void)name; return 0; }
 W32_EXPORT int64_t GetAncestor(int64_t hwnd, int64_t flags) { (void)hwnd; (void)flags; return 0; }
-W32_EXPORT int GetForegroundWindow(void) { return 0; }
-W32_EXPORT int GetForeGroundWindow(void) { return 0; }
-W32_EXPORT int SetForegroundWindow(int hwnd) { (void)hwnd; return 0; }
 W32_EXPORT int GetWindowThreadProcessId(intptr_t hwnd, int *pid) { (void)hwnd; if (pid) *pid = 0; return 0; }
 W32_EXPORT int EnumChildWindows(int hwnd, void *proc, intptr_t lp) { (void)hwnd; (void)proc; (void)lp; return 0; }
 W32_EXPORT int SetLayeredWindowAttributes(int hwnd, int key, int alpha, int flags) { (void)hwnd; (void)key; (void)alpha; (void)flags; return 0; }
