@@ -77,6 +77,7 @@ Friend Module CanvasUse
     End Sub
 
     Friend Sub Menu(ByVal p As ProgramFixture, ByVal name As String)
+        UserComesToTheMainWindow(p)
         p.Run(Sub() CType(p.Field(name), ToolStripMenuItem).PerformClick())
     End Sub
 

@@ -44,6 +44,7 @@ Public Class MenuTests
     End Function
 
     Private Sub Click(ByVal m As ToolStripItem)
+        UserComesToTheMainWindow(p)
         p.Run(Sub() m.PerformClick())
     End Sub
 
