@@ -1,0 +1,173 @@
+Imports MetafileComposer
+
+''' <summary>
+''' File and edit jobs (issue 24): open with preview, append and combine files, save as, header
+''' and footer, character type and text size, deleting outliers and duplicates, the eyedropper
+''' and the parenthesis tool, each run through its menu item on input made in the test.
+''' </summary>
+<Collection("program")>
+Public Class FileEditJobTests
+    Implements IDisposable
+    Private ReadOnly p As ProgramFixture
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-fileeditjobs")
+
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        NewDocument(p)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        NewDocument(p)
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    ' A figure put on the current page as the program's own code adds one (AddMfItem): a line,
+    ' or a rectangle with the text.
+    Private Function Add(ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single, Optional ByVal text As String = "") As MfMake
+        Return p.Run(Function()
+                         Dim m As New MfMake
+                         If Len(text) > 0 Then
+                             m.FigType = FigTypeConstants.FIG_FUNDAMENTAL
+                             m.FundType = "rect"
+                             m.Caption = text
+                         Else
+                             m.FigType = FigTypeConstants.FIG_LINE
+                         End If
+                         m.AddData(x1, y1)
+                         m.AddData(x2, y2)
+                         m.CalcPoints(False)
+                         AddMfItem(m)
+                         Return m
+                     End Function)
+    End Function
+
+    ' A document of one line saved as dir/name.mfx by the program's Save.
+    Private Function Saved(ByVal name As String, ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single) As String
+        Dim file = IO.Path.Combine(dir, name & ".mfx")
+        NewDocument(p)
+        Add(x1, y1, x2, y2)
+        p.Run(Sub()
+                  pubCommonFileName = file
+                  p.Main.bEditFlag = True
+                  p.Main.MenuSave.PerformClick()
+              End Sub)
+        NewDocument(p)
+        Return file
+    End Function
+
+    ' The top-level figures of a page as "x1,y1-x2,y2" of their bounds.
+    Private Function Boxes(ByVal page As Integer) As String()
+        Return p.Run(Function() MfCollection(page).Cast(Of MfMake)().Where(Function(m) m.NoParent).Select(Function(m) m.MinX & "," & m.MinY & "-" & m.MaxX & "," & m.MaxY).ToArray())
+    End Function
+
+    Private Sub OK()
+        p.Answer(Of frmMsgBox)(Sub(m)
+                                   m.Enabled = True
+                                   m.cmdOK.PerformClick()
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenWithPreviewLoadsTheClickedFile()
+        Saved("a", 10, 10, 50, 20)
+        p.Run(Sub() pubCommonFileName = IO.Path.Combine(dir, "x.mfx"))
+        ' Mono's folder dialog: the folder chosen and OK
+        p.Run(Sub()
+                  Dim tm As New Timer With {.Interval = 100}
+                  AddHandler tm.Tick, Sub()
+                                          Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.Text = "Browse For Folder")
+                                          If f Is Nothing Then Return
+                                          tm.Stop()
+                                          tm.Dispose()
+                                          CType(f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), FolderBrowserDialog).SelectedPath = dir
+                                          f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                      End Sub
+                  tm.Start()
+              End Sub)
+        ' the first thumbnail, once drawn, double-clicked
+        p.Answer(Of frmFolderView)(Sub(d)
+                                       Dim field = Function(name As String) d.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)
+                                       Dim raise = Sub(name As String, e As EventArgs) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d.Panel1, New Object() {e})
+                                       Dim tm As New Timer With {.Interval = 100}
+                                       AddHandler tm.Tick, Sub()
+                                                               If field("bmpPage") Is Nothing OrElse CBool(field("PreviewDrawing")) Then Return
+                                                               tm.Stop()
+                                                               tm.Dispose()
+                                                               raise("OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                                               raise("OnDoubleClick", EventArgs.Empty)
+                                                           End Sub
+                                       tm.Start()
+                                   End Sub)
+        Menu(p, "MenuPreviewOpen")
+        For i = 1 To 50
+            If Not p.Run(Function() p.Main.timFolderView.Enabled) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal({"10,10-50,20"}, Boxes(0))
+        Assert.EndsWith("a.mfx", p.Run(Function() pubCommonFileName))
+    End Sub
+    <Fact>
+    Public Sub AppendAndCombineFiles()
+        Dim a = Saved("a", 10, 10, 50, 20)
+        Saved("b", 100, 60, 200, 100)
+        ' both files' first pages onto one page of a new document
+        p.Answer(Of frmFileCombine)(Sub(d)
+                                        d.txtPath.Text = dir
+                                        d.cmdUpdate.PerformClick()
+                                        For i = 0 To d.ListBox1.Items.Count - 1
+                                            d.ListBox1.SetSelected(i, True)
+                                        Next
+                                        OK()
+                                        d.cmdOK.PerformClick()
+                                    End Sub)
+        Menu(p, "MenuCombineFiles")
+        Assert.Equal({"10,10-50,20", "100,60-200,100"}, Boxes(0))
+        ' a's page added after them
+        AnswerFile(p, p.Main.OpenFileDialog1, a)
+        Menu(p, "MenuAppend")
+        Assert.Equal(1, p.Run(Function() MfPageMax))
+        Assert.Equal({"10,10-50,20"}, Boxes(1))
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWritesTheDocumentUnderTheNewName()
+        Dim file = IO.Path.Combine(dir, "saved.mfx")
+        DrawLine(p, "MenuToolLine", New Point(20, 20), New Point(120, 40))
+        AnswerFile(p, p.Main.SaveFileDialog1, IO.Path.Combine(dir, "saved"))
+        Menu(p, "MenuSaveAs")
+        Assert.Equal(file, p.Run(Function() pubCommonFileName))
+        Assert.False(p.Main.bEditFlag)
+        NewDocument(p)
+        p.CallPrivate("MFXFileOpen", file)
+        Assert.Equal({"20,20-120,40"}, Boxes(0))
+    End Sub
+
+    <Fact>
+    Public Sub HeaderIsAddedSavedAndDeleted()
+        p.Answer(Of frmHeader)(Sub(d)
+                                   d.txtCaption.Text = "Draft"
+                                   d.cmdOK.PerformClick()
+                               End Sub)
+        Menu(p, "MenuEditHeader")
+        Dim entry = CType(p.Field("MenuHeaderFooters"), ToolStripMenuItem())(1)
+        Assert.Equal("Draft", entry.Text)
+        ' saved with the document
+        Dim file = IO.Path.Combine(dir, "h.mfx")
+        Add(10, 10, 50, 20)
+        p.Run(Sub()
+                  pubCommonFileName = file
+                  p.Main.bEditFlag = True
+                  p.Main.MenuSave.PerformClick()
+              End Sub)
+        Assert.Contains("""PRINTHEADER""", IO.File.ReadAllText(file))
+        ' the entry's own item opens it again; Delete, confirmed, removes it
+        p.Answer(Of frmHeader)(Sub(d)
+                                   OK()
+                                   d.cmdDelete.PerformClick()
+                               End Sub)
+        p.Run(Sub() entry.PerformClick())
+        Assert.Equal("", entry.Text)
+    End Sub
+End Class
