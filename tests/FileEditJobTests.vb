@@ -170,4 +170,85 @@ Public Class FileEditJobTests
         p.Run(Sub() entry.PerformClick())
         Assert.Equal("", entry.Text)
     End Sub
+    <Fact>
+    Public Sub CharacterTypeAndTextSize()
+        Dim m = Add(10, 10, 200, 40, "hello world")
+        p.Run(Sub()
+                  m.Selected = True
+                  p.Main.SetMfActive(m, False)
+              End Sub)
+        Dim caption = Function(item As String)
+                          Menu(p, item)
+                          Return p.Run(Function() m.Caption)
+                      End Function
+        Assert.Equal("HELLO WORLD", caption("MenuCase_Upper"))
+        Assert.Equal("hello world", caption("MenuCase_Lower"))
+        Assert.Equal("Hello World", caption("MenuCase_Proper"))
+        Assert.Equal("Ｈｅｌｌｏ　Ｗｏｒｌｄ", caption("MenuCase_Wide"))
+        Assert.Equal("Hello World", caption("MenuCase_Narrow"))
+        p.Run(Sub() m.Caption = "ひらがな")
+        Assert.Equal("ヒラガナ", caption("MenuCase_Katakana"))
+        Assert.Equal("ひらがな", caption("MenuCase_Hiragana"))
+        ' 150 percent of the size
+        Dim size0 = p.Run(Function() m.FontSize)
+        p.Answer(Of frmInput)(Sub(d)
+                                  d.txtInput.Text = "150"
+                                  d.cmbInput.Text = "150"
+                                  d.cmdOK.PerformClick()
+                              End Sub)
+        Menu(p, "MenuFontResize")
+        Assert.Equal(size0 * 1.5F, p.Run(Function() m.FontSize))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteOutliersAndDuplicates()
+        Add(10, 10, 50, 20)
+        Add(-100, -100, -50, -50)
+        Dim c = Add(10, 10, 50, 20)
+        p.Run(Sub() c.LineColor = &HFF)
+        ' the line left of and above the canvas goes
+        OK()
+        Menu(p, "MenuDeleteOutliers")
+        Assert.Equal({"10,10-50,20", "10,10-50,20"}, Boxes(0))
+        ' of the two lines that differ only in colour the front one stays
+        p.Answer(Of frmMsgBox)(Sub(d)
+                                   d.Enabled = True
+                                   d.cmdYes.PerformClick()
+                               End Sub)
+        Menu(p, "MenuDeleteDuplicated")
+        Assert.Same(c, Figures(p).Single())
+    End Sub
+
+    <Fact>
+    Public Sub EyedropperGivesTheSelectedLineTheCanvasColour()
+        Dim r = Add(100, 100, 200, 200, " ")
+        Dim l = Add(10, 10, 50, 20)
+        p.Run(Sub()
+                  r.FillColor = &HFF
+                  r.FillStyle = FillStyleConstants.FSSolid
+                  l.Selected = True
+                  p.Main.Redraw(False)
+              End Sub)
+        Dim template = p.Run(Function() p.Main.MfTemplate.LineColor)
+        Menu(p, "MenuToolSpuit")
+        ' the red at (150,150), applied as the line colour of the selection
+        p.Answer(Of frmChoose)(Sub(d) CType(d.Controls("cmd0"), Button).PerformClick())
+        Click(p, 150, 150)
+        Dim colours = p.Run(Function() {l.LineColor, p.Main.MfTemplate.LineColor})
+        p.Run(Sub() p.Main.MfTemplate.LineColor = template)
+        Assert.Equal({&HFF, &HFF}, colours)
+    End Sub
+
+    <Fact>
+    Public Sub ParenthesisToolDrawsBothBrackets()
+        ' round brackets on both sides of (100,100)-(200,200): depth 30% and width 10% of the
+        ' half width 50 put the outer curves 15 and the inner ones 10 outside the box
+        p.Answer(Of frmParenthesis)(Sub(d) d.cmdOK.PerformClick())
+        Menu(p, "MenuToolParenthesis")
+        Drag(p, 100, 100, 200, 200)
+        Menu(p, "MenuToolPointer")
+        Dim g = Active(p)
+        Assert.Equal("parenthesis", g.FundType)
+        Assert.Equal({"90,100-100,200", "85,100-100,200", "200,100-210,200", "200,100-215,200"}, p.Run(Function() g.Children.Cast(Of MfMake)().Select(Function(m) m.MinX & "," & m.MinY & "-" & m.MaxX & "," & m.MaxY).ToArray()))
+    End Sub
 End Class
