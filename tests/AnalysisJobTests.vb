@@ -203,7 +203,7 @@ Public Class AnalysisJobTests
     End Sub
 
     <Fact>
-    Public Sub ConnectLinesAndCentresBuildOneLine()
+    Public Sub ConnectLinesAndCentresAndTrace()
         Line(10, 10, 50, 10)
         Line(52, 10, 90, 30)
         ' joined by distance (limit 5): the second line's start moves onto the first one's end
@@ -217,6 +217,21 @@ Public Class AnalysisJobTests
         Line(100, 60, 200, 100)
         Menu(p, "MenuConnectCenters")
         Assert.Equal("50,20 150,80", Pts(Active(p)))
+        ' traced from one clicked point of a 3-pixel line (100,100)-(300,150): Y = 100 + (X - 100) / 4
+        NewDocument(p)
+        Dim t = Line(100, 100, 300, 150)
+        p.Run(Sub()
+                  t.LineWidth = 3
+                  ClearSelection()
+                  p.Main.Redraw(False)
+              End Sub)
+        Choose(1)
+        Menu(p, "MenuTraceCanvas")
+        Click(p, 200, 125)
+        Dim traced = Figures(p).Last(Function(m) m.FigType = FigTypeConstants.FIG_LINE)
+        Dim xy = p.Run(Function() Enumerable.Range(0, traced.DataCount).Select(Function(i) New PointF(traced(i), traced.DataY(i))).ToArray())
+        Assert.True(xy.Length > 190 AndAlso xy.First().X <= 100 AndAlso xy.Last().X >= 300)
+        Assert.All(xy.Where(Function(q) q.X >= 105 AndAlso q.X <= 295), Sub(q) Assert.InRange(q.Y, 99 + (q.X - 100) / 4, 101 + (q.X - 100) / 4))
     End Sub
 
     <Fact>
