@@ -235,7 +235,7 @@ Public Class AnalysisJobTests
     End Sub
 
     <Fact>
-    Public Sub EqualSpacingUnifyXAndDecimate()
+    Public Sub EqualSpacingUnifyXDecimateInterpolateAndSnap()
         Dim a = Line(0, 10, 5, 20, 20, 30, 30, 40, 40, 50)
         ' X from 0 to 40 in 4 equal steps, Y kept
         Choose(0)
@@ -257,6 +257,15 @@ Public Class AnalysisJobTests
         OK()
         Menu(p, "MenuDecimatePoints")
         Assert.Equal("1,0 21,0 41,20", Pts(b))
+        ' each segment halved, then every vertex moved to its nearest grid point
+        Input("2")
+        Menu(p, "MenuVertexInterpolate")
+        Assert.Equal("1,0 11,0 21,0 31,10 41,20", Pts(b))
+        Dim g = CSng(p.Field("nGridSize"))
+        Dim snap = Function(v As Single) g * Math.Floor((v + g / 2) / g)
+        OK()
+        Menu(p, "MenuAlignToGrid")
+        Assert.Equal(String.Join(" ", {1, 11, 21, 31, 41}.Zip({0, 0, 0, 10, 20}, Function(x, y) snap(x) & "," & snap(y))), Pts(b))
     End Sub
 
     <Fact>
