@@ -111,10 +111,10 @@ Public Class PageJobTests
         Menu(p, "MenuNextPage")
         Reply(Function(b) b.cmdOK)
         Menu(p, "MenuThisPageMaster")
+        Assert.Equal("P- PM P-", flags())
         Menu(p, "MenuTopPage")
         Menu(p, "MenuGotoMaster")
         Assert.Equal(1, Page())
-        Assert.Equal("P- PM P-", flags())
         p.Run(Sub() p.Main.pnlMaster.PerformClick())
         Assert.Equal("P- P- P-", flags())
         Dim shown As Boolean
