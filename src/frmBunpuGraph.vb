@@ -1,5 +1,5 @@
 Friend Class frmBunpuGraph
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
     Public Centered As Boolean
     Public nToBarGraph As Integer       ' 分布グラフ、箱ひげ図を棒グラフに変換する場合

@@ -3,7 +3,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Public Class frmFileFind
-  Inherits System.Windows.Forms.Form
+  Inherits DialogForm
   Public Centered As Boolean
   Private strPattern As String
   Private bAbort As Boolean

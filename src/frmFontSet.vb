@@ -3,7 +3,7 @@
 ''' OK stores them under the EpsFont section.
 ''' </summary>
 Friend Class frmFontSet
-	Inherits System.Windows.Forms.Form
+	Inherits DialogForm
 
 	Public Centered As Boolean
 

@@ -156,6 +156,7 @@ Partial Friend Class frmMain
         ' 設定をメニューとボタンに反映
         MenuGridAlign.Checked = bGridAlign
         btnGridAlign.Checked = bGridAlign
+        btnStartEnd.Checked = Not bOffMarker
         Call DoWhiteHandle()
 
         ' 最近使ったファイルの一覧
@@ -206,6 +207,8 @@ Partial Friend Class frmMain
         ' コマンドライン（.mfx の関連付け、MOVE_POSITION x y、FILE_NAME_R 読み取り専用）
         Call OpenCommandLine()
         Call Redraw(False)
+        ' 読み込み前の Resize は何もしないので、ここでウインドウに合わせてキャンバスを配置する
+        Call frmMain_Resize(Me, EventArgs.Empty)
     End Sub
 
     ' レジストリの設定値を読む（空文字列なら既定値）

@@ -1,5 +1,5 @@
 Partial Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
     Friend WithEvents XSheet1 As MetafileComposer.XSheet
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip

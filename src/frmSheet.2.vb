@@ -1,5 +1,5 @@
 Partial Public Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
 #Region " Windows Form Designer generated code "
 #End Region

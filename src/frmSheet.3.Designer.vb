@@ -1,5 +1,5 @@
 Partial Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
     Friend WithEvents MenuOtherCopy As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuCopyExcg As System.Windows.Forms.ToolStripMenuItem

@@ -6,7 +6,7 @@ Imports System.IO
 Imports System.Text
 
 Partial Public Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
     ' sw turns True at the end of the first activation (see frmSheet_Activated).
     Private sw As Boolean
 #Region "Form Frame"
@@ -402,7 +402,8 @@ MenuDisps_4.Click, MenuDisps_5.Click, MenuDisps_6.Click, MenuDisps_7.Click, Menu
         With frmTableFormat
             .txtRows.Text = CStr(XSheet1.RowCount)
             .txtCols.Text = CStr(XSheet1.ColCount)
-            .XFuncStr = XFuncStr
+            ' 新しいテーブル（XFuncStr が空）はダイアログにある様式（初めはフォームの既定値）で始める
+            If Len(XFuncStr) > 0 Then .XFuncStr = XFuncStr
             '   リセット判定のため、ダイアログ上で変更される項目をキャプチャ
             Dim bLeftWidth As Boolean = .chkLeftWidth.Checked
             Dim strLeftWidth As String = .txtLeftWidth.Text

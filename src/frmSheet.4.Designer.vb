@@ -1,5 +1,5 @@
 Partial Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
     Friend WithEvents MenuCopySameCols As ToolStripMenuItem
     Friend WithEvents ManuPasteEvery2Row As ToolStripMenuItem

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Partial Public Class frmSheet
-	Inherits System.Windows.Forms.Form
+	Inherits DialogForm
     Private Sub XSheet1_SelChange(ByVal Sender As Object, ByVal e As XSheet.SelChangeEventArgs) Handles XSheet1.SelChange
 		Dim SelStartX As Integer
 		Dim SelStartY As Integer

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Public Class frmSheet
-	Inherits System.Windows.Forms.Form
+	Inherits DialogForm
 	' te is the last choice of the sort-range box in DoSort, offered again next time. tg is
 	' the last 0-based key column of a row sort. ti is the foreground window handle last seen
 	' by Timer1. tj is the last column separator typed for "copy with separator".

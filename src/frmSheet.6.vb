@@ -1,5 +1,5 @@
 Partial Public Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
     Private tk As Boolean
     Private tl As Boolean

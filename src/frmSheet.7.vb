@@ -1,6 +1,6 @@
 Imports Microsoft.VisualBasic.Constants
 Partial Public Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
 
     Private Sub MenuBackStyleSet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuBackStyleSet.Click

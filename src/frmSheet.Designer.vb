@@ -1,5 +1,5 @@
 Partial Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
     'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
     'Windows フォーム デザイナーを使用して変更できます。  

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmSheet
-    Inherits System.Windows.Forms.Form
+    Inherits DialogForm
 
     ''' <summary>
     ''' Win32 GetForegroundWindow returns the handle of the window the user is working in. It can

@@ -1,0 +1,155 @@
+Imports MetafileComposer
+
+''' <summary>
+''' The main window and the dialogs that end themselves with Hide() (issue 15): after each the main
+''' window takes input again, the table tool's format dialog gives OK back, and the marker button
+''' follows its setting from the start.
+''' </summary>
+<Collection("program")>
+Public Class WindowTests
+    Private ReadOnly p As ProgramFixture
+
+    Public Sub New(ByVal p As ProgramFixture)
+        Me.p = p
+        NewDocument(p)
+    End Sub
+
+    Private Function MainEnabled() As Boolean
+        Return p.Run(Function() p.Main.Enabled)
+    End Function
+
+    ''' <summary>The table tool dragged over the page; the format dialog is answered with OK and the
+    ''' worksheet with the cells given (rows of tab-separated text), then closed with its menu.</summary>
+    Private Sub MakeTable(ByVal r As Rectangle, ByVal cells As String, Optional ByVal format As Action(Of frmTableFormat) = Nothing, Optional ByVal sheet As Action(Of frmSheet) = Nothing)
+        Menu(p, "MenuToolTable")
+        p.Answer(Of frmTableFormat)(Sub(d)
+                                        If format IsNot Nothing Then format(d)
+                                        If d.Visible Then d.cmdOK.PerformClick()
+                                    End Sub)
+        p.Answer(Of frmSheet)(Sub(s)
+                                  Dim rows = Split(cells, vbLf)
+                                  For i = 0 To rows.Length - 1
+                                      Dim c = Split(rows(i), vbTab)
+                                      For j = 0 To c.Length - 1
+                                          s.XSheet1(i, j) = c(j)
+                                      Next
+                                  Next
+                                  If sheet IsNot Nothing Then sheet(s)
+                                  s.MenuClose.PerformClick()
+                              End Sub)
+        Drag(p, r.Left, r.Top, r.Right, r.Bottom)
+    End Sub
+
+    <Fact>
+    Public Sub EpsFontSetIsStoredAndTheMainWindowTakesInputAgain()
+        Dim old As String = Nothing
+        p.Answer(Of frmFontSet)(Sub(d)
+                                    old = d.txtTimesRoman.Text
+                                    d.txtTimesRoman.Text = " Times-Test "
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        p.Run(Sub() p.Main.MenuSaveEPS_FontSet.PerformClick())
+        Assert.Equal("Times-Test", GetSetting("メタファイル コンポーザ", "EpsFont", "tr"))
+        Assert.True(MainEnabled())
+        ' Shown again, it puts the name back.
+        p.Answer(Of frmFontSet)(Sub(d)
+                                    d.txtTimesRoman.Text = old
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        p.Run(Sub() p.Main.MenuSaveEPS_FontSet.PerformClick())
+        Assert.True(MainEnabled())
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundPicturePositionIsTakenWhenTheDialogIsClosed()
+        Dim png = IO.Path.Combine(IO.Path.GetTempPath(), "mfc_window_bg.png")
+        Using b As New Bitmap(40, 20)
+            b.Save(png, Imaging.ImageFormat.Png)
+        End Using
+        AnswerFile(p, p.Main.OpenFileDialog1, png, 3)
+        Dim old As String = Nothing
+        p.Answer(Of frmBitmap)(Sub(d)
+                                   old = d.txtLeft.Text
+                                   d.txtLeft.Text = "30"
+                                   d.Close()
+                               End Sub)
+        p.Run(Sub() p.Main.MenuBkgPicture_Load.PerformClick())
+        Assert.Equal(30, CInt(p.Field("bmpLeft")))
+        Assert.True(MainEnabled())
+        ' Shown again after that close, it puts the position back.
+        p.Answer(Of frmBitmap)(Sub(d)
+                                   d.txtLeft.Text = old
+                                   d.Close()
+                               End Sub)
+        p.Run(Sub() p.Main.MenuBkgPicture_PosSize.PerformClick())
+        Assert.True(MainEnabled())
+        p.Run(Sub() p.Main.MenuBkgPicture_Clear.PerformClick())
+        IO.File.Delete(png)
+    End Sub
+
+    <Fact>
+    Public Sub TableToolMakesATableWithTheFormatDialogsValues()
+        Dim shown As String = Nothing
+        MakeTable(New Rectangle(60, 60, 200, 100), "1" & vbTab & "2",
+                  Sub(d)
+                      shown = d.txtMinWidth.Text & "|" & d.txtHeight.Text & "|" & d.colCellBack.Color2
+                      ' An empty format is not confirmed: the table built from it ends in an error box.
+                      If shown.StartsWith("|") Then d.cmdCancel.PerformClick()
+                  End Sub)
+        Dim t = Figures(p).Single(Function(m) m.FundType = "table")
+        Dim f = Split(t.XFuncStr, "|")
+        ' Minimum width and row height as the dialog offered them, and no cell background.
+        Assert.Equal(shown, f(0) & "|" & f(1) & "|" & f(8))
+        Assert.Equal("-1", f(8))
+        Assert.True(MainEnabled())
+    End Sub
+
+    <Fact>
+    Public Sub LinkPasteDrawsTheCopiedTableColumnsOnTheAxis()
+        Menu(p, "MenuToolAxis")
+        p.Answer(Of frmAxis)(Sub(d) d.cmdOK.PerformClick())
+        Drag(p, 40, 40, 300, 240)
+        Dim axis = Active(p)
+        MakeTable(New Rectangle(320, 40, 120, 80), "1" & vbTab & "2" & vbLf & "2" & vbTab & "4" & vbLf & "3" & vbTab & "6", Nothing,
+                  Sub(s)
+                      s.MenuSelectAll.PerformClick()
+                      s.MenuCopy.PerformClick()
+                  End Sub)
+        Assert.True(MainEnabled())
+        p.Run(Sub() p.Main.SetMfActive(axis, False))
+        p.Answer(Of frmInput)(Sub(d)
+                                  d.txtInput.Text = "t1"
+                                  d.cmdOK.PerformClick()
+                              End Sub)
+        p.Answer(Of frmLinkedLine)(Sub(d) d.cmdOK.PerformClick())
+        p.Run(Sub() p.Main.MenuData_Link.PerformClick())
+        Dim ln = Figures(p).Single(Function(m) m.FigType = FigTypeConstants.FIG_LINE AndAlso Len(m.LinkSource()) > 0)
+        Assert.Equal("T1|0|0|0|2", ln.XFuncStr)
+        Assert.Equal("T1|1|0|1|2", ln.YFuncStr)
+        Assert.Equal(3, ln.DataCount())
+    End Sub
+
+    <Fact>
+    Public Sub MarkerButtonTurnsTheMarkersOffOnItsFirstPress()
+        Dim before = CBool(p.Field("bOffMarker"))
+        p.Run(Sub() p.Main.btnStartEnd.PerformClick())
+        Assert.NotEqual(before, CBool(p.Field("bOffMarker")))
+        p.Run(Sub() p.Main.btnStartEnd.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TableFormatMenuOfTheWorksheetChangesTheTablesRowHeight()
+        MakeTable(New Rectangle(60, 60, 200, 100), "1" & vbTab & "2")
+        p.Answer(Of frmSheet)(Sub(s)
+                                  s.MenuFormat.PerformClick()
+                                  s.MenuClose.PerformClick()
+                              End Sub)
+        p.Answer(Of frmTableFormat)(Sub(d)
+                                        d.txtHeight.Text = "15"
+                                        d.cmdOK.PerformClick()
+                                    End Sub)
+        p.Run(Sub() p.Main.MenuConvert.PerformClick())
+        Assert.Equal("15", Split(Active(p).XFuncStr, "|")(1))
+        Assert.True(MainEnabled())
+    End Sub
+End Class
