@@ -62,18 +62,16 @@ Public Class WindowTests
 
     <Fact>
     Public Sub BackgroundPicturePositionIsTakenWhenTheDialogIsClosed()
-        Dim png = IO.Path.Combine(IO.Path.GetTempPath(), "mfc_window_bg.png")
-        Using b As New Bitmap(40, 20)
-            b.Save(png, Imaging.ImageFormat.Png)
-        End Using
-        AnswerFile(p, p.Main.OpenFileDialog1, png, 3)
+        ' The picture is given directly: a second use of Mono's file dialog in one run can hang
+        ' on its thumbnail thread.
+        p.Run(Sub() GetType(frmMain).GetField("imgBackground", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(p.Main, New Bitmap(40, 20)))
         Dim old As String = Nothing
         p.Answer(Of frmBitmap)(Sub(d)
                                    old = d.txtLeft.Text
                                    d.txtLeft.Text = "30"
                                    d.Close()
                                End Sub)
-        p.Run(Sub() p.Main.MenuBkgPicture_Load.PerformClick())
+        p.Run(Sub() p.Main.MenuBkgPicture_PosSize.PerformClick())
         Assert.Equal(30, CInt(p.Field("bmpLeft")))
         Assert.True(MainEnabled())
         ' Shown again after that close, it puts the position back.
@@ -84,7 +82,6 @@ Public Class WindowTests
         p.Run(Sub() p.Main.MenuBkgPicture_PosSize.PerformClick())
         Assert.True(MainEnabled())
         p.Run(Sub() p.Main.MenuBkgPicture_Clear.PerformClick())
-        IO.File.Delete(png)
     End Sub
 
     <Fact>
