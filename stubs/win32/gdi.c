@@ -430,7 +430,15 @@ W32_EXPORT int MoveToEx(int hdc, int x, int y, uintptr_t oldp)
 
 W32_EXPORT int GetDeviceCaps(int hdc, int idx)
 {
-    (void)hdc;
+    W32DC *dc = w32_dc(hdc);
+    if (dc && dc->prn_dpi) switch (idx) {   /* a printer: its page, no unprintable margin */
+    case 2: return 2;                       /* TECHNOLOGY: DT_RASPRINTER */
+    case 4: case 6: return (int)((idx == 4 ? dc->prn_w : dc->prn_h) * 25.4 / dc->prn_dpi + 0.5);
+    case 8: case 110: return dc->prn_w;     /* HORZRES, PHYSICALWIDTH */
+    case 10: case 111: return dc->prn_h;    /* VERTRES, PHYSICALHEIGHT */
+    case 88: case 90: return dc->prn_dpi;   /* LOGPIXELSX/Y */
+    case 112: case 113: return 0;           /* PHYSICALOFFSETX/Y */
+    }
     switch (idx) {
     case 2: return 0x400;       /* DRIVERVERSION */
     case 4: return 508;         /* HORZSIZE mm */
@@ -1167,12 +1175,14 @@ int w32_dc_graphics_image(W32DC *dc, void **bmp)
 typedef struct GDC { void *g; int hdc; void *img; struct GDC *next; } GDC;
 static GDC *gdcs;
 
+int w32_printer_page(void *g, int *w, int *h, int *dpi);   /* gdip.c */
 int w32_dc_from_graphics(void *g)
 {
     W32DC *dc = w32_new_dc(W32_MEMDC);
     dc->gp_graphics = g;
-    /* a fresh surface the size of the screen; drawing on it is copied back on release */
-    W32Bitmap *b = w32_new_bitmap(1920, 1080, 32, 0);
+    /* a fresh surface the size of the screen (of a printer's page); drawing on it is copied back on release */
+    int printer = w32_printer_page(g, &dc->prn_w, &dc->prn_h, &dc->prn_dpi);
+    W32Bitmap *b = w32_new_bitmap(printer ? dc->prn_w : 1920, printer ? dc->prn_h : 1080, 32, 0);
     if (b) {
         dc->own_bitmap = w32_alloc(W32_BITMAP, b);
         dc->s.bitmap = dc->own_bitmap;

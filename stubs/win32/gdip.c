@@ -40,14 +40,49 @@ void w32_release_graphics_dc(void *g, int hdc);     /* gdi.c */
 int w32_bitmap_from_gpbitmap(void *bmp);            /* gdi.c */
 void *w32_gpbitmap_copy(int hbm);                   /* gdi.c */
 
+/* A printer's page: libgdiplus's PostScript graphics (a cairo_t after its first field) leaves
+ * the visible area 0 x 0; a printer's is its page in device pixels: the surface's extents in
+ * points at the graphics' dpi. Noted for GetDeviceCaps on the graphics' DC. */
+static struct { void *g; int w, h, dpi; } prn;
+static void printer_page(void *g)
+{
+    void *(*target)(void *) = dlsym(RTLD_DEFAULT, "cairo_get_target");
+    int (*type)(void *) = dlsym(RTLD_DEFAULT, "cairo_surface_get_type");
+    void *(*create)(void *) = dlsym(RTLD_DEFAULT, "cairo_create");
+    void (*extents)(void *, double *, double *, double *, double *) = dlsym(RTLD_DEFAULT, "cairo_clip_extents");
+    void (*destroy)(void *) = dlsym(RTLD_DEFAULT, "cairo_destroy");
+    float dpi = 0;
+    void *ct = ((void **)g)[1];
+    if (!target || !type || !create || !extents || !destroy || !p_GdipSetVisibleClip_linux || !ct || type(target(ct)) != 2 /* PS */) return;
+    void *c = create(target(ct));
+    double x0, y0, x1, y1;
+    extents(c, &x0, &y0, &x1, &y1);
+    destroy(c);
+    p_GdipGetDpiX(g, &dpi);
+    GpRect r = { 0, 0, (int)((x1 - x0) * dpi / 72 + 0.5), (int)((y1 - y0) * dpi / 72 + 0.5) };
+    p_GdipSetVisibleClip_linux(g, &r);
+    prn.g = g; prn.w = r.Width; prn.h = r.Height; prn.dpi = (int)(dpi + 0.5);
+}
+
+int w32_printer_page(void *g, int *w, int *h, int *dpi)
+{
+    if (!g || g != prn.g) return 0;
+    *w = prn.w; *h = prn.h; *dpi = prn.dpi;
+    return 1;
+}
+
 /* Graphics.FromHdc: a libgdiplus Graphics drawing straight into the DC's pixels; a handle
  * that is not one of our DCs (Mono's printing passes libgdiplus's PostScript context) goes
- * to libgdiplus's own GdipCreateFromHDC */
+ * to libgdiplus's own GdipCreateFromHDC, with the printer's page as its visible area */
 W32_EXPORT int GdipCreateFromHDC(void *hdc, void **g)
 {
     if (!g || !gdip_load()) return 2;
     W32DC *dc = (uintptr_t)hdc <= INT32_MAX ? w32_dc((int)(intptr_t)hdc) : NULL;
-    if (!dc) return p_GdipCreateFromHDC ? p_GdipCreateFromHDC(hdc, g) : 2;
+    if (!dc) {
+        int st = p_GdipCreateFromHDC ? p_GdipCreateFromHDC(hdc, g) : 2;
+        if (st == 0) printer_page(*g);
+        return st;
+    }
     void *bmp = NULL;
     if (!w32_dc_graphics_image(dc, &bmp) || !bmp) return 2;
     int st = p_GdipGetImageGraphicsContext(bmp, g);

@@ -74,6 +74,8 @@ typedef struct { uint32_t Width, Height; int32_t Stride; int32_t PixelFormat; vo
  X(int, GdipMeasureString, (void *g, const uint16_t *s, int n, void *font, const GpRectF *r, void *fmt, GpRectF *box, int *fit, int *lines)) \
  X(int, GdipDrawImageRectRectI, (void *g, void *img, int dx, int dy, int dw, int dh, int sx, int sy, int sw, int sh, int unit, void *attr, void *cb, void *cbdata)) \
  X(int, GdipCreateFromHDC, (void *hdc, void **g)) \
+ X(int, GdipSetVisibleClip_linux, (void *g, const GpRect *r)) \
+ X(int, GdipGetDpiX, (void *g, float *dpi)) \
  X(int, GdipGetDC, (void *g, void **hdc)) \
  X(int, GdipReleaseDC, (void *g, void *hdc)) \
  X(int, GdipCreateBitmapFromHBITMAP, (void *hbm, void *hpal, void **bmp)) \

@@ -127,6 +127,7 @@ typedef struct W32DC {
     void *meta;         /* non-NULL: recording DC (owned by meta.c) */
     void *gp_graphics;  /* GpGraphics* this DC came from (GdipGetDC), or NULL */
     int own_bitmap;     /* bitmap made for this DC (GetDC screen / GdipGetDC) */
+    int prn_w, prn_h, prn_dpi; /* a printer's page (GdipGetDC on its graphics): pixels, dpi; else 0 */
 } W32DC;
 
 typedef struct W32Obj { int type; void *p; } W32Obj;
