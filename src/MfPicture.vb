@@ -125,7 +125,7 @@ Friend Class MfPicture
         bHasPicture = True
         b2 = Nothing
 
-        i = InStrRev(f, "\")
+        i = InStrRev(f, IO.Path.DirectorySeparatorChar)
         If i > 0 Then
             f = Mid(f, i + 1)
         End If

@@ -180,8 +180,8 @@ Partial Friend Class frmMain
                 .FileName = ExtractFile
                 If .ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
                 FileSave = .FileName
-                iPos = VB.InStrRev(FileSave, "\")
-                ' An extension is added only when the name after the last backslash has no dot.
+                iPos = VB.InStrRev(FileSave, IO.Path.DirectorySeparatorChar)
+                ' An extension is added only when the name after the last path separator has no dot.
                 ' Filter 1 gives .txt; any other filter gives .csv.
                 If VB.InStr(VB.Right(FileSave, Len(FileSave) - iPos), ".") = 0 Then
                     If .FilterIndex = 1 Then

@@ -216,7 +216,7 @@ Partial Friend Class frmMain
                 sFile = .FileName
 				FilterIndex = .FilterIndex
 			End With
-			i = InStrRev(sFile, "\")
+			i = InStrRev(sFile, IO.Path.DirectorySeparatorChar)
 			If i = 0 Then
 				pall = sFile
 			Else

@@ -126,7 +126,7 @@ Partial Friend Class frmMain
 
         If Index < 5 Then
             '拡張子か
-            lp = InStrRev(strSaveFile, "\")
+            lp = InStrRev(strSaveFile, IO.Path.DirectorySeparatorChar)
             If lp = 0 Then
                 nPages = strSaveFile
             Else
@@ -644,9 +644,9 @@ QuitError:
             If dlgtxt = vbNullString Then
                 If CanWrite() Then Exit Do
             Else
-                ' A trailing backslash is needed because file names are appended directly to
+                ' A trailing path separator is needed because file names are appended directly to
                 ' pubWorkDir.
-                If Strings.Right(dlgtxt, 1) <> "\" Then dlgtxt = dlgtxt & "\"
+                If Strings.Right(dlgtxt, 1) <> IO.Path.DirectorySeparatorChar Then dlgtxt = dlgtxt & IO.Path.DirectorySeparatorChar
                 pubWorkDir = dlgtxt
                 MF_TEMPX = pubWorkDir & "mf_temp.mfx"
                 MF_TEMPD = pubWorkDir & "mf_temp.mfd"
@@ -661,7 +661,7 @@ QuitError:
             ' the current setting.
             strWorkDir = GetTempDir()
             pubWorkDir = strWorkDir
-            If Strings.Right(pubWorkDir, 1) <> "\" Then pubWorkDir = pubWorkDir & "\"
+            If Strings.Right(pubWorkDir, 1) <> IO.Path.DirectorySeparatorChar Then pubWorkDir = pubWorkDir & IO.Path.DirectorySeparatorChar
         Loop
         SaveSetting("メタファイル コンポーザ", "Setting", "WorkDir", pubWorkDir)
     End Sub

@@ -141,7 +141,7 @@ Partial Friend Class frmMain
 		' Start from the current file's folder, else the last folder chosen; if neither applies
 		' fld stays Nothing.
 		If Len(pubCommonFileName) > 0 Then
-			pos = InStrRev(pubCommonFileName, "\")
+			pos = InStrRev(pubCommonFileName, IO.Path.DirectorySeparatorChar)
 			If pos > 0 Then
 				fld = Strings.Left(pubCommonFileName, pos - 1)
 			End If

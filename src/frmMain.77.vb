@@ -108,8 +108,8 @@ Partial Friend Class frmMain
                 Exit Function
             End If
         End With
-        ' Makes sure the path ends with a backslash so file names can be appended.
-        If VB.Right(sPath, 1) <> "\" Then sPath = sPath & "\"
+        ' Makes sure the path ends with a path separator so file names can be appended.
+        If VB.Right(sPath, 1) <> IO.Path.DirectorySeparatorChar Then sPath = sPath & IO.Path.DirectorySeparatorChar
 
         'メインフォームのイベント動作を反映する
         System.Windows.Forms.Application.DoEvents()
@@ -138,7 +138,7 @@ Partial Friend Class frmMain
         For lFile = 0 To UBound(sGetFiles)
             'ページ群を取得
             pubCommonFileName = sPath & sGetFiles(lFile)
-            j = VB.InStrRev(pubCommonFileName, "\")
+            j = VB.InStrRev(pubCommonFileName, IO.Path.DirectorySeparatorChar)
             sOpeningFile = Mid(pubCommonFileName, j + 1)
             ' Drops the last four characters and adds a colon, so "plot1.abc" becomes "plot1:".
             sOpeningFile = VB.Left(sOpeningFile, VB.Len(sOpeningFile) - 4) & ":"
