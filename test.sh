@@ -5,5 +5,9 @@ here=$(cd "$(dirname "$0")" && pwd)
 make -C "$here/stubs"
 export MONO_CONFIG="$here/stubs/build/mono.config"
 export MONO_IOMAP=all
+# Mono keeps the program's settings under $HOME/.mono: the tests start from empty settings in a
+# HOME of their own, with the .NET SDK's and NuGet's folders left where they are.
+export NUGET_PACKAGES="${NUGET_PACKAGES:-$HOME/.nuget/packages}" DOTNET_CLI_HOME="${DOTNET_CLI_HOME:-$HOME}"
+export HOME="$(mktemp -d)"
 export LD_LIBRARY_PATH="$here/stubs/build${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 xvfb-run -a dotnet test "$here/tests/MetafileComposer.Tests.vbproj" -nologo

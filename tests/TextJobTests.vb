@@ -6,18 +6,22 @@ Public Class TextJobTests
     Implements IDisposable
     Private ReadOnly p As ProgramFixture
     Private ReadOnly align As TextAlignConstants
+    Private ReadOnly font As Object()
 
     Public Sub New(ByVal p As ProgramFixture)
         Me.p = p
         p.Run(Sub() p.Main.Enabled = True)
         NewDocument(p)
         align = p.Run(Function() p.Main.MfTemplate.TextAlign)
+        font = p.Run(Function() New Object() {p.Main.MfTemplate.FontName, p.Main.MfTemplate.FontCharSet})
     End Sub
 
-    ' The alignment items also set that of new shapes.
+    ' The alignment items, and the font replaced on a selected shape, also set those of new shapes.
     Public Sub Dispose() Implements IDisposable.Dispose
         p.Run(Sub()
                   p.Main.MfTemplate.TextAlign = align
+                  p.Main.MfTemplate.FontName = CStr(font(0))
+                  p.Main.MfTemplate.FontCharSet = CInt(font(1))
                   Clipboard.Clear()
               End Sub)
     End Sub
