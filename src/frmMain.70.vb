@@ -510,11 +510,6 @@ Partial Friend Class frmMain
         Call Redraw(False)
     End Sub
 
-    ''' <summary>
-    ''' Here it is read only to enable the ninth trim item.
-    ''' </summary>
-    Private nTrimWidth As Integer
-
     Private Sub MenuCanvasTrim1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuCanvasTrim1.Click
         pubDialogTitle = GetMenuName(sender)
         On Error Resume Next
@@ -575,8 +570,8 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuCanvasTrim_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuCanvasTrim.DropDownOpening
-        ' The ninth item is available only while nTrimWidth is positive.
-        MenuCanvasTrim9.Enabled = (nTrimWidth > 0)
+        ' The ninth item is available only while there is a trimming to undo.
+        MenuCanvasTrim9.Enabled = bTrimUndo
     End Sub
 
 End Class
