@@ -245,6 +245,7 @@ Partial Friend Class XSheet
         If StatNum Then
 
             StatMean = StatSum / StatNum
+            z = 0
             If bTextMode Then
                 For ii = jmin To jmax
                     For i = imin To imax
