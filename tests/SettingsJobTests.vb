@@ -7,6 +7,7 @@ Imports MetafileComposer
 ''' </summary>
 <Collection("program")>
 Public Class SettingsJobTests
+    Implements IDisposable
     Private ReadOnly p As ProgramFixture
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-settingstests")
 
@@ -15,6 +16,10 @@ Public Class SettingsJobTests
         NewDocument(p)
         If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
         IO.Directory.CreateDirectory(dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        IO.Directory.Delete(dir, True)
     End Sub
 
     ' The program's own message box: pressed is the name of its button that is clicked.
