@@ -241,13 +241,14 @@ Public Class GraphTests
     <Fact>
     Public Sub BisectorThroughACanvasCornerCrossesTheCanvas()
         AddLine(100, 200, 200, 200, 200, 100)
+        Dim shown = p.Run(Function() pubGuideShow)
         p.Run(Sub()
                   pubGuideShow = True : pubGuideX = 200 : pubGuideY = 200
               End Sub)
         ' the hint on trimming that follows
         Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
         Menu(p, "MenuBisector")
-        p.Run(Sub() pubGuideShow = False)
+        p.Run(Sub() pubGuideShow = shown)
         Assert.Equal(0, Stuck)
         Dim h = p.Run(Function() Math.Min(CanvasWidth, CanvasHeight))
         Assert.Equal("0,0 " & h & "," & h, Points(Figures(p).Last()))

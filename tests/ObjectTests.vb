@@ -9,12 +9,14 @@ Public Class ObjectTests
     Implements IDisposable
     Private ReadOnly p As ProgramFixture
     Private ReadOnly template As Object()
+    Private ReadOnly guideShown As Boolean
 
     Public Sub New(ByVal p As ProgramFixture)
         Me.p = p
         ' A modal dialog answered by an earlier test can leave the main window disabled under Mono,
         ' and its toolbar then takes no click; the user's main window takes input here.
         p.Run(Sub() p.Main.Enabled = True)
+        guideShown = p.Run(Function() pubGuideShow)
         template = p.Run(Function() New Object() {p.Main.MfTemplate.LineStyle, p.Main.MfTemplate.LineColor, p.Main.MfTemplate.FillStyle, p.Main.MfTemplate.FillColor, p.Main.MfTemplate.TextColor})
     End Sub
 
@@ -27,7 +29,7 @@ Public Class ObjectTests
                       .FillStyle = template(2) : .FillColor = template(3) : .TextColor = template(4)
                   End With
                   p.Main.MenuVertexMove_Free.PerformClick()
-                  p.Main.PopupMenuGuide_Invisible.PerformClick()
+                  pubGuideShow = guideShown
                   Clipboard.Clear()
               End Sub)
     End Sub
