@@ -73,7 +73,10 @@ Public Class AnalysisJobTests
     ' the given ranges drawn over the same box; gives back the graph's group.
     Private Function LineGraph(ByVal data As String, ByVal x1 As String, ByVal x2 As String, ByVal y1 As String, ByVal y2 As String) As MfMake
         p.Run(Sub() Clipboard.SetText(data))
-        p.Answer(Of frmFile)(Sub(d) d.cmdOK.PerformClick())
+        p.Answer(Of frmFile)(Sub(d)
+                                 d.chkXYPlot.Checked = True
+                                 d.cmdOK.PerformClick()
+                             End Sub)
         Choose(0)
         Menu(p, "MenuData_Paste")
         Drag(p, 100, 100, 300, 200)
