@@ -130,5 +130,13 @@ Public Class FileTests
         Next
         Assert.NotNull(pdf)
         Assert.Equal(2, Regex.Matches(IO.File.ReadAllText(pdf), "/Type\s*/Page[^s]").Count)
+        ' each page has its figure on it: dark pixels in its grey image (pdftoppm, poppler-utils)
+        Diagnostics.Process.Start("pdftoppm", "-r 50 -gray """ & pdf & """ """ & IO.Path.Combine(dir, "page") & """").WaitForExit()
+        For Each pgm In {"page-1.pgm", "page-2.pgm"}
+            Dim b = IO.File.ReadAllBytes(IO.Path.Combine(dir, pgm))
+            ' the pixels follow the header's three lines (P5, width height, 255)
+            Dim pixels = b.Skip(Array.IndexOf(b, CByte(10), Array.IndexOf(b, CByte(10), Array.IndexOf(b, CByte(10)) + 1) + 1) + 1)
+            Assert.True(pixels.Count(Function(v) v < 128) > 100, pgm & " is blank")
+        Next
     End Sub
 End Class

@@ -5,7 +5,8 @@
 src="$1"; lib="$2"
 entries=""
 for f in GdipCreateFromHDC GdipGetDC GdipReleaseDC GdipCreateBitmapFromHBITMAP GdipCreateHBITMAPFromBitmap \
-         GdipCreateMetafileFromEmf GdipCreateMetafileFromWmf GdipGetHemfFromMetafile GdipCreateFont GdipDeleteFont; do
+         GdipCreateMetafileFromEmf GdipCreateMetafileFromWmf GdipGetHemfFromMetafile GdipCreateFont GdipDeleteFont \
+         GdipDeleteGraphics; do
   entries="$entries\\
 \\t\\t<dllentry dll=\"$lib\" name=\"$f\" target=\"$f\"/>"
 done

@@ -1,8 +1,9 @@
 /* gdip.c - part of libwin32.so (stand-in for gdi32): loads libgdiplus (Mono's
- * System.Drawing backend) to draw with, and exports the five GDI+ flat API
+ * System.Drawing backend) to draw with, and exports the GDI+ flat API
  * functions that the MONO_CONFIG redirect (stubs/mono) sends here, so that
  * System.Drawing's Graphics.FromHdc / GetHdc / ReleaseHdc / Image.FromHbitmap /
- * Bitmap.GetHbitmap meet this library's DCs and bitmaps; GdipCreateFont and
+ * Bitmap.GetHbitmap meet this library's DCs and bitmaps (and Graphics.Dispose
+ * records what GDI+ drew on a metafile's recording DC); GdipCreateFont and
  * GdipDeleteFont note Mono's fonts so that GetObjectA knows Font.ToHfont's value. */
 #include <dlfcn.h>
 #include <stdio.h>
@@ -71,6 +72,67 @@ int w32_printer_page(void *g, int *w, int *h, int *dpi)
     return 1;
 }
 
+/* GDI+ on a recording DC: the graphics draws on a transparent 32 bpp surface as large as the
+ * metafile reaches; its deletion (Graphics.Dispose) records the drawn part in the metafile as an
+ * alpha-blended picture, in its place among the GDI records */
+typedef struct GpMeta { void *g, *img; int hdc, hbm; struct GpMeta *next; } GpMeta;
+static GpMeta *gpmetas;
+void meta_extent(W32DC *dc, int *w, int *h);   /* meta.c */
+int CreateCompatibleDC(int hdc), SelectObject(int hdc, int h), DeleteDC(int hdc), DeleteObject(int h);
+int AlphaBlend(int hd, int x, int y, int w, int h, int hs, int sx, int sy, int sw, int sh, uint32_t blend);
+
+static int meta_graphics(W32DC *dc, void **g)
+{
+    int w, h, hbm;
+    void *bits = NULL, *img = NULL;
+    meta_extent(dc, &w, &h);
+    if (!(hbm = w32_create_dib(w, h, 32, &bits))) return 2;
+    if (p_GdipCreateBitmapFromScan0(w, h, w * 4, 0xE200B /* 32bppPARGB */, bits, &img) || p_GdipGetImageGraphicsContext(img, g)) {
+        if (img) p_GdipDisposeImage(img);
+        DeleteObject(hbm);
+        return 2;
+    }
+    GpMeta *e = calloc(1, sizeof *e);
+    e->g = *g; e->img = img; e->hdc = dc->handle; e->hbm = hbm;
+    pthread_mutex_lock(&W32G->lock);
+    e->next = gpmetas; gpmetas = e;
+    pthread_mutex_unlock(&W32G->lock);
+    return 0;
+}
+
+W32_EXPORT int GdipDeleteGraphics(void *g)
+{
+    if (!gdip_load()) return 18;
+    GpMeta **pp = &gpmetas, *e;
+    pthread_mutex_lock(&W32G->lock);
+    while ((e = *pp) && e->g != g) pp = &e->next;
+    if (e) *pp = e->next;
+    pthread_mutex_unlock(&W32G->lock);
+    int st = p_GdipDeleteGraphics(g);
+    if (!e) return st;
+    p_GdipDisposeImage(e->img);
+    W32Bitmap *b = w32_get(e->hbm, W32_BITMAP);
+    W32DC *dc = w32_dc(e->hdc);
+    int x0 = b->width, y0 = b->height, x1 = -1, y1 = -1;   /* the drawn part: its pixels have alpha */
+    for (int y = 0; y < b->height; y++)
+        for (int x = 0; x < b->width; x++)
+            if (((uint32_t *)(b->bits + (size_t)y * b->stride))[x] >> 24) {
+                if (x < x0) x0 = x;
+                if (x > x1) x1 = x;
+                if (y < y0) y0 = y;
+                y1 = y;
+            }
+    if (dc && dc->meta && x1 >= 0) {
+        int mdc = CreateCompatibleDC(0);
+        SelectObject(mdc, e->hbm);
+        AlphaBlend(e->hdc, x0, y0, x1 - x0 + 1, y1 - y0 + 1, mdc, x0, y0, x1 - x0 + 1, y1 - y0 + 1, 0x01FF0000 /* AC_SRC_ALPHA, 255 */);
+        DeleteDC(mdc);
+    }
+    DeleteObject(e->hbm);
+    free(e);
+    return st;
+}
+
 /* Graphics.FromHdc: a libgdiplus Graphics drawing straight into the DC's pixels; a handle
  * that is not one of our DCs (Mono's printing passes libgdiplus's PostScript context) goes
  * to libgdiplus's own GdipCreateFromHDC, with the printer's page as its visible area */
@@ -83,6 +145,7 @@ W32_EXPORT int GdipCreateFromHDC(void *hdc, void **g)
         if (st == 0) printer_page(*g);
         return st;
     }
+    if (dc->meta) return meta_graphics(dc, g);
     void *bmp = NULL;
     if (!w32_dc_graphics_image(dc, &bmp) || !bmp) return 2;
     int st = p_GdipGetImageGraphicsContext(bmp, g);

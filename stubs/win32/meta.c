@@ -72,6 +72,7 @@ extern int SelectClipRgn(int, int) WEAK;
 extern int CreateCompatibleDC(int) WEAK;
 extern int DeleteDC(int) WEAK;
 extern int StretchBlt(int, int, int, int, int, int, int, int, int, int, uint32_t) WEAK;
+extern int AlphaBlend(int, int, int, int, int, int, int, int, int, int, uint32_t) WEAK;
 extern int GetTextExtentPoint32A(int, const char *, int, W32SIZE *) WEAK;
 extern int GetDeviceCaps(int, int) WEAK;
 extern W32DC *w32_new_dc(int kind) WEAK;
@@ -387,7 +388,7 @@ static void record_pen(W32DC *dc, int h)
     r->sel_pen = i;
 }
 
-static void put_dib_bits(Rec *r, const W32Surface *s, int xs, int ys, int ws, int hs, size_t *bmi_off, size_t *bits_off, size_t at);
+static void put_dib_bits(Rec *r, const W32Surface *s, int xs, int ys, int ws, int hs, size_t *bmi_off, size_t *bits_off, int alpha);
 
 static void record_brush(W32DC *dc, int h)
 {
@@ -404,7 +405,7 @@ static void record_brush(W32DC *dc, int h)
             size_t fld = r->len;
             put32(r, 0); put32(r, 0); put32(r, 0); put32(r, 0);
             size_t bo, so;
-            put_dib_bits(r, &s, 0, 0, s.width, s.height, &bo, &so, at);
+            put_dib_bits(r, &s, 0, 0, s.width, s.height, &bo, &so, 0);
             uint32_t v[4] = {(uint32_t)(bo - at), 40, (uint32_t)(so - at), (uint32_t)(r->len - so)};
             memcpy(r->buf + fld, v, 16);
             emr_end(r, at);
@@ -520,6 +521,18 @@ W32_EXPORT int CreateEnhMetaFileW(int hdcRef, const uint16_t *file, const W32REC
     n = 0;
     if (desc) { while (desc[n]) n++; utf16_to_8(desc, n, d, sizeof d); }
     return CreateEnhMetaFileA(hdcRef, file ? f : NULL, rc, desc ? d : NULL);
+}
+
+/* the device pixels that drawing on a recording DC reaches: the reference device's, or the
+ * frame's (.01 mm) where that is larger (for GDI+ on a recording DC, gdip.c) */
+void meta_extent(W32DC *dc, int *w, int *h)
+{
+    Rec *r = REC(dc);
+    *w = r->devw; *h = r->devh;
+    if (r->has_frame) {
+        *w = (int)fmax(*w, ceil(r->frame.right * (double)r->devw / (r->mmw * 100.0)));
+        *h = (int)fmax(*h, ceil(r->frame.bottom * (double)r->devh / (r->mmh * 100.0)));
+    }
 }
 
 static void free_rec(Rec *r) { free(r->buf); free(r->obj); free(r->file); free(r); }
@@ -985,7 +998,8 @@ int meta_SetPixelV(W32DC *dc, int x, int y, COLORREF c)
     return 1;
 }
 
-/* ---- bitmaps: EMR_STRETCHDIBITS / META_STRETCHDIB with 24-bit bottom-up bits ---- */
+/* ---- bitmaps: EMR_STRETCHDIBITS / META_STRETCHDIB with 24-bit bottom-up bits; EMR_ALPHABLEND
+ * with 32-bit bits and their alpha ---- */
 static void get_px(const W32Surface *s, int x, int y, unsigned char *bgr)
 {
     int row = s->bottom_up ? s->height - 1 - y : y;
@@ -995,26 +1009,28 @@ static void get_px(const W32Surface *s, int x, int y, unsigned char *bgr)
     else if (s->bpp == 1) { int v = (p[x / 8] >> (7 - (x & 7))) & 1; bgr[0] = bgr[1] = bgr[2] = v ? 255 : 0; }
     else { bgr[0] = bgr[1] = bgr[2] = p[x * s->bpp / 8]; }
 }
-static void put_dib_bits(Rec *r, const W32Surface *s, int xs, int ys, int ws, int hs, size_t *bmi_off, size_t *bits_off, size_t at)
+static void put_dib_bits(Rec *r, const W32Surface *s, int xs, int ys, int ws, int hs, size_t *bmi_off, size_t *bits_off, int alpha)
 {
-    (void)at;
-    int stride = (ws * 3 + 3) & ~3;
+    int px = alpha ? 4 : 3;
+    int stride = (ws * px + 3) & ~3;
     *bmi_off = r->len;
-    int32_t bih[10] = {40, ws, hs, 0x00180001, 0, stride * hs, 3780, 3780, 0, 0};
+    int32_t bih[10] = {40, ws, hs, px == 4 ? 0x00200001 : 0x00180001, 0, stride * hs, 3780, 3780, 0, 0};
     put(r, bih, 40);
     *bits_off = r->len;
     unsigned char *row = calloc(1, stride);
     for (int y = hs - 1; y >= 0; y--) {
-        memset(row, 255, stride);
+        memset(row, px == 4 ? 0 : 255, stride);
         for (int x = 0; x < ws; x++) {
             int X = xs + x, Y = ys + y;
-            if (X >= 0 && Y >= 0 && X < s->width && Y < s->height) get_px(s, X, Y, row + 3 * x);
+            if (X < 0 || Y < 0 || X >= s->width || Y >= s->height) continue;
+            get_px(s, X, Y, row + px * x);
+            if (px == 4) row[4 * x + 3] = s->bpp == 32 ? s->bits[(size_t)(s->bottom_up ? s->height - 1 - Y : Y) * s->stride + 4 * X + 3] : 255;
         }
         put(r, row, stride);
     }
     free(row);
 }
-static int record_blt(W32DC *dc, int x, int y, int w, int h, int src, int xs, int ys, int ws, int hs, uint32_t rop)
+static int record_blt(W32DC *dc, int x, int y, int w, int h, int src, int xs, int ys, int ws, int hs, uint32_t rop, const uint32_t *blend)
 {
     Rec *r = REC(dc);
     W32Surface s;
@@ -1024,17 +1040,26 @@ static int record_blt(W32DC *dc, int x, int y, int w, int h, int src, int xs, in
     if (ws <= 0 || hs <= 0 || ws > 16384 || hs > 16384) return 0;
     bound_box(dc, x, y, x + w, y + h);
     if (EMF) {
-        size_t at = emr_begin(r, 81);
+        size_t at = emr_begin(r, blend ? 114 : 81);
         double X0, Y0, X1, Y1;
         lp2dp(dc, x, y, &X0, &Y0); lp2dp(dc, x + w, y + h, &X1, &Y1);
         W32RECT db = {(int)floor(fmin(X0, X1)), (int)floor(fmin(Y0, Y1)), (int)ceil(fmax(X0, X1)), (int)ceil(fmax(Y0, Y1))};
         put(r, &db, 16);
-        put32(r, x); put32(r, y); put32(r, 0); put32(r, 0); put32(r, ws); put32(r, hs);
-        size_t fld = r->len;
-        put32(r, 0); put32(r, 0); put32(r, 0); put32(r, 0);
-        put32(r, 0); put32(r, rop); put32(r, w); put32(r, h);
+        static const float id[6] = {1, 0, 0, 1, 0, 0};
+        size_t fld;
+        if (blend) {   /* EMR_ALPHABLEND: dest, BLENDFUNCTION, src origin, XformSrc, BkColorSrc, UsageSrc */
+            put32(r, x); put32(r, y); put32(r, w); put32(r, h); put32(r, *blend); put32(r, 0); put32(r, 0);
+            put(r, id, 24); put32(r, 0); put32(r, 0);
+            fld = r->len;
+            put32(r, 0); put32(r, 0); put32(r, 0); put32(r, 0); put32(r, ws); put32(r, hs);
+        } else {
+            put32(r, x); put32(r, y); put32(r, 0); put32(r, 0); put32(r, ws); put32(r, hs);
+            fld = r->len;
+            put32(r, 0); put32(r, 0); put32(r, 0); put32(r, 0);
+            put32(r, 0); put32(r, rop); put32(r, w); put32(r, h);
+        }
         size_t bo, so;
-        put_dib_bits(r, &s, xs, ys, ws, hs, &bo, &so, at);
+        put_dib_bits(r, &s, xs, ys, ws, hs, &bo, &so, blend != NULL);
         uint32_t v[4] = {(uint32_t)(bo - at), 40, (uint32_t)(so - at), (uint32_t)(r->len - so)};
         memcpy(r->buf + fld, v, 16);
         emr_end(r, at);
@@ -1045,19 +1070,19 @@ static int record_blt(W32DC *dc, int x, int y, int w, int h, int src, int xs, in
         put32(r, rop); put16(r, 0); put16(r, (uint16_t)hs); put16(r, (uint16_t)ws); put16(r, 0); put16(r, 0);
         put16(r, (uint16_t)(Y1 - Y0)); put16(r, (uint16_t)(X1 - X0)); put16(r, Y0); put16(r, X0);
         size_t bo, so;
-        put_dib_bits(r, &s, xs, ys, ws, hs, &bo, &so, at);
+        put_dib_bits(r, &s, xs, ys, ws, hs, &bo, &so, 0);
         wmr_end(r, at);
     }
     return 1;
 }
 int meta_BitBlt(W32DC *dc, int x, int y, int w, int h, int src, int xs, int ys, uint32_t rop)
-{ return record_blt(dc, x, y, w, h, src, xs, ys, w, h, rop); }
+{ return record_blt(dc, x, y, w, h, src, xs, ys, w, h, rop, NULL); }
 int meta_StretchBlt(W32DC *dc, int x, int y, int w, int h, int src, int xs, int ys, int ws, int hs, uint32_t rop)
-{ return record_blt(dc, x, y, w, h, src, xs, ys, ws, hs, rop); }
+{ return record_blt(dc, x, y, w, h, src, xs, ys, ws, hs, rop, NULL); }
 int meta_AlphaBlend(W32DC *dc, int x, int y, int w, int h, int src, int xs, int ys, int ws, int hs, uint32_t blend)
-{ (void)blend; return record_blt(dc, x, y, w, h, src, xs, ys, ws, hs, 0xCC0020); }
+{ return record_blt(dc, x, y, w, h, src, xs, ys, ws, hs, 0xCC0020, &blend); }
 int meta_TransparentBlt(W32DC *dc, int x, int y, int w, int h, int src, int xs, int ys, int ws, int hs, uint32_t cr)
-{ (void)cr; return record_blt(dc, x, y, w, h, src, xs, ys, ws, hs, 0xCC0020); }
+{ (void)cr; return record_blt(dc, x, y, w, h, src, xs, ys, ws, hs, 0xCC0020, NULL); }
 int meta_GradientFill(W32DC *dc, const void *vert, uint32_t nvert, const void *mesh, uint32_t nmesh, uint32_t mode)
 {
     /* recorded as flat rectangles in the mean colour of each rectangle's vertices */
@@ -1591,7 +1616,7 @@ static const W32POINT *pts16(const unsigned char *d, int n, W32POINT *buf)
     for (int i = 0; i < n; i++) { buf[i].x = s[2 * i]; buf[i].y = s[2 * i + 1]; }
     return buf;
 }
-static void play_dib(Play *p, int xd, int yd, int wd, int hd, int xs, int ys, int ws, int hs, const unsigned char *bmi, const unsigned char *bits, uint32_t rop)
+static void play_dib(Play *p, int xd, int yd, int wd, int hd, int xs, int ys, int ws, int hs, const unsigned char *bmi, const unsigned char *bits, uint32_t rop, const uint32_t *blend)
 {
     if (!w32_create_dib || !CreateCompatibleDC || !StretchBlt || !bmi || !bits) return;
     int32_t w = *(const int32_t *)(bmi + 4), h = *(const int32_t *)(bmi + 8);
@@ -1616,12 +1641,13 @@ static void play_dib(Play *p, int xd, int yd, int wd, int hd, int xs, int ys, in
                 int idx = bpp == 8 ? row[x] : bpp == 4 ? (row[x / 2] >> (x & 1 ? 0 : 4)) & 15 : (row[x / 8] >> (7 - (x & 7))) & 1;
                 if (idx < clr) memcpy(o, pal + 4 * idx, 3);
             }
-            o[3] = 255;
+            o[3] = blend && bpp == 32 ? row[4 * x + 3] : 255;
         }
     }
     int mdc = CreateCompatibleDC(p->hdc);
     int old = SelectObject ? SelectObject(mdc, hbm) : 0;
-    StretchBlt(p->hdc, xd, yd, wd, hd, mdc, xs, ys, ws, hs, rop ? rop : 0xCC0020);
+    if (blend && AlphaBlend) AlphaBlend(p->hdc, xd, yd, wd, hd, mdc, xs, ys, ws, hs, *blend);
+    else StretchBlt(p->hdc, xd, yd, wd, hd, mdc, xs, ys, ws, hs, rop ? rop : 0xCC0020);
     if (SelectObject && old) SelectObject(mdc, old);
     if (DeleteDC) DeleteDC(mdc);
     if (DeleteObject) DeleteObject(hbm);
@@ -1717,7 +1743,11 @@ static int play_record(Play *p, const unsigned char *rec)
     case 75: if (I[0] == 0 && SelectClipRgn) SelectClipRgn(hdc, 0); break;   /* reset only */
     case 81:   /* STRETCHDIBITS */
         play_dib(p, I[4], I[5], I[17], I[18], I[6], I[7], I[8], I[9],
-                 I[11] ? rec + I[10] : NULL, I[13] ? rec + I[12] : NULL, (uint32_t)I[15]);
+                 I[11] ? rec + I[10] : NULL, I[13] ? rec + I[12] : NULL, (uint32_t)I[15], NULL);
+        break;
+    case 114:  /* ALPHABLEND */
+        play_dib(p, I[4], I[5], I[6], I[7], I[9], I[10], I[23], I[24],
+                 I[20] ? rec + I[19] : NULL, I[22] ? rec + I[21] : NULL, 0, (const uint32_t *)&I[8]);
         break;
     case 82: {
         if (!CreateFontIndirectA) break;
@@ -1886,7 +1916,7 @@ static void wmf_dib(Play *p, int xd, int yd, int wd, int hd, int xs, int ys, int
     if (bpp > 8) clr = 0;
     const unsigned char *bits = bmi + hsz + 4 * clr + (comp == 3 ? 12 : 0);
     if (bits >= end) return;
-    play_dib(p, xd, yd, wd, hd, xs, ys, ws, hs, bmi, bits, rop);
+    play_dib(p, xd, yd, wd, hd, xs, ys, ws, hs, bmi, bits, rop, NULL);
 }
 
 static int wmf_play_record(Play *p, const unsigned char *rec)
