@@ -54,7 +54,8 @@ Partial Friend Class frmMain
 
         '自作ユーザー辞書を操作するメニューを用いてスペルチェックを行う
         '一旦動作を中断しても辞書を更新する
-        bDictionary = True
+        ' With no dictionary name set there is no user dictionary: no words to load, save or add.
+        bDictionary = Len(pubSpellCheckDic) > 0
         myDictionary = New SpellChecker
         If VB.Len(Dir(myDic)) = 0 Then
             myDate = False
@@ -70,16 +71,16 @@ Partial Friend Class frmMain
         End If
         ' A failed load or save only disables adding words through cmdAddDictionary. Checking
         ' still runs unless the user cancels.
-        If myDictionary.LoadDictionary(myDic, myDate) = False Then
+        If bDictionary AndAlso myDictionary.LoadDictionary(myDic, myDate) = False Then
             bDictionary = False
         End If
 
         '新規にユーザー辞書を作成する
-        If myDictionary.SaveDictionary(myDic) = False Then
+        If bDictionary AndAlso myDictionary.SaveDictionary(myDic) = False Then
             bDictionary = False
         End If
 
-        If bDictionary = False Then
+        If bDictionary = False AndAlso Len(pubSpellCheckDic) > 0 Then
             If GMsgBox("スペルチェックは実行できますが、新しい単語をユーザー辞書ファイル<BR 2>" & myDic & "<BR 2>に登録することはできません。", MsgBoxStyle.OkCancel, "", Nothing, 0) = MsgBoxResult.Cancel Then
                 Exit Sub
             End If

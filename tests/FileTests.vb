@@ -30,7 +30,7 @@ Public Class FileTests
     End Function
 
     ''' <summary>The text that a GMsgBox shows (the caption of its text figure).</summary>
-    Private Shared Function MsgText(ByVal m As frmMsgBox) As String
+    Friend Shared Function MsgText(ByVal m As frmMsgBox) As String
         Return CType(GetType(frmMsgBox).GetField("m", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m), MfMake).Caption
     End Function
 

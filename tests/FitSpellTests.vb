@@ -18,6 +18,25 @@ Public Class FitSpellTests
     Public Sub SpellCheckOffersTheSuggestionAndCorrectsTheCaption()
         NewDocument(p)
         DrawShape(p, "string", "This is a wrold", New Rectangle(40, 40, 200, 40))
+        ' With no user dictionary set, the check runs without one: no message but the closing one,
+        ' and no adding of words (every message box is answered, so a fault does not hang).
+        Dim messages As New List(Of String), canAdd As Boolean = True
+        Dim ok As Action(Of frmMsgBox) = Nothing
+        ok = Sub(m)
+                 messages.Add(FileTests.MsgText(m))
+                 If Not messages.Last().Contains("完了") Then Answer(Of frmMsgBox)(p, ok)
+                 m.cmdOK.PerformClick()
+             End Sub
+        Answer(Of frmSpellCheck)(p, Sub(d)
+                                        canAdd = d.cmdAddDictionary.Enabled
+                                        d.cmdIgnore.PerformClick()
+                                    End Sub)
+        Answer(Of frmMsgBox)(p, ok)
+        Dim dic = pubSpellCheckDic
+        pubSpellCheckDic = ""
+        Menu(p, "MenuSpellCheck_ThisPage")
+        Assert.Equal({"スペルチェックが完了しました。"}, messages)
+        Assert.False(canAdd)
         Dim word As String = Nothing, offered As String() = Nothing
         Answer(Of frmSpellCheck)(p, Sub(d)
                                         word = d.txtWord.Text
@@ -27,7 +46,6 @@ Public Class FitSpellTests
                                     End Sub)
         Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
         ' A user dictionary named as the user sets it (beside the program), removed afterwards.
-        Dim dic = pubSpellCheckDic
         pubSpellCheckDic = "FitSpellTests.dic"
         Menu(p, "MenuSpellCheck_ThisPage")
         pubSpellCheckDic = dic
