@@ -130,13 +130,24 @@ Public Class FileTests
         Next
         Assert.NotNull(pdf)
         Assert.Equal(2, Regex.Matches(IO.File.ReadAllText(pdf), "/Type\s*/Page[^s]").Count)
-        ' each page has its figure on it: dark pixels in its grey image (pdftoppm, poppler-utils)
-        Diagnostics.Process.Start("pdftoppm", "-r 50 -gray """ & pdf & """ """ & IO.Path.Combine(dir, "page") & """").WaitForExit()
-        For Each pgm In {"page-1.pgm", "page-2.pgm"}
-            Dim b = IO.File.ReadAllBytes(IO.Path.Combine(dir, pgm))
-            ' the pixels follow the header's three lines (P5, width height, 255)
-            Dim pixels = b.Skip(Array.IndexOf(b, CByte(10), Array.IndexOf(b, CByte(10), Array.IndexOf(b, CByte(10)) + 1) + 1) + 1)
-            Assert.True(pixels.Count(Function(v) v < 128) > 100, pgm & " is blank")
-        Next
+        ' page 1 has its rectangle (40, 40)-(240, 140) of the 640 x 480 canvas, fitted to the page's
+        ' height (210 mm, 413 pixels at 50 dpi) from its top left corner; page 2 has its ellipse
+        Dim box = Ink(pdf, 1)
+        Dim want = {34, 34, 207, 121}, got = {box.Left, box.Top, box.Right, box.Bottom}
+        Assert.True(want.Zip(got, Function(a, b) Math.Abs(a - b) <= 2).All(Function(near) near), String.Join(",", got))
+        Assert.False(Ink(pdf, 2).IsEmpty)
     End Sub
+
+    ''' <summary>The box of a PDF page's dark pixels, in pixels at 50 dpi (pdftoppm, poppler-utils).</summary>
+    Private Function Ink(ByVal pdf As String, ByVal page As Integer) As Rectangle
+        Dim root = IO.Path.Combine(dir, "page")
+        Diagnostics.Process.Start("pdftoppm", String.Format("-r 50 -gray -singlefile -f {0} -l {0} ""{1}"" ""{2}""", page, pdf, root)).WaitForExit()
+        Dim b = IO.File.ReadAllBytes(root & ".pgm")
+        ' the grey bytes follow the header's three lines: P5, width height, 255
+        Dim header = Text.Encoding.ASCII.GetString(b, 0, 30).Split(CChar(vbLf))
+        Dim w = CInt(header(1).Split(" "c)(0)), start = header(0).Length + header(1).Length + header(2).Length + 3
+        Dim dark = Enumerable.Range(0, b.Length - start).Where(Function(i) b(start + i) < 128).ToList()
+        If dark.Count = 0 Then Return Rectangle.Empty
+        Return Rectangle.FromLTRB(dark.Min(Function(i) i Mod w), dark.Min(Function(i) i \ w), dark.Max(Function(i) i Mod w), dark.Max(Function(i) i \ w))
+    End Function
 End Class

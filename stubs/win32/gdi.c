@@ -1213,7 +1213,9 @@ void w32_release_graphics_dc(void *g, int hdc)
                             p_GdipCreateMatrix2(1, 0, 0, 1, 0, 0, &m);
                             if (m) p_GdipGetWorldTransform(g, m);
                             p_GdipResetWorldTransform(g);
-                            p_GdipDrawImageRectRectI(g, tmp, 0, 0, b->width, b->height, 0, 0, b->width, b->height, 2, NULL, NULL, NULL);
+                            /* a printer's page in its dpi, on the graphics' PostScript surface whose pixels are points */
+                            int pw = dc->prn_dpi ? b->width * 72 / dc->prn_dpi : b->width, ph = dc->prn_dpi ? b->height * 72 / dc->prn_dpi : b->height;
+                            p_GdipDrawImageRectRectI(g, tmp, 0, 0, pw, ph, 0, 0, b->width, b->height, 2, NULL, NULL, NULL);
                             if (m) { p_GdipSetWorldTransform(g, m); p_GdipDeleteMatrix(m); }
                             p_GdipDisposeImage(tmp);
                         }
