@@ -405,10 +405,13 @@ DataLack:
 			Next m
 		End If
 		SetUndo(Nothing)
+		' ShowError gives a bad formula's message and sets the default mode back.
+		SetEvalErrorMode(EvalErrorMode.EEM_NoShow)
 		For Each m As MfMake In col
 			ConvertObjectColors(m, fr, fg, fb)
 			m.CalcPoints(False)
 		Next m
+		SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
 		VarClear()
 		bEditFlag = True
 		Redraw(False)

@@ -11,12 +11,16 @@
  * + - * / ^ (right-assoc., binds tighter than unary minus), comparisons
  * < <= > >= = == <> != giving 1 or 0; if(c,a,b) evaluates only the branch it
  * takes; pi; the functions in the table below; "clear" clears all variables.
+ * In the error mode EEM_DefaultShow a failed Eval shows its error in a message
+ * box: System.Windows.Forms.MessageBox.Show through Mono's embedding API (the
+ * running mono exports it); without Mono it goes to stderr.
  */
 #define MATHLIB_STANDALONE
 #define _GNU_SOURCE
 #include <Rmath.h>
 #include <complex.h>
 #include <ctype.h>
+#include <dlfcn.h>
 #include <locale.h>
 #include <math.h>
 #include <setjmp.h>
@@ -560,6 +564,36 @@ static cplx parse_statement(Ctx *c)
     return parse_expr(c);
 }
 
+/* the error text and the expression in a message box (MessageBox.Show(text, caption,
+ * OK, Exclamation)) on the caller's thread; on stderr when that can't be had */
+static void show_error(const char *s)
+{
+    static void *(*domain_get)(void), *(*image_loaded)(const char *), *(*class_from_name)(void *, const char *, const char *),
+        *(*desc_new)(const char *, int), *(*desc_search)(void *, void *), *(*string_new)(void *, const char *),
+        *(*runtime_invoke)(void *, void *, void **, void **);
+    static void *show;
+    char text[sizeof error_text + 1024];
+    snprintf(text, sizeof text, "%s\n\n%s", error_text, s);
+    if (!show && (*(void **)&domain_get = dlsym(RTLD_DEFAULT, "mono_domain_get")) && domain_get()) {
+        *(void **)&image_loaded = dlsym(RTLD_DEFAULT, "mono_image_loaded");
+        *(void **)&class_from_name = dlsym(RTLD_DEFAULT, "mono_class_from_name");
+        *(void **)&desc_new = dlsym(RTLD_DEFAULT, "mono_method_desc_new");
+        *(void **)&desc_search = dlsym(RTLD_DEFAULT, "mono_method_desc_search_in_class");
+        *(void **)&string_new = dlsym(RTLD_DEFAULT, "mono_string_new");
+        *(void **)&runtime_invoke = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
+        void *img = image_loaded ? image_loaded("System.Windows.Forms") : NULL;
+        void *klass = img ? class_from_name(img, "System.Windows.Forms", "MessageBox") : NULL;
+        if (klass && desc_new && desc_search && string_new && runtime_invoke)
+            show = desc_search(desc_new("MessageBox:Show(string,string,System.Windows.Forms.MessageBoxButtons,"
+                                        "System.Windows.Forms.MessageBoxIcon)", 1), klass);
+    }
+    if (!show) { fprintf(stderr, "VbEval: %s\n", text); return; }
+    int buttons = 0, icon = 0x30;
+    void *exc = NULL;
+    void *args[4] = { string_new(domain_get(), text), string_new(domain_get(), "VbEval"), &buttons, &icon };
+    runtime_invoke(show, NULL, args, &exc);
+}
+
 static Complex evaluate(const char *s)
 {
     Ctx c;
@@ -573,7 +607,7 @@ static Complex evaluate(const char *s)
     c.depth = 0;
     if (setjmp(c.jb)) {
         if (error_mode == EEM_DefaultShow)
-            fprintf(stderr, "VbEval: %s\n  in: %s\n", error_text, s);
+            show_error(s);
         return res;
     }
     for (;;) {
