@@ -78,6 +78,32 @@ Public Class CalcTests
         Assert.Null(p.Run(Function() modMain.MfActive))
     End Sub
 
+    <Fact>
+    Public Sub CalculatorShowsTheMessageOfABadExpression()
+        Menu(p, "MenuCalculator")
+        Dim shown As String = Nothing
+        Dim text = p.Run(Function()
+                             ' the evaluator's own message box (Mono's MessageBoxForm), answered with its OK button
+                             Dim tm As New Timer With {.Interval = 100}
+                             AddHandler tm.Tick, Sub()
+                                                     Dim b = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "MessageBoxForm")
+                                                     If b Is Nothing Then Return
+                                                     tm.Dispose()
+                                                     shown = CStr(b.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(b))
+                                                     b.Controls.OfType(Of Button)().First(Function(x) x.Text = "OK").PerformClick()
+                                                 End Sub
+                             tm.Start()
+                             Dim f = Application.OpenForms.OfType(Of frmCalc)().First()
+                             f.txtCalc.Text = "1+"
+                             f.cmdCalc.PerformClick()
+                             Dim r = f.txtCalc.Text
+                             f.Hide()
+                             Return r
+                         End Function)
+        Assert.StartsWith("構文エラー", shown)
+        Assert.Equal("1+", text)
+    End Sub
+
 End Class
 
 ''' <summary>
