@@ -89,8 +89,11 @@ Public Class DrawingApiTests
         Assert.Equal("6", Kinds(p))
         Dim line = f.Single(Function(m) m.FigType = FigTypeConstants.FIG_LINE)
         Assert.Equal("20,20 120,40", p.Run(Function() line.StartX & "," & line.StartY & " " & line.TermX & "," & line.TermY))
-        ' The WMF written above imports as a group too when this class runs alone, but now and then
-        ' adds nothing in the whole suite: left for a later look (see the closing note).
+        ' the WMF's placeable header gives its size: the line comes back at that scale
+        AnswerOwnFile(IO.Path.Combine(dir, "line.wmf"))
+        Menu(p, "MenuLoadMetafile")
+        Assert.Equal("6 6", Kinds(p))
+        Assert.Equal(2, Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Count())
     End Sub
 
     <Fact>

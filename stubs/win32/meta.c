@@ -1441,8 +1441,10 @@ W32_EXPORT int GdipCreateMetafileFromWmf(intptr_t hwmf, int del, const void *pla
     if (st == 0 && del) mf_free((int)hwmf, W32_METAFILE);
     return st;
 }
-/* the EMF bytes inside a libgdiplus GpMetafile: its header (public) is copied
-   into the object, followed by BOOL delete, BYTE *data, int length */
+/* the EMF bytes inside a libgdiplus GpMetafile: its header (public, 140 bytes) is
+   copied into the object, followed by BOOL delete, BYTE *data, int length.  A WMF
+   fills only 18 bytes of the header's 88-byte union and libgdiplus leaves the rest
+   as the heap had it, so the fields are looked for after the header only. */
 W32_EXPORT int GdipGetHemfFromMetafile(void *metafile, intptr_t *hemf)
 {
     if (!metafile || !hemf) return 2;
@@ -1455,7 +1457,7 @@ W32_EXPORT int GdipGetHemfFromMetafile(void *metafile, intptr_t *hemf)
     const unsigned char *o = metafile;
     for (int off = 0; off < 2048; off += 4) {
         if (memcmp(o + off, hdr, 40)) continue;
-        for (int k = off + 40; k < off + 400; k += (int)sizeof(void *)) {
+        for (int k = (off + 140 + (int)sizeof(void *) - 1) & ~((int)sizeof(void *) - 1); k < off + 400; k += (int)sizeof(void *)) {
             const unsigned char *d = *(const unsigned char **)(o + k);
             int len = *(const int *)(o + k + sizeof(void *));
             if ((uintptr_t)d < 4096 || len <= 0 || len > (1 << 30) || !readable(d, len < 88 ? (size_t)len : 88)) continue;
@@ -2188,7 +2190,10 @@ W32_EXPORT int SetWinMetaFileBits(uint32_t n, const unsigned char *buf, int hdcR
 /* upper half is one of the heap's (noted from the objects made here or */
 /* from a fresh allocation), the memory is checked readable without     */
 /* touching it, libgdiplus must call it a metafile image, and its bytes */
-/* become a metafile handle of ours that stands for that value.         */
+/* become a metafile handle of ours that stands for that value.  A     */
+/* freed object's address comes back for the next one, so a value seen */
+/* before is looked at again: a metafile there with other bytes takes  */
+/* the value over; none there keeps the handle the value stood for.    */
 typedef struct { int key, real; } GpAlias;
 static GpAlias gp_alias[256];
 static int n_alias;
@@ -2209,14 +2214,16 @@ static int readable(const void *p, size_t n)
 }
 static int gp_alias_real(int h, int drop)
 {
+    int hit = -1, cached = 0;
     for (int i = 0; i < n_alias; i++) {
         if (gp_alias[i].key != h) continue;
         int r = gp_alias[i].real;
-        if (drop) gp_alias[i] = gp_alias[--n_alias];
         int t = w32_type(r);
+        if (!drop) { hit = i; cached = t == W32_ENHMETAFILE || t == W32_METAFILE ? r : 0; break; }
+        gp_alias[i] = gp_alias[--n_alias];
         return t == W32_ENHMETAFILE || t == W32_METAFILE ? r : 0;
     }
-    if (drop || !gdip_load() || !p_GdipGetImageType || sizeof(void *) < 8) return 0;
+    if (drop || !gdip_load() || !p_GdipGetImageType || sizeof(void *) < 8) return cached;
     void *probe_small = malloc(64), *probe_big = malloc(1 << 20);
     gp_note_hi(probe_small); gp_note_hi(probe_big);
     free(probe_small); free(probe_big);
@@ -2238,11 +2245,17 @@ static int gp_alias_real(int h, int drop)
             mf_free((int)real, W32_METAFILE);
             if (!(real = e)) continue;
         }
+        if (hit >= 0) {
+            MetaFileObj *a = w32_get(cached, w32_type(cached)), *b = w32_get((int)real, w32_type((int)real));
+            if (a && b && a->len == b->len && !memcmp(a->data, b->data, a->len)) { mf_free((int)real, w32_type((int)real)); return cached; }
+            if (cached) mf_free(cached, w32_type(cached));
+            return gp_alias[hit].real = (int)real;
+        }
         if (n_alias == 256) { mf_free(gp_alias[0].real, w32_type(gp_alias[0].real)); gp_alias[0] = gp_alias[--n_alias]; }
         gp_alias[n_alias].key = h; gp_alias[n_alias].real = (int)real; n_alias++;
         return (int)real;
     }
-    return 0;
+    return cached;
 }
 /* GetObjectType for such a value (0 when it is none) */
 int meta_alias_type(int h)
