@@ -211,9 +211,9 @@ Partial Friend Class frmMain
 
 					Dim grp As System.Drawing.Graphics = picWork.CreateGraphics()
 					Dim hdc As IntPtr = grp.GetHdc()
-					' The pixel-to-twip factors of picWork's screen DC scale nCopyWidth and
-					' nCopyHeight into the size passed to EndDrawToFile.
-					Pixel2Twip(hdc.ToInt32, sngWidth, sngHeight) ' Scaling Factor
+					' The pixel-to-HIMETRIC factors of picWork's screen DC scale nCopyWidth and
+					' nCopyHeight into the 0.01 mm size that EndDrawToFile takes, as the EMF's frame.
+					Pixel2Himetric(hdc.ToInt32, sngWidth, sngHeight) ' Scaling Factor
 					grp.ReleaseHdc()
 					grp.Dispose()
 

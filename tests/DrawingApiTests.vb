@@ -89,11 +89,11 @@ Public Class DrawingApiTests
         Assert.Equal("6", Kinds(p))
         Dim line = f.Single(Function(m) m.FigType = FigTypeConstants.FIG_LINE)
         Assert.Equal("20,20 120,40", p.Run(Function() line.StartX & "," & line.StartY & " " & line.TermX & "," & line.TermY))
-        ' the WMF's placeable header gives its size: the line comes back at that scale
+        ' the WMF's placeable header gives the canvas's size, as the EMF's frame: its line comes back in place too
         AnswerOwnFile(IO.Path.Combine(dir, "line.wmf"))
         Menu(p, "MenuLoadMetafile")
         Assert.Equal("6 6", Kinds(p))
-        Assert.Equal(2, Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Count())
+        Assert.Equal({"20,20 120,40", "20,20 120,40"}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Select(Function(m) m.StartX & "," & m.StartY & " " & m.TermX & "," & m.TermY).ToArray()))
     End Sub
 
     <Fact>
