@@ -392,7 +392,7 @@ Partial Friend Class frmMain
 			PrepareMf(Index, cMf, 0)
 			Dim grp As System.Drawing.Graphics = picWork.CreateGraphics()
 			Dim hdc As IntPtr = grp.GetHdc()
-			Pixel2Twip(hdc.ToInt32, sngWidth, sngHeight)
+			Pixel2Himetric(hdc.ToInt32, sngWidth, sngHeight)
 			grp.ReleaseHdc()
 			grp.Dispose()
 			If Not bBitmap Then
