@@ -58,7 +58,7 @@ Public Class ObjectJobTests
         p.Answer(Of frmChoose)(Sub(d) CType(d.Controls("cmd2"), Button).PerformClick())
         Menu(p, "MenuConvFundType")
         Assert.Equal("ellipse", Active(p).FundType)
-        Box(Function(d) d.cmdOK)
+        ' a shape drawn with text has no outline and a clear fill: converted without a question
         Menu(p, "MenuStringAlone")
         Assert.Equal("string", Active(p).FundType)
         ' a 40 x 20 picture on a shape made 80 x 80: the height follows the picture, 40

@@ -38,8 +38,11 @@ Public Class ObjectTests
         p.CallPrivate("picCanvas_Mouse" & kind, p.Main.picCanvas, New MouseEventArgs(b, If(b = MouseButtons.None, 0, 1), x, y, 0))
     End Sub
 
-    ' The mouse over a vertex of the active figure, from off it, readies the vertex drag.
+    ' The mouse over a vertex of the active figure, from off it, readies the vertex drag. The
+    ' pointer itself goes there too, as a user's does: Mono sends the canvas a move to where it
+    ' is (as when the point menu opens), which picks the vertex under it.
     Private Sub Hover(ByVal x As Integer, ByVal y As Integer)
+        p.Run(Sub() Cursor.Position = p.Main.picCanvas.PointToScreen(New Point(x, y)))
         MouseB("Move", 400, 400, MouseButtons.None)
         MouseB("Move", x, y, MouseButtons.None)
     End Sub
@@ -83,9 +86,7 @@ Public Class ObjectTests
         Assert.Equal({160.0F, 60.0F, 20.0F, 20.0F}, Pts(m))
     End Sub
 
-    ' In the whole suite the right click picks the last vertex and the message box waits unanswered;
-    ' it passes in a run of this class alone: left for a later look (see the closing note).
-    <Fact(Skip:="the right click picks the last vertex in the whole suite")>
+    <Fact>
     Public Sub FirstVertexRightClickMenuMovesIt()
         Dim m = Line()
         Hover(120, 40)
