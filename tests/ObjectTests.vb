@@ -40,7 +40,8 @@ Public Class ObjectTests
 
     ' The mouse over a vertex of the active figure, from off it, readies the vertex drag. The
     ' pointer itself goes there too, as a user's does: Mono sends the canvas a move to where it
-    ' is (as when the point menu opens), which picks the vertex under it.
+    ' is (as when the main window comes to the front with the point menu open), which picks the
+    ' vertex under it.
     Private Sub Hover(ByVal x As Integer, ByVal y As Integer)
         p.Run(Sub() Cursor.Position = p.Main.picCanvas.PointToScreen(New Point(x, y)))
         MouseB("Move", 400, 400, MouseButtons.None)
