@@ -9,6 +9,7 @@ Imports MetafileComposer
 ''' </summary>
 <Collection("program")>
 Public Class GraphTests
+    Implements IDisposable
     Private ReadOnly p As ProgramFixture
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-graphtests")
 
@@ -16,6 +17,12 @@ Public Class GraphTests
         Me.p = p
         IO.Directory.CreateDirectory(dir)
         NewDocument(p)
+    End Sub
+
+    ' The worksheet is closed again (hidden, as its menu does): left open, it would be answered in
+    ' place of a later test's sheet (the table tool's, WindowTests).
+    Public Sub Dispose() Implements IDisposable.Dispose
+        p.Run(Sub() CType(p.Field("frmDataSheet"), frmSheet)?.MenuClose.PerformClick())
     End Sub
 
     ''' <summary>A line through the points, put on the page and made active.</summary>

@@ -20,10 +20,6 @@ Public Class WindowTests
 
     ''' <summary>The table tool dragged over the page; the format dialog is answered with OK and the
     ''' worksheet with the cells given (rows of tab-separated text), then closed with its menu.</summary>
-    ' The table tests hang in the whole suite with the new table's sheet left open and unanswered,
-    ' while they pass in a run of this class alone: left for a later look (see the closing note).
-    Private Const TableSheetHangs As String = "the table's sheet is left unanswered in the whole suite"
-
     Private Sub MakeTable(ByVal r As Rectangle, ByVal cells As String, Optional ByVal format As Action(Of frmTableFormat) = Nothing, Optional ByVal sheet As Action(Of frmSheet) = Nothing)
         Menu(p, "MenuToolTable")
         p.Answer(Of frmTableFormat)(Sub(d)
@@ -88,7 +84,7 @@ Public Class WindowTests
         p.Run(Sub() p.Main.MenuBkgPicture_Clear.PerformClick())
     End Sub
 
-    <Fact(Skip:=TableSheetHangs)>
+    <Fact>
     Public Sub TableToolMakesATableWithTheFormatDialogsValues()
         Dim shown As String = Nothing
         MakeTable(New Rectangle(60, 60, 200, 100), "1" & vbTab & "2",
@@ -105,7 +101,7 @@ Public Class WindowTests
         Assert.True(MainEnabled())
     End Sub
 
-    <Fact(Skip:=TableSheetHangs)>
+    <Fact>
     Public Sub LinkPasteDrawsTheCopiedTableColumnsOnTheAxis()
         Menu(p, "MenuToolAxis")
         p.Answer(Of frmAxis)(Sub(d) d.cmdOK.PerformClick())
@@ -138,7 +134,7 @@ Public Class WindowTests
         p.Run(Sub() p.Main.btnStartEnd.PerformClick())
     End Sub
 
-    <Fact(Skip:=TableSheetHangs)>
+    <Fact>
     Public Sub TableFormatMenuOfTheWorksheetChangesTheTablesRowHeight()
         MakeTable(New Rectangle(60, 60, 200, 100), "1" & vbTab & "2")
         p.Answer(Of frmSheet)(Sub(s)

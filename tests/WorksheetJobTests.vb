@@ -6,10 +6,17 @@ Imports MetafileComposer
 ''' </summary>
 <Collection("program")>
 Public Class WorksheetJobTests
+    Implements IDisposable
     Private ReadOnly p As ProgramFixture
 
     Public Sub New(ByVal p As ProgramFixture)
         Me.p = p
+    End Sub
+
+    ' The worksheet is closed again (hidden, as its menu does): left open, it would be answered in
+    ' place of a later test's sheet (the table tool's, WindowTests).
+    Public Sub Dispose() Implements IDisposable.Dispose
+        p.Run(Sub() CType(p.Field("frmDataSheet"), frmSheet)?.MenuClose.PerformClick())
     End Sub
 
     <Fact>
