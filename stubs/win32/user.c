@@ -1,6 +1,7 @@
 /* user.c - part of libwin32.so: stands for user32 - rectangle helpers, system
  * metrics and colours of a plain 96-dpi 1920x1080 screen, scroll bar info kept
- * per window and bar, the clipboard kept in the process, window properties,
+ * per window and bar (and shown as Mono's scroll bars through window.c), the
+ * clipboard kept in the process, window properties,
  * screen DCs (GetDC/ReleaseDC), DrawEdge/ScrollDC on DC pixels; DDE (no server is
  * there), menus, carets, cursors and the window calls that window.c does not serve
  * answer as a machine without them. */
@@ -133,6 +134,7 @@ static W32Scroll *scroll_get(int hwnd, int bar, int create)
 }
 
 typedef struct { uint32_t cbSize, fMask; int32_t nMin, nMax; uint32_t nPage; int32_t nPos, nTrackPos; } SCROLLINFO;
+void w32_scroll_show(int hwnd, int bar, int min, int max, int page, int pos, int visible, int enabled);   /* window.c */
 
 W32_EXPORT int SetScrollInfo(int hwnd, int bar, const SCROLLINFO *si, int redraw)
 {
@@ -150,8 +152,11 @@ W32_EXPORT int SetScrollInfo(int hwnd, int bar, const SCROLLINFO *si, int redraw
     if (s->pos > maxpos) s->pos = maxpos;
     if (s->pos < s->min) s->pos = s->min;
     s->track = s->pos;
-    int pos = s->pos;
+    int pos = s->pos, min = s->min, max = s->max, page = s->page;
     pthread_mutex_unlock(&W32G->lock);
+    /* shown while there is something to scroll (page <= max - min); SIF_DISABLENOSCROLL keeps it shown, disabled */
+    int on = max - min >= (page > 0 ? page : 1);
+    w32_scroll_show(hwnd, bar, min, max, page, pos, on || (si->fMask & 8), on);
     return pos;
 }
 
@@ -167,7 +172,23 @@ W32_EXPORT int GetScrollInfo(int hwnd, int bar, SCROLLINFO *si)
     return 1;
 }
 
-W32_EXPORT int ShowScrollBar(int hwnd, int bar, int show) { (void)hwnd; (void)bar; (void)show; return 1; }
+W32_EXPORT int ShowScrollBar(int hwnd, int bar, int show)
+{
+    for (int b = 0; b < 2; b++) {
+        if (bar != b && bar != 3) continue;     /* SB_HORZ, SB_VERT, SB_BOTH */
+        W32Scroll *s = scroll_get(hwnd, b, 1);
+        w32_scroll_show(hwnd, b, s->min, s->max, s->page, s->pos, show, s->max - s->min >= (s->page > 0 ? s->page : 1));
+    }
+    return 1;
+}
+
+/* the thumb's place while the user drags it (GetScrollInfo's nTrackPos); from stubs/mono/ScrollBars.vb */
+W32_EXPORT void w32_scroll_track(int hwnd, int bar, int pos)
+{
+    pthread_mutex_lock(&W32G->lock);
+    scroll_get(hwnd, bar, 1)->track = pos;
+    pthread_mutex_unlock(&W32G->lock);
+}
 
 /* ---------- clipboard kept in the process ---------- */
 W32_EXPORT int OpenClipboard(int hwnd)

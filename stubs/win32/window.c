@@ -1,5 +1,7 @@
 /* window.c - part of libwin32.so: stands for user32's windows side under Mono's
  * WinForms, whose window handles are X11 window ids.
+ * - SetScrollInfo's and ShowScrollBar's scroll bars are shown as Mono's scroll bars
+ *   (stubs/mono/ScrollBars.vb) on the control with that handle.
  * - SendMessageA's edit-control messages (selection, replace, cut, copy, paste,
  *   clear, undo, text) and GetWindowTextA go to Mono's controls through Mono's
  *   embedding API: System.Windows.Forms.Control.FromHandle, then the control's
@@ -184,6 +186,24 @@ W32_EXPORT int SendMessageA(int hwnd, int msg, intptr_t wp, intptr_t lp)
     default:
         return 0;
     }
+}
+
+/* ---------- a window's standard scroll bars (SetScrollInfo, ShowScrollBar) ---------- */
+/* Mono's windows have none: NativeScrollBars (stubs/mono/ScrollBars.vb, compiled into the
+ * program) shows Mono's scroll bars on the control and raises its Scroll event when the user
+ * moves one, as WM_HSCROLL/WM_VSCROLL do on Windows */
+void w32_scroll_show(int hwnd, int bar, int min, int max, int page, int pos, int visible, int enabled)
+{
+    static void *show;
+    if (!control(hwnd)) return;
+    if (!show) {
+        void *img = p_mono_image_loaded("MetafileComposer");
+        void *k = img ? p_mono_class_from_name(img, "MetafileComposer", "NativeScrollBars") : NULL;
+        show = k ? p_mono_class_get_method_from_name(k, "Show", 8) : NULL;
+        if (!show) return;
+    }
+    void *args[8] = { &hwnd, &bar, &min, &max, &page, &pos, &visible, &enabled }, *exc = NULL;
+    p_mono_runtime_invoke(show, NULL, args, &exc);
 }
 
 /* ---------- top-level windows through Xlib ---------- */
