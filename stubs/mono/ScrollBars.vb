@@ -1,9 +1,10 @@
 ' Stand-in for a window's standard scroll bars (user32's SetScrollInfo/ShowScrollBar, WM_HSCROLL
 ' and WM_VSCROLL) under Mono, part of stubs/win32 (glue for Mono). Mono's windows have none:
 ' libwin32.so keeps the range, page and position and calls Show through Mono's embedding API
-' (window.c). Show gives the ScrollableControl with that handle a Mono HScrollBar/VScrollBar
-' along its bottom/right inner edge, shown while there is something to scroll (disabled where
-' SIF_DISABLENOSCROLL keeps it). When the user moves one, the thumb's place becomes GetScrollInfo's
+' (window.c). Show gives the Panel with that handle (the drawing area, the thumbnail strip, the
+' folder view; not the worksheet's own grid control) a Mono HScrollBar/VScrollBar along its
+' bottom/right inner edge, over the client area, shown while there is something to scroll
+' (disabled where SIF_DISABLENOSCROLL keeps it). When the user moves one, the thumb's place becomes GetScrollInfo's
 ' nTrackPos and the control's Scroll event is raised with the SB_ code's ScrollEventType, as
 ' WM_HSCROLL/WM_VSCROLL raise it on Windows; the bar then shows the position the program set.
 ' The program never calls it; off Mono user32's own scroll bars are used.
@@ -21,7 +22,7 @@ Friend NotInheritable Class NativeScrollBars
 
     ''' <summary>Called by libwin32.so after SetScrollInfo and ShowScrollBar.</summary>
     Public Shared Sub Show(ByVal hwnd As Integer, ByVal bar As Integer, ByVal min As Integer, ByVal max As Integer, ByVal page As Integer, ByVal pos As Integer, ByVal visible As Integer, ByVal enabled As Integer)
-        Dim c = TryCast(Control.FromHandle(New IntPtr(hwnd)), ScrollableControl)
+        Dim c = TryCast(Control.FromHandle(New IntPtr(hwnd)), Panel)
         If c Is Nothing OrElse bar < 0 OrElse bar > 1 Then Return
         Dim pair As ScrollBar() = Nothing
         If Not Bars.TryGetValue(c, pair) Then
