@@ -6,6 +6,18 @@ Imports System.IO
 Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
 	
+	' The timekeeper's defaults for a new document or one opened without that section.
+	Private Sub ResetTimeKeeper()
+		pubTimeKeeper = 0
+		pubTimeKeeperStr = "■"
+		pubTimeKeeperPos = 0
+		pubTimeKeeperDir = 0
+		pubTimeKeeperBkColor = &HC0C0C0
+		pubTimeKeeperStrCol1 = &HE0E0E0
+		pubTimeKeeperStrCol2 = &HC00000
+		pubTimeKeeperStrCol3 = &HFF
+	End Sub
+
 	Private Sub OpenCollection(Optional ByVal bAppend As Boolean = False, Optional ByVal bInstanceChecked As Boolean = False)
 
         Dim lTickCount As Integer '***0811
@@ -124,14 +136,7 @@ ContinueOpen:
 				
 				' Timekeeper defaults are reset here so a file without that section doesn't
 				' inherit the previous document's settings.
-				pubTimeKeeper = 0
-				pubTimeKeeperStr = "■"
-				pubTimeKeeperPos = 0
-				pubTimeKeeperDir = 0
-				pubTimeKeeperBkColor = &HC0C0C0
-				pubTimeKeeperStrCol1 = &HE0E0E0
-				pubTimeKeeperStrCol2 = &HC00000
-				pubTimeKeeperStrCol3 = &HFF
+				ResetTimeKeeper()
 				MfPage = 0
 			End If
 			

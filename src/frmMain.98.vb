@@ -340,9 +340,8 @@ Partial Friend Class frmMain
         MfPage = 0
         MfPageMax = 0
         MfPicCollection = New Collection
-        ' タイムキーパーも新しい文書の既定値に戻す（OpenCollection と同じ値）
-        pubTimeKeeper = 0 : pubTimeKeeperStr = "■" : pubTimeKeeperPos = 0 : pubTimeKeeperDir = 0
-        pubTimeKeeperBkColor = &HC0C0C0 : pubTimeKeeperStrCol1 = &HE0E0E0 : pubTimeKeeperStrCol2 = &HC00000 : pubTimeKeeperStrCol3 = &HFF
+        ' タイムキーパーも新しい文書の既定値に戻す
+        ResetTimeKeeper()
         For i = 1 To UBound(PrtHeader)
             PrtHeader(i) = New HeaderFooter
             If MenuHeaderFooters(i) IsNot Nothing Then
