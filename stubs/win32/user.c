@@ -136,6 +136,9 @@ static W32Scroll *scroll_get(int hwnd, int bar, int create)
 typedef struct { uint32_t cbSize, fMask; int32_t nMin, nMax; uint32_t nPage; int32_t nPos, nTrackPos; } SCROLLINFO;
 void w32_scroll_show(int hwnd, int bar, int min, int max, int page, int pos, int visible, int enabled);   /* window.c */
 
+/* something to scroll: the range is at least a page (or 1) */
+static int scrollable(int min, int max, int page) { return max - min >= (page > 0 ? page : 1); }
+
 W32_EXPORT int SetScrollInfo(int hwnd, int bar, const SCROLLINFO *si, int redraw)
 {
     (void)redraw;
@@ -155,7 +158,7 @@ W32_EXPORT int SetScrollInfo(int hwnd, int bar, const SCROLLINFO *si, int redraw
     int pos = s->pos, min = s->min, max = s->max, page = s->page;
     pthread_mutex_unlock(&W32G->lock);
     /* shown while there is something to scroll (page <= max - min); SIF_DISABLENOSCROLL keeps it shown, disabled */
-    int on = max - min >= (page > 0 ? page : 1);
+    int on = scrollable(min, max, page);
     w32_scroll_show(hwnd, bar, min, max, page, pos, on || (si->fMask & 8), on);
     return pos;
 }
@@ -177,7 +180,7 @@ W32_EXPORT int ShowScrollBar(int hwnd, int bar, int show)
     for (int b = 0; b < 2; b++) {
         if (bar != b && bar != 3) continue;     /* SB_HORZ, SB_VERT, SB_BOTH */
         W32Scroll *s = scroll_get(hwnd, b, 1);
-        w32_scroll_show(hwnd, b, s->min, s->max, s->page, s->pos, show, s->max - s->min >= (s->page > 0 ? s->page : 1));
+        w32_scroll_show(hwnd, b, s->min, s->max, s->page, s->pos, show, scrollable(s->min, s->max, s->page));
     }
     return 1;
 }
