@@ -4,4 +4,5 @@
 here=$(cd "$(dirname "$0")" && pwd)
 export MONO_CONFIG="$here/stubs/build/mono.config"
 export MONO_IOMAP=all
+export PATH="$here/stubs/control:$PATH"
 exec mono "$here/src/bin/Debug/net48/MetafileComposer.exe" "$@"

@@ -10,6 +10,7 @@ export MONO_IOMAP=all
 export NUGET_PACKAGES="${NUGET_PACKAGES:-$HOME/.nuget/packages}" DOTNET_CLI_HOME="${DOTNET_CLI_HOME:-$HOME}"
 export HOME="$(mktemp -d)"
 export LD_LIBRARY_PATH="$here/stubs/build${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
+export PATH="$here/stubs/control:$PATH"
 # Mono's file dialog now and then hangs in a test (see README): a hung test is ended after
 # 3 minutes, and a failed run is run once more.
 run() { xvfb-run -a dotnet test "$here/tests/MetafileComposer.Tests.vbproj" -nologo --blame-hang-timeout 3m --blame-hang-dump-type none; }
