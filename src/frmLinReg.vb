@@ -434,9 +434,9 @@ Public Class frmLinReg
                 If Math.Abs(r) < 1 Then
                     'r-test
                     tr = r / Math.Sqrt((1 - r * r) / (cn - 2))
-                    ' Each p value is an evaluated expression that doubles p_t for the given t
+                    ' Each p value is an evaluated expression that doubles p_t for |t|
                     ' with cn−2 degrees of freedom.
-                    abstr = abstr & vbCrLf & "p = " & CStr(CSng(Eval("tr=" & CStr(tr) & ":2*p_t(tr," & cn - 2 & ")").Real)) & vbCrLf & vbCrLf & "n = " & CStr(CSng(cn)) & vbCrLf & "s2 = " & CStr(CSng(see / (cn - 2))) & vbCrLf & "slope = " & CStr(CSng(a)) & vbCrLf & "error of slope = " & CStr(CSng(sd_b1)) & vbCrLf & "p of slope = " & CStr(CSng(Eval("tr=" & CStr(t_a) & ":2*p_t(tr," & cn - 2 & ")").Real)) & vbCrLf & "intercept = " & CStr(CSng(d)) & vbCrLf & "error of intercept = " & CStr(CSng(sd_b0)) & vbCrLf & "p of intercept = " & CStr(CSng(Eval("tr=" & CStr(t_d) & ":2*p_t(tr," & cn - 2 & ")").Real)) & vbCrLf & "mean(x) = " & CStr(CSng(a1)) & vbCrLf & "mean(y) = " & CStr(CSng(a0)) & vbCrLf & "Sxx = " & CStr(CSng(sxx)) & vbCrLf & "Syy = " & CStr(CSng(syy)) & vbCrLf & "Sxy = " & CStr(CSng(sxy))
+                    abstr = abstr & vbCrLf & "p = " & CStr(CSng(Eval("tr=" & CStr(Math.Abs(tr)) & ":2*p_t(tr," & cn - 2 & ")").Real)) & vbCrLf & vbCrLf & "n = " & CStr(CSng(cn)) & vbCrLf & "s2 = " & CStr(CSng(see / (cn - 2))) & vbCrLf & "slope = " & CStr(CSng(a)) & vbCrLf & "error of slope = " & CStr(CSng(sd_b1)) & vbCrLf & "p of slope = " & CStr(CSng(Eval("tr=" & CStr(Math.Abs(t_a)) & ":2*p_t(tr," & cn - 2 & ")").Real)) & vbCrLf & "intercept = " & CStr(CSng(d)) & vbCrLf & "error of intercept = " & CStr(CSng(sd_b0)) & vbCrLf & "p of intercept = " & CStr(CSng(Eval("tr=" & CStr(Math.Abs(t_d)) & ":2*p_t(tr," & cn - 2 & ")").Real)) & vbCrLf & "mean(x) = " & CStr(CSng(a1)) & vbCrLf & "mean(y) = " & CStr(CSng(a0)) & vbCrLf & "Sxx = " & CStr(CSng(sxx)) & vbCrLf & "Syy = " & CStr(CSng(syy)) & vbCrLf & "Sxy = " & CStr(CSng(sxy))
                 End If
             End If
             ' rSq is what cmdScan compares across fits.

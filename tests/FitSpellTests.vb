@@ -113,14 +113,18 @@ Public Class FitSpellTests
 
     <Fact>
     Public Sub LinearRegressionRecoversSlopeAndIntercept()
-        Dim data = String.Join(vbCrLf, Enumerable.Range(0, 6).Select(Function(x) x & vbTab & (2 * x + 1)))
+        ' A falling slope: x 0..5, y 5 6 3 4 1 2; Sxx = 17.5, Sxy = -14.5, a = -29/35, b = 39/7,
+        ' se(a) = 0.2799417, t = a/se(a) = -2.959800; two-sided p = 2*P(T > |t|) with n-2 = 4
+        ' degrees of freedom, by R's 2*pt(2.959800, 4, lower.tail = FALSE) = 0.04156268.
+        Dim data = String.Join(vbCrLf, {5, 6, 3, 4, 1, 2}.Select(Function(y, x) x & vbTab & y))
         Dim c = Fit(Of frmLinReg)(data, Function(d) d.PopupMenuLeastSquare, Sub(d)
                                                                               d.optEquation_0.Checked = True
                                                                               d.cmdOK.PerformClick()
                                                                           End Sub)
         Assert.Equal(0, Stuck)
-        Assert.Equal(2.0, Param(c, "a"), 5)
-        Assert.Equal(1.0, Param(c, "b"), 5)
+        Assert.Equal(-29 / 35, Param(c, "a"), 5)
+        Assert.Equal(39 / 7, Param(c, "b"), 5)
+        Assert.Equal(0.04156268, Param(c, "p"), 6)
     End Sub
 
     <Fact>
