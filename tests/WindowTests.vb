@@ -151,20 +151,20 @@ Public Class WindowTests
 
     <Fact>
     Public Sub DisplayFormatOfTheWorksheetShowsOnThePagesTable()
-        MakeTable(New Rectangle(60, 60, 200, 100), "3.14159", Nothing,
+        MakeTable(New Rectangle(60, 60, 200, 100), "45000", Nothing,
                   Sub(s)
                       s.XSheet1.SetRange(0, 0, 0, 0)
-                      ' a display format of the user's own, with Japanese text in it
+                      ' a date format of the user's own, with Japanese text in it, on a number
                       p.Answer(Of frmInput)(Sub(d)
-                                                d.txtInput.Text = "0.00円"
-                                                d.cmbInput.Text = "0.00円"
+                                                d.txtInput.Text = "yyyy年m月d日"
+                                                d.cmbInput.Text = "yyyy年m月d日"
                                                 d.cmdOK.PerformClick()
                                             End Sub)
                       s.MenuDisps_Last.PerformClick()
                   End Sub)
         ' the table's text as drawn, copied by the main menu's item
         Menu(p, "MenuCopyTextCR")
-        Assert.Equal("3.14円", p.Run(Function() Clipboard.GetText()).Trim())
+        Assert.Equal("2023年3月15日", p.Run(Function() Clipboard.GetText()).Trim())
         p.Run(Sub() Clipboard.Clear())
     End Sub
 

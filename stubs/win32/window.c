@@ -246,18 +246,35 @@ static void date_format(const char *f, char *o)
     if (o - o0 == 1) { o0[1] = o0[0]; o0[0] = '%'; o0[2] = 0; }   /* one letter is a standard format in .NET */
 }
 
+/* whether fmt formats a date: y, d, h, m, n or s outside quotes and escapes, and not one of the
+ * named number formats */
+static int date_letters(const char *f)
+{
+    static const char *named[] = { "general number", "currency", "fixed", "standard", "percent",
+                                   "scientific", "yes/no", "true/false", "on/off" };
+    for (int i = 0; i < 9; i++)
+        if (at(f, named[i]) && !f[strlen(named[i])]) return 0;
+    for (; *f; f++)
+        if (*f == '\\' && f[1]) f++;
+        else if (*f == '"') while (f[1] && *++f != '"');
+        else if (strchr("ydhmns", lower(*f))) return 1;
+    return 0;
+}
+
 /* the VARIANT at var formatted with fmt (a text taken as its number, else its date, else given
- * back as it is), as a new BSTR; NULL when Mono or the run-time is not there */
+ * back as it is; a number under a date format taken as the OLE date it stands for), as a new
+ * BSTR; NULL when Mono or the run-time is not there */
 void *w32_var_format(void *var, const char *fmt)
 {
-    static void *marshal, *strings, *conv;
+    static void *marshal, *strings, *conv, *date;
     if (!var || !mono_load()) return NULL;
     if (!conv) {
         void *cor = p_mono_image_loaded("mscorlib"), *vb = p_mono_image_loaded("Microsoft.VisualBasic");
         marshal = cor ? p_mono_class_from_name(cor, "System.Runtime.InteropServices", "Marshal") : NULL;
         strings = vb ? p_mono_class_from_name(vb, "Microsoft.VisualBasic", "Strings") : NULL;
         conv = vb ? p_mono_class_from_name(vb, "Microsoft.VisualBasic.CompilerServices", "Conversions") : NULL;
-        if (!marshal || !strings || !conv) return conv = NULL;
+        date = cor ? p_mono_class_from_name(cor, "System", "DateTime") : NULL;
+        if (!marshal || !strings || !conv || !date) return conv = NULL;
     }
     void *args[2] = { &var, NULL }, *v = mono_call(marshal, NULL, "GetObjectForNativeVariant", 1, args), *s, *d;
     const char *cls = v ? p_mono_class_get_name(p_mono_object_get_class(v)) : "";
@@ -265,6 +282,11 @@ void *w32_var_format(void *var, const char *fmt)
         args[0] = v;
         if ((d = mono_call(conv, NULL, "ToDouble", 1, args)) || (d = mono_call(conv, NULL, "ToDate", 1, args)))
             v = d, cls = p_mono_class_get_name(p_mono_object_get_class(v));
+    }
+    if ((!strcmp(cls, "Double") || !strcmp(cls, "Single")) && date_letters(fmt ? fmt : "")) {
+        double x = *cls == 'S' ? *(float *)p_mono_object_unbox(v) : *(double *)p_mono_object_unbox(v);
+        args[0] = &x;
+        if ((d = mono_call(date, NULL, "FromOADate", 1, args))) v = d, cls = "DateTime";
     }
     char *f = calloc(strlen(fmt ? fmt : "") * 2 + 2, 1);
     if (!strcmp(cls, "DateTime")) date_format(fmt ? fmt : "", f);
