@@ -306,11 +306,6 @@ Partial Friend Class frmMain
         End If
         minx = minx - Extend : maxx = maxx + Extend
         miny = miny - Extend : maxy = maxy + Extend
-        ' Moves the selection so the extended box's top-left is the origin. Bitmap pixel (0,0)
-        ' then matches (minx,miny), and the rectangle below puts the picture back there.
-        For Each Mf In Pg '座標原点を選択範囲の左上点に移動
-            Mf.OffsetData(-minx, -miny)
-        Next Mf
 
         '===== Initialize the MfPicture object to be saved in the picture collection.
         Pic = New MfPicture
@@ -345,11 +340,21 @@ Partial Friend Class frmMain
         ' NoParent are passed to Render.
         bEmfStat = pubOutEMF
         pubOutEMF = True
+        ' While drawn, the selection is moved so the extended box's top-left is the origin: bitmap
+        ' pixel (0,0) then matches (minx,miny), where the rectangle below puts the picture. It is
+        ' moved back right after, so exits and the undo point see the figures at their own places.
+        For Each Mf In Pg '座標原点を選択範囲の左上点に移動
+            Mf.OffsetData(-minx, -miny)
+        Next Mf
         pubHideRectArea = True
         For Each Mf In Pg
             If Mf.NoParent Then Call Mf.Render(hDc, matClip, byClip, 0, False)
         Next Mf
         pubHideRectArea = False
+        Call ClearOperation()
+        For Each Mf In Pg
+            Mf.OffsetData(minx, miny)
+        Next Mf
         pubOutEMF = bEmfStat
 
         '===== Check if the image contains transparent color.

@@ -96,8 +96,8 @@ Public Class EditTests
         DrawFive(p)
         Drag(p, 140, 10, 240, 160)
         p.Answer(Of frmInput)(Sub(d) d.cmdOK.PerformClick())
-        ' the page colour shows round the ellipse: it is not made transparent
-        p.Answer(Of frmMsgBox)(Sub(d) d.cmdNo.PerformClick())
+        ' the page colour shows round the ellipse: it is made transparent
+        p.Answer(Of frmMsgBox)(Sub(d) d.cmdYes.PerformClick())
         Menu(p, "MenuConvertToBitmap")
         Assert.Equal("1 2 3rect 3string", Kinds(p))
         Dim m = Active(p)
@@ -105,6 +105,10 @@ Public Class EditTests
         Assert.True(p.Run(Function() CType(MfPicCollection(m.PictureName), MfPicture).IsBitmap))
         ' the rectangle's top-left corner is the picture's first pixel
         Assert.True(p.Run(Function() New Bitmap(CType(MfPicCollection(m.PictureName), MfPicture).Picture).GetPixel(0, 0).GetBrightness()) < 0.5)
+        ' drawn on the canvas with its transparent colour: the rectangle's left edge
+        Assert.True(p.Run(Function() m.UseTrpColor AndAlso CType(p.Main.picCanvas.Image, Bitmap).GetPixel(150, 45).GetBrightness() < 0.5))
+        Menu(p, "MenuUndo")
+        Assert.Equal("150,20,230,70 150,100,230,150", p.Run(Function() String.Join(" ", Figures(p).Skip(2).Take(2).Select(Function(f) f.MinX & "," & f.MinY & "," & f.MaxX & "," & f.MaxY))))
     End Sub
 
     <Fact>
