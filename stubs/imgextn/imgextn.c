@@ -9,7 +9,7 @@
  * fill shapes AlphaBlendFill draws the same way).
  *
  * It works on the pixels of libwin32.so (stubs/win32, the gdi32 stand-in):
- * source pixels are copied with BitBlt into a 32-bit top-down DIB made by
+ * source pixels are copied with BitBlt (w32_bitblt) into a 32-bit top-down DIB made by
  * w32_create_dib and read there; results are built in such a DIB and put on
  * the destination DC with libwin32's BitBlt / AlphaBlend, so the DC's mapping,
  * clip region and metafile recording apply as for any other blit.
@@ -28,7 +28,6 @@ extern int CreateCompatibleDC(int hdc);
 extern int DeleteDC(int hdc);
 extern int SelectObject(int hdc, int h);
 extern int DeleteObject(int h);
-extern int BitBlt(int hd, int x, int y, int w, int h, int hs, int sx, int sy, uint32_t rop);
 extern int AlphaBlend(int hd, int x, int y, int w, int h, int hs, int sx, int sy, int sw, int sh, uint32_t blend);
 
 #define SRCCOPY 0x00CC0020u
@@ -65,7 +64,7 @@ static int buf_from_dc(Buf *b, int hdc, int x, int y, int w, int h)
     if (!buf_new(b, hdc, w, h)) return 0;
     w32_flush(hdc);
     for (int i = 0; i < w * h; i++) b->px[i] = 0xffffffffu;
-    BitBlt(b->dc, 0, 0, w, h, hdc, x, y, SRCCOPY);
+    w32_bitblt(b->dc, 0, 0, w, h, hdc, x, y, SRCCOPY);
     return 1;
 }
 
@@ -225,7 +224,7 @@ EXPORT int32_t StretchBltEx(int32_t hdc1, int32_t X1, int32_t Y1, int32_t W1, in
             d.px[(size_t)j * W1 + i] = 0xff000000u | out;
         }
     }
-    int ok = BitBlt(hdc1, X1, Y1, W1, H1, d.dc, 0, 0, SRCCOPY) != 0;
+    int ok = w32_bitblt(hdc1, X1, Y1, W1, H1, d.dc, 0, 0, SRCCOPY) != 0;
     buf_free(&d); buf_free(&s);
     return ok;
 }
@@ -336,7 +335,7 @@ EXPORT int32_t RectTransform2(int32_t hDC1, int32_t x1, int32_t y1, int32_t w1, 
             d.px[(size_t)j * w1 + i] = 0xff000000u | out;
         }
     }
-    int ok = BitBlt(hDC1, x1, y1, w1, h1, d.dc, 0, 0, SRCCOPY) != 0;
+    int ok = w32_bitblt(hDC1, x1, y1, w1, h1, d.dc, 0, 0, SRCCOPY) != 0;
     buf_free(&d); buf_free(&s);
     return ok;
 }

@@ -936,6 +936,7 @@ W32_EXPORT int BitBlt(int hd, int x, int y, int w, int h, int hs, int sx, int sy
     W32DC *s = w32_dc(hs);
     return do_blt(d, x, y, w, h, s, sx, sy, w, h, rop, 0, 0);
 }
+int w32_bitblt(int hd, int x, int y, int w, int h, int hs, int sx, int sy, uint32_t rop) __attribute__((alias("BitBlt")));
 
 W32_EXPORT int StretchBlt(int hd, int x, int y, int w, int h, int hs, int sx, int sy, int sw, int sh, uint32_t rop)
 {

@@ -175,5 +175,7 @@ W32_EXPORT int w32_bitmap_surface(int hbm, W32Surface *out);
 W32_EXPORT int w32_create_dib(int w, int h, int bpp, void **bits);
 /* flush pending libgdiplus drawing into the bitmap's bits (call before reading) */
 W32_EXPORT void w32_flush(int hdc);
+/* BitBlt by a name of this library's own: libgdiplus, loaded first and globally, exports a BitBlt too */
+W32_EXPORT int w32_bitblt(int hd, int x, int y, int w, int h, int hs, int sx, int sy, uint32_t rop);
 
 #endif
