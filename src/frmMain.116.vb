@@ -350,8 +350,8 @@ Partial Friend Class frmMain
 				SetUndo(ma)
 				ma.FundType = "table"
 				ma.TextAlign = TextAlignConstants.TA_HCENTER Or TextAlignConstants.TA_VCENTER
-				' 基本図形の点 0 は左下、テーブルは点 0（左上）から下へ作るので上下を入れ替える
-				ma.SetDiagonal(ma.DataX(0), ma.DataY(0), ma.DataX(2), ma.DataY(2), True)
+				' テーブルは点 0（左上）から下へ作るので、描いた向きによらず図形の左上を点 0 にする
+				ma.SetDiagonal(Math.Min(ma.DataX(0), ma.DataX(2)), Math.Max(ma.DataY(0), ma.DataY(2)), Math.Max(ma.DataX(0), ma.DataX(2)), Math.Min(ma.DataY(0), ma.DataY(2)), True)
 				RestoreTableSub(ma, .XFuncStr, .YFuncStr, .XSheet1, 0, True)
 			End With
 		Finally
