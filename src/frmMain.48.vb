@@ -458,6 +458,7 @@ Partial Friend Class frmMain
 			GMsgBox("アクティブオブジェクトと同じ種類、同じ配置のオブジェクトはありません。", MsgBoxStyle.Information, "", Nothing, 0)
 			Exit Sub
 		End If
+		If pubClipPageCount > 0 Then EraseClipPageCollection()
 		'最初に解空間をつくります。
 		ClipCollection = New MfPageObj
 		

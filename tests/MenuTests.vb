@@ -106,10 +106,12 @@ Public Class MenuTests
                   p.Main.MenuPageListClear.PerformClick()
               End Sub)
         Assert.Equal("", p.Run(Function() p.Main.sGetPageList))
-        ' the same line on pages 1 and 2 (the active one), copied from both and pasted on page 3
+        ' the same line on pages 1 and 2 (the active one), copied from both and pasted on page 3,
+        ' without a question, though page 2 was copied as a page before
         p.Run(Sub() Add(10, 10, 50, 20))
         Click(p.Main.MenuNewPage)
         p.Run(Sub() p.Main.SetMfActive(Add(10, 10, 50, 20), False))
+        Click(p.Main.MenuCopyPage)
         p.Answer(Of frmMultiCopy)(Sub(d) d.cmdOK.PerformClick())
         Click(p.Main.MenuMultiCopy)
         Click(p.Main.MenuNewPage)
