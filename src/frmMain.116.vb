@@ -350,8 +350,12 @@ Partial Friend Class frmMain
 				SetUndo(ma)
 				ma.FundType = "table"
 				ma.TextAlign = TextAlignConstants.TA_HCENTER Or TextAlignConstants.TA_VCENTER
-				' テーブルは点 0（左上）から下へ作るので、描いた向きによらず図形の左上を点 0 にする
-				ma.SetDiagonal(Math.Min(ma.DataX(0), ma.DataX(2)), Math.Max(ma.DataY(0), ma.DataY(2)), Math.Max(ma.DataX(0), ma.DataX(2)), Math.Min(ma.DataY(0), ma.DataY(2)), True)
+				' テーブルは点 0（左上）から下へ、縦書き（90 度）では点 3（左上）から右へ作るので、描いた向きによらず図形の左上をその点にする
+				If Int(LimitAngle(ma.FontEscapement)) = 90 Then
+					ma.SetDiagonal(Math.Min(ma.DataX(0), ma.DataX(2)), Math.Min(ma.DataY(0), ma.DataY(2)), Math.Max(ma.DataX(0), ma.DataX(2)), Math.Max(ma.DataY(0), ma.DataY(2)), True)
+				Else
+					ma.SetDiagonal(Math.Min(ma.DataX(0), ma.DataX(2)), Math.Max(ma.DataY(0), ma.DataY(2)), Math.Max(ma.DataX(0), ma.DataX(2)), Math.Min(ma.DataY(0), ma.DataY(2)), True)
+				End If
 				RestoreTableSub(ma, .XFuncStr, .YFuncStr, .XSheet1, 0, True)
 			End With
 		Finally

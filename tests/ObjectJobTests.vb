@@ -67,12 +67,12 @@ Public Class ObjectJobTests
     End Sub
 
     ''' <summary>
-    ''' A rectangle (50,200)-(300,320) drawn up-left, from (300,320): the table made of its text
-    ''' starts at its top left and grows down.
+    ''' A tall rectangle (50,200)-(100,320) drawn up-left, from (100,320), so its text is vertical
+    ''' (escapement 90): the table made of its text starts at its top left.
     ''' </summary>
     <Fact>
     Public Sub ConvertToTableStartsAtTheShapesTop()
-        DrawShape(p, "rect", "a,b" & vbCrLf & "c,d", New Rectangle(300, 320, -250, -120))
+        DrawShape(p, "rect", "a,b" & vbCrLf & "c,d", New Rectangle(100, 320, -50, -120))
         p.Answer(Of frmTableFormat)(Sub(d) d.cmdOK.PerformClick())
         Menu(p, "MenuConvertToTable")
         Assert.Equal("table", Active(p).FundType)
