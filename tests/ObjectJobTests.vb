@@ -67,16 +67,19 @@ Public Class ObjectJobTests
     End Sub
 
     ''' <summary>
-    ''' A tall rectangle (50,200)-(100,320) drawn up-left, from (100,320), so its text is vertical
-    ''' (escapement 90): the table made of its text starts at its top left.
+    ''' Rectangles drawn up-left, from their bottom right: a wide one (50,200)-(300,320) and a tall
+    ''' one (350,200)-(400,320), whose text is vertical (escapement 90). The table made of each
+    ''' one's text starts at its top left.
     ''' </summary>
     <Fact>
     Public Sub ConvertToTableStartsAtTheShapesTop()
-        DrawShape(p, "rect", "a,b" & vbCrLf & "c,d", New Rectangle(100, 320, -50, -120))
-        p.Answer(Of frmTableFormat)(Sub(d) d.cmdOK.PerformClick())
-        Menu(p, "MenuConvertToTable")
-        Assert.Equal("table", Active(p).FundType)
-        Assert.Equal({50.0F, 200.0F}, p.Run(Function() {MfActive.MinX, MfActive.MinY}))
+        For Each r In {New Rectangle(300, 320, -250, -120), New Rectangle(400, 320, -50, -120)}
+            DrawShape(p, "rect", "a,b" & vbCrLf & "c,d", r)
+            p.Answer(Of frmTableFormat)(Sub(d) d.cmdOK.PerformClick())
+            Menu(p, "MenuConvertToTable")
+            Assert.Equal("table", Active(p).FundType)
+            Assert.Equal({CSng(r.Right), CSng(r.Bottom)}, p.Run(Function() {MfActive.MinX, MfActive.MinY}))
+        Next
     End Sub
 
     <Fact>
