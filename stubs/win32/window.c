@@ -214,6 +214,20 @@ void w32_scroll_show(int hwnd, int bar, int min, int max, int page, int pos, int
 static int lower(char c) { return tolower((unsigned char)c); }
 static int at(const char *f, const char *s) { while (*s && lower(*f) == *s) f++, s++; return !*s; }
 
+/* VarFormat's number format as one of Format's into o (room for twice its length and 2): an E+,
+ * E-, e+ or e- outside quotes and escapes with no 0 or # after it gets a 0, as VarFormat writes
+ * the exponent in as few digits as it needs there and Format would take it as text */
+static void number_format(const char *f, char *o)
+{
+    for (int q = 0; *f; ) {
+        if (*f == '"') q = !q;
+        else if (!q && *f == '\\' && f[1]) *o++ = *f++;
+        else if (!q && lower(*f) == 'e' && (f[1] == '+' || f[1] == '-') && f[2] != '0' && f[2] != '#')
+            { *o++ = *f++; *o++ = *f++; *o++ = '0'; continue; }
+        *o++ = *f++;
+    }
+}
+
 /* VarFormat's date format as one of .NET's into o (room for twice its length and 2): y, d, h,
  * m, n, s in any case, m after h or before s and n the minute, AM/PM and A/P the half day;
  * other letters stay literal, and a named format ("Long Date") stays as it is */
@@ -290,7 +304,7 @@ void *w32_var_format(void *var, const char *fmt)
     }
     char *f = calloc(strlen(fmt ? fmt : "") * 2 + 2, 1);
     if (!strcmp(cls, "DateTime")) date_format(fmt ? fmt : "", f);
-    else strcpy(f, fmt ? fmt : "");
+    else number_format(fmt ? fmt : "", f);
     args[0] = v;
     args[1] = mono_text(f);
     free(f);
