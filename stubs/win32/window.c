@@ -246,8 +246,9 @@ static void date_format(const char *f, char *o)
     if (o - o0 == 1) { o0[1] = o0[0]; o0[0] = '%'; o0[2] = 0; }   /* one letter is a standard format in .NET */
 }
 
-/* whether fmt formats a date: y, d, h, m, n or s outside quotes and escapes, and not one of the
- * named number formats */
+/* whether fmt formats a date: y, d, h, m, n or s outside quotes and escapes before any 0, # or .
+ * (VarFormat takes the kind from the first placeholder; after a number's, those letters are
+ * text, as in 0.0 mm), and not one of the named number formats */
 static int date_letters(const char *f)
 {
     static const char *named[] = { "general number", "currency", "fixed", "standard", "percent",
@@ -257,6 +258,7 @@ static int date_letters(const char *f)
     for (; *f; f++)
         if (*f == '\\' && f[1]) f++;
         else if (*f == '"') while (f[1] && *++f != '"');
+        else if (strchr("0#.", *f)) return 0;
         else if (strchr("ydhmns", lower(*f))) return 1;
     return 0;
 }
