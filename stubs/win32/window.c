@@ -261,9 +261,9 @@ static int date_letters(const char *f)
     return 0;
 }
 
-/* the VARIANT at var formatted with fmt (a text taken as its number, else its date, else given
- * back as it is; a number under a date format taken as the OLE date it stands for), as a new
- * BSTR; NULL when Mono or the run-time is not there */
+/* the VARIANT at var formatted with fmt (a text taken as its number, else under a date format
+ * its date, else given back as it is; a number under a date format taken as the OLE date it
+ * stands for), as a new BSTR; NULL when Mono or the run-time is not there */
 void *w32_var_format(void *var, const char *fmt)
 {
     static void *marshal, *strings, *conv, *date;
@@ -280,7 +280,7 @@ void *w32_var_format(void *var, const char *fmt)
     const char *cls = v ? p_mono_class_get_name(p_mono_object_get_class(v)) : "";
     if (!strcmp(cls, "String")) {
         args[0] = v;
-        if ((d = mono_call(conv, NULL, "ToDouble", 1, args)) || (d = mono_call(conv, NULL, "ToDate", 1, args)))
+        if ((d = mono_call(conv, NULL, "ToDouble", 1, args)) || (date_letters(fmt ? fmt : "") && (d = mono_call(conv, NULL, "ToDate", 1, args))))
             v = d, cls = p_mono_class_get_name(p_mono_object_get_class(v));
     }
     if ((!strcmp(cls, "Double") || !strcmp(cls, "Single")) && date_letters(fmt ? fmt : "")) {
