@@ -151,20 +151,28 @@ Public Class WindowTests
 
     <Fact>
     Public Sub DisplayFormatOfTheWorksheetShowsOnThePagesTable()
-        MakeTable(New Rectangle(60, 60, 200, 100), "45000", Nothing,
+        MakeTable(New Rectangle(60, 60, 200, 100), "45000" & vbLf & "45000" & vbLf & "45000", Nothing,
                   Sub(s)
-                      s.XSheet1.SetRange(0, 0, 0, 0)
+                      Dim own = Sub(row As Integer, f As String)
+                                    s.XSheet1.SetRange(row, row, 0, 0)
+                                    p.Answer(Of frmInput)(Sub(d)
+                                                              d.txtInput.Text = f
+                                                              d.cmbInput.Text = f
+                                                              d.cmdOK.PerformClick()
+                                                          End Sub)
+                                    s.MenuDisps_Last.PerformClick()
+                                End Sub
                       ' a date format of the user's own, with Japanese text in it, on a number
-                      p.Answer(Of frmInput)(Sub(d)
-                                                d.txtInput.Text = "yyyy年m月d日"
-                                                d.cmbInput.Text = "yyyy年m月d日"
-                                                d.cmdOK.PerformClick()
-                                            End Sub)
-                      s.MenuDisps_Last.PerformClick()
+                      own(0, "yyyy年m月d日")
+                      ' the menu's 0.0E+, and a number format of the user's own with a unit after it
+                      s.XSheet1.SetRange(1, 1, 0, 0)
+                      s.MenuDisps_5.PerformClick()
+                      own(2, "0.0 mm")
                   End Sub)
-        ' the table's text as drawn, copied by the main menu's item
+        ' the table's text as drawn, its cells one after another, copied by the main menu's item; the
+        ' page's table takes the format upper-cased, and MM after a number placeholder is plain text
         Menu(p, "MenuCopyTextCR")
-        Assert.Equal("2023年3月15日", p.Run(Function() Clipboard.GetText()).Trim())
+        Assert.Equal("2023年3月15日" & "4.5E+4" & "45000.0 MM", p.Run(Function() Clipboard.GetText()).Trim())
         p.Run(Sub() Clipboard.Clear())
     End Sub
 
