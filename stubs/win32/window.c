@@ -260,8 +260,9 @@ static void date_format(const char *f, char *o)
     if (o - o0 == 1) { o0[1] = o0[0]; o0[0] = '%'; o0[2] = 0; }   /* one letter is a standard format in .NET */
 }
 
-/* whether fmt formats a date: y, d, h, m, n or s outside quotes and escapes, and not one of the
- * named number formats */
+/* whether fmt formats a date: y, d, h, m, n or s outside quotes and escapes before any 0, # or .
+ * (VarFormat takes the kind from the first placeholder; after a number's, those letters are
+ * text, as in 0.0 mm), and not one of the named number formats */
 static int date_letters(const char *f)
 {
     static const char *named[] = { "general number", "currency", "fixed", "standard", "percent",
@@ -271,13 +272,14 @@ static int date_letters(const char *f)
     for (; *f; f++)
         if (*f == '\\' && f[1]) f++;
         else if (*f == '"') while (f[1] && *++f != '"');
+        else if (strchr("0#.", *f)) return 0;
         else if (strchr("ydhmns", lower(*f))) return 1;
     return 0;
 }
 
-/* the VARIANT at var formatted with fmt (a text taken as its number, else its date, else given
- * back as it is; a number under a date format taken as the OLE date it stands for), as a new
- * BSTR; NULL when Mono or the run-time is not there */
+/* the VARIANT at var formatted with fmt (a text taken as its number, else under a date format
+ * its date, else given back as it is; a number under a date format taken as the OLE date it
+ * stands for), as a new BSTR; NULL when Mono or the run-time is not there */
 void *w32_var_format(void *var, const char *fmt)
 {
     static void *marshal, *strings, *conv, *date;
@@ -294,7 +296,7 @@ void *w32_var_format(void *var, const char *fmt)
     const char *cls = v ? p_mono_class_get_name(p_mono_object_get_class(v)) : "";
     if (!strcmp(cls, "String")) {
         args[0] = v;
-        if ((d = mono_call(conv, NULL, "ToDouble", 1, args)) || (d = mono_call(conv, NULL, "ToDate", 1, args)))
+        if ((d = mono_call(conv, NULL, "ToDouble", 1, args)) || (date_letters(fmt ? fmt : "") && (d = mono_call(conv, NULL, "ToDate", 1, args))))
             v = d, cls = p_mono_class_get_name(p_mono_object_get_class(v));
     }
     if ((!strcmp(cls, "Double") || !strcmp(cls, "Single")) && date_letters(fmt ? fmt : "")) {
