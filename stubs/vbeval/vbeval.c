@@ -35,9 +35,10 @@ typedef struct { double Real, Imag; } Complex;
 
 typedef Complex (*EvalCallbackFn)(char **name, short *npara, Complex *x1, Complex *x2, Complex *x3);
 
-/* Error codes returned by EvalError() */
-enum { ERR_NONE = 0, ERR_SYNTAX = 1, ERR_UNDEF_VAR = 2, ERR_UNDEF_FUNC = 3,
-       ERR_DIV_ZERO = 4, ERR_ARGS = 5, ERR_DOMAIN = 6 };
+/* Error codes returned by EvalError(): the numbers follow the caller's table
+   (src/MfMake.57.VB EvalErrorMessage) */
+enum { ERR_NONE = 0, ERR_SYNTAX = 2, ERR_PAREN = 3, ERR_UNDEF_FUNC = 5, ERR_ARGS = 7,
+       ERR_DIV_ZERO = 8, ERR_DOMAIN = 8, ERR_UNDEF_VAR = 11 };
 
 enum { EEM_DefaultShow = 0, EEM_NoShow = 1 };
 enum { AUD_DefaultAllow = 0, AUD_RaiseError = 1 };
@@ -326,19 +327,19 @@ static cplx call_function(Ctx *c, const char *name)
         cplx cond = parse_expr(c), r = 0;
         int take = cond != 0;
         skip_ws(c);
-        if (*c->p != ',') fail(c, ERR_SYNTAX, "if: 引数の数が違います（3個必要）");
+        if (*c->p != ',') fail(c, ERR_ARGS, "if: 引数の数が違います（3個必要）");
         c->p++;
         if (!take) c->skip++;
         cplx t = parse_expr(c);
         if (!take) c->skip--;
         skip_ws(c);
-        if (*c->p != ',') fail(c, ERR_SYNTAX, "if: 引数の数が違います（3個必要）");
+        if (*c->p != ',') fail(c, ERR_ARGS, "if: 引数の数が違います（3個必要）");
         c->p++;
         if (take) c->skip++;
         cplx e = parse_expr(c);
         if (take) c->skip--;
         skip_ws(c);
-        if (*c->p != ')') fail(c, ERR_SYNTAX, "構文エラー: ')' がありません");
+        if (*c->p != ')') fail(c, ERR_PAREN, "構文エラー: ')' がありません");
         c->p++;
         r = take ? t : e;
         return r;
@@ -353,7 +354,7 @@ static cplx call_function(Ctx *c, const char *name)
         }
     }
     skip_ws(c);
-    if (*c->p != ')') fail(c, ERR_SYNTAX, "構文エラー: ')' がありません");
+    if (*c->p != ')') fail(c, ERR_PAREN, "構文エラー: ')' がありません");
     c->p++;
     if (c->skip) return 0;
 
@@ -431,7 +432,7 @@ static cplx parse_primary(Ctx *c)
         c->p++;
         cplx v = parse_expr(c);
         skip_ws(c);
-        if (*c->p != ')') fail(c, ERR_SYNTAX, "構文エラー: ')' がありません");
+        if (*c->p != ')') fail(c, ERR_PAREN, "構文エラー: ')' がありません");
         c->p++;
         return v;
     }
@@ -618,7 +619,7 @@ static Complex evaluate(const char *s)
         skip_ws(&c);
         if (*c.p == ':') { c.p++; continue; }
         if (*c.p == 0) break;
-        if (*c.p == ')') fail(&c, ERR_SYNTAX, "構文エラー: '(' がありません");
+        if (*c.p == ')') fail(&c, ERR_PAREN, "構文エラー: '(' がありません");
         fail(&c, ERR_SYNTAX, "構文エラー: '%c' の位置が正しくありません", *c.p);
     }
     v = norm0(v);
