@@ -73,6 +73,20 @@ Public Class TextJobTests
     End Sub
 
     <Fact>
+    Public Sub BadCalcFormulaIsDrawnWithTheProgramsMessage()
+        ' a refused formula is drawn as itself, a colon and the program's message (EvalErrorMessage)
+        Shape("Hello", 100)
+        p.Answer(Of frmNotePad)(Sub(d)
+                                    d.TextBox1.Text = "<CALC 0.00>[foo(1)]" & vbCrLf & "<CALC 0.00>[sqr(1,2)]" & vbCrLf & "<CALC 0.00>[1/0]" & vbCrLf & "<CALC 0.000>[1/3]"
+                                    d.Close()
+                                End Sub)
+        Menu(p, "PopupMenuTextEdit")
+        Menu(p, "MenuCopyTextCR")
+        Assert.Equal("foo(1):undefined function" & vbCrLf & "sqr(1,2):invalied number of parameters" & vbCrLf & "1/0:invalid parameter value(s)" & vbCrLf & "0.333", p.Run(Function() Clipboard.GetText()).Trim())
+        p.Run(Sub() Clipboard.Clear())
+    End Sub
+
+    <Fact>
     Public Sub FontsAreReplacedOnThePage()
         Dim a = Shape("A", 100), b = Shape("B", 200)
         ' the fonts as this machine's font system names them
