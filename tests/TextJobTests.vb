@@ -83,7 +83,6 @@ Public Class TextJobTests
         Menu(p, "PopupMenuTextEdit")
         Menu(p, "MenuCopyTextCR")
         Assert.Equal("foo(1):undefined function" & vbCrLf & "sqr(1,2):invalied number of parameters" & vbCrLf & "1/0:invalid parameter value(s)" & vbCrLf & "0.333", p.Run(Function() Clipboard.GetText()).Trim())
-        p.Run(Sub() Clipboard.Clear())
     End Sub
 
     <Fact>
