@@ -166,9 +166,9 @@ Public Class ColorButton
                 e.Graphics.FillRectangle(SystemBrushes.Control, rc)
                 e.Graphics.DrawRectangle(Pens.White, rc)
             Else
-                e.Graphics.FillRectangle(New SolidBrush( _
-                                         System.Drawing.ColorTranslator.FromOle( _
-                                         pCol)), rc)
+                Using br As New SolidBrush(System.Drawing.ColorTranslator.FromOle(pCol))
+                    e.Graphics.FillRectangle(br, rc)
+                End Using
                 ' A white fill would vanish against the background, so white gets a black outline.
                 If pCol = RGB(255, 255, 255) Then
                     ' 全体の色が白の時のコントロール色を表示する場合に白で隠れているため
@@ -181,6 +181,7 @@ Public Class ColorButton
             p = New Pen(System.Drawing.Color.Black, 1)
             p.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
             e.Graphics.DrawRectangle(p, rc2)
+            p.Dispose()
         End If
         e.DrawFocusRectangle()
     End Sub
