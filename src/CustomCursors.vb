@@ -212,7 +212,9 @@ Friend Module CustomCursors
         DeleteDC(hdcDstMem)
         ReleaseDC(IntPtr.Zero, hdcScreen)
 
-        Return CreateCursorFromBitmapInternal(ScaledBitmap, colScreen, nX2, nY2, bInvert)
+        Using ScaledBitmap
+            Return CreateCursorFromBitmapInternal(ScaledBitmap, colScreen, nX2, nY2, bInvert)
+        End Using
     End Function
 
     ''' <summary>
@@ -241,10 +243,6 @@ Friend Module CustomCursors
 
         Dim iUserCursorBaseSize As Integer = GetUserCursorBaseSizeOrDefault()
 
-        ' Converts the 32-pixel hotspot to base-size coordinates. Example: 10 at base 48 gives 15.
-        Dim nHotX2 As Integer = CInt2(nHotX * iUserCursorBaseSize / 32.0R)
-        Dim nHotY2 As Integer = CInt2(nHotY * iUserCursorBaseSize / 32.0R)
-
         ' Variants are tried from largest to smallest: X from 96, U from 80, L from 64, M from 48.
         ' A missing variant falls through to the next smaller one. Below 48 only the plain
         ' resource is used and stretched.
@@ -252,7 +250,7 @@ Friend Module CustomCursors
             Dim ResImageObjectX As Object = My.Resources.Resources.ResourceManager.GetObject("X" & BitmapName)
             Dim ResImageBitmapX As Bitmap = DirectCast(ResImageObjectX, Bitmap)
             If Not ResImageBitmapX Is Nothing Then
-                Return CreateScalableCursorFromBitmap(ResImageBitmapX, colScreen, nHotX2, nHotY2, bInvert)
+                Return CreateScalableCursorFromBitmap(ResImageBitmapX, colScreen, CInt2(nHotX * ResImageBitmapX.Width / 32.0R), CInt2(nHotY * ResImageBitmapX.Height / 32.0R), bInvert)
             End If
         End If
 
@@ -260,7 +258,7 @@ Friend Module CustomCursors
             Dim ResImageObjectU As Object = My.Resources.Resources.ResourceManager.GetObject("U" & BitmapName)
             Dim ResImageBitmapU As Bitmap = DirectCast(ResImageObjectU, Bitmap)
             If Not ResImageBitmapU Is Nothing Then
-                Return CreateScalableCursorFromBitmap(ResImageBitmapU, colScreen, nHotX2, nHotY2, bInvert)
+                Return CreateScalableCursorFromBitmap(ResImageBitmapU, colScreen, CInt2(nHotX * ResImageBitmapU.Width / 32.0R), CInt2(nHotY * ResImageBitmapU.Height / 32.0R), bInvert)
             End If
         End If
 
@@ -268,7 +266,7 @@ Friend Module CustomCursors
             Dim ResImageObjectL As Object = My.Resources.Resources.ResourceManager.GetObject("L" & BitmapName)
             Dim ResImageBitmapL As Bitmap = DirectCast(ResImageObjectL, Bitmap)
             If Not ResImageBitmapL Is Nothing Then
-                Return CreateScalableCursorFromBitmap(ResImageBitmapL, colScreen, nHotX2, nHotY2, bInvert)
+                Return CreateScalableCursorFromBitmap(ResImageBitmapL, colScreen, CInt2(nHotX * ResImageBitmapL.Width / 32.0R), CInt2(nHotY * ResImageBitmapL.Height / 32.0R), bInvert)
             End If
         End If
 
@@ -276,7 +274,7 @@ Friend Module CustomCursors
             Dim ResImageObjectM As Object = My.Resources.Resources.ResourceManager.GetObject("M" & BitmapName)
             Dim ResImageBitmapM As Bitmap = DirectCast(ResImageObjectM, Bitmap)
             If Not ResImageBitmapM Is Nothing Then
-                Return CreateScalableCursorFromBitmap(ResImageBitmapM, colScreen, nHotX2, nHotY2, bInvert)
+                Return CreateScalableCursorFromBitmap(ResImageBitmapM, colScreen, CInt2(nHotX * ResImageBitmapM.Width / 32.0R), CInt2(nHotY * ResImageBitmapM.Height / 32.0R), bInvert)
             End If
         End If
 
@@ -751,8 +749,8 @@ Friend Module CustomCursors
             WriteCur16bpp565FromBits(tmpCurPath, width, height, xHot, yHot, xor16, and1)
 
             ' Create HCURSOR (VB6-like)
-            Dim hCur As IntPtr = LoadImage(IntPtr.Zero, tmpCurPath, 2UI, 0, 0, &H10UI Or &H40UI)
-            ' LR_LOADFROMFILE | LR_DEFAULTSIZE
+            Dim hCur As IntPtr = LoadImage(IntPtr.Zero, tmpCurPath, 2UI, 0, 0, &H10UI)
+            ' LR_LOADFROMFILE
             If hCur = IntPtr.Zero Then Throw New Win32Exception(Marshal.GetLastWin32Error())
             Return hCur
 
