@@ -295,15 +295,16 @@ Module DDEModule
 		fmtWINASSOC = RegisterClipboardFormatA("Link")
 		OpenClipboard(MainForm.Handle.ToInt32())
 		hmem = GetClipboardData(fmtWINASSOC)
-		CloseClipboard()
 		
 		If hmem = 0 Then
+			CloseClipboard()
 			ClipboardGetLink = ""
 			Exit Function
 		End If
 		' The block can be larger than the data, so trailing zero bytes are trimmed below.
 		Length = GlobalSize(hmem)
 		If Length = 0 Then
+			CloseClipboard()
 			ClipboardGetLink = ""
 			Exit Function
 		End If
@@ -311,7 +312,8 @@ Module DDEModule
         lpmem = GlobalLock(hmem)
         RtlMoveMemory(Data(0), (lpmem), Length)
 		
-		GlobalUnlock(lpmem)
+		GlobalUnlock(hmem)
+		CloseClipboard()
 		Do While Data(Length - 1) = 0
 			Length = Length - 1
 		Loop
