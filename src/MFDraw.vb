@@ -277,6 +277,7 @@ Friend Class MFDraw
 			Dim g As Graphics = MetafileComposer.frmMain.picWork.CreateGraphics
 			Pixel2Himetric(g.GetHdc.ToInt32, xHimeMtrc, yHimeMtrc)
 			g.ReleaseHdc()
+			g.Dispose()
 			' With a factor of 26.46 and scale 1.0, a right edge of 1000 pixels gives 26460.
 			rect(0) = nLeft * xHimeMtrc / DispScale
 			rect(1) = nTop * yHimeMtrc / DispScale
@@ -315,6 +316,7 @@ Friend Class MFDraw
 		m_FontSize = Math.Abs(nBottom - nTop) / 10
 		
 		ChangePen()
+		ChangeBrush()
 		ChangeFont()
 		
 	End Sub
@@ -360,6 +362,7 @@ Friend Class MFDraw
 			RestoreDC(hdcMF, -1)
 			EndDrawToHandle = CloseMetaFile(hdcMF)
 		End If
+		hdcMF = 0
 	End Function
 	
 	Public Function EndDrawToClipboard(Optional ByRef xExt As Integer = 10000, Optional ByRef yExt As Integer = 10000) As Boolean
@@ -407,6 +410,7 @@ Friend Class MFDraw
 					CloseClipboard()
 					EndDrawToClipboard = True
 				End If
+				DeleteMetaFile(hMF)
 			End If
 		End If
 	End Function
@@ -460,6 +464,7 @@ Friend Class MFDraw
 					Else
 						ReDim B(BufSize - 1)
 						GetMetaFileBitsEx(MF.hMF, BufSize, B(0))
+						DeleteMetaFile(MF.hMF)
 						
 						P(0) = &HD7
 						P(1) = &HCD
