@@ -419,8 +419,8 @@ Partial Friend Class MfMake
                 ' 座標を分母分の位置に進むように進ませる
                 .ClearData()
                 .AddData(p0x, p0y)
-                .AddData(p1x, p0y)
-                .AddData(p1x, p1y)
+                .AddData(p1x + 1, p0y)
+                .AddData(p1x + 1, p1y)
                 .AddData(p0x, p1y)
                 .CalcPoints(False)
                 .Render(hdc, pt, bp, np, False)
