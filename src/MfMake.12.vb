@@ -279,7 +279,6 @@ Partial Friend Class MfMake
                                                 .AddData(Dy1, Dy2 + tx)
                                                 .AddData(Dx1, Dy2 + tx)
                                             Case Else
-                                                If Dy2 > Dx2 Then System.Diagnostics.Debugger.Break()
                                                 .AddData(Dy1, Dy2)
                                                 .AddData(Dy1 + tx, Dy2)
                                                 .AddData(Dy1 + tx, Dx2)
