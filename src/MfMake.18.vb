@@ -372,8 +372,9 @@ Partial Friend Class MfMake
         iy1 = iy0 + height
         If lw = -1000 Then
             NewRgn = CreateEllipticRgn(ix0, iy0, ix1, iy1)
-            SelectClipRgn(g.GetHdc().ToInt32, NewRgn)
-            g.ReleaseHdc()
+            Using clipRgn As Region = Region.FromHrgn(CType(NewRgn, IntPtr))
+                g.Clip = clipRgn
+            End Using
             DeleteObject(NewRgn)
             Exit Sub
         End If
@@ -434,7 +435,7 @@ Partial Friend Class MfMake
                         brush = New HatchBrush(CType((m_FillStyle - 2), HatchStyle),
                                                ColorTranslator.FromOle(m_FillColor), ColorTranslator.FromOle(m_BkColor))
                     End If
-                    g.FillEllipse(brush, New Rectangle(ix0, iy0, width - 1, height - 1))
+                    g.FillEllipse(brush, New RectangleF(ix0, iy0, width - 1, height - 1))
                     brush.Dispose()
                 End If
                 'Draw the boundary
@@ -452,14 +453,14 @@ Partial Friend Class MfMake
                     Else
                         pen.DashStyle = CType(m_LineStyle, DashStyle)
                     End If
-                    g.DrawEllipse(pen, New Rectangle(ix0, iy0, width - 1, height - 1))
+                    g.DrawEllipse(pen, New RectangleF(ix0, iy0, width - 1, height - 1))
                     pen.Dispose()
                 End If
             Else
                 If BkMode = BkModeConstants.BKM_OPAQUE AndAlso FillStyle < FillStyleConstants.FSVerticalBrick Then
                     g.SmoothingMode = SmoothingMode.HighQuality
                     Using brush As Brush = New SolidBrush(ColorTranslator.FromOle(m_BkColor))
-                        g.FillEllipse(brush, New Rectangle(ix0, iy0, width - 1, height - 1))
+                        g.FillEllipse(brush, New RectangleF(ix0, iy0, width - 1, height - 1))
                     End Using
                 End If
 
@@ -485,7 +486,7 @@ Partial Friend Class MfMake
                     Else
                         pen.DashStyle = CType(m_LineStyle, DashStyle)
                     End If
-                    g.DrawEllipse(pen, New Rectangle(ix0, iy0, width - 1, height - 1))
+                    g.DrawEllipse(pen, New RectangleF(ix0, iy0, width - 1, height - 1))
                     pen.Dispose()
                 End If
             End If
