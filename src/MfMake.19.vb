@@ -224,7 +224,7 @@ Partial Friend Class MfMake
             RR1 = Abs(uy3 * sc / 2)
             ' cp is kept a multiple of 4 so every corner starts and ends on an exact quarter
             ' angle.
-            cp = 4 * Int(RR1 / 20)
+            cp = 4 * Max(1, Int(RR1 / 20))
             ' Each corner adds cp/4 + 1 points, cp + 4 in all, which stays below RR1/5 + 10. For
             ' example, RR1 = 100 gives cp = 20, 24 points and 31 rows.
             ReDim aPts(CInt(RR1 / 5 + 10), 1)
