@@ -282,7 +282,7 @@ Partial Friend Class MfMake
     Private Sub DXFCirc(ByVal x0 As Single, ByVal y0 As Single, ByVal r As Single)
         '指定中心位置、半径に円を描く
         PrintLine(fidDXF, 0)
-        PrintLine(fidDXF, "CIRC")
+        PrintLine(fidDXF, "CIRCLE")
         PrintLine(fidDXF, 10)
         PrintLine(fidDXF, x0)
         PrintLine(fidDXF, 20)
