@@ -203,7 +203,7 @@ Partial Friend Class MfMake
         End If
         ' The four corners remove uy3 squared times (1 - PI/4). A 100 by 50 box with uy3 = 20
         ' gives 5000 - 85.8 = 4914.2.
-        m_Area = Abs((dxmax - dxmin) * (dymax - dymin)) - uy3 * uy3 * (1 - PI / 4)
+        m_Area = Abs((dxmax - dxmin) * If(Isotropic, dxmax - dxmin, dymax - dymin)) - uy3 * uy3 * (1 - PI / 4)
         If lw = -1000 Then
             hrgn = CreateRoundRectRgn(ux, uy, ux + width, uy + height, sc * uy3, sc * uy3)
             ' SelectClipRgn keeps its own copy of the region, so the handle can be deleted at

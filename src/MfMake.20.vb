@@ -71,7 +71,7 @@ Partial Friend Class MfMake
 
         ' The rounded corners cut cr squared times (1 − π/4) from the box, because cr is the full
         ' width of a corner ellipse. A 10 by 10 box with cr 4 gives 100 − 3.43 = 96.57.
-        m_Area = Math.Abs((dxmax - dxmin) * (dymax - dymin)) + cr * cr * (Math.PI / 4 - 1)
+        m_Area = dx * dy + cr * cr * (Math.PI / 4 - 1)
 
         ' An lw of -1000 only installs the shape as the clip region and draws nothing.
         ' SelectClipRgn selects a copy of the region, so the handle is deleted right away.
@@ -90,9 +90,9 @@ Partial Friend Class MfMake
             ' dt is the segment count of a full circle, kept a multiple of four so each quarter
             ' arc takes a whole number of steps. An r of 45 gives dt 8 and three points per
             ' corner.
-            Dim dt As Single = 4 * Int(r / 20)
-            ' dt never exceeds r/5, so the dt + 4 points of the four arcs fit within the r/5 + 10
-            ' rows.
+            Dim dt As Single = 4 * Math.Max(1.0F, Int(r / 20))
+            ' dt never exceeds the larger of 4 and r/5, so the dt + 4 points of the four arcs fit
+            ' within the r/5 + 10 rows.
             Dim pts(r / 5 + 10, 1) As Single
 
             ' With y pointing down, the arcs run clockwise from the bottom-right corner through
@@ -267,7 +267,7 @@ Partial Friend Class MfMake
             End Select
         Else
             w = x2 - x1
-            h = dymax - dymin
+            h = y2 - y1
             If h < w Then
                 cr = h * modMain.Eval(MinStr).Real / 100
             Else
