@@ -492,8 +492,8 @@ Partial Friend Class MfMake
             ' isotropic case:  Rhombus is a equilateral
             Select Case GVAlign
                 Case 0 : dym = (yMin + yMax) / 2
-                Case 1 : dym = dymin + x2
-                Case 2 : dym = dymax - x2
+                Case 1 : dym = yMin + x2
+                Case 2 : dym = yMax - x2
             End Select
             ptArray(0, 0) = CInt(x1 + RenderOffsetX)
             ' For a square standing on a corner, moving each edge out by d moves each vertex d·√2.
@@ -531,7 +531,7 @@ Partial Friend Class MfMake
         If (cColor And &H80000000) Then cColor = GetSysColor(cColor And &HFF)
         ' The colour is stored as 0x00BBGGRR, red in the low byte, and each channel is scaled to
         ' 0–1. For example, &H0000FF writes "1 0 0 setrgbcolor".
-        PrintLine(fidEPS, CShort(cColor And &HFF) / 255 & " " & ((cColor And &HFF00) \ &H100) / 255 & " " & ((cColor And &HFF0000) \ &H10000) / 255 & " setrgbcolor")
+        PrintLine(fidEPS, (CShort(cColor And &HFF) / 255).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & (((cColor And &HFF00) \ &H100) / 255).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & (((cColor And &HFF0000) \ &H10000) / 255).ToString(System.Globalization.CultureInfo.InvariantCulture) & " setrgbcolor")
     End Sub
 
     ''' <summary>
@@ -568,7 +568,7 @@ Partial Friend Class MfMake
         If eLineStyle = 5 Then Exit Sub
         EPSSetColor(eLineColor)
         ' The width is divided by ppEPS before it is written.
-        PrintLine(fidEPS, CStr(eLineWidth / ppEPS) & " setlinewidth")
+        PrintLine(fidEPS, (eLineWidth / ppEPS).ToString(System.Globalization.CultureInfo.InvariantCulture) & " setlinewidth")
         ' For a line style outside 0–4, no setdash is written, so the dash pattern already in the
         ' graphics state stays in effect.
         Select Case eLineStyle
@@ -589,7 +589,7 @@ Partial Friend Class MfMake
         ' then border
         If eLineStyle = 5 Then Exit Sub
         EPSSetColor(eLineColor)
-        PrintLine(fidEPS, CStr(eLineWidth / ppEPS) & " setlinewidth")
+        PrintLine(fidEPS, (eLineWidth / ppEPS).ToString(System.Globalization.CultureInfo.InvariantCulture) & " setlinewidth")
         Select Case eLineStyle
             Case 0 : PrintLine(fidEPS, "[] 0 setdash")
             Case 1 : PrintLine(fidEPS, "[18 6] 0 setdash")
