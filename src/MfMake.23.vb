@@ -313,6 +313,7 @@ Partial Friend Class MfMake
             Else
                 drawPen = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
             End If
+            If m_LineStyle < 5 Then drawPen.DashStyle = m_LineStyle
             Cross(g, drawPen, xmin, ymin, xmin + rdx, ymin + rdy)
             drawPen.Dispose()
             g.Dispose()
@@ -385,6 +386,7 @@ Partial Friend Class MfMake
 			hpen = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
 		End If
 		
+		If m_LineStyle < 5 Then hpen.DashStyle = m_LineStyle
 		Call Cross(g, hpen, xmin, ymin, xmin + rdx, ymin + rdy)
 
 		hpen.Dispose()
