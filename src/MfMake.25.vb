@@ -228,7 +228,7 @@ Partial Friend Class MfMake
                 Next i
                 ' /// At this point Chr(ch) = Chr(62) in the last Char position
                 ' /// Note: i is the index of the last angle-bracket char ">"
-                s = s.Substring(0, n) & s.Substring(i + 1)
+                s = s.Substring(0, n) & s.Substring(Math.Min(i + 1, s.Length))
                 ' /// dig out the replacement text
 
                 Dim sText As String = sb.ToString
