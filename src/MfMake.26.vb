@@ -313,6 +313,8 @@ Partial Friend Class MfMake
             If LineOffsetX(i) > LineOffsetX(i - 1) Then
                 LineMagnitudes(i) = LineMagnitudes(i - 1) + LineScale(i - 1) / aScale
                 If LineMagnitudes(i) > cgap Then cgap = LineMagnitudes(i)
+            Else
+                LineMagnitudes(i) = LineMagnitudes(i - 1)
             End If
         Next i
         ' Without "R" one more gap unit is reserved, so three equal glyphs give a cgap of 3.
@@ -530,6 +532,9 @@ Partial Friend Class MfMake
 
                             Dim Rect As RectangleF = rCollection(0).GetBounds(newGraphics)
                             .FillRectangle(bBrush, Rect)
+                            For Each rItem As Drawing.Region In rCollection
+                                rItem.Dispose()
+                            Next
                         End If
                         If LineColor(i) <> ic Then
                             ic = LineColor(i)
