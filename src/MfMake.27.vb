@@ -120,6 +120,11 @@ Partial Friend Class MfMake
 
                 If tmpError <> 0 Then
                     m_Area = -1
+                    If MfParent Is Nothing Then
+                        pubWaitForDropShadowGroup = False
+                        DeleteObject(hRgnDropShadowGroup)
+                        hRgnDropShadowGroup = 0
+                    End If
                     Return tmpError
                 End If
 
@@ -378,7 +383,7 @@ Partial Friend Class MfMake
                 End If
             End If
 
-            pubWaitForDropShadowGroup = False
+            If MfParent Is Nothing Then pubWaitForDropShadowGroup = False
             m_Area = -1
 
             Return tmpError
