@@ -483,7 +483,7 @@ Partial Friend Class MfMake
                     m_Font = New Font(Mid(value, 2), m_Font.SizeInPoints, m_Font.Style, GraphicsUnit.Point, m_Font.GdiCharSet, True)
                 End If
             Else
-                If m_Font.Name <> value Then
+                If m_Font.Name <> value OrElse m_Font.GdiVerticalFont Then
                     m_Font = New Font(value, m_Font.SizeInPoints, m_Font.Style, GraphicsUnit.Point)
                 End If
             End If
