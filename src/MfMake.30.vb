@@ -622,12 +622,12 @@ Partial Friend Class MfMake
         End If
 
         If Not MfPrev Is Nothing Then
-            ' Linked figures work out their own pivot from the mode.
-            MfPrev.ShowRotate(phdc, CosR, SinR, nDeformMode, 0, 0, False)
+            ' Linked figures work out their own pivot from the mode and the given value.
+            MfPrev.ShowRotate(phdc, CosR, SinR, nDeformMode, ValueX, ValueY, False)
         End If
 
         If Not MfNext Is Nothing Then
-            MfNext.ShowRotate(phdc, CosR, SinR, nDeformMode, 0, 0, False)
+            MfNext.ShowRotate(phdc, CosR, SinR, nDeformMode, ValueX, ValueY, False)
         End If
 
     End Sub
@@ -679,6 +679,9 @@ Partial Friend Class MfMake
         Dim rad As Single
         Dim xx As Single
         Dim yy As Single
+
+        If Operated Then Exit Sub
+        Operated = True
 
         If FigType = FigTypeConstants.FIG_DATASOURCE Then Exit Sub
 
