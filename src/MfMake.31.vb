@@ -583,8 +583,10 @@ Partial Friend Class MfMake
 							ReDim Preserve dx(dn + BIN99)
 							ReDim Preserve dy(dn + BIN99)
 						End If
-						RtlMoveMemorySS(dx(nIndex + 1), dx(nIndex), (dn - nIndex) * 4)
-						RtlMoveMemorySS(dy(nIndex + 1), dy(nIndex), (dn - nIndex) * 4)
+						If nIndex < dn Then
+							RtlMoveMemorySS(dx(nIndex + 1), dx(nIndex), (dn - nIndex) * 4)
+							RtlMoveMemorySS(dy(nIndex + 1), dy(nIndex), (dn - nIndex) * 4)
+						End If
 						dx(nIndex) = X
 						dy(nIndex) = Y
 						dn = dn + 1
@@ -637,8 +639,10 @@ Partial Friend Class MfMake
 						ReDim Preserve dy(dn + BIN99)
 					End If
 					' This shifts dn-nIndex points up one slot; the count is in bytes.
-					RtlMoveMemorySS(dx(nIndex + 1), dx(nIndex), (dn - nIndex) * 4)
-					RtlMoveMemorySS(dy(nIndex + 1), dy(nIndex), (dn - nIndex) * 4)
+					If nIndex < dn Then
+						RtlMoveMemorySS(dx(nIndex + 1), dx(nIndex), (dn - nIndex) * 4)
+						RtlMoveMemorySS(dy(nIndex + 1), dy(nIndex), (dn - nIndex) * 4)
+					End If
 					dx(nIndex) = px
 					dy(nIndex) = py
 					dn = dn + 1
