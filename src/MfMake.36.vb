@@ -1,3 +1,5 @@
+Imports System.Diagnostics
+Imports System.Globalization
 Imports System.IO
 Imports System.Runtime.InteropServices
 
@@ -100,9 +102,9 @@ Partial Friend Class MfMake
         nf.WriteLine("""{0}"",{1}", "FIGTYPE", CInt2(FigType))
         nf.WriteLine("""{0}"",""{1}""", "FUNDAMENTAL", FundType)
 
-        ' Stop breaks into the debugger when FundType contains "ERROR". This happens after the
+        ' Stop breaks into an attached debugger when FundType contains "ERROR". This happens after the
         ' header lines and before any range or formula is written.
-        If FundType Like "*ERROR*" Then Stop
+        If FundType Like "*ERROR*" AndAlso Debugger.IsAttached Then Stop
 
         If Not String.IsNullOrEmpty(MinStr) Then nf.WriteLine("""{0}"",""{1}""", "MIN", MinStr)
         If Not String.IsNullOrEmpty(MaxStr) Then nf.WriteLine("""{0}"",""{1}""", "MAX", MaxStr)
@@ -172,7 +174,7 @@ Partial Friend Class MfMake
         nf.WriteLine("""{0}""", "DATA")
         ' The array's upper bound, which is nsbound from CopyData, is written before the point
         ' count.
-        nf.WriteLine("{0}", UBound(dx))
+        nf.WriteLine("{0}", If(dx Is Nothing, 0, UBound(dx)))
 
         ' The point count picks one of three layouts. Out of range (below 0 or above 10,000,000)
         ' writes a count of 0 followed by one dummy "0,0" line. Below 10000 writes the count and
@@ -185,7 +187,7 @@ Partial Friend Class MfMake
             nf.WriteLine("{0}", dn)
             Dim i As Integer
             For i = 0 To dn - 1
-                nf.WriteLine("{0},{1}", dx(i), dy(i))
+                nf.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0},{1}", dx(i), dy(i)))
             Next i
         Else
             nf.WriteLine("{0}", -1)
