@@ -514,17 +514,17 @@ Partial Friend Class MfMake
                                 .dy(j) = yRotate - SinR * x0 + CosR * y0
                             Next j
                             If .FigType = FigTypeConstants.FIG_CURVE Then
-                                x0 = System.Math.Atan2(SinR, CosR)
+                                x0 = CSng(System.Math.Atan2(SinR, CosR) * 57.29577951308232)
                                 If (.UseVector And VectorStyleConstants.VECTOR_START) Then .StartVector = LimitAngle(.StartVector + x0)
                                 If .UseVector And VectorStyleConstants.VECTOR_END Then .EndVector = LimitAngle(.EndVector + x0)
                             End If
                             .CalcPoints(True)
 
                             ' MfMake Prev
-                            If .MfPrev IsNot Nothing Then .MfPrev.Rotate(CosR, SinR, nDeformMode)
+                            If .MfPrev IsNot Nothing Then .MfPrev.Rotate(CosR, SinR, nDeformMode, xRotate, yRotate)
 
                             ' MfMake Next
-                            If .MfNext IsNot Nothing Then .MfNext.Rotate(CosR, SinR, nDeformMode)
+                            If .MfNext IsNot Nothing Then .MfNext.Rotate(CosR, SinR, nDeformMode, xRotate, yRotate)
 
                         Case FigTypeConstants.FIG_GROUP
                             If Not ((.FundType <> "") And (.FundType <> "polypolygon")) Then
