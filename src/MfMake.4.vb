@@ -205,14 +205,12 @@ Partial Friend Class MfMake
                             ReDim Preserve ty(pointCount + BIN99)
                         End If
                         total = idx * stepLen
-                        ' Advances by at most one cubic per sample and never past the last one.
-                        ' The final sample, whose total equals the full length, therefore stays on
-                        ' the last cubic with bezT = 1.
-                        If total > bezLen(seg + 3) Then
-                            If seg + 3 < bezCount Then
-                                seg = seg + 3
-                            End If
-                        End If
+                        ' Advances past every cubic the sample has passed, but never past the
+                        ' last one. The final sample, whose total equals the full length, therefore
+                        ' stays on the last cubic with bezT = 1.
+                        Do While total > bezLen(seg + 3) AndAlso seg + 4 < bezCount
+                            seg = seg + 3
+                        Loop
                         ' bezT is the position within the current cubic, measured by
                         ' control-polygon length rather than true curve length. Example:
                         ' bezLen(seg) = 0, bezLen(seg + 3) = 30 and total = 12 give bezT = 0.4.
