@@ -386,13 +386,14 @@ Partial Friend Class MfMake
             Dim g As Graphics = frmMain.picWork.CreateGraphics
             Dim hdc As Integer = CreateCompatibleDC(g.GetHdc.ToInt32)
             g.ReleaseHdc()
+            g.Dispose()
 
             BeginPath(hdc)
             If IsWin9x() Then Convert2Line = True
             Dim orgX As Single = .MinX
             Dim orgY As Single = .MinY
-            Dim tRenderOffsetX As Integer = CInt(.RenderOffsetX)
-            Dim tRenderOffsetY As Integer = CInt(.RenderOffsetY)
+            Dim tRenderOffsetX As Single = .RenderOffsetX
+            Dim tRenderOffsetY As Single = .RenderOffsetY
             ' Rendering with offset -MinX, -MinY puts the object's corner at the device
             ' origin. Points are mapped back below as orgX + p / xScale.
             .RenderOffsetX = -orgX
@@ -422,9 +423,9 @@ Partial Friend Class MfMake
             DeleteDC(hdc)
             Dim n As Integer = 0
             For i As Integer = 0 To cpt - 1
-                ' A type byte of PT_MOVETO (6) starts a new figure, so n counts figures. The
-                ' PT_CLOSEFIGURE bit (1) marks the last point of a closed figure.
-                If (dty(i) And &H6) = &H6 Then n += 1
+                ' A type byte of PT_MOVETO (6) starts a new figure, so n counts figures after
+                ' the first. The PT_CLOSEFIGURE bit (1) marks the last point of a closed figure.
+                If i > 0 AndAlso (dty(i) And &H6) = &H6 Then n += 1
             Next
             .Caption = ""
             If .FundType <> "string" Then
@@ -563,8 +564,8 @@ Partial Friend Class MfMake
         Caption = ""
         EchoNumEchos = 0
         Dim tScale As Single = pubRenderScaling
-        Dim tRenderOffsetX As Integer = CInt(RenderOffsetX)
-        Dim tRenderOffsetY As Integer = CInt(RenderOffsetY)
+        Dim tRenderOffsetX As Single = RenderOffsetX
+        Dim tRenderOffsetY As Single = RenderOffsetY
         ' The offset is zeroed here rather than moved to MinX, so the scale comes from MaxX
         ' and MaxY.
         Dim xScale As Single = 32000 / MaxX
@@ -596,6 +597,7 @@ Partial Friend Class MfMake
         ' other exits.
         If cpt = 0 Then
             g.ReleaseHdc()
+            g.Dispose()
             Caption = tCaption
             EchoNumEchos = tEchoNumEchos
             Return True
@@ -604,6 +606,7 @@ Partial Friend Class MfMake
         Dim dty() As Byte = New Byte(cpt - 1) {}
         GetPath(hdc, dpt(0, 0), dty(0), cpt)
         g.ReleaseHdc()
+        g.Dispose()
         '--------------------------------------------------
         For i As Integer = 0 To cpt - 1
             If (dty(i) And &H6) = &H6 Then

@@ -160,10 +160,10 @@ Public Class GeometryJobTests
         Assert.True(p.Run(Function() f(0).Selected AndAlso f(1).Selected))
         Menu(p, "MenuConnectedObject_Unify")
         Assert.Equal("20,20 60,20 100,20 180,60", Pts(Figures(p).Single()))
-        ' a rectangle becomes a group holding a closed line object round its corners
+        ' a rectangle becomes a closed line object round its corners
         DrawShape(p, "rect", "", New Rectangle(200, 100, 80, 50))
         Menu(p, "MenuConvertToLine")
-        Dim r = p.Run(Function() MfActive.Children.Cast(Of MfMake)().Single())
+        Dim r = p.Run(Function() MfActive)
         Assert.Equal("FIG_LINE 5", p.Run(Function() r.FigType.ToString() & " " & r.DataCount))
         Assert.Equal("200,100,280,150", Box(r))
     End Sub
