@@ -549,7 +549,7 @@ Partial Friend Class MfMake
                 End If
             Next
             ' A trailing run of spikes takes the last kept value.
-            If oo < dn - 1 Then
+            If oo >= 0 AndAlso oo < dn - 1 Then
                 For jj = oo + 1 To dn - 1
                     sy(jj) = dy(oo)
                     cc(jj) = 1
