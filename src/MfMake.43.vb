@@ -350,9 +350,9 @@ Partial Friend Class MfMake
                             For j = 0 To num - 1
                                 If j > 0 Then prtstr = prtstr & mnstr
                                 If idx < col(j) Then
-                                    prtstr = prtstr & mnstr & da(idx, 2 * j) & mnstr & da(idx, 2 * j + 1)
+                                    prtstr = prtstr & da(idx, 2 * j) & mnstr & da(idx, 2 * j + 1)
                                 Else
-                                    prtstr = prtstr & mnstr & mnstr
+                                    prtstr = prtstr & mnstr
                                 End If
                             Next j
                             PrintLine(fn, prtstr)
