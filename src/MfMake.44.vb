@@ -102,10 +102,10 @@ Partial Friend Class MfMake 'Figure Make
                                     If LineStyle <> 5 Then
                                         p = New Pen(ColorTranslator.FromOle(LineColor), lw) 'LineWidth
                                         SetGeometricPen(p)
-                                        ' Style 3 keeps the stroke inside the outline instead of
+                                        ' Style 6 keeps the stroke inside the outline instead of
                                         ' dashing it. Other styles are used directly as a
                                         ' DashStyle.
-                                        If LineStyle = 3 Then
+                                        If LineStyle = 6 Then
                                             p.Alignment = PenAlignment.Inset
                                         Else
                                             p.DashStyle = LineStyle
@@ -190,7 +190,7 @@ Partial Friend Class MfMake 'Figure Make
                                     g.SmoothingMode = SmoothingMode.HighQuality
                                     Using p As Pen = New Pen(ColorTranslator.FromOle(LineColor), lw)
                                         SetGeometricPen(p)
-                                        If LineStyle = 3 Then
+                                        If LineStyle = 6 Then
                                             p.Alignment = PenAlignment.Inset
                                         Else
                                             p.DashStyle = LineStyle
