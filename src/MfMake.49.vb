@@ -499,7 +499,7 @@ Partial Friend Class MfMake
                 Next i
                 ' When the range stops before the end, vertex E is the right-hand anchor. When it
                 ' reaches the end, trailing below-limit vertices are cut off at s. If every vertex
-                ' is below, dn becomes 0.
+                ' is below, no vertex is kept.
                 If E < dn Then
                     If E > s + 1 Then
                         If s >= 0 Then
@@ -515,16 +515,23 @@ Partial Friend Class MfMake
                         dxbuff(i) = dx(i)
                         dybuff(i) = dy(i)
                     Next i
+                    en = dn
                 Else
-                    dn = s + 1
+                    en = s + 1
                 End If
                 ' Fewer than two remaining vertices shows the message and returns without
                 ' recalculating the points.
-                If dn - nSkip < 2 Then
+                If en - nSkip < 2 Then
+                    If n Then
+                        For i = 0 To n
+                            dx(i) = sx(n - i)
+                            dy(i) = sy(n - i)
+                        Next
+                    End If
                     GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
                     Exit Function
                 Else
-                    dn = dn - nSkip
+                    dn = en - nSkip
                 End If
                 ' n = 0 means no reversal took place, so a straight copy is used. Otherwise the
                 ' kept vertices are copied back in reverse, restoring the caller's original
@@ -562,6 +569,12 @@ Partial Friend Class MfMake
                     s = s + 1
                 Next i
                 If s < 2 Then
+                    If n Then
+                        For i = 0 To n
+                            dx(i) = sx(n - i)
+                            dy(i) = sy(n - i)
+                        Next
+                    End If
                     GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
                     Exit Function
                 Else
@@ -744,8 +757,12 @@ Partial Friend Class MfMake
                 End If
             Loop
             ' A run still open when the range ends leaves its vertex below the limit. Except in
-            ' mode 1, the last vertex of the line is dropped.
+            ' mode 1, that run vertex is dropped.
             If bSuccessive And nMode <> 1 Then
+                If E < dn Then
+                    RtlMoveMemorySS(dx(E - 1), dx(E), (dn - E) * 4)
+                    RtlMoveMemorySS(dy(E - 1), dy(E), (dn - E) * 4)
+                End If
                 dn = dn - 1
             End If
 

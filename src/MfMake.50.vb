@@ -358,6 +358,10 @@ Partial Friend Class MfMake
 				End If
 			Loop
 			If bOverTop And Not nMode = 1 Then
+				If indx2 < dn Then
+					RtlMoveMemorySS(dx(indx2 - 1), dx(indx2), (dn - indx2) * 4)
+					RtlMoveMemorySS(dy(indx2 - 1), dy(indx2), (dn - indx2) * 4)
+				End If
 				dn = dn - 1
 			End If
 			' Turns points that were reversed back into their original descending order.
