@@ -129,7 +129,10 @@ Partial Class MfMake
         p2 = 1
         Do
             p2 = bf.IndexOf("<TMID", p2, StringComparison.Ordinal) + 1
-            If 0 = p2 Then sp = bf.Substring(p1 - 1) : rows.Add(New TableRow With {.Row = sp.Substring(0, sp.LastIndexOf("]<") + 1)}) : Exit Do  ' substring of all
+            If 0 = p2 Then
+                If rows.Count > 0 OrElse bf.IndexOf("<TMID", StringComparison.Ordinal) >= 0 Then sp = bf.Substring(p1 - 1) : rows.Add(New TableRow With {.Row = sp.Substring(0, sp.LastIndexOf("]<") + 1)})  ' substring of all
+                Exit Do
+            End If
             ' Index p2 + 4 is the character right after "<TMID". Only "+", " " or ">" there
             ' make a row boundary, so longer tag names are skipped.
             If 0 <= "+ >".IndexOf(bf(p2 + 4)) Then                                                  ' "dT<TMID 2> abc"
