@@ -484,7 +484,11 @@ Partial Friend Class MfMake
                             If s >= 0 Then
                                 For en = s + 1 To i - 1
                                     dxbuff(en) = dx(en)
-                                    dybuff(en) = dy(s) + (dy(i) - dy(s)) / (dx(i) - dx(s)) * (dx(en) - dx(s))
+                                    If dx(i) = dx(s) Then
+                                        dybuff(en) = dy(s)
+                                    Else
+                                        dybuff(en) = dy(s) + (dy(i) - dy(s)) / (dx(i) - dx(s)) * (dx(en) - dx(s))
+                                    End If
                                 Next en
                             Else
                                 ' s < 0 happens only when the range starts at vertex 0 and the
@@ -505,7 +509,11 @@ Partial Friend Class MfMake
                         If s >= 0 Then
                             For en = s + 1 To E - 1
                                 dxbuff(en) = dx(en)
-                                dybuff(en) = dy(s) + (dy(E) - dy(s)) / (dx(E) - dx(s)) * (dx(en) - dx(s))
+                                If dx(E) = dx(s) Then
+                                    dybuff(en) = dy(s)
+                                Else
+                                    dybuff(en) = dy(s) + (dy(E) - dy(s)) / (dx(E) - dx(s)) * (dx(en) - dx(s))
+                                End If
                             Next en
                         Else
                             nSkip = E
@@ -702,9 +710,9 @@ Partial Friend Class MfMake
 
             i = Bgn
             ' Trims each run of vertices at or below yBottom down to its two crossing points on y
-            ' = yBottom. bSuccessive means vertex i-1 is in such a run. In mode 2 the range starts
-            ' at the last vertex left of xValue, so that vertex is never treated as part of a run.
-            bSuccessive = (dy(i) >= yBottom AndAlso nMode <> 2)
+            ' = yBottom. bSuccessive means vertex i-1 is in such a run. In modes 2 and 3 a start
+            ' vertex left of xValue lies before the range, so it is never treated as part of a run.
+            bSuccessive = (dy(i) >= yBottom AndAlso (nMode < 2 OrElse dx(i) >= xValue))
             Do
                 i = i + 1
                 If i = E Then Exit Do

@@ -126,7 +126,11 @@ Partial Friend Class MfMake
 									' the nearest kept points on either side. For example, kept
 									' (0,10) and (4,30) give a dropped point at x=1 the value y =
 									' 10 + 20/4*1 = 15.
-									dy3(j) = dy(nLast) + (dy(i) - dy(nLast)) / (dx(i) - dx(nLast)) * (dx(j) - dx(nLast))
+									If dx(i) = dx(nLast) Then
+										dy3(j) = dy(nLast)
+									Else
+										dy3(j) = dy(nLast) + (dy(i) - dy(nLast)) / (dx(i) - dx(nLast)) * (dx(j) - dx(nLast))
+									End If
 								Next
 							Else
 								' Points before the first kept one have nothing to interpolate
@@ -142,7 +146,11 @@ Partial Friend Class MfMake
 						If nLast >= 0 Then
 							For j = nLast + 1 To indx2 - 1
 								dx3(j) = dx(j)
-								dy3(j) = dy(nLast) + (dy(indx2) - dy(nLast)) / (dx(indx2) - dx(nLast)) * (dx(j) - dx(nLast))
+								If dx(indx2) = dx(nLast) Then
+									dy3(j) = dy(nLast)
+								Else
+									dy3(j) = dy(nLast) + (dy(indx2) - dy(nLast)) / (dx(indx2) - dx(nLast)) * (dx(j) - dx(nLast))
+								End If
 							Next
 						Else
 							nFirst = indx2
@@ -152,16 +160,23 @@ Partial Friend Class MfMake
 						dx3(i) = dx(i)
 						dy3(i) = dy(i)
 					Next
+					j = dn
 				Else
 					' With no kept point after the range, the trailing dropped points are removed
 					' instead of interpolated.
-					dn = nLast + 1
+					j = nLast + 1
 				End If
-				If dn - nFirst < 2 Then
+				If j - nFirst < 2 Then
+					If nBound <> 0 Then
+						For i = 0 To nBound
+							dx(i) = dx2(nBound - i)
+							dy(i) = dy2(nBound - i)
+						Next
+					End If
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
-				dn = dn - nFirst
+				dn = j - nFirst
 				If nBound = 0 Then
 					RtlMoveMemorySS(dx(0), dx3(nFirst), 4 * dn)
 					RtlMoveMemorySS(dy(0), dy3(nFirst), 4 * dn)
@@ -193,6 +208,12 @@ Partial Friend Class MfMake
 					j = j + 1
 				Next
 				If j < 2 Then
+					If nBound <> 0 Then
+						For i = 0 To nBound
+							dx(i) = dx2(nBound - i)
+							dy(i) = dy2(nBound - i)
+						Next
+					End If
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
@@ -288,13 +309,13 @@ Partial Friend Class MfMake
 				For i = dn - 1 To 0 Step -1
 					If dx(i) < xValue Then Exit For
 				Next
-				nIndex = i
+				nIndex = Max(i, 0)
 				indx2 = dn
 			Case 3
 				For i = dn - 1 To 0 Step -1
 					If dx(i) < xValue Then Exit For
 				Next
-				nIndex = i
+				nIndex = Max(i, 0)
 				For i = 0 To dn - 1
 					If dx(i) > xValue + xValue2 Then Exit For
 				Next
@@ -311,9 +332,9 @@ Partial Friend Class MfMake
 			End If
 		Else
 			i = nIndex
-			' A point at or beyond yTop counts as over the edge. In mode 2 the first point lies
-			' before the range, so it is never treated as over the edge.
-			bOverTop = dy(i) <= yTop AndAlso Not nMode = 2
+			' A point at or beyond yTop counts as over the edge. In modes 2 and 3 a first point that
+			' lies before the range is never treated as over the edge.
+			bOverTop = dy(i) <= yTop AndAlso (nMode < 2 OrElse dx(i) >= xValue)
 			Do
 				i = i + 1
 				If i = indx2 Then Exit Do
@@ -552,14 +573,21 @@ Partial Friend Class MfMake
 						dx3(i) = dx(i)
 						dy3(i) = dy(i)
 					Next
+					j = dn
 				Else
-					dn = nLast + 1
+					j = nLast + 1
 				End If
-				If dn - nFirst < 2 Then
+				If j - nFirst < 2 Then
+					If nBound <> 0 Then
+						For i = 0 To nBound
+							dx(i) = dx2(nBound - i)
+							dy(i) = dy2(nBound - i)
+						Next
+					End If
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
-				dn = dn - nFirst
+				dn = j - nFirst
 				If nBound = 0 Then
 					RtlMoveMemorySS(dx(0), dx3(nFirst), 4 * dn)
 					RtlMoveMemorySS(dy(0), dy3(nFirst), 4 * dn)
@@ -591,6 +619,12 @@ Partial Friend Class MfMake
 					j = j + 1
 				Next
 				If j < 2 Then
+					If nBound <> 0 Then
+						For i = 0 To nBound
+							dx(i) = dx2(nBound - i)
+							dy(i) = dy2(nBound - i)
+						Next
+					End If
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
