@@ -39,7 +39,7 @@ Partial Friend Class MfMake
                 nw = child.LeftTrimPoints(xLeft, nMode, yValue, yValue2)
                 If nw Then nEdge = nw
             Next
-            Exit Function
+            Return nEdge
         End If
         If FigType <> modMain.FigTypeConstants.FIG_LINE And FigType <> modMain.FigTypeConstants.FIG_CURVE Then Exit Function
 
@@ -183,6 +183,10 @@ Partial Friend Class MfMake
         ' A run that ends hidden leaves one hidden point at the end; it is dropped, except in mode
         ' 1.
         If lFirstHidden AndAlso nMode <> 1 Then
+            If np2 < dn Then
+                RtlMoveMemorySS(dx(np2 - 1), dx(np2), (dn - np2) * 4)
+                RtlMoveMemorySS(dy(np2 - 1), dy(np2), (dn - np2) * 4)
+            End If
             dn -= 1
         End If
 
@@ -375,6 +379,7 @@ LeftTrimEnd:
         Dim np1 As Integer, np2 As Integer, nbuf As Integer
         Dim n0 As Integer, n1 As Integer, n2 As Integer, nn1 As Integer
         Dim nx1 As Integer, ny1 As Integer
+        Dim nKeep As Integer
         Dim wx() As Single, wy() As Single
         Dim child As MfMake, nEdge As Integer
 
@@ -386,7 +391,7 @@ LeftTrimEnd:
                 nw = child.RightDeletePoints(xRight, bInterpolate, nMode, yValue, yValue2)
                 If nw Then nEdge = nw
             Next
-            Exit Function
+            Return nEdge
         End If
         If FigType <> modMain.FigTypeConstants.FIG_LINE And FigType <> modMain.FigTypeConstants.FIG_CURVE Then Exit Function
 
@@ -486,7 +491,11 @@ LeftTrimEnd:
                             For n2 = n1 + 1 To n0 - 1
                                 ' Example: kept points (2,0) and (4,10) place a removed point at y
                                 ' = 5 at x = 3.
-                                wx(n2) = dx(n1) + (dx(n0) - dx(n1)) / (dy(n0) - dy(n1)) * (dy(n2) - dy(n1))
+                                If dy(n0) <> dy(n1) Then
+                                    wx(n2) = dx(n1) + (dx(n0) - dx(n1)) / (dy(n0) - dy(n1)) * (dy(n2) - dy(n1))
+                                Else
+                                    wx(n2) = dx(n1) + (dx(n0) - dx(n1)) * (n2 - n1) / (n0 - n1)
+                                End If
                                 wy(n2) = dy(n2)
                             Next
                         Else
@@ -498,6 +507,7 @@ LeftTrimEnd:
                     n1 = n0
                 End If
             Next
+            nKeep = dn
             If np2 < dn Then
                 If np2 > n1 + 1 Then
                     If n1 >= 0 Then
@@ -515,15 +525,16 @@ LeftTrimEnd:
                 Next
             Else
                 ' The band reaches the end, so the trailing removed points are cut off.
-                dn = n1 + 1
+                nKeep = n1 + 1
             End If
             ' Fewer than two points would remain, so the message is shown and wx is not copied
             ' back.
-            If dn - nn1 < 2 Then
+            If nKeep - nn1 < 2 Then
                 GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
+                If nbuf > 0 Then ReverseBandPoints(dn)
                 GoTo RightDeleteEnd
             End If
-            dn -= nn1
+            dn = nKeep - nn1
             If nbuf = 0 Then
                 RtlMoveMemorySS(dx(0), wx(nn1), 4 * dn)
                 RtlMoveMemorySS(dy(0), wy(nn1), 4 * dn)
@@ -558,6 +569,7 @@ LeftTrimEnd:
             Next
             If n1 < 2 Then
                 GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
+                If nbuf > 0 Then ReverseBandPoints(dn)
                 GoTo RightDeleteEnd
             End If
             dn = n1
@@ -584,6 +596,17 @@ RightDeleteEnd:
         Return nEdge
     End Function
 
+    ''' <summary>
+    ''' Reverses the order of the first nCount points in place.
+    ''' </summary>
+    Private Sub ReverseBandPoints(ByVal nCount As Integer)
+        Dim n As Integer, w As Single
+        For n = 0 To nCount \ 2 - 1
+            w = dx(n) : dx(n) = dx(nCount - 1 - n) : dx(nCount - 1 - n) = w
+            w = dy(n) : dy(n) = dy(nCount - 1 - n) : dy(nCount - 1 - n) = w
+        Next
+    End Sub
+
 
     ''' <summary>
     ''' Mirror of LeftTrimPoints: points at or right of xRight are hidden, and crossing segments are
@@ -606,7 +629,7 @@ RightDeleteEnd:
                 nw = child.RightTrimPoints(xRight, nMode, yValue, yValue2)
                 If nw Then nEdge = nw
             Next
-            Exit Function
+            Return nEdge
         End If
         If FigType <> modMain.FigTypeConstants.FIG_LINE And FigType <> modMain.FigTypeConstants.FIG_CURVE Then Exit Function
 
@@ -732,6 +755,10 @@ RightDeleteEnd:
 
         ' As on the left side, a trailing hidden point is dropped, except in mode 1.
         If lFirstHidden And nMode <> 1 Then
+            If np2 < dn Then
+                RtlMoveMemorySS(dx(np2 - 1), dx(np2), (dn - np2) * 4)
+                RtlMoveMemorySS(dy(np2 - 1), dy(np2), (dn - np2) * 4)
+            End If
             dn -= 1
         End If
 
