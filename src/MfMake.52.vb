@@ -248,7 +248,7 @@ Partial Friend Class MfMake
 
     Public Function CrossX(ByVal X As Single) As Single
         Dim i As Integer
-        For i = 0 To dn - 1
+        For i = 0 To dn - 2
             ' Returns the y of the point that starts the segment whose x-range [dx(i), dx(i+1))
             ' holds X, with no interpolation. Returns 0 when no segment holds X. Points must be in
             ' ascending x.
@@ -346,13 +346,13 @@ Partial Friend Class MfMake
         Dim n As Integer, bExtendHead As Boolean, bExtendTail As Boolean
         With MfHead
             c1 = .DataX(0) : d1 = .DataY(0) : c2 = .DataX(1) : d2 = .DataY(1)
-            bExtendHead = (.FigType = FigTypeConstants.FIG_LINE And (d1 < ToY And d2 < d1) Or (d1 > ToY And d2 > d1))
+            bExtendHead = (.FigType = FigTypeConstants.FIG_LINE And ((d1 < ToY And d2 < d1) Or (d1 > ToY And d2 > d1)))
         End With
         With MfTail
             n = .DataCount
             v1 = .DataX(n - 1) : v2 = .DataY(n - 1)
             d1 = .DataX(n - 2) : d2 = .DataY(n - 2)
-            bExtendTail = (.FigType = FigTypeConstants.FIG_LINE And (v2 < ToY And d2 < v2) Or (v2 > ToY And d2 > v2))
+            bExtendTail = (.FigType = FigTypeConstants.FIG_LINE And ((v2 < ToY And d2 < v2) Or (v2 > ToY And d2 > v2)))
         End With
         CanExtendToGuideY = bExtendHead Or bExtendTail
     End Function
