@@ -163,7 +163,7 @@ Friend Partial Class MfMake
             Loop While th > 0
             ' The loop stops once th passes 0; the exact end point is added here because delta
             ' rarely divides pi/2 evenly.
-            If th < 0 Then
+            If th <= 0 Then
                 If zdn Mod BIN100 = 0 Then
                     ReDim Preserve zdx(zdn + BIN99)
                     ReDim Preserve zdy(zdn + BIN99)
@@ -201,7 +201,7 @@ Friend Partial Class MfMake
                 zdn = zdn + 1
                 th = th + delta
             Loop While th < Math.PI / 2
-            If th > Math.PI / 2 Then
+            If th >= Math.PI / 2 Then
                 If zdn Mod BIN100 = 0 Then
                     ReDim Preserve zdx(zdn + BIN99)
                     ReDim Preserve zdy(zdn + BIN99)
