@@ -160,7 +160,7 @@ Partial Friend Class MfMake
         With mSrc
             FillStyle = .FillStyle
             If .FillStyle = FillStyleConstants.FSTransparent Then
-                .FillColor = 0
+                FillColor = 0
             Else
                 FillColor = .FillColor
             End If
@@ -828,7 +828,7 @@ Partial Friend Class MfMake
 
         ' Points are rewritten and recalculated only if something was removed.
         If j < dn Then
-            If onclose Then
+            If onclose AndAlso j > 0 Then
                 ' A figure that was closed stays closed: if removing points broke the first/last
                 ' match, the first surviving point is appended again. There is room for it because
                 ' j < dn here.
@@ -858,7 +858,7 @@ Partial Friend Class MfMake
         Dim r2x, r2y, r3x, r3y As Single
         Dim dptx, dpty As Single
         Dim a1, b1, a2, b2 As Double
-        Dim i, j, cn As Integer
+        Dim i, j, cn, nd As Integer
         Dim nn As Integer = dn
 
         Dim m As MfMake = mRef
@@ -869,7 +869,9 @@ Partial Friend Class MfMake
             r1x = m(i + 1)
             r1y = m.dy(i + 1)
             If (r0x <> r1x) OrElse (r0y <> r1y) Then
-                For j = 0 To dn - 2
+                j = 0
+                Do While j <= dn - 2
+                    nd = dn
                     r2x = dx(j)
                     r2y = dy(j)
                     r3x = dx(j + 1)
@@ -886,8 +888,9 @@ Partial Friend Class MfMake
 
                                     If ((r2y - dpty) * (r3y - dpty) <= 0) Then
                                         If ((r0y - dpty) * (r1y - dpty) <= 0) Then
-                                            ' Each hit is inserted between j and j+1, so the next
-                                            ' j starts from the new point.
+                                            ' Each hit is inserted between j and j+1; the
+                                            ' segment starting at an inserted point is stepped
+                                            ' over.
                                             InsertData(j + 1, r0x, dpty)
                                         End If
                                     End If
@@ -925,7 +928,8 @@ Partial Friend Class MfMake
                             End If
                         End If
                     End If
-                Next j
+                    j += 1 + dn - nd
+                Loop
             End If
         Next i
         ' CalcPoints runs only if at least one point was inserted.
