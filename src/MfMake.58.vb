@@ -66,9 +66,9 @@ Partial Friend Class MfMake
             cpy.PointMode = InterpolateConstants.INTP_BYDISTANCE
             cpy.DistanceStr = "0.1"
             cpy.CalcPoints(False)
-            Res = zpx(0)
-            For i = 1 To zn - 1
-                If zpx(i) < Res Then Res = zpx(i)
+            Res = cpy.zpx(0)
+            For i = 1 To cpy.zn - 1
+                If cpy.zpx(i) < Res Then Res = cpy.zpx(i)
             Next i
         End If
         QueryMinX = Res
@@ -90,9 +90,9 @@ Partial Friend Class MfMake
             cpy.PointMode = InterpolateConstants.INTP_BYDISTANCE
             cpy.DistanceStr = "0.1"
             cpy.CalcPoints(False)
-            Res = zpx(0)
-            For i = 1 To zn - 1
-                If zpx(i) > Res Then Res = zpx(i)
+            Res = cpy.zpx(0)
+            For i = 1 To cpy.zn - 1
+                If cpy.zpx(i) > Res Then Res = cpy.zpx(i)
             Next i
         End If
         QueryMaxX = Res
@@ -114,9 +114,9 @@ Partial Friend Class MfMake
             cpy.PointMode = InterpolateConstants.INTP_BYDISTANCE
             cpy.DistanceStr = "0.1"
             cpy.CalcPoints(False)
-            Res = zpy(0)
-            For i = 1 To zn - 1
-                If zpy(i) < Res Then Res = zpy(i)
+            Res = cpy.zpy(0)
+            For i = 1 To cpy.zn - 1
+                If cpy.zpy(i) < Res Then Res = cpy.zpy(i)
             Next i
         End If
         QueryMinY = Res
@@ -138,9 +138,9 @@ Partial Friend Class MfMake
             cpy.PointMode = InterpolateConstants.INTP_BYDISTANCE
             cpy.DistanceStr = "0.1"
             cpy.CalcPoints(False)
-            Res = zpy(0)
-            For i = 1 To zn - 1
-                If zpy(i) > Res Then Res = zpy(i)
+            Res = cpy.zpy(0)
+            For i = 1 To cpy.zn - 1
+                If cpy.zpy(i) > Res Then Res = cpy.zpy(i)
             Next i
         End If
         QueryMaxY = Res
