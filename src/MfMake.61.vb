@@ -87,6 +87,7 @@ Partial Friend Class MfMake
     Public Function ContainErrorBarGroup() As Boolean
         If FigType = FigTypeConstants.FIG_GROUP Then
             Dim Count As Integer = ChildrenCount()
+            If Count = 0 Then Exit Function
             Dim i, j As Integer
             Dim ErrBarGroupCount As Integer
             i = 1
@@ -236,6 +237,8 @@ Partial Friend Class MfMake
                         BaseRow = arr(40)
                     End If
 
+                    ' In a one-row table the bottom border is the first row's border.
+                    If nIndex = 1 AndAlso bFirstRowIsDifferent AndAlso RowNum = 1 Then nIndex = 0
                     Select Case nIndex
                         Case 0
                             ' The first-row border can only be moved when the first row has its
@@ -416,7 +419,7 @@ lblGMsgBox:
                         ptsW(i) = ptsW(i - 1) + obj(2 + i)
                     Next
 
-                    If nIndex = ColNum - 1 Then ''一番右の列（最終列）をマウスアップした場合
+                    If nIndex = ColNum - 1 AndAlso nIndex > 0 Then ''一番右の列（最終列）をマウスアップした場合
                         Dim msgMode As String = "テーブルの列幅を変更します。" + strEval
                         Dim modeOL As String = "最後の列のみ列幅を変更(&L)*"
                         Dim modeA As String = "すべての列幅を均等に変更(&A)"
@@ -728,14 +731,16 @@ lblGMsgBox:
     ''' <remarks></remarks>
     Private Sub GetTextExtentPoint32(ByVal hdc_ref As MfCompDC, ByVal t As String, ByVal nchar As Integer, ByVal pnt() As Single)
 
-        Dim strngFrmt As New StringFormat
+        Using strngFrmt As New StringFormat
 
         strngFrmt.SetMeasurableCharacterRanges({New CharacterRange(0, t.Length)})
         strngFrmt.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap Or StringFormatFlags.NoClip
 
         ' NoWrap and NoClip let the zero-size layout rectangle measure the whole line.
         ' MeasureTrailingSpaces keeps trailing spaces in the width.
-        Dim bnds As RectangleF = hdc_ref.g.MeasureCharacterRanges(t, sctl.Font, New RectangleF(0, 0, 0, 0), strngFrmt)(0).GetBounds(hdc_ref.g)
+        Dim rgns() As Region = hdc_ref.g.MeasureCharacterRanges(t, sctl.Font, New RectangleF(0, 0, 0, 0), strngFrmt)
+        Dim bnds As RectangleF = rgns(0).GetBounds(hdc_ref.g)
+        rgns(0).Dispose()
         ' A zero width, for example with an empty string, falls back to MeasureString. The
         ' caller's array must have at least two elements.
         If bnds.Width <> 0 Then
@@ -747,6 +752,7 @@ lblGMsgBox:
         Dim strSiz As SizeF = hdc_ref.g.MeasureString(t, sctl.Font, New Point(0, 0), strngFrmt)
         pnt(0) = strSiz.Width
         pnt(1) = strSiz.Height
+        End Using
     End Sub
 
     Private Sub MoveToEx2(ByVal hdc_ref As MfCompDC, ByVal X As Single, ByVal Y As Single)
@@ -782,11 +788,13 @@ lblGMsgBox:
     ''' <remarks></remarks>
     Private Sub TextOut(ByVal hdc_ref As MfCompDC, ByVal X As Single, ByVal Y As Single, ByVal t As String, ByVal nchar As Integer)
 
-        Dim strngFrmt As New StringFormat
+        Using strngFrmt As New StringFormat
         strngFrmt.SetMeasurableCharacterRanges({New CharacterRange(0, t.Length)})
         strngFrmt.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap Or StringFormatFlags.NoClip
 
-        Dim bnds As RectangleF = hdc_ref.g.MeasureCharacterRanges(t, sctl.Font, New RectangleF(0, 0, 0, 0), strngFrmt)(0).GetBounds(hdc_ref.g)
+        Dim rgns() As Region = hdc_ref.g.MeasureCharacterRanges(t, sctl.Font, New RectangleF(0, 0, 0, 0), strngFrmt)
+        Dim bnds As RectangleF = rgns(0).GetBounds(hdc_ref.g)
+        rgns(0).Dispose()
 
         Dim siz As SizeF
 
@@ -806,6 +814,7 @@ lblGMsgBox:
                 hdc_ref.CurrentX += siz.Width * sctl.FontWidth / 100
             End If
         End If
+        End Using
     End Sub
 
     Private Sub TextOutNum(ByVal hdc_ref As MfCompDC, ByVal X As Single, ByVal Y As Single, ByVal Num As Byte, ByVal nchar As Integer)
