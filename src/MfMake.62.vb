@@ -657,6 +657,7 @@ Partial Friend Class MfMake
                     Maxx = Eval(MaxStr).Real()
                     Midx = 0.5 * (Minx + Maxx)
                     x = Eval(xs(i)).Real
+                    b = False
                     NumSet("T", Midx)
                     dev = Math.Abs(Eval(FuncStrx).Real - x)
                     ' First pass assumes x(t) rises with t; 100 halvings shrink the interval by a
