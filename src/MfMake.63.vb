@@ -55,6 +55,7 @@ Partial Class MfMake
                     t1A = Eval(MaxStr).Real
                     t0A = 0.5 * (t0 + t1A)
                     t1C = xd(i)
+                    bCross = False
                     NumSet("T", t0A)
                     dD = Math.Abs(Eval(s).Real - t1C)
                     ' The first pass assumes X(t) rises with t. If the distance to the target
@@ -84,7 +85,7 @@ Partial Class MfMake
                             Else
                                 t1A = t0A
                             End If
-                            If Math.Abs(Eval(XFuncStr).Real - t1C) > dD Then
+                            If Math.Abs(Eval(s).Real - t1C) > dD Then
                                 dD = -1
                                 Exit For
                             End If
@@ -165,6 +166,7 @@ L0:
             Else
                 MfPrev.MfNext = MfNext
                 MfNext.MfPrev = MfPrev
+                MfNext = Nothing
             End If
             MfPrev = Nothing
         End If
@@ -212,7 +214,7 @@ L0:
     ''' </summary>
     Public Function ChildrenSamePos() As Boolean
         Dim n, i As Integer
-        Dim vx0, vy0 As Single
+        Dim vx0, vy0 As Double
         If FigType = FigTypeConstants.FIG_GROUP Then
             n = ChildrenCount()
             If n >= 2 Then
