@@ -516,7 +516,7 @@ Partial Friend Class MfMake
                     ' Skip the whole series when no row has both X and Y numeric.
                     Dim ch As Boolean = False
                     For cr As Integer = 0 To ubPoints
-                        If CShort(pteTemp(0, cr) * pteTemp(i + ipy, cr)) > 0 Then
+                        If i + ipy <= ubSeries AndAlso CShort(pteTemp(0, cr) * pteTemp(i + ipy, cr)) > 0 Then
                             ch = True
                             Exit For
                         End If
