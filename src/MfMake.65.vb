@@ -361,6 +361,9 @@ Partial Friend Class MfMake
                         frmSheet.xs2.Clear(1, 1, False)
                     End If
                     mParent = MfParent
+                    If mParent Is Nothing Then
+                        modMain.RemoveMfItem(Me, False)
+                    Else
                     With mParent
                         ' The plot is detached from its parent and removed. A parent left with no
                         ' children is removed as well, so no empty group stays on the page.
@@ -370,6 +373,7 @@ Partial Friend Class MfMake
                             modMain.RemoveMfItem(mParent, False)
                         End If
                     End With
+                    End If
                 End If
         End Select
     End Function
