@@ -206,7 +206,17 @@ Partial Friend Class MfMake
 
         '*** analyze breaks
         If (TextAlign And TextAlignConstants.TA_BOTH) = TextAlignConstants.TA_BOTH Then
-            If String.IsNullOrEmpty(outstr) Then Exit Sub
+            If String.IsNullOrEmpty(outstr) Then
+                If hdc <> 0 AndAlso Not pubRenderMetafile Then
+                    SetTextAlign(hdc, oldAlign)
+                    SetBkMode(hdc, oldBkMode)
+                    SetBkColor(hdc, oldBkColor)
+                End If
+                SetFont(hdc, measureDC, 0, Nothing, 2, curSize, isBold, isItalic, isUnder, isStrike, fontWidth)
+                gr.ReleaseHdc()
+                gr.Dispose()
+                Exit Sub
+            End If
             strLen = outstr.Length
             ' A final "<" is taken off before the rewrite and put back after it. The rewritten
             ' string then still ends with the "<" that flushes the last text run.
@@ -289,7 +299,7 @@ Partial Friend Class MfMake
         ' Main scan, with pos 1-based. Plain characters collect in textBuf, and a "<" flushes that
         ' run and then reads one tag. Nothing after the loop flushes textBuf, so text after the
         ' last tag is output only when the string ends with "<".
-        Do
+        Do While pos <= textLen
             ch = outstr(pos - 1)
             If ch <> "<" Then
                 textBuf.AddString(ch)
@@ -520,7 +530,7 @@ Partial Friend Class MfMake
                                                     .AddStr(lineStartX, lineStartY, lineBuf.LeftStr(lineLen - spaces), 0, lineScale, False)
                                                     GetTextExtentPoint32(measureDC, lineBuf.RightStr(spaces), spaces, ext(0))
                                                     .AddLine(prevX - ext(0))
-                                                    word = lineBuf.RightStr(1) & LTrim(word)
+                                                    tagName = lineBuf.RightStr(1) & tagName
                                                 End If
                                                 handled = True
                                             End If
@@ -2613,7 +2623,7 @@ Partial Friend Class MfMake
             ' After a DEF expansion pos is 0 here, so scanning resumes at the first character of
             ' the expanded text.
             pos = pos + 1
-        Loop While pos <= textLen
+        Loop
 
         ' The caller's alignment and background are restored, except when pubRenderMetafile is
         ' set.
