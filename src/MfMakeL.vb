@@ -85,9 +85,9 @@ DOTTED:
             d = dx(i) - dx(i - 1)
             dd = dy(i) - dy(i - 1)
             dl = System.Math.Sqrt(d * d + dd * dd)
-            ' pdt holds the running length from point 0. A zero-length segment leaves entries at
-            ' 0, which the loop at ccc3 reads as the start of a new run.
-            If dl = 0 Then i = i + 1 : GoTo ccc1
+            ' pdt holds the running length from point 0. Outside the plain line path, a zero-length
+            ' segment leaves its entry at 0, which the loop at ccc3 reads as the start of a new run.
+            If dl = 0 And Not (FigType = MetafileComposer.modMain.FigTypeConstants.FIG_LINE And PitchMode = 0) Then GoTo ccc1
             pdt(i) = pdt(i - 1) + dl
 ccc1:
         Next i
@@ -182,7 +182,7 @@ ccc3:
                 ' A zero running length after the first point marks a zero-length step. The point
                 ' is written and a is reset, so the spacing restarts there.
                 If pdt(i) = 0 Then
-                    If zpx(zn - 1) <> dx(i) Or zpy(zn - 1) <> dy(i) Then
+                    If zn = 0 OrElse (zpx(zn - 1) <> dx(i) Or zpy(zn - 1) <> dy(i)) Then
                         If zn Mod BIN100 = 0 Then
                             ReDim Preserve zpx(zn + BIN99)
                             ReDim Preserve zpy(zn + BIN99)
