@@ -170,6 +170,13 @@ Partial Friend Class MfMake
         '------------------------------
         If (TextAlign And TextAlignConstants.TA_BOTH) = TextAlignConstants.TA_BOTH Then
             If String.IsNullOrEmpty(outstr) Then
+                If hdc <> 0 AndAlso Not pubRenderMetafile Then
+                    SetTextAlign(hdc, olddc)
+                    SetBkMode(hdc, modemg)
+                    SetBkColor(hdc, mode2)
+                End If
+                SetFont(hdc, txMfDC, 0, Nothing, 2, ang, bBold, bItalic, bUnder, bStrike, clw)
+                txMfDC.g.Dispose()
                 Exit Sub
             End If
             nLen = outstr.Length
@@ -499,7 +506,7 @@ Partial Friend Class MfMake
                                                     .AddStr(orgx1, orgy, sbf2.LeftStr(ldef - kk), 0, angf, False)
                                                     GetTextExtentPoint32(txMfDC, sbf2.RightStr(kk), kk, ExtPoint)
                                                     .AddLine(lx1 - ExtPoint(0))
-                                                    chf = sbf2.RightStr(1) & LTrim(chf)
+                                                    i2 = sbf2.RightStr(1) & i2
                                                 End If
                                                 bDone = True
                                             End If
