@@ -35,7 +35,7 @@ Friend Class MfPageObj
         If Item Is Nothing Then Exit Sub
         Try
             n = c.Count
-            If 0 < n AndAlso n < 100 Then
+            If 0 < n AndAlso n < 100 AndAlso (Key Is Nothing OrElse Not c.Contains(CStr(Key)) OrElse c.Item(CStr(Key)) Is Item) Then
                 For i = n To 1 Step -1
                     If c.Item(i) Is Item Then c.Remove(i) : Exit For
                 Next i
