@@ -218,9 +218,8 @@ ErrorReturn:
             FileGet(hFile, b)
             FileClose(hFile)
 
-            Dim fst As New FileStream(MF_TEMPD, FileMode.Open, FileAccess.Read)
+            Dim fst As New MemoryStream(b)
             p = System.Drawing.Image.FromStream(fst)
-            fst.Close()
             System.IO.File.Delete(MF_TEMPD)
             bHasPicture = True
             PictureName = f & " " & sz
@@ -481,6 +480,7 @@ ErrorReturn:
                             If (pDir And 2) Then LeftRightDib(hDib)
                         Case 1
                         Case Else
+                            imgctl.DeleteDIB(hDib)
                             Exit Function
                     End Select
                 End If
@@ -842,17 +842,17 @@ ErrorReturn:
                 Case 32
                     pOrg.RotateFlip(RotateFlipType.Rotate180FlipNone)
                 Case 33
-                    pOrg.RotateFlip(RotateFlipType.RotateNoneFlipY)
-                Case 34
                     pOrg.RotateFlip(RotateFlipType.RotateNoneFlipX)
+                Case 34
+                    pOrg.RotateFlip(RotateFlipType.RotateNoneFlipY)
                 Case 35
                     pOrg.RotateFlip(RotateFlipType.RotateNoneFlipNone)
                 Case 48
                     pOrg.RotateFlip(RotateFlipType.Rotate270FlipNone)
                 Case 49
-                    pOrg.RotateFlip(RotateFlipType.Rotate90FlipY)
-                Case 50
                     pOrg.RotateFlip(RotateFlipType.Rotate90FlipX)
+                Case 50
+                    pOrg.RotateFlip(RotateFlipType.Rotate90FlipY)
                 Case 51
                     pOrg.RotateFlip(RotateFlipType.Rotate90FlipNone)
             End Select
@@ -1056,8 +1056,9 @@ ErrorReturn:
                     End If
                 End If
             End If
+            pOrg.Dispose()
         ElseIf TypeOf p Is System.Drawing.Imaging.Metafile Then
-            If ((t = OBJ_MEMDC) Or t = OBJ_ENHMETADC) And (outPPT = 0) Then
+            If ((t = OBJ_MEMDC) Or t = OBJ_ENHMETADC) Or (outPPT <> 0) Then
                 rect(0) = x1new
                 rect(1) = y1new
                 rect(2) = x2new
@@ -1261,8 +1262,8 @@ ErrorReturn:
 
         If rx1 - X1 < 0 Then fOutside = True
         If ry1 - Y1 < 0 Then fOutside = True
-        If rx2 - rx1 > ws Then fOutside = True
-        If ry2 - ry1 > hs Then fOutside = True
+        If rx2 - rx1 > X2 - X1 Then fOutside = True
+        If ry2 - ry1 > Y2 - Y1 Then fOutside = True
 
         If fOutside Then
             imgctl.DeleteDIB(h)
@@ -1305,6 +1306,7 @@ ErrorReturn:
             Dim hMF As Integer
             mpt.xExt = 1000
             mpt.yExt = 1000
+            mpt.mm = MM_ANISOTROPIC
 
             ' wmfファイルとして保存
             If Not b Is Nothing Then
@@ -1414,7 +1416,7 @@ ErrorReturn:
         If imgctl.GrayDIB(hDib, 255) Then
             Return (ReplaceWith(hDib, PictureName))
         Else
-            DeleteDC(hDib)
+            imgctl.DeleteDIB(hDib)
             Return ""
         End If
 
@@ -1590,7 +1592,7 @@ ErrorReturn:
         If imgctl.RepaintDIB(hDib, rI, 1) Then
             Return (ReplaceWith(hDib, PictureName))
         Else
-            DeleteDC(hDib)
+            imgctl.DeleteDIB(hDib)
             Return ""
         End If
 
@@ -2234,7 +2236,7 @@ ErrorReturn:
                         RtlMoveMemory(t, Dots(x), 3&)
                         Select Case t
                             Case 0, 16777215
-                            Case cTransparentColor
+                            Case (cTransparentColor And 65280) Or ((cTransparentColor And 255) << 16) Or ((cTransparentColor >> 16) And 255)
                             Case Else
 
                                 kRandom = (100 + factor * (Rnd() - 0.5)) / 100
