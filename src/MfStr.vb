@@ -180,9 +180,9 @@ Class MfStr
 			If (StrAlign And TextAlignConstants.TA_LEFT) Then
 				sx = X(m) - tw / 2
 			ElseIf (StrAlign And TextAlignConstants.TA_RIGHT) Then
-				sx = tw / 2 - lw(l(m)) + X(m)
+				sx = tw / 2 - Math.Abs(lw(l(m))) + X(m)
 			Else
-				sx = -lw(l(m)) / 2 + X(m)
+				sx = -Math.Abs(lw(l(m))) / 2 + X(m)
 			End If
 			If (StrAlign And TextAlignConstants.TA_TOP) Then
 				sy = Y(m) - th / 2
@@ -200,9 +200,9 @@ Class MfStr
 				If (StrAlign And TextAlignConstants.TA_LEFT) Then
 					sx = X(m) - tw / 2
 				ElseIf (StrAlign And TextAlignConstants.TA_RIGHT) Then
-					sx = tw / 2 - lw(l(m)) + X(m)
+					sx = tw / 2 - Math.Abs(lw(l(m))) + X(m)
 				Else
-					sx = -lw(l(m)) / 2 + X(m)
+					sx = -Math.Abs(lw(l(m))) / 2 + X(m)
 				End If
 				If (StrAlign And TextAlignConstants.TA_TOP) Then
 					sy = Y(m) - th / 2
@@ -442,6 +442,7 @@ Class MfStr
 							TextBackground(gr, Font, dOld, w)
 						End If
 						gr.DrawString(w, Font, gb, 0.0, 0.0, sf1)
+						sf1.Dispose()
 					Else
 						gr.TranslateTransform(ex, ey)
 						If fback <> 0 Then gr.RotateTransform(-fback)
@@ -454,6 +455,7 @@ Class MfStr
 					End If
 					gr.Dispose()
 					gb.Dispose()
+					If Not dOld Is Nothing Then dOld.Dispose()
 					If DropShadowMode < 0 Then
 						DropShadowGText(hdc, Font, ex, ey, w, eCos, eSin, DropShadowMode, DropShadowWidth, DropShadowColor, DropShadowDistance, DropShadowAngle, FontWidth)
 					End If
