@@ -19,7 +19,7 @@ Public Class SCPictureBox
                 ' data the event needs.
                 CloseGestureInfoHandle(m.LParam.ToInt32())
 
-                RaiseEvent Gesture(tGesInfo.dwID, tGesInfo.ptsLocationX, tGesInfo.ptsLocationX, tGesInfo.ullArguments1, tGesInfo.ullArguments2)
+                RaiseEvent Gesture(tGesInfo.dwID, tGesInfo.ptsLocationX, tGesInfo.ptsLocationY, tGesInfo.ullArguments1, tGesInfo.ullArguments2)
 
             Case Else
                 MyBase.WndProc(m)
