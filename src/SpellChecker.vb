@@ -30,7 +30,7 @@ Public Class SpellChecker
 ErrorHandler:  '*** エラー補足処理 ***
         ' Error 75 on a read-only file gets its own message; any other failure shows the runtime
         ' description.
-        If Err.Number = 75 AndAlso (System.IO.File.GetAttributes(fdic) And System.IO.FileAttributes.ReadOnly) <> 0 Then
+        If Err.Number = 75 AndAlso System.IO.File.Exists(fdic) AndAlso (System.IO.File.GetAttributes(fdic) And System.IO.FileAttributes.ReadOnly) <> 0 Then
             GMsgBox(fdic & "<BR 2>は書込み禁止です。", vbExclamation, "", Nothing, 0)
         Else
             GMsgBox(fdic & "<BR 2>" & Err.Description, vbExclamation, "", Nothing, 0)
@@ -88,6 +88,7 @@ ErrorHandler:  '*** エラー補足処理 ***
         If j = 0 Then
             ' 最初の単語
             cWords.Add(w)
+            AddWord = True
             Exit Function
         End If
 
