@@ -181,8 +181,9 @@ Friend Module StdPictureCreator
 		Else
 			Dim iid As System.Guid = New System.Guid("7BF80980-BF32-101A-8BBB-00AA00300CAB") ' IPicture 
 			If OleLoadPicture(stmFile, lngFileLength, False, iid, picOLE) Then
-				GlobalFree(hGlobal)
+				Marshal.Release(New System.IntPtr(stmFile))
 			Else
+				Marshal.Release(New System.IntPtr(stmFile))
 				mfp.xExt = CInt2(CallByName(picOLE, "Width", CallType.Get))
 				mfp.yExt = CInt2(CallByName(picOLE, "Height", CallType.Get))
 				mfp.mm = MM_ANISOTROPIC
@@ -214,7 +215,10 @@ Friend Module StdPictureCreator
 		' showing the message.
 		Dim S As System.IO.FileStream = New System.IO.FileStream(FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 		Try
-			Ret = System.Drawing.Image.FromStream(S)
+			Dim M As New System.IO.MemoryStream
+			S.CopyTo(M)
+			M.Position = 0
+			Ret = System.Drawing.Image.FromStream(M)
 		Catch ex As Exception
 			Dim xxx As String = ex.Message
 		Finally
@@ -410,7 +414,7 @@ Friend Module StdPictureCreator
 							DeleteEnhMetaFile(hMeta)
 							.Dispose()
 						End With
-						bSuccess = True
+						bSuccess = System.IO.File.Exists(SaveName)
 					Case FileName Like "*.WMF"
 						Dim tMeta As METAFILEPICTTYPE
 						With CType(pic.Clone, System.Drawing.Imaging.Metafile)
@@ -434,6 +438,7 @@ Friend Module StdPictureCreator
 							' The header must be copied out while the clipboard memory is locked.
 							RMMMetafilePictTypeFromPtr(tMeta, hMeta, 16)
 							GlobalUnlock(hEmfClip)
+							tMeta.hMF = CopyMetaFileZero(tMeta.hMF, 0)
 
 							.Dispose()
 						End With
@@ -526,6 +531,7 @@ Friend Module StdPictureCreator
 		hGlobal = GlobalLock(hClip)
 		RMMMetafilePictTypeFromPtr(mfp, hGlobal, 16)
 		GlobalUnlock(hClip)
+		mfp.hMF = CopyMetaFileZero(mfp.hMF, 0)
 
 		Dim lngSize As Integer
 		lngSize = GetMetaFileBitsGetSize(mfp.hMF, 0, 0)
