@@ -383,6 +383,11 @@ E0:
             j = j + 1
         Loop
 
+        If nObjCount = 0 Then
+            Cursor = cc
+            Exit Sub
+        End If
+
         iDispCnt = 0
         nNotObjCount = 0
         iLoc = 0
@@ -617,7 +622,7 @@ ErrExtract:
             iEnd = nRowCount
         End If
 
-        If iStart < 1 Or iEnd < 1 Or iEnd < iStart Then Exit Sub
+        If iStart < 1 Or iEnd < 1 Or iEnd < iStart Or iEnd > nRowCount Then Exit Sub
 
         cc = Cursor
         Cursor = Cursors.WaitCursor
