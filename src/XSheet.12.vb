@@ -446,7 +446,9 @@ Partial Friend Class XSheet
             e.Graphics.DrawImage(bmpSheet, 0, 0)
         End If
         If Shape1.Visible = True Then
-            e.Graphics.DrawRectangle(New Pen(SystemColors.ControlDark, 2), Shape1.Left, Shape1.Top, Shape1.Width, Shape1.Height)
+            Using pen As New Pen(SystemColors.ControlDark, 2)
+                e.Graphics.DrawRectangle(pen, Shape1.Left, Shape1.Top, Shape1.Width, Shape1.Height)
+            End Using
         End If
 
         ' The scroll bars are refreshed on every paint.
@@ -541,9 +543,10 @@ Partial Friend Class XSheet
 
         ' Shift with the wheel scrolls columns, the plain wheel scrolls rows, and Ctrl with the
         ' wheel is ignored. Each notch moves one less than a page regardless of the size of Delta.
-        ' Here the position is clamped by hand instead of being read back.
+        ' The position is read back after it is set, since the bar keeps it within the range.
         If ShiftKeyDown() Then
 
+            t.cbSize = Len(t)
             t.fMask = 7
             GetScrollInfo(hWnd, SB_HORZ, t)
 
@@ -570,11 +573,13 @@ Partial Friend Class XSheet
             End If
 
             SetScrollInfo(hWnd, SB_HORZ, t, 1)
+            GetScrollInfo(hWnd, SB_HORZ, t)
             nColLeft = t.nPos
             UpdateCell(nSelX, nSelY, False)
 
         ElseIf CtrlKeyDown() = False Then
 
+            t.cbSize = Len(t)
             t.fMask = 7
             GetScrollInfo(hWnd, SB_VERT, t)
 
@@ -601,6 +606,7 @@ Partial Friend Class XSheet
             End If
 
             SetScrollInfo(hWnd, SB_VERT, t, 1)
+            GetScrollInfo(hWnd, SB_VERT, t)
             nRowTop = t.nPos
             UpdateCell(nSelX, nSelY, False)
 
