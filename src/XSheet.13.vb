@@ -566,6 +566,10 @@ Partial Friend Class XSheet
                 ' The counts are passed because the arrays are longer than the data they hold.
                 equUnpairedFuncs = MannWhitney(ary1, i1, ary2, i2, opnt)
             Case UnpairedFuncs.fnOpntSNA, UnpairedFuncs.fnOpntAP, UnpairedFuncs.fnOpntDiff
+                If i1 < 4 Then
+                    equUnpairedFuncs = PARAM_LACK
+                    Exit Function
+                End If
                 ' Bisection on 0 to 300 in Single precision: top is the lower bound and bottom the
                 ' upper. It looks for the point where my1 equals middle. When my1 lies above
                 ' middle the crossing is higher, so the lower bound moves up.
