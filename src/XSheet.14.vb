@@ -45,6 +45,7 @@ Partial Class XSheet
                         s = CellEval(dt(columnI1 + j, rowI1 + i), columnI1 + j, rowI1 + i, nDepth)
                         ' A cell error stops collection and is returned unchanged.
                         If Strings.Left(s, 1) = "*" Then Return s
+                        If Len(s) = 0 Then Continue For
                         ud(n) = s
                         n += 1
                     End If
