@@ -509,6 +509,10 @@ nextrs:
 				
             Else
                 buf2 = CellEval("=" & buf, nIndexC, nIndexR, nDepth)
+                If (nPair = 1) Then
+                    ReDim a(0, 0)
+                    ReDim cc(0, 0)
+                End If
                 If Not String.IsNullOrEmpty(buf2) Then
                     If (buf2(0) = "*"c) Then
                         Return buf2
