@@ -387,9 +387,9 @@ Partial Friend Class XSheet
         While True
             i = InStr(i + 1, m, "R")
             If i = 0 Then Exit While
-            ' The "R" must follow a terminator character. This stops letters inside a name, such
-            ' as the R in "ERR", from being read as a reference.
-            If InStr(CHAR_TERM, Mid(m, i - 1, 1)) = 0 Then Continue While
+            ' The "R" must start the text or follow a terminator character. This stops letters
+            ' inside a name, such as the R in "ERR", from being read as a reference.
+            If i > 1 AndAlso InStr(CHAR_TERM, Mid(m, i - 1, 1)) = 0 Then Continue While
             m2 = Mid(m, i + 1, 1)
 
             If (m2 <> "[") AndAlso (m2 Like "#" = False) Then Continue While
