@@ -400,6 +400,12 @@ Partial Friend Class XSheet
                 If nStart > 1 Then
                     sSeg = Mid(m_org, nF, nG - nF)
                     sA = equRep(sSeg, nIndexC, nIndexR, nDepth)
+                    If VB.Len(sA) <= 0 Then
+                        Return CellEval
+                    End If
+                    If IsStartWithAsterisk(sA) Then
+                        Return sA
+                    End If
 
                     sR = Trim(VB.Left(sTmp, nStart - 1))
                     sRest = Trim(Mid(sTmp, nG + 1))
