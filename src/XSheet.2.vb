@@ -550,7 +550,7 @@ Partial Friend Class XSheet
                 ss = GetParam(sCond)
                 If Eval(odd).Real <> 0 Then
                     Do
-                        sx = GetParam(ss)
+                        sx = GetParamComma(ss)
                         Select Case sx
                             Case "B", "BOLD"
                                 bBold = True
