@@ -309,7 +309,7 @@ Partial Friend Class XSheet
         ' A fraction of 0.5 or more rounds up.
         y = 0.01 * (n - 1) * ps
         f = CInt2(Int(y))
-        If rc Then
+        If rc AndAlso f < n - 1 Then
             Return CStr(qa(f) * (f + 1 - y) + qa(f + 1) * (y - f))
         Else
             If y - f >= 0.5 Then
@@ -482,6 +482,12 @@ Partial Friend Class XSheet
                         db(0, 0) += 1
                     End If
                     Continue Do
+                ElseIf comi = 1 Then
+                    b = 0
+                    b1 = 0
+                    ReDim x(0, 0)
+                    ReDim db(0, 0)
+                    ReDim xx(0, 0)
                 End If
             End If
 
@@ -734,6 +740,7 @@ Partial Friend Class XSheet
 
         Dim z As Double
         Dim l As Integer, j As Integer, n As Integer, m As Integer
+        Dim s As Double = 1
         If v = 2 Then
             ' Rule of Sarrus: three products along one diagonal direction minus three along the
             ' other.
@@ -748,8 +755,24 @@ Partial Friend Class XSheet
 
         ' GAUSS
         For l = 0 To v
-            ' Forward elimination below each pivot y(l, l), with no row exchange. Double division
-            ' by a zero pivot gives Infinity or NaN rather than an error code.
+            ' Forward elimination below each pivot y(l, l). A zero pivot is exchanged with a lower
+            ' row, flipping the sign; if no such row exists the determinant is zero.
+            If y(l, l) = 0 Then
+                For n = l + 1 To v
+                    If y(n, l) <> 0 Then
+                        For m = 0 To v
+                            z = y(l, m)
+                            y(l, m) = y(n, m)
+                            y(n, m) = z
+                        Next m
+                        s = -s
+                        Exit For
+                    End If
+                Next n
+                If y(l, l) = 0 Then
+                    Return "0"
+                End If
+            End If
             For n = 0 To v
                 If l < n Then
                     z = y(n, l) / y(l, l)
@@ -761,7 +784,7 @@ Partial Friend Class XSheet
         Next l
         ' After elimination the matrix is upper triangular, so the determinant is the product of
         ' its diagonal.
-        z = y(0, 0)
+        z = s * y(0, 0)
         For j = 1 To v
             z *= y(j, j)
         Next j
