@@ -1164,8 +1164,8 @@ Partial Friend Class XSheet
     '値が大きすぎてCSngできない時は元の値を返す
     Private Function CSngEx(ByVal v As Object) As String
         On Error Resume Next
-        CSngEx = CStr(CSng(v))
         CSngEx = v
+        CSngEx = CStr(CSng(v))
     End Function
 
 
