@@ -451,14 +451,18 @@ Partial Friend Class XSheet
             ta = Split(d, vbCrLf)
             ysize = UBound(ta) + 1
             tb = Split(ta(0), vbTab)
-            ' The column count comes from the first line, so every later line needs at least that
-            ' many tab-separated fields. "a\tb\r\nc\td\r\n" gives 2 by 2.
+            ' The column count comes from the first line, and a later line with fewer
+            ' tab-separated fields is filled out with empty cells. "a\tb\r\nc\td\r\n" gives 2 by 2.
             xsize = UBound(tb) + 1
             ReDim tcells(xsize - 1, ysize - 1)
             For cy = 0 To ysize - 1
                 tb = Split(ta(cy), vbTab)
                 For cx = 0 To xsize - 1
-                    tcells(cx, cy) = PasteCell(LTrim(tb(cx)))
+                    If cx <= UBound(tb) Then
+                        tcells(cx, cy) = PasteCell(LTrim(tb(cx)))
+                    Else
+                        tcells(cx, cy) = PasteCell("")
+                    End If
                 Next
             Next
         Catch ex As Exception
