@@ -481,6 +481,9 @@ abort:
 			End If
 			System.Windows.Forms.Clipboard.SetText(sCell)
 		Else
+			If nQty = 0 Then
+				Exit Sub
+			End If
 			If ClearClipboard(ClipboardConstants.Text) = False Then
 				Exit Sub
 			End If
@@ -706,6 +709,9 @@ ErrorHandler:
 			End If
 			System.Windows.Forms.Clipboard.SetText(SwapRowColText(sCell))
 		Else
+			If nQty = 0 Then
+				Exit Sub
+			End If
 			If ClearClipboard(ClipboardConstants.Text) = False Then
 				Exit Sub
 			End If
