@@ -114,7 +114,7 @@ Partial Class XSheet
                     Else
                         dDiffRank = (dGroupRankSum(i) / nGroupSize(i)) - (dGroupRankSum(j) / nGroupSize(j))
                         ' This scale depends only on N, H and k, so it is the same for every pair.
-                        dScale = (nCount - 1.0 - dKRuskal) / (nCount - 1.0 - kGroups)
+                        dScale = (nCount - 1.0 - dKRuskal) / (CDbl(nCount) - kGroups)
                         t = Math.Abs(dDiffRank / Math.Sqrt(dVariance * dScale * ((1.0 / nGroupSize(i)) + (1.0 / nGroupSize(j)))))
 
                         ' These calls overwrite the evaluator variables T and DF before the
