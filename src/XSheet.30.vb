@@ -275,6 +275,11 @@ Partial Friend Class XSheet
                 Next nIndexC
                 m2(nIndexR) /= nFactor1Levels
             Next nIndexR
+            Tmean = 0
+            For nIndexC = 0 To nFactor1Levels - 1
+                Tmean += m1(nIndexC)
+            Next nIndexC
+            Tmean /= nFactor1Levels
             For nIndexC = 0 To nFactor1Levels - 1
                 Dim p As Double = m1(nIndexC) - Tmean
                 ssA += itemCount1 * nFactor2Levels * p * p
