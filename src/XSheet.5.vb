@@ -87,6 +87,7 @@ Partial Friend Class XSheet
         ' A negative target only commits and redraws, and the selection stays on the old cell.
         If nNewX < 0 OrElse nNewY < 0 Then
             Call UpdateSheet()
+            If bDataChanged Then RaiseEvent CellChanged()
             Exit Sub
         End If
         nSelX = nNewX
