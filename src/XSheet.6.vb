@@ -151,7 +151,9 @@ Friend Partial Class XSheet
             If jmin > 0 Then
                 ' Each row boundary except the top one gets a grid line across the whole cell
                 ' area.
-                graSheet.DrawLine(New Pen(ColorTranslator.FromOle(clr)), nIndexWidth + 1, iCellHeight, UserWidth, iCellHeight)
+                Using gp As New Pen(ColorTranslator.FromOle(clr))
+                    graSheet.DrawLine(gp, nIndexWidth + 1, iCellHeight, UserWidth, iCellHeight)
+                End Using
             End If
             SetRect(SelRect(0), 0, iCellHeight + 1, nIndexWidth, iCellHeight + nCellHeight)
             graSheet.FillRectangle(SystemBrushes.Control, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
@@ -170,6 +172,7 @@ Friend Partial Class XSheet
                 sf.LineAlignment = StringAlignment.Center
                 graSheet.DrawString(RowStr & CStr(j + 1), idxFont, Brushes.Black, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
             End Using
+            idxFont.Dispose()
             SelRect(1) -= 1
             graSheet.DrawLine(Pens.White, SelRect(2) - 1, SelRect(1), SelRect(0), SelRect(1))
             graSheet.DrawLine(Pens.White, SelRect(0), SelRect(1), SelRect(0), SelRect(3))
@@ -190,7 +193,9 @@ Friend Partial Class XSheet
         For imin = 0 To m1
             i = nColLeft + imin
             If imin > 0 Then
-                graSheet.DrawLine(New Pen(ColorTranslator.FromOle(clr)), iCellWidth, nCellHeight + 1, iCellWidth, UserHeight)
+                Using gp As New Pen(ColorTranslator.FromOle(clr))
+                    graSheet.DrawLine(gp, iCellWidth, nCellHeight + 1, iCellWidth, UserHeight)
+                End Using
             End If
 
             SetRect(SelRect(0), iCellWidth + 1, 0, iCellWidth + nCellWidth, nCellHeight)
@@ -210,10 +215,14 @@ Friend Partial Class XSheet
                     If bTitle Then
                         If Len(ColStrs(i)) <> 0 Then
                             ' cColColor holds one OLE colour per column index.
-                            graSheet.DrawString(ColStrs(i), idxFont, New SolidBrush(ColorTranslator.FromOle(cColColor(i))), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                            Using br As New SolidBrush(ColorTranslator.FromOle(cColColor(i)))
+                                graSheet.DrawString(ColStrs(i), idxFont, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                            End Using
                         End If
                     Else
-                        graSheet.DrawString(ColStr & CStr(i + 1), idxFont, New SolidBrush(ColorTranslator.FromOle(cColColor(i))), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                        Using br As New SolidBrush(ColorTranslator.FromOle(cColColor(i)))
+                            graSheet.DrawString(ColStr & CStr(i + 1), idxFont, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                        End Using
                     End If
                 Else
                     If bTitle Then
@@ -225,6 +234,7 @@ Friend Partial Class XSheet
                     End If
                 End If
             End Using
+            idxFont.Dispose()
 
             SelRect(1) -= 1
             graSheet.DrawLine(Pens.White, SelRect(2) - 1, SelRect(1), SelRect(0), SelRect(1))
@@ -465,7 +475,9 @@ Friend Partial Class XSheet
                                         If Not dBold(i, j) Then fs = fs Xor FontStyle.Bold
                                         If Not dItalic(i, j) Then fs = fs Xor FontStyle.Italic
                                         cText = ColorTranslator.FromOle(ColorByName(dColor(i, j)))
-                                        graSheet.DrawString(sCellStr, New Font(Me.Font, fs), New SolidBrush(cText), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                        Using cf As New Font(Me.Font, fs), br As New SolidBrush(cText)
+                                            graSheet.DrawString(sCellStr, cf, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                        End Using
 
                                     End If
                                 ElseIf bTextMode Then
@@ -482,7 +494,9 @@ Friend Partial Class XSheet
                                         End Select
                                         ' cText is still HighlightText here, so text on the
                                         ' highlighted background stays readable.
-                                        graSheet.DrawString(sCellStr, Font, New SolidBrush(cText), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                        Using br As New SolidBrush(cText)
+                                            graSheet.DrawString(sCellStr, Font, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                        End Using
 
                                     End If
                                 Else
@@ -495,9 +509,12 @@ Friend Partial Class XSheet
                                         sCellStr = CStr(dv(i, j))
                                     End If
                                     sf.Alignment = StringAlignment.Far
-                                    graSheet.DrawString(sCellStr, Font, New SolidBrush(cText), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    Using br As New SolidBrush(cText)
+                                        graSheet.DrawString(sCellStr, Font, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    End Using
 
                                 End If
+                                sf.Dispose()
                                 bNotDisplay = True
                             End If
                         End If
@@ -512,7 +529,9 @@ Friend Partial Class XSheet
                                     If cc(i, j) < 0 Then
                                         graSheet.FillRectangle(SystemBrushes.Window, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
                                     Else
-                                        graSheet.FillRectangle(New SolidBrush(ColorTranslator.FromOle(cc(i, j))), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
+                                        Using br As New SolidBrush(ColorTranslator.FromOle(cc(i, j)))
+                                            graSheet.FillRectangle(br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
+                                        End Using
                                     End If
                                 Else
                                     graSheet.FillRectangle(SystemBrushes.Window, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
@@ -574,7 +593,9 @@ Friend Partial Class XSheet
                                     If Not dBold(i, j) Then fs = fs Xor FontStyle.Bold
                                     If Not dItalic(i, j) Then fs = fs Xor FontStyle.Italic
                                     cText = ColorTranslator.FromOle(ColorByName(dColor(i, j)))
-                                    graSheet.DrawString(sCellStr, New Font(Me.Font, fs), New SolidBrush(cText), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    Using cf As New Font(Me.Font, fs), br As New SolidBrush(cText)
+                                        graSheet.DrawString(sCellStr, cf, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    End Using
 
                                 End If
                             ElseIf bTextMode Then
@@ -590,7 +611,9 @@ Friend Partial Class XSheet
                                         Case 2
                                             sf.Alignment = StringAlignment.Center
                                     End Select
-                                    graSheet.DrawString(sCellStr, Font, New SolidBrush(cText), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    Using br As New SolidBrush(cText)
+                                        graSheet.DrawString(sCellStr, Font, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    End Using
                                 End If
                             Else
                                 ' default mode
@@ -604,11 +627,16 @@ Friend Partial Class XSheet
                                 If bUseColColor Then
                                     ' Column colours apply to cell text only in default mode and
                                     ' only for cells outside the selection highlight.
-                                    graSheet.DrawString(sCellStr, Font, New SolidBrush(ColorTranslator.FromOle(cColColor(i))), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    Using br As New SolidBrush(ColorTranslator.FromOle(cColColor(i)))
+                                        graSheet.DrawString(sCellStr, Font, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    End Using
                                 Else
-                                    graSheet.DrawString(sCellStr, Me.Font, New SolidBrush(cText), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    Using br As New SolidBrush(cText)
+                                        graSheet.DrawString(sCellStr, Me.Font, br, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)), sf)
+                                    End Using
                                 End If
                             End If
+                            sf.Dispose()
                         End If
 
                     Case CellState.EMPTY_V
@@ -650,11 +678,15 @@ Friend Partial Class XSheet
             SelRect(1) = (nSelEndY - nRowTop + 1) * nCellHeight
             SelRect(2) = SelRect(0) + nCellWidth
             SelRect(3) = SelRect(1) + nCellHeight
-            graSheet.DrawRectangle(New Pen(pcolor), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
+            Using pp As New Pen(pcolor)
+                graSheet.DrawRectangle(pp, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
+            End Using
             ' A small 3x3 square is filled in the frame's bottom-right corner.
             SelRect(0) = SelRect(2) - 3
             SelRect(1) = SelRect(3) - 3
-            graSheet.FillRectangle(New SolidBrush(pcolor), Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
+            Using pb As New SolidBrush(pcolor)
+                graSheet.FillRectangle(pb, Rectangle.FromLTRB(SelRect(0), SelRect(1), SelRect(2), SelRect(3)))
+            End Using
         End If
 
         SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
