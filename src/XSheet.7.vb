@@ -529,7 +529,7 @@ PROC_ERR:
                             Call QSort(pvtArray, q)
                             If q Mod 2 Then
                                 q2 = pvtArray((q - 1) / 2)
-                            Else
+                            ElseIf q > 0 Then
                                 q2 = (pvtArray(q / 2) + pvtArray(q / 2 - 1)) / 2
                             End If
                     End Select
@@ -561,7 +561,7 @@ PROC_ERR:
                             Call QSort(pvtArray, q)
                             If q Mod 2 Then
                                 q2 = pvtArray((q - 1) / 2)
-                            Else
+                            ElseIf q > 0 Then
                                 q2 = (pvtArray(q / 2) + pvtArray(q / 2 - 1)) / 2
                             End If
                     End Select
