@@ -167,7 +167,7 @@ Public Class XText
     ''' clicks place the caret normally until focus leaves and returns.
     ''' </summary>
     Private Sub MyBaseMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
-        If bFocused Then
+        If bFocused AndAlso Not m_DisableAutoSelect Then
             SelectAll()
             bFocused = False
         End If
