@@ -540,8 +540,8 @@ Public Class frmArrow
         ' These shared render settings are set on every paint before the preview figure is drawn.
         pubRenderScaling = 1
         pubRenderMetafile = False
-        w = e.ClipRectangle.Width
-        h = e.ClipRectangle.Height
+        w = PictureBox1.ClientSize.Width
+        h = PictureBox1.ClientSize.Height
         fig = New MfMake
         fig.FigType = FigTypeConstants.FIG_LINE
         fig.LineWidth = LineWidth

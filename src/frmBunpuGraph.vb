@@ -140,10 +140,10 @@ Friend Class frmBunpuGraph
             ' device context rather than a metafile.
             pubRenderScaling = 1
             pubRenderMetafile = False
-            ' Centers the marker in the clip area. For example, a 74 by 66 clip with size 10 gives
+            ' Centers the marker in the preview box. For example, a 74 by 66 box with size 10 gives
             ' offsets 32 and 28.
-            .RenderOffsetX = (e.ClipRectangle.Width - .SizeX) / 2
-            .RenderOffsetY = (e.ClipRectangle.Height - .SizeY) / 2
+            .RenderOffsetX = (PictureBox1.ClientSize.Width - .SizeX) / 2
+            .RenderOffsetY = (PictureBox1.ClientSize.Height - .SizeY) / 2
             With e.Graphics
                 ' Clear runs before GetHdc, because the Graphics object must not be used while its
                 ' HDC is held. ReleaseHdc must follow Render.
