@@ -433,6 +433,11 @@ Public Class frmAxis
             GMsgBox("文字列の書式(E)と(10E)は対数目盛でないと使えません。", MsgBoxStyle.Information, "", Nothing, 0)
             Exit Sub
         End If
+        If Not IsNumeric(txtAxisWidth.Text) Then
+            txtAxisWidth.Focus()
+            GMsgBox("軸の線幅には数値を指定してください。", MsgBoxStyle.Exclamation, "", Nothing, 0)
+            Exit Sub
+        End If
         ' Order matters here. CheckTick rejects zero or negative spacing before CheckTick2 divides
         ' by it; otherwise a zero spacing gives an infinite tick count and the wrong prompt. Each
         ' check returns True when it has reported a problem.
@@ -484,7 +489,7 @@ L0:
         Dim Code As Integer
         On Error GoTo L0
         ' And does not short-circuit, so Eval also runs on a disabled field's text, and an error
-        ' there still blocks OK. An error jumps to L0 past the message and returns True.
+        ' there still blocks OK. An error jumps to L0, shows its description and returns True.
         If ((txtXTick.Enabled) And (Eval(txtXTick.Text).Real <= 0)) Then
             Code = 1
         ElseIf ((txtXSubTick.Enabled) And (Eval(txtXSubTick.Text).Real <= 0)) Then
@@ -498,6 +503,7 @@ L0:
         End If
         GMsgBox("目盛り間隔に0以下の数値は指定できません。" & "<BR 2>軸の最大値が最小値よりも小さい場合でも、目盛り間隔は正の値で指定してください。", MsgBoxStyle.Information, "", Nothing, 0)
 L0:
+        If Err.Number <> 0 Then GMsgBox(Err.Description, MsgBoxStyle.Exclamation, "", Nothing, 0)
 
         Select Case Code
             Case 1
@@ -888,7 +894,7 @@ L0:
         ' An empty answer keeps the current setting.
         If Len(v) = 0 Then Exit Sub
         v = Replace(Replace(v, " ", ""), ",", "|")
-        If v <> s Then
+        If v <> Replace(s, ",", "|") Then
             cmd3DAxis.Tag = v
             chk3DAxis.Tag = "CHANGED"
         End If
