@@ -425,7 +425,7 @@ Public Class frmBarGraph
     End Sub
 
     Private Sub MenuDisp_3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuDisp_3.Click
-        DoDisplay(1)
+        DoDisplay(3)
     End Sub
 
     Private Sub MenuDisp_4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuDisp_4.Click
