@@ -58,8 +58,9 @@ Friend Class frmBunpuGraph
             .Add("3. 四分位点 (n-1)*P/100 に隣接する点の加重平均")
             .Add("4. 四分位点 (n+1)*P/100-1 に隣接する点の加重平均")
         End With
-        ' Index 2 is the third method, the same fallback InitDialogWith uses.
-        cmbQTL.SelectedIndex = 2
+        ' The saved method is restored. Index 2, the third method, is the default, the same
+        ' fallback InitDialogWith uses.
+        cmbQTL.SelectedIndex = CInt2(GetSetting("メタファイル コンポーザ", "Setting", "QTLmode", "2"))
 
         With imcMarker
             ' Items are owner-drawn; only the index matters, and IndexToFundType maps it to a
@@ -158,7 +159,7 @@ Friend Class frmBunpuGraph
         ShowHelp(0, "toolbunpu", "")
     End Sub
 
-    Private Sub optNoGraph_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optSE.CheckedChanged, optNoGraph.CheckedChanged, optSD.CheckedChanged, optSDn.CheckedChanged
+    Private Sub optNoGraph_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optSE.CheckedChanged, optNoGraph.CheckedChanged, optSD.CheckedChanged, optSDn.CheckedChanged, optCI.CheckedChanged
         ' Choosing one of these styles clears key-point mode, which always forces the box plot.
         If CType(sender, RadioButton).Checked Then
             chkKeyPoints.Checked = False
@@ -265,8 +266,8 @@ Friend Class frmBunpuGraph
     End Sub
 
     Private Sub frmBunpuGraph_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If imcMarker.SelectedIndex < 0 Then
-            imcMarker.SelectedIndex = CInt2(GetSetting("メタファイル コンポーザ", "Setting", "QTLmode", "2"))
+        If cmbQTL.SelectedIndex < 0 Then
+            cmbQTL.SelectedIndex = CInt2(GetSetting("メタファイル コンポーザ", "Setting", "QTLmode", "2"))
         End If
         SetToolTips(Me, ToolTip1)
     End Sub
