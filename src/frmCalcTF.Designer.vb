@@ -385,7 +385,7 @@ Partial Class frmCalcTF
         Me.cmdStep.Size = New System.Drawing.Size(195, 24)
         Me.cmdStep.TabIndex = 19
         Me.cmdStep.Text = "ステップ応答のコピー(&R)..."
-        Me.ToolTip1.SetToolTip(Me.cmdStep, "IFFTの実部を積分してステップ応答を計算し、\nクリップボードにコピーします。" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10))
+        Me.ToolTip1.SetToolTip(Me.cmdStep, "IFFTの実部を積分してステップ応答を計算し、" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "クリップボードにコピーします。" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10))
         Me.cmdStep.UseVisualStyleBackColor = True
         '
         'chkDataLen
