@@ -207,8 +207,8 @@ Public Class frmColor
     ''' </summary>
     Private Sub SetCustomColor()
 
-        ' Reloads the swatches and finds any button already holding LastColor.
-        SetColor(LastColor, False, False)
+        ' Finds any button already holding LastColor, keeping the swatches as they are in the picker.
+        SetColor(LastColor, False, True)
         Dim bInColor As Boolean
         If Not btnColorSelected Is Nothing Then
             bInColor = InStr(btnColorSelected.Name, "btnColor_") > 0
