@@ -343,7 +343,7 @@ Public Class frmColumnInfo
                 psum = 0
                 numv = 0
                 t0 = 0
-                t1 = 0
+                t1 = imax
                 t2 = 0
 
                 For i = imin To imax
@@ -467,8 +467,8 @@ Public Class frmColumnInfo
 
                 ' This runs after the column's strings are built, so the copied values are from
                 ' before normalization, as the warning above says. Normalizing needs a range
-                ' length above 0.
-                If NormalizeFlag And plen > 0 Then
+                ' length above 0 and a nonzero range mean.
+                If NormalizeFlag And plen > 0 And alllast <> 0 Then
                     For i = imin To imax
                         .CellValue(i, j) = CSng(.CellValue(i, j) / alllast)  '各列を指定した点数の平均値で正規化
                     Next
