@@ -123,7 +123,7 @@ Partial Class frmCopyVertexData
         Me.Label4.Location = New System.Drawing.Point(12, 84)
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(138, 13)
-        Me.Label4.TabIndex = 8
+        Me.Label4.TabIndex = 6
         Me.Label4.Text = "4. 最大のセグメント数(&M)"
         '
         'Label5
