@@ -39,23 +39,35 @@ Public Class frmErrorBar
     Private Sub optBarY_1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles optBarY_1.Paint
         ' Buttons 1 to 3 have no caption, so their picture is drawn on every paint. Button 0 shows
         ' its text instead.
-        DrawButtonImage(e, My.Resources.ERR_YUP, Color.White, optBarY_1)
+        Using bmp As Bitmap = My.Resources.ERR_YUP
+            DrawButtonImage(e, bmp, Color.White, optBarY_1)
+        End Using
     End Sub
     Private Sub optBarY_2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles optBarY_2.Paint
-        DrawButtonImage(e, My.Resources.ERR_YDOWN, Color.White, optBarY_2)
+        Using bmp As Bitmap = My.Resources.ERR_YDOWN
+            DrawButtonImage(e, bmp, Color.White, optBarY_2)
+        End Using
     End Sub
     Private Sub optBarY_3_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles optBarY_3.Paint
-        DrawButtonImage(e, My.Resources.ERR_YBOTH, Color.White, optBarY_3)
+        Using bmp As Bitmap = My.Resources.ERR_YBOTH
+            DrawButtonImage(e, bmp, Color.White, optBarY_3)
+        End Using
     End Sub
 
     Private Sub optBarX_1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles optBarX_1.Paint
-        DrawButtonImage(e, My.Resources.ERR_XRIGHT, Color.White, optBarX_1)
+        Using bmp As Bitmap = My.Resources.ERR_XRIGHT
+            DrawButtonImage(e, bmp, Color.White, optBarX_1)
+        End Using
     End Sub
     Private Sub optBarX_2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles optBarX_2.Paint
-        DrawButtonImage(e, My.Resources.ERR_XLEFT, Color.White, optBarX_2)
+        Using bmp As Bitmap = My.Resources.ERR_XLEFT
+            DrawButtonImage(e, bmp, Color.White, optBarX_2)
+        End Using
     End Sub
     Private Sub optBarX_3_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles optBarX_3.Paint
-        DrawButtonImage(e, My.Resources.ERR_XBOTH, Color.White, optBarX_3)
+        Using bmp As Bitmap = My.Resources.ERR_XBOTH
+            DrawButtonImage(e, bmp, Color.White, optBarX_3)
+        End Using
     End Sub
 
     Private Sub frmErrorBar_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
