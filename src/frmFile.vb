@@ -925,7 +925,7 @@ ReadError:
                 On Error Resume Next
                 For i = 0 To nd - 1
                     dd(i) = CSng(dDouble(i))
-                    If Err.Number <> 0 Then
+                    If Err.Number <> 0 OrElse Single.IsInfinity(dd(i)) Then
                         OpenBinary = 1
                         Exit Function
                     End If
@@ -966,7 +966,7 @@ ReadError:
                 On Error Resume Next
                 For i = 0 To nd - 1
                     dd(i) = CSng(BigEndianDouble(bDouble(i)))
-                    If Err.Number <> 0 Then
+                    If Err.Number <> 0 OrElse Single.IsInfinity(dd(i)) Then
                         OpenBinary = 1
                         Exit Function
                     End If
@@ -1361,6 +1361,8 @@ AbortError:
                 End If
                 If bCannotRead Then
                     bAlreadyRead = False
+                Else
+                    pSwapXandY = False
                 End If
             End If
         End If
@@ -1404,6 +1406,7 @@ AbortError:
                     .GetDataEmptyFlagNoExChange(pteTemp(0, 0))
                 End With
             End With
+            fsheet.Dispose()
         End If
     End Sub
 
@@ -1415,8 +1418,8 @@ AbortError:
         yp = Me.Label3.Top - 10
 
         cx = e.Graphics
-        cx.DrawLine(New Drawing.Pen(SystemColors.ControlDark), 0, yp, Me.ClientSize.Width, yp)
-        cx.DrawLine(New Drawing.Pen(SystemColors.ControlLightLight), 0, yp + 1, Me.ClientSize.Width, yp + 1)
+        cx.DrawLine(SystemPens.ControlDark, 0, yp, Me.ClientSize.Width, yp)
+        cx.DrawLine(SystemPens.ControlLightLight, 0, yp + 1, Me.ClientSize.Width, yp + 1)
     End Sub
 
     Dim ptsBuf(,) As Single
@@ -1509,14 +1512,14 @@ AbortError:
     End Sub
 
     ''' <summary>
-    ''' Exchanges series 0 and 1 once per read; pSwapXandY blocks a second swap until bAlreadyRead
-    ''' is cleared. Returns True when the series count is odd, which makes CheckMinMax stop. Any
+    ''' Exchanges series 0 and 1 once per read; pSwapXandY blocks a second swap until the data is
+    ''' read again. Returns True when the series count is odd, which makes CheckMinMax stop. Any
     ''' even count passes, and only the first two series are exchanged.
     ''' </summary>
     Public Function DoSwapXandY() As Boolean
         '读取数据后XYを交換する
         Static _bNoticeSwap As Boolean
-        Dim yp As Integer, xp As Integer, xd As Integer, x As Single
+        Dim yp As Integer, xp As Integer, xd As Integer, x As Single, ex As Short
         If Not pSwapXandY AndAlso (Me.chkSwapXandY.Enabled And Me.chkSwapXandY.Checked) Then
             xp = UBound(ptsTemp, 1) : yp = UBound(ptsTemp, 2)
             If (xp + 1) Mod 2 = 1 Then
@@ -1535,6 +1538,9 @@ AbortError:
                     x = ptsTemp(0, xd)
                     ptsTemp(0, xd) = ptsTemp(1, xd)
                     ptsTemp(1, xd) = x
+                    ex = pteTemp(0, xd)
+                    pteTemp(0, xd) = pteTemp(1, xd)
+                    pteTemp(1, xd) = ex
                 Next
                 pSwapXandY = True 'フラグを立てて二度とXYを入れ換えないようにする
             End If

@@ -214,8 +214,8 @@ Public Class frmSmoothing
             ' The separator is drawn 5 pixels below pnlResampling, across the clip rectangle's
             ' width.
             Dim y As Integer = pnlResampling.Top + pnlResampling.Height + 5
-            .DrawLine(New Pen(SystemColors.ControlDark), 0, y, e.ClipRectangle.Width, y)
-            .DrawLine(New Pen(SystemColors.ControlLightLight), 0, y + 1, e.ClipRectangle.Width, y + 1)
+            .DrawLine(SystemPens.ControlDark, 0, y, e.ClipRectangle.Width, y)
+            .DrawLine(SystemPens.ControlLightLight, 0, y + 1, e.ClipRectangle.Width, y + 1)
         End With
     End Sub
 
