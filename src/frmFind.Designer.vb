@@ -155,7 +155,7 @@ Partial Class frmFind
 		'
 		'cmdHelp
 		'
-		Me.cmdHelp.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		Me.cmdHelp.DialogResult = System.Windows.Forms.DialogResult.None
 		Me.cmdHelp.Location = New System.Drawing.Point(340, 60)
 		Me.cmdHelp.Name = "cmdHelp"
 		Me.cmdHelp.Size = New System.Drawing.Size(100, 24)
