@@ -555,7 +555,7 @@ Partial Friend Class frmFunc2
 
         ' Leaving n, s or k unset by a missing comma uses the fallbacks above. Out-of-range input
         ' leaves every field unchanged.
-        If n < 1 Or s <= 0 Or s > 1 Then Exit Sub
+        If n < 1 Or s <= 0 Or s >= 1 Then Exit Sub
 
         txtMin.Text = "0"
         txtMax.Text = "2*pi"
