@@ -30,6 +30,7 @@ Partial Friend Class frmFunc2
 			Dim bLoop As Boolean
 			If CheckLoop(strBuf, bLoop) = False Then
 				SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+				SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
 				Exit Function
 			End If
 			If bLoop = True Then
@@ -237,6 +238,7 @@ Partial Friend Class frmFunc2
 			CheckFunction = True
 		Else
 			SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+			SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
 		End If
 
 		Exit Function
@@ -246,6 +248,7 @@ Partial Friend Class frmFunc2
 CheckFunctionError:
 
 		SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+		SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
 		If Len(nStr) > 0 Then
 			GMsgBox(nStr & ": " & strBuf & "<BR 2>" & Err.Description, MsgBoxStyle.Exclamation, "")
 		Else
@@ -559,7 +562,7 @@ CheckFunctionError:
 			For i = 1 To nUse
 				pr = "P" & CStr(i)
 				' Parameters whose name appears in ParamNotUsed are reported as not used.
-				If InStr(frmLeastSq.ParamNotUsed, pr) > 0 Then
+				If ContainsParamName(frmLeastSq.ParamNotUsed, pr) Then
 					strBuf = strBuf & pr & " = not used" & vbNewLine
 				Else
 					strBuf = strBuf & pr & " = " & CSng(.FitValue(i)) & vbNewLine
@@ -593,5 +596,15 @@ PopupMenuNonlinearLSError:
 		GetDataFromClipboard = GetDataFromClipboard1(Msg, nMode, sHelp)
 		EndCheckNumeric()
 
+	End Function
+
+	Private Function ContainsParamName(list As String, pr As String) As Boolean
+		Dim k As Integer = InStr(list, pr)
+		Do While k > 0
+			Dim nx As Integer = k + Len(pr)
+			If nx > Len(list) OrElse Not Char.IsDigit(list, nx - 1) Then Return True
+			k = InStr(k + 1, list, pr)
+		Loop
+		Return False
 	End Function
 End Class

@@ -433,7 +433,7 @@ Partial Friend Class frmMain
                             ss31 = "P" & CStr(i)
                             ' Parameters named in ParamNotUsed are reported as not used instead of
                             ' by value.
-                            If InStr(frmLeastSq.ParamNotUsed, ss31) > 0 Then
+                            If InStr(frmLeastSq.ParamNotUsed & "、", ss31 & "、") > 0 Then
                                 sst.AppendLine(ss31 & " = not used")
                             Else
                                 sst.AppendLine(ss31 & " = " & CStr(CSng(frmLeastSq.FitValue(i))))
