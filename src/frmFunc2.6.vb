@@ -45,12 +45,13 @@ Partial Friend Class frmFunc2
 				fst = InStr(sdat1, j)
 				If fst = 0 Then GoTo ERR_PROC
 				' Runs of spaces are collapsed across the whole text so each gap counts as one
-				' separator. sdat1 keeps the original spacing.
+				' separator. sdat1 is then taken again from the collapsed text.
 				Do 
 					fst = InStr(sdat, "  ")
 					If fst = 0 Then Exit Do
 					sdat = VB.Left(sdat, fst - 1) & Mid(sdat, fst + 1)
 				Loop 
+				sdat1 = VB.Left(sdat, InStr(sdat, vbCrLf) - 1)
 			End If
 		End If
 		
@@ -142,7 +143,7 @@ Partial Friend Class frmFunc2
 					snd1 = 0
 					Dim isEnd As Boolean = False
 					Do 
-						If (c_DataCount Mod 10) = 0 Then
+						If (c_DataCount Mod 10) = 0 Or snd1 >= k Then
 							' k tracks the widest row, so p is sized to the longest line. Shorter
 							' rows leave trailing cells at their default.
 							ReDimDouble(p, c_DataCount + 9, k)
@@ -195,10 +196,12 @@ Partial Friend Class frmFunc2
 						Next iCol
 					Else
 						GMsgBox("関数オブジェクトには2行または2列のデータしか読み込めません。", MsgBoxStyle.Exclamation, "", Nothing, 0)
+						sheet.Dispose()
 						GetDataFromClipboard1 = True
 						Exit Function
 					End If
 				End With
+				sheet.Dispose()
 			End If
 		End If
 		
@@ -581,6 +584,7 @@ ERR_PROC:
 				End If
 			End If
 		End With
+		sheet.Dispose()
 	End Sub
 	
 	Private Sub MenuCommentClear_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuCommentClear.Click
