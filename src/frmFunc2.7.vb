@@ -257,6 +257,7 @@ Partial Friend Class frmFunc2
         Try
             frmMain.DoCopyParam()
         Catch ex As Exception
+            GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
     End Sub
 
@@ -265,6 +266,7 @@ Partial Friend Class frmFunc2
         Try
             frmMain.DoCopyComment()
         Catch ex As Exception
+            GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
     End Sub
 
@@ -295,6 +297,7 @@ Partial Friend Class frmFunc2
             End If
             FuncMf = Nothing
         Catch ex As Exception
+            GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
     End Sub
 
