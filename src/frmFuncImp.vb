@@ -131,6 +131,7 @@ Public Class frmFuncImp
             ' evaluation of F(X,Y) below.
             If CheckLoop(Lp, False) = False Then
                 SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+                SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
                 Exit Sub
             End If
         End If
@@ -172,6 +173,7 @@ Public Class frmFuncImp
         ' Only the real part is tested, so 4.9 is rejected while 5 and 5.5 pass.
         If Value < 5 Then
             SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+            SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
             GMsgBox("分割数は5以上で指定してください。", MsgBoxStyle.OkOnly, "", Nothing, 0)
             Exit Sub
         End If
@@ -198,11 +200,13 @@ Public Class frmFuncImp
         ' Only equality is rejected. A minimum larger than its maximum passes this check.
         If Eval(txtMinX.Text).Real = Eval(txtMaxX.Text).Real Then
             SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+            SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
             GMsgBox("Xの最小値と最大値が同じです。", MsgBoxStyle.OkOnly, "", Nothing, 0)
             Exit Sub
         End If
         If Eval(txtMinY.Text).Real = Eval(txtMaxY.Text).Real Then
             SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+            SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
             GMsgBox("Yの最小値と最大値が同じです。", MsgBoxStyle.OkOnly, "", Nothing, 0)
             Exit Sub
         End If
@@ -221,6 +225,7 @@ Public Class frmFuncImp
                 ' together with its log setting.
                 Lp = Lp & " 対数目盛り"
                 Value = Math.Log(Value)
+                If Double.IsNaN(Value) OrElse Double.IsInfinity(Value) Then Err.Raise(5)
             End If
 
             LimitName = "X座標軸の最大値"
@@ -232,9 +237,11 @@ Public Class frmFuncImp
             If chkLogX.Checked Then
                 Lp = Lp & " 対数目盛り"
                 Value = Math.Log(Value)
+                If Double.IsNaN(Value) OrElse Double.IsInfinity(Value) Then Err.Raise(5)
             End If
             If Eval(txtLimX1.Text).Real = Eval(txtLimX2.Text).Real Then
                 SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+                SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
                 GMsgBox("X座標軸の最小値と最大値が同じです。", MsgBoxStyle.OkOnly, "", Nothing, 0)
                 Exit Sub
             End If
@@ -248,6 +255,7 @@ Public Class frmFuncImp
             If chkLogY.Checked Then
                 Lp = Lp & " 対数目盛り"
                 Value = Math.Log(Value)
+                If Double.IsNaN(Value) OrElse Double.IsInfinity(Value) Then Err.Raise(5)
             End If
 
             LimitName = "Y座標軸の最大値"
@@ -259,9 +267,11 @@ Public Class frmFuncImp
             If chkLogY.Checked Then
                 Lp = Lp & " 対数目盛り"
                 Value = Math.Log(Value)
+                If Double.IsNaN(Value) OrElse Double.IsInfinity(Value) Then Err.Raise(5)
             End If
             If Eval(txtLimY1.Text).Real = Eval(txtLimY2.Text).Real Then
                 SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+                SetAllowUndefined(AllowUndefinedMode.AUD_DefaultAllow)
                 GMsgBox("Y座標軸の最小値と最大値が同じです。", MsgBoxStyle.OkOnly, "", Nothing, 0)
                 Exit Sub
             End If
@@ -553,7 +563,7 @@ ErrorDone:
         txtMinY.Text = "-5"
         txtMaxY.Text = "5"
         txtPoints.Text = "100"
-        txtFuncXY.Text = "x^2-y^2=1"
+        txtFuncXY.Text = "x^2-y^2=r^2"
         txtLoop.Text = "{r=1}"
         txtLimX1.Text = "-5"
         txtLimX2.Text = "5"
