@@ -363,10 +363,14 @@ Partial Friend Class frmFuncXYZ
 			' loop, and before GetZInfo inspects which Z variables are used.
 			Eval(strFunc)
 			If ShowError(EvalError(), Pmsg) Then Exit Function
-			If (Not GetZInfo(iz0, iz1)) Then Exit Function
+			If (Not GetZInfo(iz0, iz1)) Then
+				SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+				VarClear()
+				Exit Function
+			End If
 			Dim sZ As String = "Z"
-			' Pass 0 uses "Z", and each later pass uses the name set at the loop end ("Z0", "Z1",
-			' "Z2"). If that name is unused, pass 0 evaluates the function itself and later passes
+			' Pass 0 uses "Z", and each later pass uses the name set at the loop end ("Z1", "Z2",
+			' "Z3"). If that name is unused, pass 0 evaluates the function itself and later passes
 			' stop. dZ1 and dZ2 restart on every pass, so the limits written below come from the
 			' last pass that runs.
 			For iz = 0 To 3
@@ -397,7 +401,7 @@ Partial Friend Class frmFuncXYZ
 						If u < dZ1 Then dZ1 = u
 					Next ix
 				Next iy
-				sZ = "Z" & iz
+				sZ = "Z" & (iz + 1)
 			Next iz
 			If bSetValue Then
 				txtLimZ1.Text = CStr(CSng(dZ1))
@@ -433,7 +437,11 @@ Partial Friend Class frmFuncXYZ
 			dT = t1
 			Eval(strFunc)
 			If ShowError(EvalError(), Pmsg) Then Exit Function
-			If (Not GetZInfo(iz0, iz1)) Then Exit Function
+			If (Not GetZInfo(iz0, iz1)) Then
+				SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
+				VarClear()
+				Exit Function
+			End If
 			' Z is read back after the whole expression runs, so H(T) has to assign Z.
 			dZ1 = NumGet("Z")
 			dZ2 = dZ1

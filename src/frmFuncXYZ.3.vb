@@ -241,7 +241,7 @@ Partial Friend Class frmFuncXYZ
                     X1 = xmin : Y1 = ymin
                     Eval(FuncText)
                     Dim narray_index, narray_size As Integer
-                    If Not GetZInfo(narray_index, narray_size) Then Exit Sub
+                    If Not GetZInfo(narray_index, narray_size) Then VarClear() : Exit Sub
 
                     If narray_size > 0 Then
                         GMsgBox("関数Z1=F(X1,Y1)などはデータシート上に正しく表示できません。", MsgBoxStyle.Exclamation)
@@ -282,7 +282,7 @@ Partial Friend Class frmFuncXYZ
                     NumShared("T", X1)
                     Eval(FuncText)
                     Dim narray_index, narray_size As Integer
-                    If Not GetZInfo(narray_index, narray_size) Then Exit Sub
+                    If Not GetZInfo(narray_index, narray_size) Then VarClear() : Exit Sub
 
                     X1 = tmin
                     Dim errString As String = ""
