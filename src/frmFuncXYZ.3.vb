@@ -280,6 +280,7 @@ Partial Friend Class frmFuncXYZ
                     VarClear()
                     ' T is bound to X1, so X1 holds the parameter here, not an X coordinate.
                     NumShared("T", X1)
+                    X1 = tmin
                     Eval(FuncText)
                     Dim narray_index, narray_size As Integer
                     If Not GetZInfo(narray_index, narray_size) Then VarClear() : Exit Sub
@@ -316,7 +317,7 @@ Partial Friend Class frmFuncXYZ
                         Next nTPoints
 
                         With .XSheet1
-                            .Clear(nRows, 2, False)
+                            .Clear(nRows, 3, False)
                             .SetDataNoExchange(zval(0, 0), 2, nRows - 1)
                             .ColStrs(0) = "X"
                             .ColStrs(1) = "Y"
@@ -342,7 +343,7 @@ Partial Friend Class frmFuncXYZ
                         Next k
 
                         With .XSheet1
-                            .Clear(nRows * narray_size, 2, False)
+                            .Clear(nRows * narray_size, 3, False)
 
                             .SetDataNoExchange(zval(0, 0), 2, nRows * narray_size - 1)
                             .ColStrs(0) = "X"
@@ -392,6 +393,7 @@ finished:
 
         ' In function mode the sheet only shows the sampled values, and edits are not kept.
         If chkUseData.Checked = False Then
+            frm.Dispose()
             Exit Sub
         Else
             With frm.XSheet1
@@ -399,6 +401,7 @@ finished:
                 ' XYZ mode needs exactly three columns.
                 If optDataType(1).Checked AndAlso cols <> 3 Then
                     GMsgBox("データはXYZの値の組として設定する必要があります。", MsgBoxStyle.Exclamation)
+                    frm.Dispose()
                     Exit Sub
                 End If
 
@@ -424,10 +427,12 @@ finished:
             txtPoints2.Text = CStr(rows)
             txtNumLines2.Text = CStr(cols)
         End If
+        frm.Dispose()
         Exit Sub
 
 ErrorHandler:
         Me.UseWaitCursor = False
+        If frm IsNot Nothing Then frm.Dispose()
         GMsgBox(Err.Description)
     End Sub
 
