@@ -39,6 +39,6 @@
     ''' The kernel32 entry point is resolved on the first call, not when the form loads, so a
     ''' missing or mismatched export fails only at that call, with an EntryPointNotFoundException.
     ''' </summary>
-    Private Declare Sub RtlMoveMemory Lib "kernel32" (ByVal Dest As Single, ByVal sorce_ptr As Long, ByVal n As Long)
+    Private Declare Sub RtlMoveMemory Lib "kernel32" (ByRef Dest As Single, ByVal sorce_ptr As Long, ByVal n As Long)
 
 End Class
