@@ -142,8 +142,10 @@ Partial Friend Class frmFund
         With e.Graphics
             ' A dark line with a light line one pixel below it draws a sunken separator at y = 181
             ' across the area being repainted.
-            .DrawLine(New Pen(SystemColors.ControlDark), 0, 181, e.ClipRectangle.Width, 181)
-            .DrawLine(New Pen(SystemColors.ControlLightLight), 0, 181 + 1, e.ClipRectangle.Width, 181 + 1)
+            Using pDark As New Pen(SystemColors.ControlDark), pLight As New Pen(SystemColors.ControlLightLight)
+                .DrawLine(pDark, 0, 181, e.ClipRectangle.Right, 181)
+                .DrawLine(pLight, 0, 181 + 1, e.ClipRectangle.Right, 181 + 1)
+            End Using
         End With
     End Sub
 
