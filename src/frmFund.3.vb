@@ -281,6 +281,7 @@ Partial Friend Class frmFund
             Case Else
                 gg.DrawImage(My.Resources.FUND_RECT, New Rectangle(rc.X + 4, rc.Y, 16, 16), 0, 0, 16, 16, GraphicsUnit.Pixel, attr)
         End Select
+        attr.Dispose()
 
         If (e.State And DrawItemState.Selected) > 0 Then
             rc.X += 1
@@ -291,6 +292,7 @@ Partial Friend Class frmFund
             Dim pen As New Pen(Color.Black, 1)
             pen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
             gg.DrawRectangle(pen, rc)
+            pen.Dispose()
         End If
 
         Dim size As SizeF = gg.MeasureString("A", e.Font)
@@ -519,18 +521,18 @@ Partial Friend Class frmFund
                 ' Byte mode draws codes 32 to 255, and Unicode mode draws nUnicode + 0 to nUnicode
                 ' + 223. Both fill the same 224 cells.
                 For i = 32 To 255
-                    x = ((i - 32) Mod 16) * e.ClipRectangle.Width \ 16 + 4
+                    x = ((i - 32) Mod 16) * pnlCode.ClientSize.Width \ 16 + 4
                     ' Rows are spaced over the height left below the close button, split into 14
-                    ' rows, the same as in pnlCode_MouseClick. Positions use the clip rectangle,
-                    ' so they match the click mapping only when the whole panel is repainted.
-                    y = ((i - 32) \ 16) * (e.ClipRectangle.Height - cmdCodeClose.Height - 16) \ 14 + cmdCodeClose.Height + 16
+                    ' rows, the same as in pnlCode_MouseClick. Positions use the panel's client
+                    ' size, so they match the click mapping.
+                    y = ((i - 32) \ 16) * (pnlCode.ClientSize.Height - cmdCodeClose.Height - 16) \ 14 + cmdCodeClose.Height + 16
                     s(0) = i
                     TextOutNum(hdc, x, y, s(0), 1)
                 Next
             Else
                 For i = 0 To 223
-                    x = (i Mod 16) * e.ClipRectangle.Width \ 16 + 4
-                    y = (i \ 16) * (e.ClipRectangle.Height - cmdCodeClose.Height - 16) \ 14 + cmdCodeClose.Height + 16
+                    x = (i Mod 16) * pnlCode.ClientSize.Width \ 16 + 4
+                    y = (i \ 16) * (pnlCode.ClientSize.Height - cmdCodeClose.Height - 16) \ 14 + cmdCodeClose.Height + 16
                     TextOutW(hdc, x, y, ChrW(nUnicode + i), 1)
                 Next
             End If
