@@ -245,8 +245,8 @@ Partial Friend Class frmFund
                 fName(2).Visible = True
                 fName(3).Visible = True
                 fName(4).Visible = True
-                ' The suggested name follows the type chosen last time: 1 png, 2 jpg, 3 gif, and
-                ' anything else bmp.
+                ' The suggested name follows the type chosen last time: 1 png, 2 jpg, 3 gif, 4 tiff,
+                ' and anything else bmp.
                 Select Case nBitmapType
                     Case 1
                         sBitmapName = IncrementName("png")
@@ -254,6 +254,8 @@ Partial Friend Class frmFund
                         sBitmapName = IncrementName("jpg")
                     Case 3
                         sBitmapName = IncrementName("gif")
+                    Case 4
+                        sBitmapName = IncrementName("tiff")
                     Case Else
                         sBitmapName = IncrementName("bmp")
                 End Select
@@ -266,7 +268,7 @@ Partial Friend Class frmFund
                 End If
                 Application.DoEvents()
                 sBitmapName = fName.GetName()
-                For n As Integer = 0 To 3
+                For n As Integer = 0 To 4
                     If fName(n).Checked Then
                         nBitmapType = n
                     End If
