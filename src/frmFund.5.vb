@@ -37,6 +37,7 @@ Partial Friend Class frmFund
                 ' The HDC is released before the bitmap is handed to ReplaceWith, so the GDI
                 ' drawing is flushed into it.
                 g.ReleaseHdc()
+                g.Dispose()
                 g = Nothing
                 ' ReplaceWith returns the new picture name, or an empty string on failure. Mf is
                 ' fetched again under that name so the chosen operation acts on the bitmap.
@@ -142,6 +143,7 @@ Partial Friend Class frmFund
                             & "<BLUE>0.透明色解除</COL><BR>" _
                             & "1.左上隅の点<BR>2.左下隅の点<BR>3.右上隅の点<BR>4.右下隅の点<BR 2>" _
                             & "透明化する色を直接指定するときは、R(赤)G(緑)B(青)の値(0～255)をカンマで区切って入力するか、色ボタンで選択してください。", , fg, "1"))
+                    frmInput.ColButton1.Visible = False
                     If Len(sFind) = 0 Then Exit Sub
                     fg = sFind
                     ' "0" turns transparency off. The colour is reset so that no stale value is
@@ -229,7 +231,7 @@ Partial Friend Class frmFund
                     ' three components are changed.
                     If fRotate <= 0! Or fRotate > 100! Then Exit Sub
                     fi = sAns
-                    Me.Cursor = Cursors.WaitCursor
+                    Cursor.Current = Cursors.WaitCursor
                     Using gr As Graphics = frmMain.CreateGraphics
                         ' The mask takes one weight per digit of the RGB flags: red 255, green
                         ' 65280, blue 16711680. These are the low, middle and high bytes of a GDI
