@@ -76,7 +76,7 @@ Public Class frmGradation
 
         ' The device context taken here must be released on the next line before the Graphics
         ' object is used again.
-        BackgroundPaint(e.Graphics.GetHdc.ToInt32, obj, 0, 0, e.ClipRectangle.Width, e.ClipRectangle.Height)
+        BackgroundPaint(e.Graphics.GetHdc.ToInt32, obj, 0, 0, PictureBox1.ClientSize.Width, PictureBox1.ClientSize.Height)
         e.Graphics.ReleaseHdc()
     End Sub
 
