@@ -45,13 +45,14 @@ Public Class frmInfoText
     Private Sub DoMenuNotepad()
         ' Any failure is swallowed, and Hide is then skipped, so the window stays shown.
         Try
-            Shell("notepad.exe", AppWinStyle.NormalFocus)
+            Dim pid As Integer = Shell("notepad.exe", AppWinStyle.NormalFocus)
             Clipboard.Clear()
-            Clipboard.SetText(TextBox1.Text)
+            If TextBox1.TextLength > 0 Then Clipboard.SetText(TextBox1.Text)
             Application.DoEvents()
-            ' Notepad needs time to open and take focus, because the Ctrl+V below goes to whatever
-            ' window is active at that moment.
-            Sleep(100)
+            ' Wait until Notepad is ready for input and bring it to the front, because the Ctrl+V below
+            ' goes to whatever window is active at that moment.
+            System.Diagnostics.Process.GetProcessById(pid).WaitForInputIdle()
+            AppActivate(pid)
             SendKeys.Send("^V")
             Me.Hide()
         Catch ex As Exception
