@@ -97,7 +97,7 @@ Public Class frmInput
             If ht < picMinHeight Then ht = picMinHeight
             Picture1.Height = CInt2(ht)
             Dim pos As Integer = Picture1.Top + Picture1.Height
-            txtInput.Top = pos + dhText + 10
+            txtInput.Top = pos + dhText
             cmbInput.Top = txtInput.Top
             Me.Height = txtInput.Top + dhForm
         End With
@@ -299,6 +299,7 @@ Public Class frmInput
             Dim iw As Integer = picImage.Width
             Dim ih As Integer = picImage.Height
             e.Graphics.DrawImage(picImage, New Rectangle(0, 0, iw, ih), 0, 0, iw, ih, GraphicsUnit.Pixel, attr)
+            attr.Dispose()
         End If
     End Sub
 
@@ -376,7 +377,7 @@ Public Class frmInput
         ' replaced.
         If NoReplace Then
             ' The converted text is put on the clipboard so the native paste inserts it.
-            Clipboard.SetText(sClip)
+            If sClip = "" Then Clipboard.Clear() Else Clipboard.SetText(sClip)
             If txtInput.Visible Then
                 modMain.ApiTextPaste(txtInput.Handle.ToInt32)
             Else
