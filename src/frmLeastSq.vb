@@ -208,7 +208,9 @@ Public Class frmLeastSq
 
 	Private Sub cmdClear_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClear.Click
 		bmpSample = New Bitmap(picSample.ClientSize.Width, picSample.ClientSize.Height)
-		Graphics.FromImage(bmpSample).Clear(Color.White)
+		Using g As Graphics = Graphics.FromImage(bmpSample)
+			g.Clear(Color.White)
+		End Using
 		picSample.Refresh()
 	End Sub
 
@@ -480,7 +482,9 @@ Public Class frmLeastSq
 
 
 		bmpSample = New Bitmap(picSample.ClientSize.Width, picSample.ClientSize.Height)
-		Graphics.FromImage(bmpSample).Clear(Color.White)
+		Using g As Graphics = Graphics.FromImage(bmpSample)
+			g.Clear(Color.White)
+		End Using
 		DrawGraph(True)
 
 		Call VarClear()
@@ -840,6 +844,11 @@ ModifyRange:
 		minX = Eval(CType(Controls("txtMinX"), TextBox).Text).Real
 		maxX = Eval(CType(Controls("txtMaxX"), TextBox).Text).Real
 		stepX = (maxX - minX) / 100#
+		If stepX = 0 Then
+			GMsgBox("X座標軸が正しく設定されていません。", MsgBoxStyle.Information)
+			txtMinX.Focus()
+			Exit Sub
+		End If
 		func = CType(Controls("txtFunction"), TextBox).Text
 		NumShared("X", subX)
 		NumSetAll()
@@ -879,7 +888,9 @@ ModifyRange:
 
 		If bChange Then
 			bmpSample = New Bitmap(picSample.ClientSize.Width, picSample.ClientSize.Height)
-			Graphics.FromImage(bmpSample).Clear(Color.White)
+			Using g As Graphics = Graphics.FromImage(bmpSample)
+				g.Clear(Color.White)
+			End Using
 		End If
 
 		txtMinY.Text = CStr(minY)
@@ -937,7 +948,9 @@ cmdOK_Click_Error:
 
 		If bChange Then
 			bmpSample = New Bitmap(picSample.ClientSize.Width, picSample.ClientSize.Height)
-			Graphics.FromImage(bmpSample).Clear(Color.White)
+			Using g As Graphics = Graphics.FromImage(bmpSample)
+				g.Clear(Color.White)
+			End Using
 		End If
 		txtMinX.Text = CStr(minX)
 		txtMaxX.Text = CStr(maxX)
@@ -986,7 +999,7 @@ cmdOK_Click_Error:
 
 	End Sub
 
-	Private Sub txtParamResult_GotFocus(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles txtParamResult_0.GotFocus, txtParamResult_1.GotFocus, txtParamResult_2.GotFocus, txtParamResult_3.GotFocus, txtParamResult_4.GotFocus, txtParamResult_5.Click, txtParamResult_6.GotFocus, txtParamResult_7.GotFocus, txtParamResult_8.GotFocus, txtParamResult_9.GotFocus
+	Private Sub txtParamResult_GotFocus(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles txtParamResult_0.GotFocus, txtParamResult_1.GotFocus, txtParamResult_2.GotFocus, txtParamResult_3.GotFocus, txtParamResult_4.GotFocus, txtParamResult_5.GotFocus, txtParamResult_6.GotFocus, txtParamResult_7.GotFocus, txtParamResult_8.GotFocus, txtParamResult_9.GotFocus
 		Dim nIndex As Integer
 		Dim vv As Object = eventSender
 		nIndex = CInt2(VB.Right(CType(vv, Control).Name, 1))
@@ -1301,14 +1314,16 @@ cmdOK_Click_Error:
 			Dim s As String = .FileName
 			Try
 				' One entry per line in Shift-JIS, the same layout that import checks.
-				Dim f As New System.IO.StreamWriter(s, False, EncodingShiftJIS)
-				Dim i As Integer
-				For i = 1 To FitFunctions.Count
-					f.WriteLine("{0}", FitFunctions(i))
-				Next i
-				f.Close()
-				f.Dispose()
+				Using f As New System.IO.StreamWriter(s, False, EncodingShiftJIS)
+					Dim i As Integer
+					For i = 1 To FitFunctions.Count
+						f.WriteLine("{0}", FitFunctions(i))
+					Next i
+					f.Close()
+					f.Dispose()
+				End Using
 			Catch ex As Exception
+				GMsgBox(ex.Message, MsgBoxStyle.Exclamation)
 			End Try
 
 		End With
@@ -1334,7 +1349,7 @@ cmdOK_Click_Error:
 			End If
 			Dim s As String = .FileName
 			Try
-				Dim f As New System.IO.StreamReader(s, EncodingShiftJIS)
+				Using f As New System.IO.StreamReader(s, EncodingShiftJIS)
 				Dim t As String
 				Dim buff() As String
 				While Not f.EndOfStream
@@ -1363,16 +1378,18 @@ cmdOK_Click_Error:
 							End If
 						Next sItem
 
-						If Len(t) > 0 Then FitFunctions.Add(StrConv(t, vbProperCase))
+						If Len(t) > 0 Then FitFunctions.Add(t)
 					End If
 				End While
 
 				f.Close()
 				f.Dispose()
+				End Using
 				If bFormatChecked Then
 					Call UpdateFunctionList()
 				End If
 			Catch ex As Exception
+				GMsgBox(ex.Message, MsgBoxStyle.Exclamation)
 			End Try
 		End With
 	End Sub
