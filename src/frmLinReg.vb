@@ -809,6 +809,7 @@ ErrHandler:
         Dim xpoint As Double, ypoint As Double
         Dim bFirstTime As Boolean
         Dim newx As Double, newy As Double
+        Dim g2 As Graphics = Nothing
 
         txtComment.Text = ""
         For EquationType = 0 To 15
@@ -849,7 +850,7 @@ ErrHandler:
         ' True means DoFit rejected the input or failed. Only the data points are drawn, and
         ' bErrorOccurred tells cmdScan and Activated.
         If Result Then
-            Dim g2 As Graphics = Graphics.FromImage(bmpSample)
+            g2 = Graphics.FromImage(bmpSample)
             g2.Clear(Color.White)
             For i = 0 To cn - 1
                 ' Screen y is inverted: ymxty maps to row 0 and ymity to row yy. Example: yy =
@@ -857,6 +858,7 @@ ErrHandler:
                 g2.FillEllipse(System.Drawing.Brushes.Black, CInt2(xx * (cx(i) - xmin) / (xmax - xmin)) - 3, CInt2(yy * (cy(i) - ymxty) / (ymity - ymxty)) - 3, 6, 6)
                 g2.DrawEllipse(System.Drawing.Pens.Black, CInt2(xx * (cx(i) - xmin) / (xmax - xmin)) - 3, CInt2(yy * (cy(i) - ymxty) / (ymity - ymxty)) - 3, 6, 6)
             Next i
+            g2.Dispose()
             g2 = Nothing
             Me.picSample.Refresh()
             bErrorOccurred = True
@@ -962,10 +964,14 @@ ErrHandler:
         End If
         VarClear()
 
+        g.Dispose()
         g = Nothing
         Me.picSample.Refresh()
 ' Also reached by falling through after a normal draw, hence the Err.Number check.
 ErrorHandler:
+        If g2 IsNot Nothing Then g2.Dispose()
+        If g IsNot Nothing Then g.Dispose()
+        If LogPen IsNot Nothing AndAlso LogPen IsNot Pens.Red Then LogPen.Dispose()
         If Err.Number <> 0 Then
             bErrorOccurred = True
             If Not bSkipError Then
@@ -1249,9 +1255,9 @@ ErrHandler:
         ' clamping keeps Math.Sqrt from returning NaN.
         If disc < 0 Then disc = 0
         Dim lmax As Double = 0.5 * (det + Math.Sqrt(disc))
-        ' The eigenvector can be written as (sxy, lmax − sxx) or as (lmax − syy, sxy). The form
-        ' with the larger divisor is used so the ratio stays well conditioned. Example: sxx=4,
-        ' syy=4, sxy=2 give trace 8, l2 12 and lmax 6. That takes the second form, with direction
+        ' The eigenvector is (sxy, lmax − sxx). It is divided by its component of larger
+        ' magnitude so the ratio stays well conditioned. Example: sxx=4,
+        ' syy=4, sxy=2 give trace 8, l2 12 and lmax 6. That takes the second branch, with direction
         ' (1,1) and slope 1.
         If Math.Abs(sxy) > Math.Abs(lmax - sxx) Then
             ndirx = 1
@@ -1260,7 +1266,7 @@ ErrHandler:
             ndirx = 0
             ndiry = 1
             If Math.Abs(sxy) > 0 Then
-                ndirx = sxy / (lmax - syy)
+                ndirx = sxy / (lmax - sxx)
             End If
         End If
         nlen = Math.Sqrt(ndirx * ndirx + ndiry * ndiry)
