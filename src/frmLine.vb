@@ -243,6 +243,7 @@ Friend Class frmLine
         ' edge, both at the item's top. Disabled items get the control background, grey text and
         ' no icon.
         Dim cenY As Integer
+        If e.Index < 0 Then Exit Sub
         With e
             cenY = .Bounds.Top
             With .Graphics
@@ -278,9 +279,10 @@ Friend Class frmLine
                         ' DrawRectangle covers width+1 pixels, e.g. bounds 139 wide give a
                         ' 137-wide rect drawn across pixels 1 to 138.
                         rect.X += 1 : rect.Width -= 2 : rect.Height -= 1
-                        Dim pen As New Pen(Color.Black)
-                        pen.DashStyle = DashStyle.Dot
-                        .DrawRectangle(pen, rect)
+                        Using pen As New Pen(Color.Black)
+                            pen.DashStyle = DashStyle.Dot
+                            .DrawRectangle(pen, rect)
+                        End Using
                     End If
                 End If
             End With
@@ -292,6 +294,7 @@ Friend Class frmLine
     Private Sub cmbEndVector_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles cmbEndVector.DrawItem
         ' Same layout as the start box, using the end-vector icons.
         Dim cenY As Integer
+        If e.Index < 0 Then Exit Sub
         With e
             cenY = .Bounds.Top
             With .Graphics
@@ -324,9 +327,10 @@ Friend Class frmLine
                     If (e.State And Windows.Forms.DrawItemState.Focus) > 0 Then
                         Dim rect As Rectangle = e.Bounds
                         rect.X += 1 : rect.Width -= 2 : rect.Height -= 1
-                        Dim pen As New Pen(Color.Black)
-                        pen.DashStyle = DashStyle.Dot
-                        .DrawRectangle(pen, rect)
+                        Using pen As New Pen(Color.Black)
+                            pen.DashStyle = DashStyle.Dot
+                            .DrawRectangle(pen, rect)
+                        End Using
                     End If
                 End If
             End With
