@@ -46,7 +46,7 @@ Public Class frmLineStyle
 
         ls = cmbStyle.SelectedIndex
         lw = Eval(cmbWidth.Text).Real
-        lp = Choose(cmbPitch.SelectedIndex + 1, 0.7, 1, 1.5, 0, 3)
+        lp = Choose(cmbPitch.SelectedIndex + 1, 0.7, 1, 1.5, 2, 3)
         lc = ColButton1.Color2
     End Sub
 
