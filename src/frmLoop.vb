@@ -67,6 +67,7 @@ Public Class frmLoop
       GMsgBox("クリップボードにデータがありません。", MsgBoxStyle.Exclamation, "", Nothing, 0)
       Return
     End If
+    cb = cb.TrimEnd(ControlChars.Cr, ControlChars.Lf)
     Dim values() As String
     ' Tab takes priority over CRLF, so a tab-separated row that ends in a line break still splits
     ' on tabs only.
@@ -169,10 +170,15 @@ ErrHandler:
       End If
       pos = InStr(buf, "=")
       Dim value As Double
+      Err.Clear()
       If pos = 0 Then
         value = Eval(buf).Real
       Else
         value = Eval(Mid(buf, pos + 1)).Real
+      End If
+      If Err.Number <> 0 Then
+        GMsgBox(Err.Description, MsgBoxStyle.Exclamation, "", Nothing, 0)
+        Return
       End If
       If Len(result) > 0 Then
         result &= vbTab & value
@@ -200,10 +206,15 @@ ErrHandler:
       End If
       pos = InStr(buf, "=")
       Dim value As Double
+      Err.Clear()
       If pos = 0 Then
         value = Eval(buf).Real
       Else
         value = Eval(Mid(buf, pos + 1)).Real
+      End If
+      If Err.Number <> 0 Then
+        GMsgBox(Err.Description, MsgBoxStyle.Exclamation, "", Nothing, 0)
+        Return
       End If
       If Len(result) > 0 Then
         result &= vbCrLf & value
@@ -216,7 +227,7 @@ ErrHandler:
 
   Private Sub PopupMenuEdit_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles PopupMenuEdit.Opening
     On Error Resume Next
-    PopupMenuUndo.Enabled = txtOuter.CanUndo
+    PopupMenuUndo.Enabled = txtTarget IsNot Nothing AndAlso txtTarget.CanUndo
 
     ' Both flags stay False until a text box has been clicked.
     Dim selected As Boolean, TextLength As Boolean
