@@ -771,6 +771,7 @@ Partial Friend Class frmMain
 			g.DrawImage(My.Resources.CHECKMARK, rPaint2, rImage2.Left, rImage2.Top, rImage2.Width, rImage2.Height, System.Drawing.GraphicsUnit.Pixel, b)
 		End If
 		
+		b.Dispose()
 		g = Nothing
 		
 	End Sub
