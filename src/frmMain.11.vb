@@ -75,6 +75,16 @@ Partial Friend Class frmMain
         If MfA.FillStyle <> FillStyleConstants.FSTransparent Then
             SelectColor(MfA.FillColor)
         Else
+            ' picColor_Paint clears btnColorSelected, so the check mark is looked for on every
+            ' swatch.
+            For Each c As Control In picColor.Controls
+                Dim a As Button = DirectCast(c, Button)
+                If a IsNot btnTransparentColor AndAlso a.Image IsNot Nothing Then
+                    Dim img As Image = a.Image
+                    a.Image = Nothing
+                    img.Dispose()
+                End If
+            Next
             btnColorSelected = btnTransparentColor
         End If
         MfA = Nothing
@@ -104,7 +114,7 @@ Partial Friend Class frmMain
         LastUsedColor = c
 
         ' The check mark bitmap belongs to this form, so it is disposed before being dropped.
-        If btnColorSelected IsNot Nothing Then
+        If btnColorSelected IsNot Nothing AndAlso btnColorSelected IsNot btnTransparentColor Then
             Dim pic As Image = btnColorSelected.Image
             btnColorSelected.Image = Nothing
             pic.Dispose()
