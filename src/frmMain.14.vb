@@ -110,7 +110,7 @@ Partial Friend Class frmMain
             ' zoom 2, a click 1.5 units from the vertical guide is 3 px away, which is under 4, so
             ' the guide menu opens. Being near either guide line is enough. This menu is placed in
             ' canvas coordinates, the others at MousePosition.
-            If 4 > Math.Abs(X - pubGuideX) * ZoomCanvas Or 3 > Math.Abs(Y - pubGuideY) * ZoomCanvas Then
+            If 4 > Math.Abs(X - pubGuideX) * ZoomCanvas Or 4 > Math.Abs(Y - pubGuideY) * ZoomCanvas Then
                 Me.PopupMenuGuideB.Show(Me.picCanvas, New Point(CInt2(X * ZoomCanvas), CInt2(Y * ZoomCanvas)))
                 Exit Sub
             End If
@@ -883,8 +883,10 @@ Partial Friend Class frmMain
             ' tick starts over.
             Dim d As MfMake = MfAttr()
 
-            Me.btnBold.Checked = d.FontBold
-            Me.btnItalic.Checked = d.FontItalic
+            If d IsNot Nothing Then
+                Me.btnBold.Checked = d.FontBold
+                Me.btnItalic.Checked = d.FontItalic
+            End If
 
             Me.btnFontName.Invalidate()
             Me.btnFontSize.Invalidate()
