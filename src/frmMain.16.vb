@@ -468,7 +468,10 @@ Partial Friend Class frmMain
         ' returns before any figure is written. No keeps markers at their current pen.
         If bMarkerOn Then
             intResult = GMsgBox("ジオメトリックペンの設定を頂点図形にも適用しますか。", vbYesNoCancel Or vbDefaultButton2)
-            If intResult = MsgBoxResult.Cancel Then Exit Sub
+            If intResult = MsgBoxResult.Cancel Then
+                UseWaitCursor = False
+                Exit Sub
+            End If
             If intResult = MsgBoxResult.No Then bMarkerOn = False
         End If
         For Each Fig In MfCollection(MfPage)
@@ -509,7 +512,7 @@ Partial Friend Class frmMain
             If Not bGeometricNoticeShown Then
                 With frmMsgBox
                     .SetFeedback()
-                    GMsgBox("サムネイル作成中... {0}ページ")
+                    GMsgBox("ジオメトリックペンを使うと、線の端点と接合部の形状を指定して線を描きます。", vbInformation)
                     bGeometricNoticeShown = .Checked()
                 End With
             End If
