@@ -37,6 +37,7 @@ Partial Class frmMain
             End If
 
             If bUpdate Then
+                If listFont IsNot Nothing Then listFont.Dispose()
                 listFont = New Font(MfAttr.FontName, 10, FontStyle.Regular, GraphicsUnit.Point)
                 .BeginUpdate()
                 .Items.Clear()
@@ -241,10 +242,12 @@ Partial Class frmMain
         ' neither key moves anything, not even the selection.
         If (Shift And 4) > 0 Then 'with alt key
             If pubGuideShow Then
+                Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
                     With mg
                         If .MinX >= pubGuideX And .NoParent Then
                             .OffsetData(dx, 0)
+                            moved.Add(mg)
                             If .MinX < mmx Then mmx = .MinX
                             c = True
                         End If
@@ -252,14 +255,14 @@ Partial Class frmMain
                 Next mg
                 ' Int floors the smallest MinX among the moved objects, and the same set is
                 ' shifted by the difference. For example, a left edge at 12.3 gets an offset of
-                ' -0.3 and lands on 12. The set is tested again after the first move.
+                ' -0.3 and lands on 12. The set is the objects recorded during the first move.
                 If Not bKeepFraction And ZoomCanvas = 1 Then ' 等倍表示のときは整数位置にそろえる
                     mx = Int(mmx)
                     If mx <> mmx Then
                         ClearOperation()
                         For Each mg In MfCollection(MfPage)
                             With mg
-                                If .MinX >= pubGuideX And .NoParent Then
+                                If moved.Contains(mg) Then
                                     .OffsetData(mx - mmx, 0)
 
                                 End If
@@ -343,10 +346,12 @@ Partial Class frmMain
         ' Ctrl moves the objects right of it, away.
         If (Shift And 4) > 0 Then 'with alt key
             If pubGuideShow Then
+                Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
                     With mg
                         If .MaxX <= pubGuideX And .NoParent Then
                             .OffsetData(dx, 0)
+                            moved.Add(mg)
                             If .MinX < mmx Then mmx = .MinX
                             c = True
                         End If
@@ -358,7 +363,7 @@ Partial Class frmMain
                         ClearOperation()
                         For Each mg In MfCollection(MfPage)
                             With mg
-                                If .MaxX <= pubGuideX And .NoParent Then
+                                If moved.Contains(mg) Then
                                     .OffsetData(mx - mmx, 0)
 
                                 End If
@@ -441,10 +446,12 @@ Partial Class frmMain
         ' it, away.
         If (Shift And 4) > 0 Then 'with alt key
             If pubGuideShow Then
+                Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
                     With mg
                         If .MaxY <= pubGuideY And .NoParent Then
                             .OffsetData(0, dy)
+                            moved.Add(mg)
                             If .MinY < mmy Then mmy = .MinY
                             c = True
                         End If
@@ -456,7 +463,7 @@ Partial Class frmMain
                         ClearOperation()
                         For Each mg In MfCollection(MfPage)
                             With mg
-                                If .MaxY <= pubGuideY And .NoParent Then
+                                If moved.Contains(mg) Then
                                     .OffsetData(0, my - mmy)
 
                                 End If
@@ -541,10 +548,12 @@ Partial Class frmMain
         ' away.
         If (Shift And 4) > 0 Then 'with alt key
             If pubGuideShow Then
+                Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
                     With mg
                         If .MinY >= pubGuideY And .NoParent Then
                             .OffsetData(0, dy)
+                            moved.Add(mg)
                             If .MinY < mmy Then mmy = .MinY
                             c = True
                         End If
@@ -556,7 +565,7 @@ Partial Class frmMain
                         ClearOperation()
                         For Each mg In MfCollection(MfPage)
                             With mg
-                                If .MinY >= pubGuideY And .NoParent Then
+                                If moved.Contains(mg) Then
                                     .OffsetData(0, my - mmy)
 
                                 End If
@@ -652,12 +661,13 @@ Partial Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Any exception from DoMenuConvert is discarded, so EndMenu always runs.
+    ''' Any exception from DoMenuConvert is shown to the user, and EndMenu always runs.
     ''' </summary>
     Private Sub MenuConvert_Click(sender As Object, e As EventArgs) Handles MenuConvert.Click, PMenuConvert.Click
         Try
             DoMenuConvert()
         Catch ex As Exception
+            GMsgBox(ex.Message, vbExclamation, "", Nothing, 0)
         End Try
         EndMenu()
     End Sub
