@@ -200,7 +200,7 @@ Partial Friend Class frmMain
                         Case 4
                             SummarizeGraphValue(mpGrp, 2)
                         Case 5
-                            SummarizeGraphValue(mpGrp, 2)
+                            SummarizeGraphValue(mpGrp, 3)
                         Case 6
                             DoMenuUngroup()
                         Case Else
