@@ -8,10 +8,10 @@ Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub DoGroupPicture(ByVal s As String)
-        ' 図形表示フォームを中央に配置する
-        CenterAlign(frmPicShow, DLG_VERTPOS.DVP_Center)
         ' 図形表示フォームを設定する
         Dim Name As New frmPicShow
+        ' 図形表示フォームを中央に配置する
+        CenterAlign(Name, DLG_VERTPOS.DVP_Center)
         Name.Text = s
         Name.Page = MfPage
         Name.RangeMinX = CInt2(MfActive.MinX)
