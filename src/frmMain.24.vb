@@ -110,8 +110,11 @@ hikki:
 ' Returns the error number on failure. On success the function value is never set, so it returns
 ' 0.
 hell:
-        Reset()
         SaveClipCollection = Err.Number
+        If stw IsNot Nothing Then stw.Dispose()
+        If bw IsNot Nothing Then bw.Dispose()
+        If fsw IsNot Nothing Then fsw.Dispose()
+        Reset()
 
     End Function
 
@@ -135,7 +138,7 @@ over2:
 		Dim ttime As Double
 		Dim sTmp As String
 		
-        On Error Resume Next
+        On Error GoTo failed
 check1:
         sLinkInfo = ClipboardGetLink(Me)
         sErrMsg = "もう一つのメタファイルコンポーザからの貼り付けに失敗しました。"
@@ -227,6 +230,9 @@ check1:
 over2:
         CopyFromNowhere = True
         CheckLinkData = True
+        Exit Function
+failed:
+        CheckLinkData = False
     End Function
 
     Private Function ModifyObjname(t As String, mpo As MfPageObj) As String
