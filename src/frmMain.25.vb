@@ -215,7 +215,7 @@ Partial Friend Class frmMain
                                                     If .WrapMode = MfMake.WrapModeConstants.WRAP_AUTOSIZE Then
                                                         Select Case (.TextAlign And TextAlignConstants.TA_HORZ_MASK)
                                                             Case TextAlignConstants.TA_LEFT : mx = .MinX
-                                                            Case TextAlignConstants.TA_VCENTER, TextAlignConstants.TA_BOTH : mx = .CenterX
+                                                            Case TextAlignConstants.TA_HCENTER, TextAlignConstants.TA_BOTH : mx = .CenterX
                                                             Case TextAlignConstants.TA_RIGHT : mx = .MaxX
                                                         End Select
                                                         Select Case (.TextAlign And TextAlignConstants.TA_VERT_MASK)
@@ -228,7 +228,7 @@ Partial Friend Class frmMain
                                                         
                                                         Select Case (.TextAlign And TextAlignConstants.TA_HORZ_MASK)
                                                             Case TextAlignConstants.TA_LEFT : mx = mx - .MinX
-                                                            Case TextAlignConstants.TA_VCENTER, TextAlignConstants.TA_BOTH : mx = mx - .CenterX
+                                                            Case TextAlignConstants.TA_HCENTER, TextAlignConstants.TA_BOTH : mx = mx - .CenterX
                                                             Case TextAlignConstants.TA_RIGHT : mx = mx - .MaxX
                                                         End Select
                                                         Select Case (.TextAlign And TextAlignConstants.TA_VERT_MASK)
