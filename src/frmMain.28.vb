@@ -527,7 +527,7 @@ Partial Friend Class frmMain
 									
 									' The position advances for every column, including ones
 									' without data, so an empty column leaves an empty slot.
-									If (nMf.ExchangeXY) Then
+									If (.chkSwap.Checked) Then
 										Y = Y + offset
 										MoveY += offset
 									Else
