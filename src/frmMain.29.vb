@@ -606,8 +606,10 @@ Partial Friend Class frmMain
                                 End If
                                 If hw = 0 Then
                                     DoMenuLinkedLine()
-                                Else
+                                ElseIf hw = 1 Then
                                     DoMenuLineReadSub(1)
+                                Else
+                                    hv = 0
                                 End If
                                 ptsTemp = Nothing : pteTemp = Nothing
                                 EndMenu()
