@@ -123,6 +123,7 @@ Partial Friend Class frmMain
         PCls()
         If hbmCanvas = 0 Then
             GMsgBox("メモリ不足のためページを正しく表示できません。<BR>ファイルを分割するなどしてください。", MsgBoxStyle.Exclamation, "", Nothing, 0)
+            bRedrawing = False
             Exit Sub
         End If
         xm = CInt2(ZoomCanvas * CanvasWidth)
