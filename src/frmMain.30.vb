@@ -87,8 +87,8 @@ Partial Friend Class frmMain
 					End With
 				End If
 			Next 
+			Me.Cursor = System.Windows.Forms.Cursors.Default
 			If nShowThumbnail > 0 Then
-				Me.Cursor = System.Windows.Forms.Cursors.Default
 				StatusBarHelp("")
 			End If
 			ShowThumbnails()
@@ -264,16 +264,19 @@ NextMember10:
                     '出力座標軸を指定する
                     CenterAlign(frmSetAxis, DLG_VERTPOS.DVP_CENTER)
                     bNoMouseMove = True
-                    With frmSetAxis
-                        If .ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
-                        LimitX1 = Eval(.txtLimX1.Text).Real
-                        LimitX2 = Eval(.txtLimX2.Text).Real
-                        LimitY1 = Eval(.txtLimY1.Text).Real
-                        LimitY2 = Eval(.txtLimY2.Text).Real
-                        LogX = .chkLogX.Checked
-                        LogY = .chkLogY.Checked
-                    End With
-                    bNoMouseMove = False
+                    Try
+                        With frmSetAxis
+                            If .ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+                            LimitX1 = Eval(.txtLimX1.Text).Real
+                            LimitX2 = Eval(.txtLimX2.Text).Real
+                            LimitY1 = Eval(.txtLimY1.Text).Real
+                            LimitY2 = Eval(.txtLimY2.Text).Real
+                            LogX = .chkLogX.Checked
+                            LogY = .chkLogY.Checked
+                        End With
+                    Finally
+                        bNoMouseMove = False
+                    End Try
                     Select Case Index
                         Case 0 'FileSave
                             ' The range string always has the same order, joined with "|": pixel
