@@ -468,9 +468,6 @@ Partial Friend Class frmMain
         Dim x1 As Single
         Dim y1 As Single
 
-        'Undoモードに設定
-        Call SetUndo(Nothing)
-
         Dim Option1 As Integer
         Select Case Index
             Case 0
@@ -485,6 +482,8 @@ Partial Friend Class frmMain
                     Call Redraw(False)
                     Exit Sub
                 End If
+                'Undoモードに設定
+                Call SetUndo(Nothing)
                 For Each MfItem In GroupItemCol
                     MfItemAdd0 = New MfMake
                     MfItemAdd1 = New MfMake
@@ -633,6 +632,8 @@ Partial Friend Class frmMain
                     Call Redraw(False)
                     Exit Sub
                 End If
+                'Undoモードに設定
+                Call SetUndo(Nothing)
                 For Each MfItem In GroupItemCol
                     MfItemAdd0 = New MfMake
                     MfItemAdd1 = New MfMake
