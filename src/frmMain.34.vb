@@ -498,6 +498,9 @@ DoneCheckForm:
         _bmp.DrawLine(_pen, ZoomCanvas * CSng(MoveX), ZoomCanvas * CSng(MoveY), ZoomCanvas * CSng(MoveX) + 100, ZoomCanvas * CSng(MoveY))
         _bmp.FillEllipse(_brush, ZoomCanvas * CSng(MoveX) - 3, ZoomCanvas * CSng(MoveY) - 3, CSng(6), CSng(6))
         _bmp.DrawEllipse(_pen, ZoomCanvas * CSng(MoveX) - 3, ZoomCanvas * CSng(MoveY) - 3, CSng(6), CSng(6))
+        _brush.Dispose()
+        _pen.Dispose()
+        _bmp.Dispose()
 
         ' The cursor starts on the tip of the pole, 100 pixels right of the pivot, so the mouse
         ' begins at the drawn angle of zero.
@@ -581,6 +584,8 @@ DoneCheckForm:
         Dim _bmp As Graphics = picCanvas.CreateGraphics
         Dim _pen As Pen = New Pen(ColorTranslator.FromOle(DrawForeColor)) ' 描画色変更
         _bmp.DrawLine(_pen, ZoomCanvas * CSng(MoveX), ZoomCanvas * CSng(MoveY), ZoomCanvas * CSng(MoveX) + 100, ZoomCanvas * CSng(MoveY))
+        _pen.Dispose()
+        _bmp.Dispose()
         picCanvas.Cursor = curPlgHorz(nCursorMode)
 
         ' For horizontal slant the cursor starts 100 pixels below the reference point.
@@ -621,6 +626,8 @@ DoneCheckForm:
         Dim _pen As Pen = New Pen(ColorTranslator.FromOle(DrawForeColor)) ' 描画色変更
         _bmp.DrawLine(_pen, ZoomCanvas * CSng(MoveX), ZoomCanvas * CSng(MoveY), ZoomCanvas * CSng(MoveX) + 100, ZoomCanvas * CSng(MoveY))
 
+        _pen.Dispose()
+        _bmp.Dispose()
         picCanvas.Cursor = curPlgVert(nCursorMode)
         ' For vertical slant the cursor starts 100 pixels right of the reference point.
         Cursor.Position = picCanvas.PointToScreen(New Point(CInt2(MoveX * ZoomCanvas + 100), CInt2(MoveY * ZoomCanvas)))
