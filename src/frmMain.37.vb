@@ -960,8 +960,14 @@ Partial Friend Class frmMain
 
                     If pos > 1 Then
                         If g.Children.Item(pos - 1).FigType = FigTypeConstants.FIG_GROUP Then
-                            If g.Children.Item(pos - 1).DataCount() < 2 Then
-                                TempMfPageObj.Add(g.Children.Item(pos), Nothing, Nothing, Nothing)
+                            If lineObj.DataCount() < 2 Then
+                                TempMfPageObj.Add(g.Children.Item(pos - 1), Nothing, Nothing, Nothing)
+                                ' Its error columns are skipped, so the next line reads its own columns.
+                                If g.Children.Item(pos - 1).ChildrenCount() <= nDataCnt Then
+                                    nCntObj = nCntObj + 1
+                                Else
+                                    nCntObj = nCntObj + 2
+                                End If
                             Else
                                 nErrStyle = GetErrorBarStyle(g.Children.Item(pos - 1))
                                 With g.Children.Item(pos - 1)
