@@ -162,7 +162,7 @@ Partial Friend Class frmMain
                         If c > 1 Then
                             If g.Children(c - 1).FigType = FigTypeConstants.FIG_GROUP Then
                                 b.Add(g.Children(c - 1), Nothing, Nothing, Nothing)
-                                If Not sr(i) Then
+                                If Not sr(n) Then
                                     mError.Add(g.Children(c - 1), Nothing, Nothing, Nothing)
                                 End If
                             End If
