@@ -87,6 +87,7 @@ Partial Friend Class frmMain
 					Case MsgBoxResult.Cancel
 						resn = GMsgBox("いったんメタファイルコンポーザを終了するまでグラフの軸のチェックを行わないようにしますか。", VB.MsgBoxStyle.YesNoCancel, "", Nothing, 0)
 						If resn = MsgBoxResult.Cancel Then
+							Me.Cursor = System.Windows.Forms.Cursors.Default
 							GoTo SkipMsg
 						ElseIf resn = MsgBoxResult.Yes Then
 							bMsgFlag2 = True
