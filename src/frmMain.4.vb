@@ -510,11 +510,12 @@ ContinueOpen:
 							End If
 							MfPage = PageBase + nPage
 						Else 
-							Input(FileNo, MfPage)
-							If MfPage >= 500 Then
+							Input(FileNo, nPage)
+							If nPage >= 500 Then
 								Call GMsgBox("これ以上はページを読み込めません。", MsgBoxStyle.Exclamation)
 								Exit Do
 							End If
+							MfPage = nPage
 						End If
 						
 						Call StatusBarHelp(sOpeningFile & String.Format("読み込み中... {0}ページ", MfPage + 1))
@@ -721,7 +722,7 @@ ContinueOpen:
 					picTmp = New MfPicture
 					If picTmp.LoadObject(PicOpen) Then
 						If Len(picTmp.PictureName) > 0 Then
-							Call MfPicCollection.Add(picTmp, picTmp.PictureName)
+							If Not MfPicCollection.Contains(picTmp.PictureName) Then Call MfPicCollection.Add(picTmp, picTmp.PictureName)
 						Else
 							GoTo CloseFile
 						End If
