@@ -251,10 +251,10 @@ Partial Friend Class frmMain
         Else
             ' With thumbnails hidden, only the picture box images are released. Each index is
             ' touched by exactly one iteration.
-            Parallel.For(0, imgThumbnail.Count, Sub(ii)
-                                                    If imgThumbnail(ii).Image IsNot Nothing Then imgThumbnail(ii).Image.Dispose()
-                                                    imgThumbnail(ii).Image = Nothing
-                                                End Sub)
+            For ii As Integer = 0 To imgThumbnail.Count - 1
+                If imgThumbnail(ii).Image IsNot Nothing Then imgThumbnail(ii).Image.Dispose()
+                imgThumbnail(ii).Image = Nothing
+            Next
         End If
         UseWaitCursor = False
         bSkipShowThumbnail = False
@@ -321,11 +321,14 @@ Partial Friend Class frmMain
 
     Private Sub MenuThumbnails_0_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuThumbnails_0.Click, PMenuThumbnails_0.Click
         pubDialogTitle = "サムネイルを表示しない"
-        ' Any exception is discarded so that EndMenu always runs.
+        ' Any exception is caught and reported so that EndMenu always runs.
         Try
             DoMenuThumbnails(0)
         Catch ex As Exception
-
+            UseWaitCursor = False
+            bSkipShowThumbnail = False
+            StatusBarHelp("")
+            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
         EndMenu()
     End Sub
@@ -335,7 +338,10 @@ Partial Friend Class frmMain
         Try
             DoMenuThumbnails(1)
         Catch ex As Exception
-
+            UseWaitCursor = False
+            bSkipShowThumbnail = False
+            StatusBarHelp("")
+            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
         EndMenu()
     End Sub
@@ -345,7 +351,10 @@ Partial Friend Class frmMain
         Try
             DoMenuThumbnails(2)
         Catch ex As Exception
-
+            UseWaitCursor = False
+            bSkipShowThumbnail = False
+            StatusBarHelp("")
+            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
         EndMenu()
     End Sub
@@ -355,7 +364,10 @@ Partial Friend Class frmMain
         Try
             DoMenuThumbnails(3)
         Catch ex As Exception
-
+            UseWaitCursor = False
+            bSkipShowThumbnail = False
+            StatusBarHelp("")
+            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
         EndMenu()
     End Sub
