@@ -522,7 +522,7 @@ Partial Friend Class frmMain
 								Case 5 '右端
 									offX = CInt2(posInfoW - headerX - titleW)
 							End Select
-							headerY = PrtHeader(i).VLength / 2.54 * wDpi
+							headerY = PrtHeader(i).VLength / 2.54 * hDpi
 							Select Case (PrtHeader(i).VAlign)
 								Case 0 '上下端
 									offY = CInt2(headerY)
@@ -757,6 +757,7 @@ Partial Friend Class frmMain
 			If GetPage(PrintPageList, PrintingPage) >= 0 Then
 				If bNext And iItem = 0 Then
 					e.HasMorePages = True
+					bShowFineThumbnail = bTmpShowFine
 					Exit Sub
 				End If
 			Else
