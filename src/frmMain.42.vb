@@ -270,6 +270,7 @@ L0:
         Exit Sub
 
 L0:
+        UseWaitCursor = False
         GMsgBox(Err.Description, MsgBoxStyle.Exclamation, "")
     End Sub
 
@@ -470,6 +471,7 @@ L0:
         Dim hdc As System.IntPtr = g.GetHdc()
         Pixel2Himetric(hdc.ToInt32(), twpx, thpx) 'HIMETRICに変換しちゃう
         g.ReleaseHdc()
+        g.Dispose()
         hMeta.EndDraw(CInt2(CanvasWidth * twpx), CInt2(CanvasHeight * thpx))
 
         FileClose(fidEPS)
@@ -538,6 +540,7 @@ EndBlock:
         End If
 
         FineScaling = fineScaling_sav
+        pubRenderScaling = fineScaling_sav
         pubRenderMetafile = bsav
 
         pubCopying = False
