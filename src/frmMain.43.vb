@@ -119,10 +119,10 @@ Partial Friend Class frmMain
         '======== 一時記憶域にメタファイルがあるか調べる
         OpenClipboard(Me.Handle.ToInt32)
         hMf = GetClipboardData(CF_ENHMETAFILE)
-        CloseClipboard()
         ' A zero handle means the clipboard holds no enhanced metafile, so nothing is changed and
         ' no undo entry is made.
         If hMf = 0 Then
+            CloseClipboard()
             GMsgBox("クリップボードにメタファイルがありません。", MsgBoxStyle.Exclamation, "", Nothing, 0)
             Exit Sub
         End If
@@ -138,6 +138,7 @@ Partial Friend Class frmMain
 
         Call InitMetaFileProc()
         Call EnumEnhMetaFile(0, hMf, AddressOf EnhMetaFileProc, 0, 0)
+        CloseClipboard()
 
         Call StatusBarHelp("")
 
