@@ -253,7 +253,7 @@ Partial Friend Class frmMain
 		End If
 
         ' From the On Error below, every error, including Err.Raise(480), goes to Cleanup, which
-        ' restores the page, flags and cursor and deletes the DCs. Earlier exits skip Cleanup
+        ' restores the page, flags and cursor and deletes the DCs and bitmaps. Earlier exits skip Cleanup
         ' because nothing has been changed or allocated yet.
         System.Windows.Forms.Application.DoEvents()
         'UPGRADE_WARNING (#2050)~~$(Project) On Error statement is not supported in Visual Basic .NET. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="FE5AF614-D20D-4DAE-B1F6-FAC2C2D747AB"'
@@ -348,9 +348,9 @@ Redo_AllpagesNext:
                 BitmapObject2 = StdPictureCreator.CreateBitmap24(CInt2(OutWidth), CInt2(OutHeight))
                 If BitmapObject2 = 0 Then
                     SelectObject(CompatDC, OldBitmap)
-                    ' Cleanup deletes only DCs, so the first bitmap is released here before the
-                    ' error is raised.
+                    ' The first bitmap is released here before the error is raised.
                     DeleteObject(BitmapObject)
+                    BitmapObject = 0
                     NoError = False
                     Err.Raise(480)
                 End If
@@ -395,7 +395,8 @@ Redo_AllpagesNext:
 
                 SelectObject(CompatDC, OldBitmap)
                 DeleteObject(BitmapObject)
-                SelectObject(CompatDC, OldBitmap2)
+                BitmapObject = 0
+                SelectObject(CompatDC2, OldBitmap2)
 
                 If Index = 4 Then
                     If ClickNext Or nClickPrint > 0 Then
@@ -423,6 +424,8 @@ Redo_AllpagesNext:
                 End If
             End If
 
+            BitmapObject = 0
+            BitmapObject2 = 0
             If CompatDC <> 0 Then
                 DeleteDC(CompatDC)
                 ' Reset to 0 so Cleanup does not delete the same DC again after ESC or an error on
@@ -492,6 +495,8 @@ Cleanup:
         pubAskFirstTime = False
         If CompatDC <> 0 Then DeleteDC(CompatDC)
         If CompatDC2 <> 0 Then DeleteDC(CompatDC2)
+        If BitmapObject <> 0 Then DeleteObject(BitmapObject)
+        If BitmapObject2 <> 0 Then DeleteObject(BitmapObject2)
         ' マウスカーソル
         'UPGRADE_ISSUE (#2064)~~Property was not upgraded. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="84899E76-C689-4DB2-A6AA-A5A6D8D012B7"'
         Me.Cursor = Cursors.Default
