@@ -36,10 +36,11 @@ Partial Friend Class frmMain
         '
         If VB.Right(s, 1) = """" Then s = VB.Left(s, Len(s) - 1)
         '
-        GetLongPathName(s, dataBuffer, 511)
-        ' Err is set only by an exception from the call; the API's return value is not consulted
-        ' here.
-        If Err.Number Then
+        Dim nRet As Integer
+        nRet = GetLongPathName(s, dataBuffer, 511)
+        ' Err is set only by an exception from the call; a zero return value means the API
+        ' failed.
+        If Err.Number <> 0 Or nRet = 0 Then
             GetLongName = s
         Else
             GetLongName = dataBuffer.ToString
