@@ -77,6 +77,7 @@ Partial Friend Class frmMain
 																								Exit For
 																							Case 1
 																							Case Else
+																								cls.Dispose()
 																								Exit Function
 																						End Select
 																						bAnswer = True
@@ -130,6 +131,7 @@ Partial Friend Class frmMain
 						
 						' Re-entry finds no duplicates, because they were just removed, and opens
 						' the dialog on the merged command. Its result becomes this call's result.
+						cls.Dispose()
 						EditDraw = EditDraw(ConvertModeConstants.CONVERT_SHOWDIALOG, X, Y)
 						
 						Exit Function
@@ -193,6 +195,8 @@ Partial Friend Class frmMain
 					Call CopyXCombo(frmDrawPlot.txtLimY1, cls.txtLimY1)
 					Call CopyXCombo(frmDrawPlot.txtLimX2, cls.txtLimX2)
 					Call CopyXCombo(frmDrawPlot.txtLimY2, cls.txtLimY2)
+					frmDrawPlot.chkLogX.Checked = cls.chkLogX.Checked
+					frmDrawPlot.chkLogY.Checked = cls.chkLogY.Checked
 					
 					oldms = Nothing
 					Call SetUndo(oldms)
@@ -225,9 +229,11 @@ Partial Friend Class frmMain
 				Else
 					' Cancel returns without UpdateGroup and without setting bEditFlag.
 					EditDraw = False
+					cls.Dispose()
 					Exit Function
 				End If
 			End With
+			cls.Dispose()
 		End If
 		
 		'編集対象物更新
