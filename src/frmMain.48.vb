@@ -71,11 +71,11 @@ Partial Friend Class frmMain
 								.nPos = .nPos + 10
 							Case System.Windows.Forms.ScrollEventType.LargeDecrement
 								nDiffScroll = CInt2(.nPage / 4) - 1
-								If nDiffScroll < 0 Then nDiffScroll = 1
+								If nDiffScroll < 1 Then nDiffScroll = 1
 								.nPos = .nPos - nDiffScroll
 							Case System.Windows.Forms.ScrollEventType.LargeIncrement
 								nDiffScroll = CInt2(.nPage / 4) - 1
-								If nDiffScroll < 0 Then nDiffScroll = 1
+								If nDiffScroll < 1 Then nDiffScroll = 1
 								.nPos = .nPos + nDiffScroll
 							Case System.Windows.Forms.ScrollEventType.ThumbPosition, System.Windows.Forms.ScrollEventType.ThumbTrack
 								.nPos = .nTrackPos
