@@ -112,7 +112,7 @@ Partial Friend Class frmMain
 		With frmGetTimeSeries
 			.Tag = ""
 			'フォームをアクティブにしてモーダル表示
-			If .ShowDialog(Me) = System.Windows.Forms.DialogResult.Cancel Then Exit Function
+			If .ShowDialog(Me) = System.Windows.Forms.DialogResult.Cancel Then RestoreTraceBackup() : Exit Function
 			nPts = CInt2(Eval(.txtNumPoints.Text).Real)
 			For i = 0 To 5
 				If .optDir(i).Checked Then nDir = i
@@ -124,6 +124,7 @@ Partial Friend Class frmMain
 				If .chkColor(2).Checked Then nColElem = nColElem Or 4
 				If nColElem = 0 Then
 					GMsgBox("検査対象の色要素（赤、緑、青）の少なくとも1つはチェックする必要があります。", MsgBoxStyle.Exclamation)
+					RestoreTraceBackup()
 					Exit Function
 				End If
 				' A negative mask selects the inverted test in CheckColor.
@@ -134,6 +135,7 @@ Partial Friend Class frmMain
 					' listed forms.
 					If InStr("<>=", Strings.Left(th(i), 1)) = 0 Then
 						GMsgBox("閾値は「<値」「<=値」「==値」「>値」「>=値」のいずれかの形式で設定する必要があります。", MsgBoxStyle.Exclamation)
+						RestoreTraceBackup()
 						Exit Function
 					End If
 				Next
@@ -160,6 +162,7 @@ Partial Friend Class frmMain
 		' The scan step divides by nPts - 1.
 		If nPts <= 1 Then
 			GMsgBox("折れ線の頂点の数は2点以上でなければなりません。", MsgBoxStyle.Exclamation)
+			RestoreTraceBackup()
 			Exit Function
 		End If
 		' Corners may arrive in any order; sorting them lets every scan loop assume X1 <= X2 and
@@ -186,7 +189,7 @@ Partial Friend Class frmMain
 		Application.DoEvents()
 		
 		' From here any error, such as GetPixel outside the bitmap, jumps to the cleanup that
-		' restores grid, guides and cursor and reports failure.
+		' restores page, grid, guides and cursor and reports failure.
 		On Error GoTo TraceDataEnd
 		
 		UseWaitCursor = True
@@ -554,12 +557,22 @@ Partial Friend Class frmMain
 		mmExtract = Nothing
 ' Reached both after normal completion and through On Error.
 TraceDataEnd: 
+		RestoreTraceBackup()
 		nGridShow = nGridShow0
 		pubGuideShow = bGridShow0
 		Redraw(False)
 		UseWaitCursor = False
 		If Not TraceData Then GMsgBox("折れ線はトレースできませんでした。", MsgBoxStyle.OkOnly, "", My.Resources.MSG_FAIL, 0)
 	End Function
+	
+	Private Sub RestoreTraceBackup()
+		If pubTraceBackup Is Nothing Then Exit Sub
+		MfCollection(MfPage) = pubTraceBackup
+		MfActive = pubTraceActive
+		pubTraceBackup = Nothing
+		pubTraceActive = Nothing
+		Redraw(False)
+	End Sub
 	
 	'条件チェック
 	'  nColElem : 色要素  赤=1, 緑=2, 青=4, 赤緑=3, 赤青=5, 緑青=6, 全色=7  の「和」を負にしたもので選択閾値の反転を示す
