@@ -79,7 +79,7 @@ Partial Friend Class frmMain
             If Len(MenuFileList(i).Tag) > 0 Then FLUpper = i
         Next
         If FLUpper = 0 Then
-            MenuFileBar.Visible = False
+            MenuFileBar.Visible = True
         Else
             MenuFileBar.Visible = True
             For i = 1 To 5
