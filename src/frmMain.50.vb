@@ -54,6 +54,7 @@ Partial Friend Class frmMain
                 Exit Sub
             End If
             If GMsgBox("グループ内の直線オブジェクトを接続して1つにまとめます。", MsgBoxStyle.OkCancel, "", Nothing, 0) = MsgBoxResult.Ok Then
+                SetUndo(Nothing)
                 mfComp = New MfMake
                 mfLine.Children(1).CopyObject(mfComp, False, False)
                 ' A lone child of the first child is copied and reattached under the merged line,
@@ -80,6 +81,8 @@ Partial Friend Class frmMain
                 End If
                 mfComp.MfParent = mfLine
                 mfLine.Children.Add(mfComp, Nothing, Nothing, Nothing)
+                '変更フラグを設定
+                bEditFlag = True
                 Redraw(False)
             Else
                 Exit Sub
@@ -383,6 +386,7 @@ Partial Friend Class frmMain
                             AddGroup(mfLine2)
                         Else
                             mfLS.Remove(mfLine.Key)
+                            mfLine2 = mfLine
                         End If
                     End If
                 End With
@@ -585,6 +589,7 @@ Partial Friend Class frmMain
                 ' At least 2 points are needed to hold both the minimum and the maximum X.
                 If Eval(s).Real < 2 Then
                     GMsgBox("分割点数は2以上でなければなりません。", MsgBoxStyle.Information, "", Nothing, 0)
+                    Me.UseWaitCursor = False
                     Exit Sub
                 End If
                 ' Stored only after validation, so a rejected entry does not replace the
