@@ -465,6 +465,7 @@ Partial Friend Class frmMain
         End If
         If Not pubGuideShow Then
             GMsgBox("ガイド線を表示してから実行してください。", MsgBoxStyle.Information)
+            Exit Sub
         End If
 
         '元のオブジェクトをコピー 2020/11/18
@@ -574,6 +575,7 @@ Partial Friend Class frmMain
         SetUndo()
         AddMfItem(MfTangent)
         Redraw()
+        bEditFlag = True
     End Sub
 
     Private Sub DoMenuTangent()
