@@ -153,4 +153,21 @@ Public Class FigureTests
         Assert.Equal("1 2 3rect 3ellipse 3string", Kinds(p))
     End Sub
 
+    <Fact>
+    Public Sub SquareRoundedRectangleHasTheAreaOfItsSquare()
+        NewDocument(p)
+        p.Run(Sub() p.Main.MenuToolFundamental.PerformClick())
+        p.Answer(Of frmFund)(Sub(d)
+                                 d.SelectFundType("rrect")
+                                 d.txtRoundRadius.Text = "10"
+                                 d.chkNormal.Checked = True
+                                 d.cmdOK.PerformClick()
+                             End Sub)
+        Drag(p, 50, 50, 170, 110)
+        ' the drawn square is as wide as the 120 by 60 box; its corners are 10% of that width
+        Dim m = Active(p)
+        Dim w = p.Run(Function() m.MaxX - m.MinX)
+        Assert.Equal(w * w + (w / 10) ^ 2 * (Math.PI / 4 - 1), p.Run(Function() CDbl(m.Area())), 0)
+    End Sub
+
 End Class
