@@ -115,6 +115,23 @@ Public Class LineJobTests
     End Sub
 
     <Fact>
+    Public Sub RefusedDeleteAboveTheGuideKeepsTheLine()
+        ' with interpolation only (200,300) would stay below the guide's y 240: refused, line kept
+        Dim m = Line(New Point(200, 300), New Point(260, 200), New Point(320, 180), New Point(380, 150))
+        p.Run(Sub()
+                  pubGuideShow = True : pubGuideY = 240
+              End Sub)
+        Reply(Function(b) b.cmdNo)
+        p.Answer(Of frmChoose)(Sub(d)
+                                   CType(d.Controls("Check1"), CheckBox).Checked = True
+                                   Reply(Function(b) b.cmdOK)
+                                   CType(d.Controls("cmd0"), Button).PerformClick()
+                               End Sub)
+        Menu(p, "MenuVertexRemove_Top")
+        Assert.Equal("200,300 260,200 320,180 380,150", Pts(m))
+    End Sub
+
+    <Fact>
     Public Sub ExtendAndTrimByAClosedFigureAndToTheGuide()
         DrawShape(p, "rect", "", New Rectangle(100, 100, 200, 100))
         Dim m = Line(New Point(50, 150), New Point(200, 150))
