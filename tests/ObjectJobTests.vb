@@ -82,6 +82,18 @@ Public Class ObjectJobTests
         Next
     End Sub
 
+    ''' <summary>A table of one column is made wider by dragging its right border.</summary>
+    <Fact>
+    Public Sub OneColumnTableWidensByItsBorder()
+        DrawShape(p, "rect", "a" & vbCrLf & "b", New Rectangle(100, 100, 200, 100))
+        p.Answer(Of frmTableFormat)(Sub(d) d.cmdOK.PerformClick())
+        Menu(p, "MenuConvertToTable")
+        Dim right = CInt(p.Run(Function() MfActive.MaxX))
+        p.CallPrivate("picCanvas_MouseMove", p.Main.picCanvas, New MouseEventArgs(MouseButtons.None, 0, right, 110, 0))
+        Drag(p, right, 110, right + 30, 110)
+        Assert.Equal(right + 30.0F, p.Run(Function() MfActive.MaxX))
+    End Sub
+
     <Fact>
     Public Sub LockHiddenFromOutputAndHighlightedBorders()
         DrawShape(p, "rect", "", New Rectangle(150, 20, 80, 50))
