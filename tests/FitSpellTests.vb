@@ -143,4 +143,30 @@ Public Class FitSpellTests
         Assert.Equal(3.0, Param(c, "P1"), 3)
         Assert.Equal(0.4, Param(c, "P2"), 3)
     End Sub
+
+    ''' <summary>
+    ''' With the X axis from 2 to 2 the function's Y range is refused with the axis message instead
+    ''' of sampling forever.
+    ''' </summary>
+    <Fact>
+    Public Sub FunctionRangeOnAnXAxisOfNoWidthIsRefused()
+        Dim data = String.Join(vbCrLf, Enumerable.Range(0, 5).Select(Function(i) i & vbTab & (2 * i + 1)))
+        Dim message As String = Nothing
+        Fit(Of frmLeastSq)(data, Function(d) d.PopupMenuNonlinearLS, Sub(d)
+                                                                     d.txtFunction.Text = "y = P1+P2*x"
+                                                                     d.txtNumParam.Text = "2"
+                                                                     d.txtParamInit(0).Text = "1"
+                                                                     d.txtParamInit(1).Text = "2"
+                                                                     d.txtMinX.Text = "2"
+                                                                     d.txtMaxX.Text = "2"
+                                                                     Answer(Of frmMsgBox)(p, Sub(m)
+                                                                                                 message = FileTests.MsgText(m)
+                                                                                                 m.cmdOK.PerformClick()
+                                                                                             End Sub)
+                                                                     d.cmdMinMaxInitial.PerformClick()
+                                                                     d.cmdCancel.PerformClick()
+                                                                 End Sub)
+        Assert.Equal(0, Stuck)
+        Assert.Equal("X座標軸が正しく設定されていません。", message)
+    End Sub
 End Class
