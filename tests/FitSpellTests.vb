@@ -128,6 +128,19 @@ Public Class FitSpellTests
     End Sub
 
     <Fact>
+    Public Sub OrthogonalRegressionRecoversASteepLine()
+        ' Points on y = 2x + 1; this report prints the slope as a and the intercept as b.
+        Dim data = String.Join(vbCrLf, {1, 3, 5, 7}.Select(Function(y, x) x & vbTab & y))
+        Dim c = Fit(Of frmLinReg)(data, Function(d) d.PopupMenuLeastSquare, Sub(d)
+                                                                              d.optEquation_15.Checked = True
+                                                                              d.cmdOK.PerformClick()
+                                                                          End Sub)
+        Assert.Equal(0, Stuck)
+        Assert.Equal(2.0, Param(c, "a"), 5)
+        Assert.Equal(1.0, Param(c, "b"), 5)
+    End Sub
+
+    <Fact>
     Public Sub NonlinearFitRecoversTheExponentialsParameters()
         Dim data = String.Join(vbCrLf, Enumerable.Range(0, 9).Select(Function(i) (i / 2) & vbTab & (3 * Math.Exp(0.4 * i / 2))))
         Dim c = Fit(Of frmLeastSq)(data, Function(d) d.PopupMenuNonlinearLS, Sub(d)
