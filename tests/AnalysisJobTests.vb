@@ -224,6 +224,22 @@ Public Class AnalysisJobTests
     End Sub
 
     <Fact>
+    Public Sub TraceOfTheSelectionAloneGivesBackTheOtherObjectsWhenCancelled()
+        Dim a = Line(10, 10, 50, 10)
+        Line(10, 50, 90, 30)
+        p.Run(Sub() a.Selected = False)
+        ' only the selected line shown, a range dragged, the trace dialog cancelled
+        p.Answer(Of frmChoose)(Sub(d)
+                                   CType(d.Controls("Check1"), CheckBox).Checked = True
+                                   CType(d.Controls("cmd0"), Button).PerformClick()
+                               End Sub)
+        Menu(p, "MenuTraceCanvas")
+        p.Answer(Of frmGetTimeSeries)(Sub(d) d.cmdCancel.PerformClick())
+        Drag(p, 100, 100, 200, 200)
+        Assert.Equal({"10,10 50,10", "10,50 90,30"}, PageLines())
+    End Sub
+
+    <Fact>
     Public Sub EqualSpacingUnifyXDecimateInterpolateAndSnap()
         Dim a = Line(0, 10, 5, 20, 20, 30, 30, 40, 40, 50)
         ' X from 0 to 40 in 4 equal steps, Y kept
