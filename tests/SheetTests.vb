@@ -44,6 +44,14 @@ Public Class SheetTests
         Assert.Equal("10", p.Run(Function() x.CellTextEx(0, 2, True)))
     End Sub
 
+    ''' <summary>Rows 1 and 2 of the 4x4 identity swapped: a zero first pivot, determinant -1.</summary>
+    <Fact>
+    Public Sub DeterminantOfAMatrixWithAZeroPivot()
+        Dim x = Sheet({"0", "1", "0", "0"}, {"1", "0", "0", "0"}, {"0", "0", "1", "0"}, {"0", "0", "0", "1"}, {"=MDETERM(R1C1:R4C4)"})
+        Assert.Equal(0, Stuck)
+        Assert.Equal("-1", p.Run(Function() x.CellTextEx(4, 0, True)))
+    End Sub
+
     ''' <summary>
     ''' Three groups of five with the same spread (pooled MSE 2.5, error df 12): group means are
     ''' placed at the published critical values, so the p-values are the tables' levels. Tukey
