@@ -74,4 +74,17 @@ Public Class SheetTests
         Assert.Equal(0.05, Val(dunnett(0)), 2)
         Assert.Equal(0.01, Val(dunnett(1)), 2)
     End Sub
+
+    ''' <summary>
+    ''' Conover's test of groups 1 2 3, 4 5 6 and 7 8 9 (one a column): the ranks are the values,
+    ''' N 9, k 3, H = 12 / 90 × (6² + 15² + 24²) / 3 − 30 = 7.2, S² = (285 − 9 × 10² / 4) / 8 = 7.5.
+    ''' Groups 1 and 2 differ by 3 in mean rank: t = 3 / sqrt(7.5 × (9 − 1 − 7.2) / (9 − 3) × 2 / 3)
+    ''' = 3.674 with 9 − 3 = 6 df, two-sided p 0.0104.
+    ''' </summary>
+    <Fact>
+    Public Sub ConoverGivesThePValueOfTwoGroups()
+        Dim x = Sheet({"1", "4", "7"}, {"2", "5", "8"}, {"3", "6", "9"}, {"=conover(R1C1:R3C3,0,1,2)"})
+        Assert.Equal(0, Stuck)
+        Assert.Equal(0.0104, Val(p.Run(Function() x.CellTextEx(3, 0, True))), 4)
+    End Sub
 End Class
