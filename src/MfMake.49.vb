@@ -484,7 +484,11 @@ Partial Friend Class MfMake
                             If s >= 0 Then
                                 For en = s + 1 To i - 1
                                     dxbuff(en) = dx(en)
-                                    dybuff(en) = dy(s) + (dy(i) - dy(s)) / (dx(i) - dx(s)) * (dx(en) - dx(s))
+                                    If dx(i) = dx(s) Then
+                                        dybuff(en) = dy(s)
+                                    Else
+                                        dybuff(en) = dy(s) + (dy(i) - dy(s)) / (dx(i) - dx(s)) * (dx(en) - dx(s))
+                                    End If
                                 Next en
                             Else
                                 ' s < 0 happens only when the range starts at vertex 0 and the
@@ -499,13 +503,17 @@ Partial Friend Class MfMake
                 Next i
                 ' When the range stops before the end, vertex E is the right-hand anchor. When it
                 ' reaches the end, trailing below-limit vertices are cut off at s. If every vertex
-                ' is below, dn becomes 0.
+                ' is below, no vertex is kept.
                 If E < dn Then
                     If E > s + 1 Then
                         If s >= 0 Then
                             For en = s + 1 To E - 1
                                 dxbuff(en) = dx(en)
-                                dybuff(en) = dy(s) + (dy(E) - dy(s)) / (dx(E) - dx(s)) * (dx(en) - dx(s))
+                                If dx(E) = dx(s) Then
+                                    dybuff(en) = dy(s)
+                                Else
+                                    dybuff(en) = dy(s) + (dy(E) - dy(s)) / (dx(E) - dx(s)) * (dx(en) - dx(s))
+                                End If
                             Next en
                         Else
                             nSkip = E
@@ -515,16 +523,23 @@ Partial Friend Class MfMake
                         dxbuff(i) = dx(i)
                         dybuff(i) = dy(i)
                     Next i
+                    en = dn
                 Else
-                    dn = s + 1
+                    en = s + 1
                 End If
                 ' Fewer than two remaining vertices shows the message and returns without
                 ' recalculating the points.
-                If dn - nSkip < 2 Then
+                If en - nSkip < 2 Then
+                    If n Then
+                        For i = 0 To n
+                            dx(i) = sx(n - i)
+                            dy(i) = sy(n - i)
+                        Next
+                    End If
                     GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
                     Exit Function
                 Else
-                    dn = dn - nSkip
+                    dn = en - nSkip
                 End If
                 ' n = 0 means no reversal took place, so a straight copy is used. Otherwise the
                 ' kept vertices are copied back in reverse, restoring the caller's original
@@ -562,6 +577,12 @@ Partial Friend Class MfMake
                     s = s + 1
                 Next i
                 If s < 2 Then
+                    If n Then
+                        For i = 0 To n
+                            dx(i) = sx(n - i)
+                            dy(i) = sy(n - i)
+                        Next
+                    End If
                     GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
                     Exit Function
                 Else
@@ -689,9 +710,9 @@ Partial Friend Class MfMake
 
             i = Bgn
             ' Trims each run of vertices at or below yBottom down to its two crossing points on y
-            ' = yBottom. bSuccessive means vertex i-1 is in such a run. In mode 2 the range starts
-            ' at the last vertex left of xValue, so that vertex is never treated as part of a run.
-            bSuccessive = (dy(i) >= yBottom AndAlso nMode <> 2)
+            ' = yBottom. bSuccessive means vertex i-1 is in such a run. In modes 2 and 3 a start
+            ' vertex left of xValue lies before the range, so it is never treated as part of a run.
+            bSuccessive = (dy(i) >= yBottom AndAlso (nMode < 2 OrElse dx(i) >= xValue))
             Do
                 i = i + 1
                 If i = E Then Exit Do
@@ -744,8 +765,12 @@ Partial Friend Class MfMake
                 End If
             Loop
             ' A run still open when the range ends leaves its vertex below the limit. Except in
-            ' mode 1, the last vertex of the line is dropped.
+            ' mode 1, that run vertex is dropped.
             If bSuccessive And nMode <> 1 Then
+                If E < dn Then
+                    RtlMoveMemorySS(dx(E - 1), dx(E), (dn - E) * 4)
+                    RtlMoveMemorySS(dy(E - 1), dy(E), (dn - E) * 4)
+                End If
                 dn = dn - 1
             End If
 
