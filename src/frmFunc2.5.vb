@@ -562,7 +562,7 @@ CheckFunctionError:
 			For i = 1 To nUse
 				pr = "P" & CStr(i)
 				' Parameters whose name appears in ParamNotUsed are reported as not used.
-				If ContainsParamName(frmLeastSq.ParamNotUsed, pr) Then
+				If InStr(frmLeastSq.ParamNotUsed & "、", pr & "、") > 0 Then
 					strBuf = strBuf & pr & " = not used" & vbNewLine
 				Else
 					strBuf = strBuf & pr & " = " & CSng(.FitValue(i)) & vbNewLine
@@ -596,15 +596,5 @@ PopupMenuNonlinearLSError:
 		GetDataFromClipboard = GetDataFromClipboard1(Msg, nMode, sHelp)
 		EndCheckNumeric()
 
-	End Function
-
-	Private Function ContainsParamName(list As String, pr As String) As Boolean
-		Dim k As Integer = InStr(list, pr)
-		Do While k > 0
-			Dim nx As Integer = k + Len(pr)
-			If nx > Len(list) OrElse Not Char.IsDigit(list, nx - 1) Then Return True
-			k = InStr(k + 1, list, pr)
-		Loop
-		Return False
 	End Function
 End Class
