@@ -451,12 +451,7 @@ Partial Friend Class MfMake
             End Select
             ' An empty range leaves the line as it was, undoing any reversal.
             If Bgn = E Then
-                If n Then
-                    For i = 0 To n
-                        dx(i) = sx(n - i)
-                        dy(i) = sy(n - i)
-                    Next
-                End If
+                If n Then RestoreReversedPoints(sx, sy, n)
                 Exit Function
             End If
 
@@ -530,12 +525,7 @@ Partial Friend Class MfMake
                 ' Fewer than two remaining vertices shows the message and returns without
                 ' recalculating the points.
                 If en - nSkip < 2 Then
-                    If n Then
-                        For i = 0 To n
-                            dx(i) = sx(n - i)
-                            dy(i) = sy(n - i)
-                        Next
-                    End If
+                    If n Then RestoreReversedPoints(sx, sy, n)
                     GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
                     Exit Function
                 Else
@@ -577,12 +567,7 @@ Partial Friend Class MfMake
                     s = s + 1
                 Next i
                 If s < 2 Then
-                    If n Then
-                        For i = 0 To n
-                            dx(i) = sx(n - i)
-                            dy(i) = sy(n - i)
-                        Next
-                    End If
+                    If n Then RestoreReversedPoints(sx, sy, n)
                     GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
                     Exit Function
                 Else
@@ -699,12 +684,7 @@ Partial Friend Class MfMake
                     If E > dn Then E = dn
             End Select
             If Bgn = E Then
-                If n Then
-                    For i = 0 To n
-                        dx(i) = sx(n - i)
-                        dy(i) = sy(n - i)
-                    Next
-                End If
+                If n Then RestoreReversedPoints(sx, sy, n)
                 Exit Function
             End If
 
@@ -824,6 +804,18 @@ Partial Friend Class MfMake
             End Select
             Call RemoveOverwrappedPoints()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Puts the points back in their order before the reversal: bx and by hold the original
+    ''' points 0 to nLast in reversed order.
+    ''' </summary>
+    Private Sub RestoreReversedPoints(ByVal bx() As Single, ByVal by() As Single, ByVal nLast As Integer)
+        Dim i As Integer
+        For i = 0 To nLast
+            dx(i) = bx(nLast - i)
+            dy(i) = by(nLast - i)
+        Next
     End Sub
 
 End Class

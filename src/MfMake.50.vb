@@ -97,12 +97,7 @@ Partial Friend Class MfMake
 		
 		If nIndex = indx2 Then
 			' Nothing falls in the range, so only the original point order is restored.
-			If nBound <> 0 Then
-				For i = 0 To nBound
-					dx(i) = dx2(nBound - i)
-					dy(i) = dy2(nBound - i)
-				Next
-			End If
+			If nBound <> 0 Then RestoreReversedPoints(dx2, dy2, nBound)
 		Else
 			ReDim dx3(UBound(dx))
 			ReDim dy3(UBound(dx))
@@ -167,12 +162,7 @@ Partial Friend Class MfMake
 					j = nLast + 1
 				End If
 				If j - nFirst < 2 Then
-					If nBound <> 0 Then
-						For i = 0 To nBound
-							dx(i) = dx2(nBound - i)
-							dy(i) = dy2(nBound - i)
-						Next
-					End If
+					If nBound <> 0 Then RestoreReversedPoints(dx2, dy2, nBound)
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
@@ -208,12 +198,7 @@ Partial Friend Class MfMake
 					j = j + 1
 				Next
 				If j < 2 Then
-					If nBound <> 0 Then
-						For i = 0 To nBound
-							dx(i) = dx2(nBound - i)
-							dy(i) = dy2(nBound - i)
-						Next
-					End If
+					If nBound <> 0 Then RestoreReversedPoints(dx2, dy2, nBound)
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
@@ -523,12 +508,7 @@ Partial Friend Class MfMake
 		End Select
 		
 		If nIndex = indx2 Then
-			If nBound <> 0 Then
-				For i = 0 To nBound
-					dx(i) = dx2(nBound - i)
-					dy(i) = dy2(nBound - i)
-				Next
-			End If
+			If nBound <> 0 Then RestoreReversedPoints(dx2, dy2, nBound)
 		Else
 			ReDim dx3(UBound(dx))
 			ReDim dy3(UBound(dx))
@@ -578,12 +558,7 @@ Partial Friend Class MfMake
 					j = nLast + 1
 				End If
 				If j - nFirst < 2 Then
-					If nBound <> 0 Then
-						For i = 0 To nBound
-							dx(i) = dx2(nBound - i)
-							dy(i) = dy2(nBound - i)
-						Next
-					End If
+					If nBound <> 0 Then RestoreReversedPoints(dx2, dy2, nBound)
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
@@ -619,12 +594,7 @@ Partial Friend Class MfMake
 					j = j + 1
 				Next
 				If j < 2 Then
-					If nBound <> 0 Then
-						For i = 0 To nBound
-							dx(i) = dx2(nBound - i)
-							dy(i) = dy2(nBound - i)
-						Next
-					End If
+					If nBound <> 0 Then RestoreReversedPoints(dx2, dy2, nBound)
 					modMain.GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 					Exit Function
 				End If
