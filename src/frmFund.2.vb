@@ -142,10 +142,8 @@ Partial Friend Class frmFund
         With e.Graphics
             ' A dark line with a light line one pixel below it draws a sunken separator at y = 181
             ' across the area being repainted.
-            Using pDark As New Pen(SystemColors.ControlDark), pLight As New Pen(SystemColors.ControlLightLight)
-                .DrawLine(pDark, 0, 181, e.ClipRectangle.Right, 181)
-                .DrawLine(pLight, 0, 181 + 1, e.ClipRectangle.Right, 181 + 1)
-            End Using
+            .DrawLine(SystemPens.ControlDark, 0, 181, e.ClipRectangle.Right, 181)
+            .DrawLine(SystemPens.ControlLightLight, 0, 181 + 1, e.ClipRectangle.Right, 181 + 1)
         End With
     End Sub
 
