@@ -319,16 +319,23 @@ Partial Friend Class frmMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Clears what UpdateThumbnails leaves set when it fails part way and reports the error.
+    ''' </summary>
+    Private Sub ThumbnailsFailed(ByVal ex As Exception)
+        UseWaitCursor = False
+        bSkipShowThumbnail = False
+        StatusBarHelp("")
+        Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
+    End Sub
+
     Private Sub MenuThumbnails_0_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuThumbnails_0.Click, PMenuThumbnails_0.Click
         pubDialogTitle = "サムネイルを表示しない"
         ' Any exception is caught and reported so that EndMenu always runs.
         Try
             DoMenuThumbnails(0)
         Catch ex As Exception
-            UseWaitCursor = False
-            bSkipShowThumbnail = False
-            StatusBarHelp("")
-            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
+            ThumbnailsFailed(ex)
         End Try
         EndMenu()
     End Sub
@@ -338,10 +345,7 @@ Partial Friend Class frmMain
         Try
             DoMenuThumbnails(1)
         Catch ex As Exception
-            UseWaitCursor = False
-            bSkipShowThumbnail = False
-            StatusBarHelp("")
-            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
+            ThumbnailsFailed(ex)
         End Try
         EndMenu()
     End Sub
@@ -351,10 +355,7 @@ Partial Friend Class frmMain
         Try
             DoMenuThumbnails(2)
         Catch ex As Exception
-            UseWaitCursor = False
-            bSkipShowThumbnail = False
-            StatusBarHelp("")
-            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
+            ThumbnailsFailed(ex)
         End Try
         EndMenu()
     End Sub
@@ -364,10 +365,7 @@ Partial Friend Class frmMain
         Try
             DoMenuThumbnails(3)
         Catch ex As Exception
-            UseWaitCursor = False
-            bSkipShowThumbnail = False
-            StatusBarHelp("")
-            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
+            ThumbnailsFailed(ex)
         End Try
         EndMenu()
     End Sub
