@@ -1319,8 +1319,6 @@ cmdOK_Click_Error:
 					For i = 1 To FitFunctions.Count
 						f.WriteLine("{0}", FitFunctions(i))
 					Next i
-					f.Close()
-					f.Dispose()
 				End Using
 			Catch ex As Exception
 				GMsgBox(ex.Message, MsgBoxStyle.Exclamation)
@@ -1382,8 +1380,6 @@ cmdOK_Click_Error:
 					End If
 				End While
 
-				f.Close()
-				f.Dispose()
 				End Using
 				If bFormatChecked Then
 					Call UpdateFunctionList()
