@@ -528,6 +528,11 @@ Partial Friend Class frmMain
 			End If
 		End With
 		
+		If (iX2 - iX1) * (iY3 - iY1) = (iY2 - iY1) * (iX3 - iX1) Then
+			GMsgBox("傍接円は描けません。", MsgBoxStyle.OkOnly, "", My.Resources.MSG_FAIL, 0)
+			Exit Sub
+		End If
+		
 		Dim Answer As Integer
 		Answer = ChooseBox(Nothing, New Object() {"1つめの点に対して傍接円を描画(&1)*", "2つめの点に対して傍接円を描画(&2)", "3つめの点に対して傍接円を描画(&3)", "キャンセル#"})
 		

@@ -33,6 +33,8 @@ Partial Friend Class frmMain
                     ' 1.
                     If .ChildrenCount() = 1 Then
                         MfTri = .Children(1)
+                    Else
+                        MfTri = MfActive
                     End If
                 Else
                     MfTri = MfActive
@@ -250,6 +252,8 @@ Partial Friend Class frmMain
                 If (.FigType = FigTypeConstants.FIG_GROUP) And (.FundType = "") Then
                     If .ChildrenCount() = 1 Then
                         MfTri = .Children(1)
+                    Else
+                        MfTri = MfActive
                     End If
                 Else
                     MfTri = MfActive
@@ -468,6 +472,8 @@ Partial Friend Class frmMain
                 If (.FigType = FigTypeConstants.FIG_GROUP) And (.FundType = "") Then
                     If .ChildrenCount() = 1 Then
                         MfTri = .Children(1)
+                    Else
+                        MfTri = MfActive
                     End If
                 Else
                     MfTri = MfActive
@@ -542,6 +548,12 @@ Partial Friend Class frmMain
 
             End If
         End With
+
+        a1 = (TriP2X - TriP1X) * (TriP3Y - TriP1Y) - (TriP2Y - TriP1Y) * (TriP3X - TriP1X)
+        If a1 = 0 Then
+            GMsgBox("重心は描けません。", MsgBoxStyle.OkOnly, "", My.Resources.MSG_FAIL, 0)
+            Exit Sub
+        End If
 
         '片方の直線を求める
 
@@ -670,6 +682,8 @@ Partial Friend Class frmMain
                 If (.FigType = FigTypeConstants.FIG_GROUP) And (.FundType = "") Then
                     If .ChildrenCount() = 1 Then
                         MfTri = .Children(1)
+                    Else
+                        MfTri = MfActive
                     End If
                 Else
                     MfTri = MfActive
@@ -744,6 +758,12 @@ Partial Friend Class frmMain
 
             End If
         End With
+
+        C1 = (TriP2X - TriP1X) * (TriP3Y - TriP1Y) - (TriP2Y - TriP1Y) * (TriP3X - TriP1X)
+        If C1 = 0 Then
+            GMsgBox("傍心は描けません。", MsgBoxStyle.OkOnly, "", My.Resources.MSG_FAIL, 0)
+            Exit Sub
+        End If
 
         'どの点に対する傍心を描くかを指定する
         Menu = ChooseBox(Nothing, "1つめの点に対する傍心を描画(&1)*", "2つめの点に対する傍心を描画(&2)", _
@@ -917,6 +937,8 @@ Partial Friend Class frmMain
                 If (.FigType = FigTypeConstants.FIG_GROUP) And (.FundType = "") Then
                     If .ChildrenCount() = 1 Then
                         MfTri = .Children(1)
+                    Else
+                        MfTri = MfActive
                     End If
                 Else
                     MfTri = MfActive

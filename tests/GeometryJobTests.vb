@@ -330,4 +330,16 @@ Public Class GeometryJobTests
         Menu(p, "MenuVertexRemove_Bottom")
         Assert.Equal("100,200 180,220", Pts(b))
     End Sub
+
+    <Fact>
+    Public Sub CentroidOfAGroupOfTwoTrianglesIsRefused()
+        ' an unnamed group of two triangles is not one triangle: the guidance shows, nothing is added
+        SelectOnly(Line(100, 100, 180, 100, 100, 160, 100, 100), Line(300, 100, 380, 100, 300, 160, 300, 100))
+        Menu(p, "MenuGroup_Group")
+        Assert.Equal(FigTypeConstants.FIG_GROUP, Active(p).FigType)
+        Dim before = Figures(p).Count
+        Ok()
+        Menu(p, "MenuDrawGravitationalCenter")
+        Assert.Equal(before, Figures(p).Count)
+    End Sub
 End Class
