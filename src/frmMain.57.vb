@@ -243,6 +243,9 @@ Partial Friend Class frmMain
             ih = Abs(py2 - py1)
             ' A zero-width or zero-height cut has nothing to copy.
             If iw = 0 Or ih = 0 Then
+                SelectObject(Bmp0, Bmp0Attr)
+                DeleteObject(Bmp1)
+                DeleteDC(Bmp0)
                 StatusBarHelp("")
                 Exit Sub
             End If
