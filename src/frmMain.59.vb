@@ -369,6 +369,9 @@ Partial Friend Class frmMain
 		g.DrawLine(pMyPen, ZoomCanvas * MoveX, ZoomCanvas * MoveY, ZoomCanvas * X, ZoomCanvas * Y)
 		
 		g.DrawString(Format(-theta * 180 / PI, "0.0#"), Font, pMyBrush, ZoomCanvas * mx + sngWidth, ZoomCanvas * my - sngWidth / 2)
+		pMyBrush.Dispose()
+		pMyPen.Dispose()
+		g.Dispose()
 		g = Nothing
 	End Sub
 	
@@ -433,6 +436,9 @@ Partial Friend Class frmMain
 		Dim sngWidth As Single = g.MeasureString("A", Font).Height
 		g.DrawString(Format(theta * 180 / PI, "0.0#"), Font, pMyBrush, ZoomCanvas * mx + sngWidth, ZoomCanvas * my - sngWidth / 2)
 		
+		pMyBrush.Dispose()
+		pMyPen.Dispose()
+		g.Dispose()
 		g = Nothing
 	End Sub
 	
@@ -496,6 +502,9 @@ Partial Friend Class frmMain
 		Dim sngWidth As Single = g.MeasureString("A", Font).Height
 		g.DrawString(Format(theta * 180 / PI, "0.0#"), Font, pMyBrush, ZoomCanvas * mx + sngWidth, ZoomCanvas * my - sngWidth / 2)
 		
+		pMyBrush.Dispose()
+		pMyPen.Dispose()
+		g.Dispose()
 		g = Nothing
 	End Sub
 	
@@ -555,6 +564,8 @@ Partial Friend Class frmMain
 		Else
 			g.DrawLines(pMyPen, {New PointF(ZoomCanvas * MoveX, ZoomCanvas * MoveY), New PointF(ZoomCanvas * X, ZoomCanvas * MoveY), New PointF(ZoomCanvas * TrpzX, ZoomCanvas * TrpzY), New PointF(ZoomCanvas * MoveX, ZoomCanvas * TrpzY), New PointF(ZoomCanvas * MoveX, ZoomCanvas * MoveY)})
 		End If
+		pMyPen.Dispose()
+		g.Dispose()
 		g = Nothing
 		
 	End Sub
@@ -612,6 +623,8 @@ Partial Friend Class frmMain
 		Else
 			g.DrawLines(pMyPen, {New PointF(ZoomCanvas * MoveX, ZoomCanvas * MoveY), New PointF(ZoomCanvas * MoveX, ZoomCanvas * Y), New PointF(ZoomCanvas * TrpzX, ZoomCanvas * TrpzY), New PointF(ZoomCanvas * TrpzX, ZoomCanvas * MoveY), New PointF(ZoomCanvas * MoveX, ZoomCanvas * MoveY)})
 		End If
+		pMyPen.Dispose()
+		g.Dispose()
 		g = Nothing
 		
 	End Sub
