@@ -53,6 +53,7 @@ Partial Friend Class frmMain
                             .colLineColor.Transparent = True
                         Else
                             .colLineColor.Transparent = False
+                            If MfActive.LineStyle < .cmbLineStyle.Items.Count Then .cmbLineStyle.SelectedIndex = CInt(MfActive.LineStyle)
                         End If
                         .colFillColor.Color = MfActive.FillColor
                         If MfActive.FillStyle = FillStyleConstants.FSTransparent Then
