@@ -203,8 +203,12 @@ Partial Friend Class frmMain
 
                 ' The charset of the replacement font is copied onto each replaced item, so a
                 ' Japanese font does not keep an English charset or the reverse.
-                sFont1 = New System.Drawing.Font(savFont1, 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point).GdiCharSet
-                sFont2 = New System.Drawing.Font(savFont2, 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point).GdiCharSet
+                Using fnt1 As New System.Drawing.Font(savFont1, 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
+                    sFont1 = fnt1.GdiCharSet
+                End Using
+                Using fnt2 As New System.Drawing.Font(savFont2, 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
+                    sFont2 = fnt2.GdiCharSet
+                End Using
 
                 UseWaitCursor = True
                 For i = i1 To i2
