@@ -149,12 +149,12 @@ Partial Friend Class frmMain
 
         If srcIndex = dstIndex Then Exit Sub
 
-        bmpT = bmpThumbnail(srcIndex)
+        If nShowThumbnail > 0 Then bmpT = bmpThumbnail(srcIndex)
         mfpT = MfCollection(srcIndex)
 
-        bmpThumbnail(srcIndex) = bmpThumbnail(dstIndex)
+        If nShowThumbnail > 0 Then bmpThumbnail(srcIndex) = bmpThumbnail(dstIndex)
         MfCollection(srcIndex) = MfCollection(dstIndex)
-        bmpThumbnail(dstIndex) = bmpT
+        If nShowThumbnail > 0 Then bmpThumbnail(dstIndex) = bmpT
         MfCollection(dstIndex) = mfpT
 
         MfPage = dstIndex

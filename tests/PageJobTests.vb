@@ -115,4 +115,25 @@ Public Class PageJobTests
         Menu(p, "MenuGotoMaster")
         Assert.True(shown)
     End Sub
+
+    <Fact>
+    Public Sub PagesAddedWithThumbnailsHiddenAreReversed()
+        ' a new document with thumbnails shown, then hidden before two pages are added
+        Dim shown = CInt(p.Field("nShowThumbnail"))
+        Menu(p, "MenuThumbnails_1")
+        NewDocument(p)
+        Menu(p, "MenuThumbnails_0")
+        Menu(p, "MenuNewPage")
+        Menu(p, "MenuNewPage")
+        Dim pages = p.Run(Function() {MfCollection(0), MfCollection(1), MfCollection(2)})
+        Menu(p, "MenuMultiPageEdit")
+        p.Run(Sub()
+                  Dim d = Application.OpenForms.OfType(Of frmMultiPageEdit)().First()
+                  d.txtPages.Text = "1-3"
+                  d.MenuReverse.PerformClick()
+              End Sub)
+        Dim order = p.Run(Function() Enumerable.Range(0, 3).Select(Function(i) Array.IndexOf(pages, MfCollection(i))).ToArray())
+        Menu(p, "MenuThumbnails_" & shown)
+        Assert.Equal({2, 1, 0}, order)
+    End Sub
 End Class
