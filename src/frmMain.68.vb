@@ -210,6 +210,8 @@ Partial Friend Class frmMain
 					ret = ChooseBoxCheck2(ChooseBoxSel1, "グラフの配置", "", N, "縦方向に貼り付け(&V)|上から下に処理した後、右の列に移る", "横方向に貼り付け(&H)|左から右に処理した後、下の行に移る", "キャンセル#")
 					If ret < 0 Or ret > 1 Then MultiplePasteText = True : Exit Function
 					ChooseBoxOK1 = N
+				Else
+					ret = ChooseBoxSel1
 				End If
 			Case 2
 				If Not ChooseBoxOK2 Then
@@ -217,6 +219,8 @@ Partial Friend Class frmMain
 					ret = ChooseBoxCheck2(ChooseBoxSel2, "グラフの配置", "", N, "背面から前面に貼り付け(&F)", "前面から背面に貼り付け(&B)", "キャンセル#")
 					If ret < 0 Or ret > 1 Then MultiplePasteText = True : Exit Function
 					ChooseBoxOK2 = N
+				Else
+					ret = ChooseBoxSel2
 				End If
 		End Select
 		rowtext = Split(t, vbCrLf)
@@ -238,8 +242,8 @@ Partial Friend Class frmMain
 			Method2 = 1000000000
 			C = 1000000000
             MfGraph = Nothing
-            ' ret is still 0 when no arrangement box was shown, so that case takes the
-            ' column-by-column order: smallest X first, then smallest Y.
+            ' ret is 0 for the first choice, or when the layout needs no choice, so that case
+            ' takes the column-by-column order: smallest X first, then smallest Y.
             If ret = 0 Then
                 For Each MfX In MfList1
                     If MfX.Operated = False Then
