@@ -724,7 +724,7 @@ Partial Friend Class frmMain
                         If .TextColor = .BkColor And nBkMode = 2 Then
                             nBkMode = 1
                             LostBackError = True
-                        ElseIf .FillStyle > 1 Then
+                        ElseIf .FillStyle > 1 AndAlso pubTransparentIfFilled Then
                             nBkMode = 1
                             MakeTransparentBack = True
                         End If
@@ -807,7 +807,11 @@ Partial Friend Class frmMain
                 Next MfObj
             Else
 
-                MfObj = MfActive
+                If MfActive.FigType = FigTypeConstants.FIG_GROUP Then
+                    MfObj = MfActive.Children(1)
+                Else
+                    MfObj = MfActive
+                End If
 
                 If Len(MfObj.Caption) > 0 Then
                     With MfObj
