@@ -145,9 +145,9 @@ Partial Friend Class frmMain
 				' An empty reply leaves LineColor as it was.
 				If Len(Buf) > 0 Then
 					MfTemplate.LineColor = ToColor(Buf)
+					MfTemplate.LineStyle = LineStyleConstants.Solid
 				End If
 			End With
 		End If
-		MfTemplate.LineStyle = LineStyleConstants.Solid
 	End Sub
 End Class
