@@ -33,6 +33,7 @@ Partial Friend Class frmMain
         Dim xp1 As Single
         Dim xq1, yq1 As Single
         Dim mpt As MfMake
+        Dim lstToggle As New System.Collections.Generic.List(Of Integer)
 		
 		' ptsTemp is indexed (column, point): column 0 holds X and columns 1..N the rest. pteTemp
 		' flags a cell as valid when it is > 0. N and Narr are upper bounds, so there are N+1
@@ -300,15 +301,14 @@ Partial Friend Class frmMain
 			M = CInt2(Val(frmFile.txtCount.Text))
 			If M > 0 Then
 				If frmFile.chkSkip.Checked Then
-					ReDim ptsNew(N, Narr)
-					ReDim pteNew(N, Narr)
+					nPointsPerItem = CInt2(VB.Int((Narr + M) / M))
+					ReDim ptsNew(N, M * nPointsPerItem - 1)
+					ReDim pteNew(N, M * nPointsPerItem - 1)
 					
 					' With 6 points and M = 2, nPointsPerItem is 3 and the new order is
 					' 0,2,4,1,3,5. Each chunk of 3 then holds every second point. Slots whose
 					' source index passes Narr keep flag 0 and are skipped as invalid.
-					nPointsPerItem = CInt2(VB.Int((Narr + 1) / M))
-					
-					For i = 0 To Narr
+					For i = 0 To M * nPointsPerItem - 1
 						k = CInt2(VB.Int(i / nPointsPerItem) + (i Mod nPointsPerItem) * M)
 						If k <= Narr Then
 							For j = 0 To N
@@ -317,6 +317,7 @@ Partial Friend Class frmMain
 							Next 
 						End If
 					Next 
+					Narr = M * nPointsPerItem - 1
 					ptsTemp = ptsNew
 					pteTemp = pteNew
 				Else
@@ -642,6 +643,7 @@ Partial Friend Class frmMain
 				AddMfItem(mm)
 				
 				mmg0.Children.Add(mm, Nothing, Nothing, Nothing)
+				lstToggle.Add(iToggle)
 			End If
 			' This steps to the next chunk. Once j1 reaches Narr it resets to 0 and the loop moves
 			' on to the next series, so a lone final point never forms an object of its own.
@@ -693,7 +695,7 @@ Partial Friend Class frmMain
                 If mm.ChildrenCount > 0 Then
                     mpt = mm.Children.Item(1)
                     If mpt.IsLineMarker Then
-                        xp1 = Eval(frmSeries.SeriesMarkerSize(k Mod 10)).Real
+                        xp1 = Eval(frmSeries.SeriesMarkerSize(lstToggle(k))).Real
                         With mpt
                             .ClearData()
                             .AddData(0, 0)
@@ -772,6 +774,10 @@ Partial Friend Class frmMain
 ' This is reached on normal completion as well as on any error, so the cursor reset, edit flag and
 ' redraw always run unless an earlier Exit Sub was taken.
 ErrHandler: 
+		If Err.Number <> 0 Then
+			If mmg0 IsNot Nothing Then mmg0.DeleteChildren(False)
+			GMsgBox("直線オブジェクトの追加中にエラーが発生しました。<BR>" & Err.Description, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "", Nothing, 0)
+		End If
 		Me.Cursor = Cursors.Default
 		bEditFlag = True
 		Redraw(False)

@@ -366,4 +366,28 @@ Public Class GraphTests
             Return 0
         End Function
     End Class
+
+    ''' <summary>
+    ''' Five pasted points split cyclically into 2 series: points 0, 2, 4 and 1, 3, each point once.
+    ''' </summary>
+    <Fact>
+    Public Sub PointsSplitCyclicallyKeepEveryPointOnce()
+        Dim f As frmFile = Nothing
+        p.Run(Sub() Clipboard.SetText("1" & vbCrLf & "2" & vbCrLf & "3" & vbCrLf & "4" & vbCrLf & "5" & vbCrLf))
+        Try
+            Dim g = ReadData("MenuData_Paste", Sub(d)
+                                                   f = d
+                                                   d.chkUserAxis.Checked = False
+                                                   d.chkCount.Checked = True : d.txtCount.Text = "2" : d.chkSkip.Checked = True
+                                               End Sub)
+            ' X 0..4 -> 100..300, Y 1..5 -> 300..100
+            Assert.Equal({"100,300 200,200 300,100", "150,250 250,150"}, Lines(g).Select(Function(m) Points(m)).ToArray())
+        Finally
+            If f IsNot Nothing Then
+                p.Run(Sub()
+                          f.chkCount.Checked = False : f.chkSkip.Checked = False : f.txtCount.Text = "5"
+                      End Sub)
+            End If
+        End Try
+    End Sub
 End Class
