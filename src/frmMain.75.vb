@@ -316,9 +316,9 @@ Partial Friend Class frmMain
                             If ymin <= mf.MinY And mf.MaxY <= ymax Then
                                 If Math.Abs(xmin - mf.MinX) <= 0.0001 Then
                                     If Math.Abs(xmax - mf.MaxX) <= 0.0001 Then
-                                        If mf.LimX1Str = limX1 Then
-                                            If mf.LimX2Str = limX2 Then
-                                                If mf.LogX = bLogX Then
+                                        If IIf(mf.ExchangeXY, mf.LimY1Str, mf.LimX1Str) = limX1 Then
+                                            If IIf(mf.ExchangeXY, mf.LimY2Str, mf.LimX2Str) = limX2 Then
+                                                If IIf(mf.ExchangeXY, mf.LogY, mf.LogX) = bLogX Then
                                                     mList.Add(mf, Nothing, Nothing, Nothing)
                                                 End If
                                             End If
@@ -333,9 +333,9 @@ Partial Friend Class frmMain
                             If xmin <= mf.MinX And mf.MaxX <= xmax Then
                                 If Math.Abs(ymin - mf.MinY) <= 0.0001 Then
                                     If Math.Abs(ymax - mf.MaxY) <= 0.0001 Then
-                                        If mf.LimY1Str = limY1 Then
-                                            If mf.LimY2Str = limY2 Then
-                                                If mf.LogY = bLogY Then
+                                        If IIf(mf.ExchangeXY, mf.LimX1Str, mf.LimY1Str) = limY1 Then
+                                            If IIf(mf.ExchangeXY, mf.LimX2Str, mf.LimY2Str) = limY2 Then
+                                                If IIf(mf.ExchangeXY, mf.LogX, mf.LogY) = bLogY Then
                                                     mList.Add(mf, Nothing, Nothing, Nothing)
                                                 End If
                                             End If
@@ -537,6 +537,7 @@ EndSub:
 
         ' ReleaseHdc must follow GetHdc before g can draw again.
         g.ReleaseHdc()
+        g.Dispose()
         g = Nothing
 
     End Sub
