@@ -177,7 +177,7 @@ Partial Friend Class frmMain
                                 Mf.Operated = False
                             Next Mf
                             For Each Mf In PageObj(lFileCountMax)
-                                If Mf.NoParent = True AndAlso Mf.GetName() = "gline" Then
+                                If Mf.NoParent = True AndAlso Mf.Operated = False AndAlso Mf.GetName() = "gline" Then
                                     For Each CopyMf In PageObj(lFileCountMax)
                                         ' A group never absorbs itself, and a group already
                                         ' absorbed is not absorbed again.
@@ -497,6 +497,11 @@ Partial Friend Class frmMain
             ' gives a width of 150, and a 1000 by 500 canvas then gives a height of 75.
             nWidth = 50 + 50 * nShowThumbnail
             nHeight = CInt2(CDbl(nWidth * CanvasHeight) / CanvasWidth)
+            If bmpThumbnail IsNot Nothing Then
+                For j = 0 To UBound(bmpThumbnail)
+                    If bmpThumbnail(j) IsNot Nothing Then bmpThumbnail(j).Dispose()
+                Next j
+            End If
             ReDim bmpThumbnail(MfPageMax)
             For j = 0 To MfPageMax
                 StatusBarHelp("サムネイル作成中... " & CStr(j + 1) & "ページ")
