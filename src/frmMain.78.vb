@@ -496,7 +496,7 @@ RETOrG116:
 					y = .DataY(ptIndex)
 					ArgString = Narrow(GInputBox(Nothing, "頂点の座標をカンマで区切って指定してください。", "", CStr(x) & ", " & CStr(y), "", "", False))
 					If Len(ArgString) = 0 Then
-						Exit Sub
+						Exit Select
 					Else
 						Dim minusflag As Integer
 						Dim strx, stry As String
@@ -544,7 +544,7 @@ RETOrG116:
 				Next B
 				If Axis Is Nothing Then
 					GMsgBox("このコマンドは選択された頂点に最も近い座標軸を使って、頂点の位置を取得または設定します。<BR 2>キャンバスに座標軸オブジェクトを少なくとも1つ配置してから実行してください。", MsgBoxStyle.Information, "", Nothing, 0)
-					Return
+					Exit Select
 				End If
 				If GetCoordinate(Axis, x, y, "頂点の移動", "座標軸における頂点の位置をテキストボックスに表示しています。<BR>頂点の位置を設定するときは、X座標とY座標をカンマで区切って入力してください。<BR 2>") Then
 					If MfActive.NeedMovePoint(ptIndex, x, y) Then
