@@ -269,7 +269,9 @@ Partial Friend Class frmMain
         If MFOne.DropShadowFrame <> 0 Then
             If GMsgBox("ドロップシャドウを設定するとグループの輪郭表示は解除されます。", _
                 MsgBoxStyle.OkCancel, "", Nothing, 0) = MsgBoxResult.Cancel Then Exit Sub
+            SetUndo(Nothing)
             MFOne.DropShadowFrame = 0
+            bEditFlag = True
         End If
 
         CenterAlign(CType(frmDropShadow, Form), DLG_VERTPOS.DVP_Center)
