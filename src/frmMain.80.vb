@@ -146,16 +146,16 @@ Partial Friend Class frmMain
                     'クリップボードの内容を取り出してからにする
                     AnalyzeClipboard(nRow, nCol, asCell)
                     StartCheckNumeric()
-                    ' Every cell must evaluate as a number; the first failure leaves the function
-                    ' at Quit.
+                    ' Every cell must evaluate as a number; the first failure ends the check.
                     For i = 0 To nRow - 1
                         For j = 0 To nCol - 1
                             Eval(asCell(i, j))
                             If modMain.EvalError() <> 0 Then
                                 EvalError = True
-                                GoTo Quit
+                                Exit For
                             End If
                         Next
+                        If EvalError Then Exit For
                     Next
                     EndCheckNumeric()
 
@@ -395,8 +395,9 @@ Partial Friend Class frmMain
                                         UpdateBunpuGraph(MfTmp, False, 0, 0)
                                     End If
                                     ' The offset direction follows ExchangeXY as GetDialogData set
-                                    ' it on the graph.
-                                    If MfTmp.ExchangeXY Then
+                                    ' it on the graph; before the first graph it goes along X, as
+                                    ' for the graphs made here.
+                                    If MfTmp IsNot Nothing AndAlso MfTmp.ExchangeXY Then
                                         y += Sx
                                         MoveY += Sx
                                     Else

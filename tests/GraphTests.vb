@@ -357,6 +357,31 @@ Public Class GraphTests
         Assert.Equal({20 * sc, 40 * sc, 100 * sc, 50 * sc}, {shape.Left, shape.Top, shape.Width, shape.Height}.Select(Function(v) CSng(Math.Round(v, 1))).ToArray(), New RoundedComparer())
     End Sub
 
+    ''' <summary>
+    ''' Distribution graphs pasted from three columns, the first one blank, on (60,60)-(100,140)
+    ''' at a distance of 100%: the blank column's place stays empty and the others take the next
+    ''' two places along X.
+    ''' </summary>
+    <Fact>
+    Public Sub PastedDistributionsLeaveABlankFirstColumnsPlaceEmpty()
+        Dim dlg As frmBunpuGraph = Nothing, old As Object() = Nothing
+        p.Run(Sub() Clipboard.SetText(vbTab & "1" & vbTab & "2" & vbCrLf & vbTab & "3" & vbTab & "4"))
+        p.Answer(Of frmBunpuGraph)(Sub(d)
+                                       dlg = d : old = {d.chkPasteData.Checked, d.chkSwap.Checked, d.txtDistance.Text}
+                                       d.chkPasteData.Checked = True : d.chkSwap.Checked = False : d.txtDistance.Text = "100"
+                                       d.cmdOK.PerformClick()
+                                   End Sub)
+        p.Answer(Of frmChoose)(Sub(d) d.Controls.OfType(Of Button)().First().PerformClick())
+        Menu(p, "MenuToolBunpu")
+        Drag(p, 60, 60, 100, 140)
+        ' The dialog keeps its settings for the next graph: they are put back.
+        p.Run(Sub()
+                  dlg.chkPasteData.Checked = old(0) : dlg.chkSwap.Checked = old(1) : dlg.txtDistance.Text = old(2)
+              End Sub)
+        Dim g = Figures(p).Last(Function(m) m.NoParent)
+        Assert.Equal({"140,60", "220,60"}, p.Run(Function() g.Children.Cast(Of MfMake)().Select(Function(m) m.MinX & "," & m.MinY).ToArray()))
+    End Sub
+
     Private Class RoundedComparer
         Implements IEqualityComparer(Of Single)
         Public Overloads Function Equals(ByVal a As Single, ByVal b As Single) As Boolean Implements IEqualityComparer(Of Single).Equals
