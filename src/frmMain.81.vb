@@ -117,6 +117,7 @@ Partial Friend Class frmMain
         If nShowThumbnail = 0 Then  'すでにサムネイル表示していない場合はこのプロセス中でのみ使ったサムネイルを捨てる
             bmpThumbnail(MfPage).Dispose()
             bmpThumbnail(MfPage) = Nothing
+            bShowFineThumbnail = bFine
         Else
             If bFine = False Then   '元に戻す
                 bShowFineThumbnail = False
