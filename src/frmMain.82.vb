@@ -53,6 +53,7 @@ Partial Friend Class frmMain
                         MfWork.IsGroupLine AndAlso FindAxis(MfWork) IsNot Nothing Then
                     If Int(MfWork.MinY) < fNearY Then
                         fNearY = Int(MfWork.MinY)
+                        fNearX = Int(MfWork.MinX)
                         MfNear = MfWork
                     ElseIf Int(MfWork.MinY) = fNearY AndAlso Int(MfWork.MinX) < fNearX Then
                         fNearX = Int(MfWork.MinX)
@@ -371,7 +372,10 @@ Partial Friend Class frmMain
             Next fig
             Exit Do
         Loop
-        GMsgBox("このコマンドは選択された2つの図形に対する接線を引きます。<BR>ただし、図形の配置によっては接線を決定できないことがあります。", MsgBoxStyle.Information, "", Nothing, 0)
+        If fig1 Is Nothing OrElse fig2 Is Nothing Then
+            GMsgBox("このコマンドは選択された2つの図形に対する接線を引きます。<BR>ただし、図形の配置によっては接線を決定できないことがあります。", MsgBoxStyle.Information, "", Nothing, 0)
+            Exit Sub
+        End If
 
         ' Picks a scale that keeps both canvas dimensions within 32000 units, capped at 10. For
         ' example, an 800 x 600 canvas gives min(40, 53.3), which is capped to 10, and a canvas
@@ -396,6 +400,8 @@ Partial Friend Class frmMain
         End Using
         If RgnHdl1 = Nothing OrElse RgnHdl2 = Nothing Then
             GMsgBox("選択されたオブジェクトで領域（閉鎖図形）を作れないので、接線は引けません。", MsgBoxStyle.Exclamation, "", Nothing, 0)
+            If RgnHdl1 <> Nothing Then DeleteObject(RgnHdl1)
+            If RgnHdl2 <> Nothing Then DeleteObject(RgnHdl2)
             Exit Sub
         End If
 
@@ -508,7 +514,6 @@ Partial Friend Class frmMain
         If pageobj.Count() > 0 Then
             SetUndo(Nothing)
             For Each fig In pageobj
-                AddMfItem(fig)
                 AddMfItem(fig)
             Next
             bEditFlag = True
