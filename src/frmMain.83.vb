@@ -204,6 +204,7 @@ DataOK:
                             fftSampNo = Offset(line - 1) + (NextPoint - 1) * fftLenHarf
                             If fftSampNo + SegLen2 > nPoint Then Exit Do
                         Loop
+                        If NextPoint = 1 Then Continue For
                         ' Steps back to the last start that fitted. The statistics then cover
                         ' Offset through the end of the last full segment, the same samples the
                         ' spectra use (0 to 2559 in the example).
@@ -241,6 +242,7 @@ DataOK:
                             fftSampNo = Offset(line - 1) + (NextPoint - 1) * fftLenHarf
                             If fftSampNo + SegLen2 > nPoint Then Exit Do
                         Loop
+                        If NextPoint = 1 Then Continue For
                         fftSampNo = fftSampNo - fftLenHarf
                         For i = Offset(line - 1) To fftSampNo + SegLen2 - 1
                             TotalP += (fx(i) - sum) ^ 2
