@@ -48,9 +48,9 @@ Partial Friend Class frmMain
             btn(snSD) = btn(snSD) & "*"
         End If
         i = ChooseBoxEx("", msg, btn)
-        ' Only SD, SDn and SE (0 to 2) are applied, so picking CI or Cancel leaves the graphs as
+        ' Only SD, SDn, SE and CI (0 to 3) are applied, so picking Cancel leaves the graphs as
         ' they are.
-        If (i < 0) Or (i > 2) Then Exit Sub
+        If (i < 0) Or (i > 3) Then Exit Sub
         ' Choosing the current setting again makes no change and adds no undo entry.
         If i = snSD Then Exit Sub
         snSD = i
@@ -200,6 +200,7 @@ Partial Friend Class frmMain
                 ' record later.
                 SetUndo(Nothing)
                 intp = True
+                bChange = True
                 For Each mt In bgg.Children
                     mt.LimZ1Str = ""
                 Next
@@ -434,6 +435,7 @@ Partial Friend Class frmMain
                     End If
                 End With
             End With
+            frm.Dispose()
         End If
         If bChange Then
             If bBargraph Then
