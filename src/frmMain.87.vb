@@ -338,11 +338,12 @@ Partial Friend Class frmMain
         Return True
     End Function
     Private Sub MenuSpellCheck_EditDictionary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSpellCheck_EditDictionary.Click
-        ' Any exception in the dictionary edit is swallowed, so a failure leaves no message.
+        ' Any exception in the dictionary edit is reported in a message box.
         pubDialogTitle = GetMenuName(sender)
         Try
             Call DoEditDictionary()
         Catch ex As Exception
+            Call GMsgBox(ex.Message, MsgBoxStyle.OkOnly, "", Nothing, 0)
         End Try
     End Sub
 
@@ -361,12 +362,15 @@ Partial Friend Class frmMain
         Ifn = FreeFile()
         If File.Exists(OutFilename) Then
             FileOpen(Ifn, OutFilename, OpenMode.Input)
-            Do While Not EOF(Ifn)
-                sline = LineInput(Ifn)
-                ' Blank lines are dropped when the dictionary is loaded into the editor.
-                If Len(sline) > 0 Then sb.AppendLine(sline)
-            Loop
-            Call FileClose(Ifn)
+            Try
+                Do While Not EOF(Ifn)
+                    sline = LineInput(Ifn)
+                    ' Blank lines are dropped when the dictionary is loaded into the editor.
+                    If Len(sline) > 0 Then sb.AppendLine(sline)
+                Loop
+            Finally
+                Call FileClose(Ifn)
+            End Try
         End If
 
         With frmInfoText
@@ -381,14 +385,19 @@ Partial Friend Class frmMain
         ' dialog result is not checked.
         Ifn = FreeFile()
         FileOpen(Ifn, OutFilename, OpenMode.Output)
-        Print(Ifn, frmInfoText.InfoText)
-        FileClose(Ifn)
+        Try
+            Print(Ifn, frmInfoText.InfoText)
+        Finally
+            FileClose(Ifn)
+        End Try
 
     End Sub
     Private Sub MenuCreateWinding_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuCreateWinding.Click
         Try
             Call DoConvertToFrame()
         Catch ex As Exception
+            Call Redraw(False)
+            Call GMsgBox(ex.Message, MsgBoxStyle.OkOnly, "", Nothing, 0)
         End Try
     End Sub
     '選択されたオブジェクト（一つ）中のオブジェクト群を結びつけて一つの輪郭オブジェクトにする
@@ -611,7 +620,8 @@ Partial Friend Class frmMain
         Try
             Call DoMenuConvX()
         Catch ex As Exception
-
+            Call Redraw(False)
+            Call GMsgBox(ex.Message, MsgBoxStyle.OkOnly, "", Nothing, 0)
         End Try
     End Sub
 
