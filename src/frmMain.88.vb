@@ -458,6 +458,7 @@ Partial Friend Class frmMain
                 nDataCount(nCol) = nData
             Next
             xs = Nothing
+            frm.Dispose()
             frm = Nothing
             If Not bChanged Then
                 Exit Sub
