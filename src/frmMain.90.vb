@@ -348,7 +348,7 @@ Partial Friend Class frmMain
                 '外形寸法間隔の変更
                 If Not minx_equal Then
                     If Len(araidx) > 0 And Len(distance) > 0 Then
-                        If Eval(araidx).Real = sx And Eval(distance).Real = ox Then GoTo LineExit1
+                        If Eval(araidx).Real = sx And Eval(distance).Real = ox - sx Then GoTo LineExit1
                         sx = Eval(araidx).Real
                         ox = Eval(distance).Real
                         ' Re-layout keeps the first bar in ord1 order where it is and packs the
@@ -391,7 +391,7 @@ Partial Friend Class frmMain
                     End If
                 Else
                     If Len(araidx) > 0 And Len(distance) > 0 Then
-                        If Eval(araidx).Real = sy And Eval(distance).Real = oy Then GoTo LineExit1
+                        If Eval(araidx).Real = sy And Eval(distance).Real = oy - sy Then GoTo LineExit1
                         sy = Eval(araidx).Real
                         oy = Eval(distance).Real
                         sty = .Children(ord1(1)).MinY()
@@ -678,9 +678,12 @@ LineExit1:
                 i = i + idiv
             Loop While (i < isf)
 
-            ' The original is removed only after all its pieces have been copied from it.
-            If fig.HasParent Then fig.MfParent.Children.Remove(fig)
-            RemoveMfItem(fig, False)
+            ' The original is removed only after all its pieces have been copied from it, and
+            ' only if at least one piece was made.
+            If i > 0 Then
+                If fig.HasParent Then fig.MfParent.Children.Remove(fig)
+                RemoveMfItem(fig, False)
+            End If
         Next fig
 
 

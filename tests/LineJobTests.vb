@@ -209,4 +209,17 @@ Public Class LineJobTests
                                   End Sub)
         Menu(p, "PopupMenuFillAlpha")
     End Sub
+
+    <Fact>
+    Public Sub PeriodicDivideKeepsALineShorterThanThePeriod()
+        ' period 4 on lines of 9 and 3 vertices, short last pieces refused: the long one becomes
+        ' vertices 1-4 and 5-8, the short one makes no piece and stays as it was
+        Dim a = Line(New Point(100, 100), New Point(120, 150), New Point(140, 100), New Point(160, 150), New Point(180, 100), New Point(200, 150), New Point(220, 100), New Point(240, 150), New Point(260, 100))
+        Line(New Point(100, 300), New Point(150, 350), New Point(200, 300))
+        p.Run(Sub() a.Selected = True)
+        AnswerInput(p, "4")
+        Reply(Function(b) b.cmdNo)
+        Menu(p, "MenuPeriodicDivide")
+        Assert.Equal({"100,100 120,150 140,100 160,150", "100,300 150,350 200,300", "180,100 200,150 220,100 240,150"}, Figures(p).Select(Function(m) Pts(m)).OrderBy(Function(s) s).ToArray())
+    End Sub
 End Class
