@@ -325,7 +325,9 @@ Partial Friend Class frmMain
 		Using g As Graphics = Graphics.FromImage(picCanvas.Image)
 			' The rectangle is drawn 1 pixel outside the object bounds on each side, at the
 			' current zoom.
-			g.DrawRectangle(New Pen(Color.Magenta), ZoomCanvas * m.MinX - 1, ZoomCanvas * m.MinY - 1, ZoomCanvas * m.SizeX + 2, ZoomCanvas * m.SizeY + 2)
+			Using pen As New Pen(Color.Magenta)
+				g.DrawRectangle(pen, ZoomCanvas * m.MinX - 1, ZoomCanvas * m.MinY - 1, ZoomCanvas * m.SizeX + 2, ZoomCanvas * m.SizeY + 2)
+			End Using
 		End Using
 		picCanvas.Refresh()
 	End Sub
@@ -415,10 +417,10 @@ Partial Friend Class frmMain
                 preheight(2) += CSng(widths(2 + i))
             Next i
         Else
-            preheight(0) = editpitch
-            If c1 > 0 Then preheight(0) += xscale * (c1 - 1)
+            If c1 > 0 Then preheight(0) = editpitch
+            If c1 > 1 Then preheight(0) += xscale * (c1 - 1)
             preheight(2) = editpitch
-            If C2 > 0 Then preheight(2) += xscale * (C2 - 1)
+            If C2 > 0 Then preheight(2) += xscale * C2
         End If
         inc1 = m.FontEscapement
         ' For rotated tables, the row and column offsets are measured from the edge the rotation
