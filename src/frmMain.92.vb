@@ -294,6 +294,7 @@ Partial Friend Class frmMain
                 m.Close()
                 m.Dispose()
             Catch ex As Exception
+                GMsgBox("ユーザー定義色のエクスポートに失敗しました。<BR>" & ex.Message, MsgBoxStyle.OkOnly, "", Nothing, 0)
             End Try
         End If
     End Sub
@@ -356,6 +357,7 @@ Partial Friend Class frmMain
                     ToolTipColor.SetToolTip(btnColorUser(i), ColorTipText(btnColorUser(i).BackColor))
                 Next
             Catch ex As Exception
+                If m IsNot Nothing Then m.Dispose()
             End Try
         End If
     End Sub
