@@ -66,10 +66,10 @@ Partial Friend Class frmMain
                         pX(2) += CSng(YFuncTbl(2 + nI))  'X2
                     Next
                 Else  'fixed col width
-                    pX(0) = dStepColW2 'adjust cols captions
-                    If nIndexC1 > 0 Then pX(0) += dStepColW * (nIndexC1 - 1)  'adjst cols
-                    pX(2) = dStepColW2 'adjust cols captions
-                    If nIndexC2 > 0 Then pX(2) += dStepColW * (nIndexC2 - 1)  'adjst cols
+                    If nIndexC1 > 0 Then pX(0) += dStepColW2 'adjust cols captions
+                    If nIndexC1 > 1 Then pX(0) += dStepColW * (nIndexC1 - 1)  'adjst cols
+                    pX(2) += dStepColW2 'adjust cols captions
+                    If nIndexC2 > 0 Then pX(2) += dStepColW * nIndexC2  'adjst cols
                 End If
 
                 ' The red box is drawn on the screen only, not into the image, so this repaint
