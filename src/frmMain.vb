@@ -177,13 +177,8 @@ Partial Friend Class frmMain
 			eventArgs.Cancel = True
 			Exit Sub
 		End If
-		Call DdeQuit()
-		bFormUnloading = True
         ' From here on, errors are ignored so that shutdown always runs to the end.
         On Error Resume Next
-		Call CloseHelp()
-        System.Windows.Forms.Application.DoEvents()
-        Call UninitializeHelp()
         Dim sMsg As String = ""
         Dim pKey, pKey2, pKey3 As String
         pKey = "Position"
@@ -216,6 +211,11 @@ Partial Friend Class frmMain
                     bFormUnloading = False : eventArgs.Cancel = True : Exit Sub
             End Select
 		End If
+		Call DdeQuit()
+		bFormUnloading = True
+		Call CloseHelp()
+        System.Windows.Forms.Application.DoEvents()
+        Call UninitializeHelp()
 		'UPGRADE_WARNING: UseWaitCursor の設定は、新しい動作を生成します。
 		Me.UseWaitCursor = True
         Call StatusBarHelp("終了処理中...")
