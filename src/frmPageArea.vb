@@ -193,7 +193,8 @@ Public Class frmPageArea
     End Sub
 
     '   選択されている項目が変わったときに、説明文を更新
-    Private Sub txtPageName_GotFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtPageName_GotFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _
+        txtPageName.GotFocus
         UpdateExp()
     End Sub
 
