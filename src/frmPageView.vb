@@ -116,8 +116,10 @@ Public Class frmPageView
                     If bShowPageNumber Then
                         ShowText = pIndex + 1
                         Dim sz As Drawing.SizeF = GrThumb.MeasureString(ShowText, Panel1.Font)
-                        GrThumb.FillRectangle(New SolidBrush(ColorTranslator.FromOle(&H80C0FF)),
+                        Using br As New SolidBrush(ColorTranslator.FromOle(&H80C0FF))
+                            GrThumb.FillRectangle(br,
                                             New Rectangle(0, 0, CInt2(sz.Width + 1), CInt2(sz.Height + 1)))
+                        End Using
                         GrThumb.DrawString(ShowText, Panel1.Font, Brushes.Black, 1, 1)
                     End If
 
@@ -196,7 +198,7 @@ EndSub:
         cx = ClientSize.Width - GetSystemMetrics(SM_CXVSCROLL)
         cy = ClientSize.Height
 
-        w = CInt2(cx / nDiv)
+        w = CInt2(Int(cx / nDiv))
         h = CInt2(w * CanvasHeight / CanvasWidth)
 
         ww = CInt2(cy / h)
@@ -229,6 +231,10 @@ EndSub:
             End If
             i += 1
         Loop Until Y > ww
+        Do While i <= PageMaxIndex
+            picPage(i).Visible = False
+            i += 1
+        Loop
 
         Panel1.Refresh()
     End Sub
@@ -596,6 +602,9 @@ EndSub:
             Next
             picPage = Nothing
             MfPage = PageIndex
+            If MfPage > MfPageMax Then
+                MfPage = 0
+            End If
             frmMain.Redraw(False)
             Exit Sub
         End If
@@ -699,6 +708,9 @@ EndSub:
             End If
             PageMaxIndex -= 1
             ReDim Preserve picPage(PageMaxIndex)
+            If PageIndex > PageMaxIndex Then
+                PageIndex = PageMaxIndex
+            End If
         End If
 
         Call SetVScrollMaxPage()

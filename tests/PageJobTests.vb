@@ -136,4 +136,31 @@ Public Class PageJobTests
         Menu(p, "MenuThumbnails_" & shown)
         Assert.Equal({2, 1, 0}, order)
     End Sub
+
+    <Fact>
+    Public Sub PageListDeletesTheLastPageTwice()
+        ' in the page list (ページ > 別窓で一覧表示) the last page is selected and Delete pressed
+        ' twice: pages 3 and 2 go, and OK to the change leaves page 1
+        Dim failed As Exception = Nothing
+        p.Answer(Of frmInput)(Sub(d) d.cmdOK.PerformClick())
+        p.Answer(Of frmPageView)(Sub(d)
+                                     Dim key = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                     Try
+                                         For Each k In {Keys.Right, Keys.Right, Keys.Delete, Keys.Delete}
+                                             key.Invoke(d, {New KeyEventArgs(k)})
+                                         Next
+                                     Catch ex As Exception
+                                         failed = ex.GetBaseException()
+                                     End Try
+                                     d.Close()
+                                 End Sub)
+        Reply(Function(b) b.cmdOK)
+        Menu(p, "MenuPageView")
+        Dim sw = Stopwatch.StartNew()
+        Do While p.Run(Function() MfPageMax) = 2 AndAlso sw.ElapsedMilliseconds < 10000
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Null(failed)
+        Assert.Equal({0, 0}, p.Run(Function() {MfPageMax, MfPage}))
+    End Sub
 End Class
