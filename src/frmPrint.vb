@@ -12,6 +12,7 @@ Public Class frmPrint
     Public optHeight(1) As System.Windows.Forms.RadioButton
     Public optPages(4) As System.Windows.Forms.RadioButton
     Private bNoUpdate As Boolean
+    Private bListed As Boolean
     Private Sub chkBackground_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkBackground.CheckedChanged
         frmMain.bEditFlag = True
     End Sub
@@ -92,6 +93,10 @@ Public Class frmPrint
         End If
         Try
             s2 = Me.Tag
+            ' While the dialog stays open, the printer chosen in the list is kept; each showing
+            ' starts from the one saved at the last OK.
+            If bListed And Combo1.SelectedIndex >= 0 Then s2 = Combo1.Items.Item(Combo1.SelectedIndex)
+            bListed = True
             ' コンボボックスへ
             Combo1.Items.Clear()
             For Each s In System.Drawing.Printing.PrinterSettings.InstalledPrinters
@@ -197,6 +202,10 @@ Public Class frmPrint
         bNoUpdate = True
         frmLineStyle.Text = "枠線の設定"
         frmLineStyle.ShowDialog_Renamed(Me, cmdFrame.Handle.ToInt32, FrameStyle, FrameWidth, FramePitch, FrameColor)
+    End Sub
+
+    Private Sub frmPrint_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        bListed = False
     End Sub
 
     Private Sub cmbDivision_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDivision.SelectedIndexChanged
