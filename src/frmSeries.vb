@@ -520,154 +520,157 @@ Public Class frmSeries
         ' UpdateSeries again (imcMarker_SelectedIndexChanged does). The static flag makes such
         ' nested calls return at once.
         bSkip = True
-        i = cmbSer.SelectedIndex
-        If i >= 0 Then
-            With sData(i)
-                If .LineColor = -1 Then
-                    'x imcStyleには、-1の値を持つボタンが存在しない。
-                    '  仮に有効な値を表示しておいて、colLineColor.Transparent で、
-                    '  無効であることを表現する。
-                    imcStyle.SelectedIndex = 0
-                    ' Selecting index 0 above raises imcStyle_SelectedIndexChanged when the index
-                    ' changes. That handler stores the first item, Solid, as this series'
-                    ' LineStyle.
-                    colLineColor.Transparent = True
-                Else
-                    For n = 0 To imcStyle.Items.Count - 1
-                        If CInt(imcStyle.Items(n)) = .LineStyle Then
-                            imcStyle.SelectedIndex = n
-                            Exit For
-                        End If
-                    Next n
-                    colLineColor.Transparent = False
-                    colLineColor.Color = .LineColor
-                End If
-                ' The value list must stay in step with the index-to-pitch table in
-                ' cmbPitch_SelectedIndexChanged.
-                cmbPitch.SelectedIndex = ChooseRevSafe(3, .LinePitch, 0.7, 1, 1.5, 2, 3)
-                ' Int keeps three decimals: a stored "1.23456" shows as 1.234.
-                ' cmbWidth.TextChanged then stores this text back into the series through
-                ' ChangeLineWidth, which does not look at bSkip.
-                cmbWidth.Text = 0.001 * Int(1000.0# * Eval(.LineWidth).Real)
-                imcMarker.SelectedIndex = .Marker
-                bMarker = .Marker > 0
-                'x それぞれの Enabled は、ユーザーが操作する可能性のある場所でのみ設定している。
-                Call EnableControl(lblMKLWidth, bMarker)
-                Call EnableControl(cmbMarkerWidth, bMarker)
-                Call EnableControl(lblMKLColor, bMarker)
-                Call EnableControl(colMarkerLine, bMarker)
-                Call EnableControl(lblMKFColor, bMarker)
-                Call EnableControl(colMarkerFill, bMarker)
-                Call EnableControl(lblMKSize, bMarker)
-                Call EnableControl(cmbSize, bMarker)
-                cmbMarkerWidth.Text = 0.001 * Int(1000.0# * Eval(.MarkerLineWidth).Real)
-                If .MarkerLineColor = -1 Then
-                    colMarkerLine.Transparent = True
-                Else
-                    colMarkerLine.Transparent = False
-                    colMarkerLine.Color = .MarkerLineColor
-                End If
-                If .MarkerFillColor = -1 Then
-                    colMarkerFill.Transparent = True
-                Else
-                    colMarkerFill.Transparent = False
-                    colMarkerFill.Color = .MarkerFillColor
-                End If
-                cmbSize.Text = 0.001 * Int(1000.0# * Eval(.MarkerSize).Real)
-                ' nLinePoints can be shorter than the series count. Series beyond its end show an
-                ' empty label.
-                If lblNumPoints.Visible Then
-                    If bLinePointInit Then
-                        If i <= UBound(nLinePoints) Then
-                            lblNumPoints.Text = "頂点の数: " & nLinePoints(i)
+        Try
+            i = cmbSer.SelectedIndex
+            If i >= 0 Then
+                With sData(i)
+                    If .LineColor = -1 Then
+                        'x imcStyleには、-1の値を持つボタンが存在しない。
+                        '  仮に有効な値を表示しておいて、colLineColor.Transparent で、
+                        '  無効であることを表現する。
+                        imcStyle.SelectedIndex = 0
+                        ' Selecting index 0 above raises imcStyle_SelectedIndexChanged when the index
+                        ' changes. That handler stores the first item, Solid, as this series'
+                        ' LineStyle.
+                        colLineColor.Transparent = True
+                    Else
+                        For n = 0 To imcStyle.Items.Count - 1
+                            If CInt(imcStyle.Items(n)) = .LineStyle Then
+                                imcStyle.SelectedIndex = n
+                                Exit For
+                            End If
+                        Next n
+                        colLineColor.Transparent = False
+                        colLineColor.Color = .LineColor
+                    End If
+                    ' The value list must stay in step with the index-to-pitch table in
+                    ' cmbPitch_SelectedIndexChanged.
+                    cmbPitch.SelectedIndex = ChooseRevSafe(3, .LinePitch, 0.7, 1, 1.5, 2, 3)
+                    ' Int keeps three decimals: a stored "1.23456" shows as 1.234.
+                    ' cmbWidth.TextChanged then stores this text back into the series through
+                    ' ChangeLineWidth, which does not look at bSkip.
+                    cmbWidth.Text = 0.001 * Int(1000.0# * Eval(.LineWidth).Real)
+                    imcMarker.SelectedIndex = .Marker
+                    bMarker = .Marker > 0
+                    'x それぞれの Enabled は、ユーザーが操作する可能性のある場所でのみ設定している。
+                    Call EnableControl(lblMKLWidth, bMarker)
+                    Call EnableControl(cmbMarkerWidth, bMarker)
+                    Call EnableControl(lblMKLColor, bMarker)
+                    Call EnableControl(colMarkerLine, bMarker)
+                    Call EnableControl(lblMKFColor, bMarker)
+                    Call EnableControl(colMarkerFill, bMarker)
+                    Call EnableControl(lblMKSize, bMarker)
+                    Call EnableControl(cmbSize, bMarker)
+                    cmbMarkerWidth.Text = 0.001 * Int(1000.0# * Eval(.MarkerLineWidth).Real)
+                    If .MarkerLineColor = -1 Then
+                        colMarkerLine.Transparent = True
+                    Else
+                        colMarkerLine.Transparent = False
+                        colMarkerLine.Color = .MarkerLineColor
+                    End If
+                    If .MarkerFillColor = -1 Then
+                        colMarkerFill.Transparent = True
+                    Else
+                        colMarkerFill.Transparent = False
+                        colMarkerFill.Color = .MarkerFillColor
+                    End If
+                    cmbSize.Text = 0.001 * Int(1000.0# * Eval(.MarkerSize).Real)
+                    ' nLinePoints can be shorter than the series count. Series beyond its end show an
+                    ' empty label.
+                    If lblNumPoints.Visible Then
+                        If bLinePointInit Then
+                            If i <= UBound(nLinePoints) Then
+                                lblNumPoints.Text = "頂点の数: " & nLinePoints(i)
+                            Else
+                                lblNumPoints.Text = ""
+                            End If
                         Else
                             lblNumPoints.Text = ""
                         End If
-                    Else
-                        lblNumPoints.Text = ""
                     End If
-                End If
-                ' ErrorBarStyle packs two fields. Bits 0-1 hold the Y bar as cmbErrorY index + 1
-                ' (1, 2, 3 = both). Bits 2-3 hold the X bar as 4 * (cmbErrorX index + 1) (4, 8, 12
-                ' = both). Example: 7 is Y both plus the first X direction.
-                nStyle = .ErrorBarStyle
-                ' Style 0 and a disabled GroupBox3 display the same way: both axes show as
-                ' undecided and every error bar control is disabled.
-                If nStyle = 0 Or Not GroupBox3.Enabled Then
-                    lblErrorY.Text = "Y軸誤差: 未定"
-                    EnableControl(lblErrorY, False)
-                    cmbErrorY.Visible = False
-                    lblErrorX.Text = "X軸誤差: 未定"
-                    EnableControl(lblErrorX, False)
-                    cmbErrorX.Visible = False
-                    EnableControl(lblErrorLen, False)
-                    EnableControl(cmbErrorLen, False)
-                    EnableControl(lblEBLWidth, False)
-                    EnableControl(cmbEBLWidth, False)
-                    EnableControl(lblEBLColor, False)
-                    EnableControl(colEBLColor, False)
-                    EnableControl(chkRemoveErrorBar, False)
-                Else
-                    'Y誤差
-                    If (nStyle And 3) = 0 Then
-                        lblErrorY.Text = "Y軸誤差: なし"
+                    ' ErrorBarStyle packs two fields. Bits 0-1 hold the Y bar as cmbErrorY index + 1
+                    ' (1, 2, 3 = both). Bits 2-3 hold the X bar as 4 * (cmbErrorX index + 1) (4, 8, 12
+                    ' = both). Example: 7 is Y both plus the first X direction.
+                    nStyle = .ErrorBarStyle
+                    ' Style 0 and a disabled GroupBox3 display the same way: both axes show as
+                    ' undecided and every error bar control is disabled.
+                    If nStyle = 0 Or Not GroupBox3.Enabled Then
+                        lblErrorY.Text = "Y軸誤差: 未定"
                         EnableControl(lblErrorY, False)
                         cmbErrorY.Visible = False
-                    Else
-                        lblErrorY.Text = "Y軸誤差:"
-                        EnableControl(lblErrorY, True)
-                        cmbErrorY.Visible = True
-                        cmbErrorY.SelectedIndex = (nStyle And 3) - 1
-                    End If
-                    'X誤差
-                    If (nStyle And 12) = 0 Then
-                        lblErrorX.Text = "X軸誤差: なし"
+                        lblErrorX.Text = "X軸誤差: 未定"
                         EnableControl(lblErrorX, False)
                         cmbErrorX.Visible = False
+                        EnableControl(lblErrorLen, False)
+                        EnableControl(cmbErrorLen, False)
+                        EnableControl(lblEBLWidth, False)
+                        EnableControl(cmbEBLWidth, False)
+                        EnableControl(lblEBLColor, False)
+                        EnableControl(colEBLColor, False)
+                        EnableControl(chkRemoveErrorBar, False)
                     Else
-                        lblErrorX.Text = "X軸誤差:"
-                        EnableControl(lblErrorX, True)
-                        cmbErrorX.Visible = True
-                        ' Example: nStyle = 9 gives (9 And 12) / 4 - 1 = 1, the second X entry.
-                        ' The division yields a Double, hence CInt2.
-                        cmbErrorX.SelectedIndex = CInt2((nStyle And 12) / 4 - 1)
+                        'Y誤差
+                        If (nStyle And 3) = 0 Then
+                            lblErrorY.Text = "Y軸誤差: なし"
+                            EnableControl(lblErrorY, False)
+                            cmbErrorY.Visible = False
+                        Else
+                            lblErrorY.Text = "Y軸誤差:"
+                            EnableControl(lblErrorY, True)
+                            cmbErrorY.Visible = True
+                            cmbErrorY.SelectedIndex = (nStyle And 3) - 1
+                        End If
+                        'X誤差
+                        If (nStyle And 12) = 0 Then
+                            lblErrorX.Text = "X軸誤差: なし"
+                            EnableControl(lblErrorX, False)
+                            cmbErrorX.Visible = False
+                        Else
+                            lblErrorX.Text = "X軸誤差:"
+                            EnableControl(lblErrorX, True)
+                            cmbErrorX.Visible = True
+                            ' Example: nStyle = 9 gives (9 And 12) / 4 - 1 = 1, the second X entry.
+                            ' The division yields a Double, hence CInt2.
+                            cmbErrorX.SelectedIndex = CInt2((nStyle And 12) / 4 - 1)
+                        End If
+                        EnableControl(lblEBLWidth, True)
+                        EnableControl(cmbEBLWidth, True)
+                        cmbEBLWidth.Text = .ErrorBarLWidth
+                        EnableControl(lblEBLColor, True)
+                        EnableControl(colEBLColor, True)
+                        colEBLColor.Color = .ErrorBarLColor
+                        EnableControl(lblErrorLen, True)
+                        EnableControl(cmbErrorLen, True)
+                        'x 0.23 -> 0.23"
+                        '  0.23" -> 0.23" : TextChanged が呼ばれ -> 0.23
+                        cmbErrorLen.Text = 0.001 * Int(1000 * .ErrorBarSize)
+                        EnableControl(chkRemoveErrorBar, True)
                     End If
-                    EnableControl(lblEBLWidth, True)
-                    EnableControl(cmbEBLWidth, True)
-                    cmbEBLWidth.Text = .ErrorBarLWidth
-                    EnableControl(lblEBLColor, True)
-                    EnableControl(colEBLColor, True)
-                    colEBLColor.Color = .ErrorBarLColor
-                    EnableControl(lblErrorLen, True)
-                    EnableControl(cmbErrorLen, True)
-                    'x 0.23 -> 0.23"
-                    '  0.23" -> 0.23" : TextChanged が呼ばれ -> 0.23
-                    cmbErrorLen.Text = 0.001 * Int(1000 * .ErrorBarSize)
-                    EnableControl(chkRemoveErrorBar, True)
-                End If
-                ' Same lazy allocation as the XOffset property, so vXOffset(i) below is within
-                ' bounds.
-                If Not bXOffsetInit Then
-                    ReDim vXOffset(0)
-                    bXOffsetInit = True
-                End If
-                If i > UBound(vXOffset) Then
-                    ReDim Preserve vXOffset(i)
-                End If
-                ' Offsets are relative to series 1, so its own offset is fixed at 0 and the
-                ' XOffset setter ignores index 0.
-                If i = 0 Then
-                    lblXOffset.ForeColor = System.Drawing.SystemColors.GrayText
-                    txtXOffset.Text = "0"
-                    txtXOffset.Enabled = False
-                Else
-                    lblXOffset.ForeColor = System.Drawing.SystemColors.ControlText
-                    txtXOffset.Text = 0.001 * Int(1000 * vXOffset(i))
-                    txtXOffset.Enabled = True
-                End If
-            End With
+                    ' Same lazy allocation as the XOffset property, so vXOffset(i) below is within
+                    ' bounds.
+                    If Not bXOffsetInit Then
+                        ReDim vXOffset(0)
+                        bXOffsetInit = True
+                    End If
+                    If i > UBound(vXOffset) Then
+                        ReDim Preserve vXOffset(i)
+                    End If
+                    ' Offsets are relative to series 1, so its own offset is fixed at 0 and the
+                    ' XOffset setter ignores index 0.
+                    If i = 0 Then
+                        lblXOffset.ForeColor = System.Drawing.SystemColors.GrayText
+                        txtXOffset.Text = "0"
+                        txtXOffset.Enabled = False
+                    Else
+                        lblXOffset.ForeColor = System.Drawing.SystemColors.ControlText
+                        txtXOffset.Text = 0.001 * Int(1000 * vXOffset(i))
+                        txtXOffset.Enabled = True
+                    End If
+                End With
+            End If
+        Finally
             bSkip = False
-        End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -1519,7 +1522,7 @@ Public Class frmSeries
                     sData(i).LineColor = .LineColor
                 End If
                 sData(i).LineWidth = .LineWidth
-                sData(i).LinePitch = CInt2(.LinePitch)
+                sData(i).LinePitch = CSng(.LinePitch)
             End With
             'x マーカー
             mmT = ClipCollection(3 + 3 * i)
@@ -1824,41 +1827,40 @@ Public Class frmSeries
             sFileName = .FileName
         End With
         Try
-            Dim stReader As New System.IO.StreamReader(sFileName, EncodingShiftJIS)
-            Dim sLine As String
-            Dim i As Integer
-            ' Reads up to 99 lines into series 1 to 99. Each line is line|marker outline|marker
-            ' fill. With two values the fill copies the outline; with one value all three share
-            ' it. Lines read before an error stay applied, since the Catch ends the import
-            ' silently.
-            For i = 0 To 98
-                If stReader.EndOfStream Then
-                    Exit For
-                End If
-                sLine = stReader.ReadLine()
-                Dim c As Integer
-                With sData(i)
-                    c = InStr(sLine, "|")
-                    If c = 0 Then
-                        .LineColor = DecodeRGB(sLine)
-                        .MarkerLineColor = .LineColor
-                        .MarkerFillColor = .MarkerLineColor
-                    Else
-                        .LineColor = DecodeRGB(VB.Left(sLine, c - 1))
-                        sLine = Mid(sLine, c + 1)
+            Using stReader As New System.IO.StreamReader(sFileName, EncodingShiftJIS)
+                Dim sLine As String
+                Dim i As Integer
+                ' Reads up to 99 lines into series 1 to 99. Each line is line|marker outline|marker
+                ' fill. With two values the fill copies the outline; with one value all three share
+                ' it. Lines read before an error stay applied, since the Catch ends the import
+                ' silently.
+                For i = 0 To 98
+                    If stReader.EndOfStream Then
+                        Exit For
+                    End If
+                    sLine = stReader.ReadLine()
+                    Dim c As Integer
+                    With sData(i)
                         c = InStr(sLine, "|")
                         If c = 0 Then
-                            .MarkerLineColor = DecodeRGB(sLine)
+                            .LineColor = DecodeRGB(sLine)
+                            .MarkerLineColor = .LineColor
                             .MarkerFillColor = .MarkerLineColor
                         Else
-                            .MarkerLineColor = DecodeRGB(VB.Left(sLine, c - 1))
-                            .MarkerFillColor = DecodeRGB(Mid(sLine, c + 1))
+                            .LineColor = DecodeRGB(VB.Left(sLine, c - 1))
+                            sLine = Mid(sLine, c + 1)
+                            c = InStr(sLine, "|")
+                            If c = 0 Then
+                                .MarkerLineColor = DecodeRGB(sLine)
+                                .MarkerFillColor = .MarkerLineColor
+                            Else
+                                .MarkerLineColor = DecodeRGB(VB.Left(sLine, c - 1))
+                                .MarkerFillColor = DecodeRGB(Mid(sLine, c + 1))
+                            End If
                         End If
-                    End If
-                End With
-            Next
-            stReader.Close()
-            stReader.Dispose()
+                    End With
+                Next
+            End Using
             UpdateSeries()
             PictureBox1.Refresh()
         Catch ex As Exception
@@ -1895,7 +1897,7 @@ Public Class frmSeries
             stWriter.Close()
             stWriter.Dispose()
         Catch ex As Exception
-
+            Call GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
     End Sub
 End Class
