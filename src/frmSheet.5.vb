@@ -443,7 +443,8 @@ ErrorHandler:
 						SD = 3 * Median(vf, W - 1) * 1.4826
 				End Select
                 i0 = -1
-                Dim nFlag As Integer
+                Dim nFlag As Integer = 0
+                Array.Clear(flag, 0, W)
 				For r = 0 To W - 1
 					D = dat(r) - Mean
 					' A point is kept when it lies within SD of the centre. SD already holds the
@@ -569,6 +570,7 @@ ErrorHandler:
                 NL = InStr(Order, ",")
                 If NL = 0 Then
                     SampL = CInt2(Eval(Order).Real)
+                    Deriv = 0
                 Else
                     SampL = CInt2(Eval(VB.Left(Order, NL - 1)).Real)
                     Deriv = CInt2(Eval(VB.Mid(Order, NL + 1)).Real)
@@ -634,6 +636,10 @@ ErrorHandler:
                 If Order < 1 Then Bad = True
                 D1 = Eval(vCode(1)).Real
                 If D1 <= 0 OrElse 1 <= D1 Then Bad = True
+                Bandpass = False
+                TW = False
+                HP = False
+                StopBand = 0
                 c = 2
                 If ic >= c Then
                     D2 = Eval(vCode(c)).Real

@@ -91,4 +91,34 @@ Public Class WorksheetJobTests
         Assert.Equal(0, Stuck)
         p.Run(Sub() Clipboard.Clear())
     End Sub
+
+    <Fact>
+    Public Sub OutliersDeletedColumnByColumnTakeOnlyTheirOwnRows()
+        ' column 1: 1..20 with 1000 in row 10, column 2: 1..20 with 1000 in row 5; both are deleted
+        Dim sh As frmSheet = Nothing, x As XSheet = Nothing
+        p.Run(Sub()
+                  p.Main.MenuWorkSheet.PerformClick()
+                  sh = CType(p.Field("frmDataSheet"), frmSheet)
+                  x = sh.XSheet1
+                  Answer(Of frmMsgBox)(p, Sub(m) m.cmdOK.PerformClick())
+                  sh.MenuModes_0.PerformClick()
+                  x.Clear(100, 10, False)
+                  For i = 0 To 19
+                      x.CellValue(i, 0) = If(i = 9, 1000, i + 1)
+                      x.CellValue(i, 1) = If(i = 4, 1000, i + 1)
+                  Next
+                  x.UpdateSheet()
+                  x.SetRange(0, 19, 0, 1)
+              End Sub)
+        Dim delete = Sub(d As frmChoose) CType(d.Controls("cmd1"), Button).PerformClick()
+        p.Answer(Of frmChoose)(Sub(d)
+                                   p.Answer(Of frmChoose)(delete)
+                                   delete(d)
+                               End Sub)
+        p.Run(Sub() sh.MenuOutliers_0.PerformClick())
+        ' rows 5 and 10 go, and the 11 that moved up into row 10 stays
+        Dim kept = {1, 2, 3, 4, 6, 7, 8, 9}.Concat(Enumerable.Range(11, 10)).Select(Function(i) CSng(i)).ToArray()
+        Assert.Equal(kept, p.Run(Function() Enumerable.Range(0, 18).Select(Function(i) x.CellValue(i, 1)).ToArray()))
+        Assert.Equal(0, Stuck)
+    End Sub
 End Class
