@@ -17,10 +17,11 @@ Partial Public Class frmSheet
             Dim dSum As Double = 0
 
             For i = i1 To i2
+                dSum = 0
                 For j = j1 To j2
-                    ' dSum is not reset between columns, so the running total carries from the
-                    ' bottom of one column to the top of the next. For example, a column of 1 and
-                    ' 2 followed by a column of 3 gives 1, 3 and 6.
+                    ' dSum is reset at the top of each column, so each column gets its own running
+                    ' total. For example, a column of 1 and 2 followed by a column of 3 gives 1, 3
+                    ' and 3.
                     dSum = dSum + .CellValue(j, i)
                     .CellValue(j, i) = dSum
                 Next j
@@ -698,10 +699,9 @@ A_END:
         s2 = Split(frmInfoText.InfoText, vbCrLf)
         nLine = 0
         nStyle = 0
-        ' Each rule is two lines, the range and then the condition. The condition line must not be
-        ' the last element of s2, so the final pair is read only if something follows it, such as
-        ' the empty piece Split leaves after a trailing vbCrLf.
-        Do While nLine + 1 < UBound(s2)
+        ' Each rule is two lines, the range and then the condition. The final pair is read whether
+        ' or not a trailing vbCrLf follows it.
+        Do While nLine + 1 <= UBound(s2)
             ls = s2(nLine)
             If Strings.Left(ls, 1) <> "[" OrElse Strings.Right(ls, 1) <> "]" Then Exit Do
             ls = Mid(ls, 2, Len(ls) - 2)
