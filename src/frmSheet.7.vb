@@ -405,8 +405,8 @@ Partial Public Class frmSheet
                 ' and k becomes the series number of the changed column.
                 If .ColStrs(0) = "系列1X座標" Then
                     k = 1 + k \ 2
-                    x = ToDataX(.CellValue(.ChangedRowIndex, 2 * k))
-                    y = ToDataY(.CellValue(.ChangedRowIndex, 2 * k + 1))
+                    x = ToDataX(.CellValue(.ChangedRowIndex, 2 * (k - 1)))
+                    y = ToDataY(.CellValue(.ChangedRowIndex, 2 * (k - 1) + 1))
                     If bSkipUpdate = False Then frmMain.UpdateVertex(k, .ChangedRowIndex, x, y)
                 ' A series header in column 1 means column 0 is a shared X and each later column
                 ' is one series, numbered by its index. An edit in column 0 is applied to series
