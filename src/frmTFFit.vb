@@ -229,10 +229,10 @@ Public Class frmTFFit
                 Select Case GMsgBox("1点目(直流成分)として 0 を挿入しますか。",
                                     MsgBoxStyle.YesNoCancel, "", Nothing, 0)
                     Case MsgBoxResult.Yes
-                        ' Rows before nInsertOffset stay zero: one row for Yes, two for No.
+                        ' Rows before nInsertOffset stay zero: one row for Yes, none for No.
                         nInsertOffset = 1
                     Case MsgBoxResult.No
-                        nInsertOffset = 2
+                        nInsertOffset = 0
                     Case Else
                         Exit Sub
                 End Select
@@ -537,9 +537,9 @@ Public Class frmTFFit
             '大域変数X,YDATAに値を設定
             NumShared("X", X_fit2)
             CmpShared("YDATA", Y_fit2)
-            X_fit2 = cfreq(i_param)
-            Y_fit2.Real = cgain(i_param) * Math.Cos(cphase(i_param))
-            Y_fit2.Imag = cgain(i_param) * Math.Sin(cphase(i_param))
+            X_fit2 = cfreq(0)
+            Y_fit2.Real = cgain(0) * Math.Cos(cphase(0))
+            Y_fit2.Imag = cgain(0) * Math.Sin(cphase(0))
             Eval(nls_Function)
             If EvalError() Then Exit Try
 
@@ -701,6 +701,7 @@ Public Class frmTFFit
             DrawGraph(True, True)
             cmdFit.Tag = "FIT"
         Catch ex As Exception
+            GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
         VarClear()
         Me.Cursor = Cursors.Default
@@ -902,9 +903,9 @@ Public Class frmTFFit
                 cValue = Eval(Func)
                 If bYUsed Then cValue = CmpGet("Y")
                 ' The average uses up to 21 measured gains centred on the cutoff bin, skipping
-                ' negative indices.
+                ' indices outside the data.
                 For k = nStartFilter - 10 To nStartFilter + 10
-                    If k >= 0 Then dGainSum += cgain(k) : nCount += 1
+                    If k >= 0 AndAlso k < cn Then dGainSum += cgain(k) : nCount += 1
                 Next k
                 ' reScale = mean measured gain / model magnitude at cutoff, e.g. 0.5 / 0.25 gives
                 ' 2.
@@ -974,6 +975,7 @@ Public Class frmTFFit
                 Clipboard.SetText(S.ToString())
             End If
         Catch ex As Exception
+            GMsgBox(ex.Message, MsgBoxStyle.Exclamation, "", Nothing, 0)
         End Try
     End Sub
     Private Sub DrawHCut(ByVal xr() As Double, ByVal xi() As Double, ByVal n As Integer)
@@ -1451,7 +1453,7 @@ Public Class frmTFFit
                     If i > 0 Then
                         idx = i - 1
                     Else
-                        idx = UBound(vallist)
+                        idx = UBound(vallist) - 1
                     End If
                 Else
                     If i < UBound(vallist) Then
