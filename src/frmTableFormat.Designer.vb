@@ -521,7 +521,7 @@ Partial Class frmTableFormat
         Me.chkOuterUD.Name = "chkOuterUD"
         Me.chkOuterUD.Size = New System.Drawing.Size(106, 17)
         Me.chkOuterUD.TabIndex = 3
-        Me.chkOuterUD.Text = "上下の外枠(&O)"
+        Me.chkOuterUD.Text = "上下の外枠(&U)"
         Me.chkOuterUD.UseVisualStyleBackColor = True
         '
         'colLeftTop
