@@ -106,12 +106,12 @@ Public Class frmTableFormat
             lsVert = GetParamLng(Value)
             lsTop = GetParamLng(Value)
             lsLeft = GetParamLng(Value)
-            lpOuterUD = GetParamLng(Value)
-            lpOuterLR = GetParamLng(Value)
-            lpHorz = GetParamLng(Value)
-            lpVert = GetParamLng(Value)
-            lpTop = GetParamLng(Value)
-            lpLeft = GetParamLng(Value)
+            lpOuterUD = GetParamSng(Value)
+            lpOuterLR = GetParamSng(Value)
+            lpHorz = GetParamSng(Value)
+            lpVert = GetParamSng(Value)
+            lpTop = GetParamSng(Value)
+            lpLeft = GetParamSng(Value)
             chkTopHeight.CheckState = CType(GetParamLng(Value), System.Windows.Forms.CheckState)
             txtTopHeight.Text = CStr(GetParamSng(Value))
             chkLeftWidth.CheckState = CType(GetParamLng(Value), System.Windows.Forms.CheckState)
@@ -151,10 +151,10 @@ Public Class frmTableFormat
 
     Private Sub frmTableFormat_Load(ByVal TheSender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'ボタン
-        cmdTop.Enabled = False
+        cmdTop.Enabled = chkTop.Checked
         ' The designer leaves these buttons enabled; afterwards only the chkTop and chkLeft
         ' handlers change them.
-        cmdLeft.Enabled = False
+        cmdLeft.Enabled = chkLeft.Checked
     End Sub
 
     Private Sub chkHorz_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkHorz.CheckedChanged
@@ -381,7 +381,9 @@ Public Class frmTableFormat
             ' A negative Color2 means no colour: the cell area falls back to the window colour,
             ' and the other fills are skipped.
             If colCellBack.Color2 >= 0 Then
-                .FillRectangle(New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colCellBack.Color2)), New System.Drawing.Rectangle(2, 2, xl, yl))
+                Using br As New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colCellBack.Color2))
+                    .FillRectangle(br, New System.Drawing.Rectangle(2, 2, xl, yl))
+                End Using
             Else
                 .FillRectangle(System.Drawing.SystemBrushes.Window, New System.Drawing.Rectangle(2, 2, xl, yl))
             End If
@@ -389,59 +391,71 @@ Public Class frmTableFormat
             ' Fills go from general to specific, so the first row paints over the first column and
             ' the corner paints over both.
             If chkLeft.Checked And colLeftBack.Color2 >= 0 Then
-                .FillRectangle(New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colLeftBack.Color2)), New System.Drawing.Rectangle(2, 2, wc, yl))
+                Using br As New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colLeftBack.Color2))
+                    .FillRectangle(br, New System.Drawing.Rectangle(2, 2, wc, yl))
+                End Using
             End If
 
             If chkTop.Checked And colTopBack.Color2 >= 0 Then
-                .FillRectangle(New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colTopBack.Color2)), New System.Drawing.Rectangle(2, 2, xl, hc))
+                Using br As New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colTopBack.Color2))
+                    .FillRectangle(br, New System.Drawing.Rectangle(2, 2, xl, hc))
+                End Using
             End If
 
             If chkTop.Checked And chkLeft.Checked And colLeftTop.Color2 >= 0 Then
-                .FillRectangle(New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colLeftTop.Color2)), New System.Drawing.Rectangle(2, 2, wc, hc))
+                Using br As New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(colLeftTop.Color2))
+                    .FillRectangle(br, New System.Drawing.Rectangle(2, 2, wc, hc))
+                End Using
             End If
 
             If chkHorz.Checked Then
-                Dim pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colHorz)), lw((lwHorz)))
-                pen.DashStyle = lsHorz
-                For i = 1 To rows - 1
-                    .DrawLine(pen, 2, 2 + hc * i, 2 + xl, 2 + hc * i)
-                Next
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colHorz)), lw((lwHorz)))
+                    pen.DashStyle = lsHorz
+                    For i = 1 To rows - 1
+                        .DrawLine(pen, 2, 2 + hc * i, 2 + xl, 2 + hc * i)
+                    Next
+                End Using
             End If
 
             If chkVert.Checked Then
-                Dim pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colVert)), lw((lwVert)))
-                pen.DashStyle = lsVert
-                For i = 1 To cols - 1
-                    .DrawLine(pen, 2 + wc * i, 2, 2 + wc * i, 2 + yl)
-                Next
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colVert)), lw((lwVert)))
+                    pen.DashStyle = lsVert
+                    For i = 1 To cols - 1
+                        .DrawLine(pen, 2 + wc * i, 2, 2 + wc * i, 2 + yl)
+                    Next
+                End Using
             End If
 
             If chkTop.Checked Then
-                Dim pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colTop)), lw((lwTop)))
-                pen.DashStyle = lsTop
-                .DrawLine(pen, 2, 2 + hc, 2 + xl, 2 + hc)
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colTop)), lw((lwTop)))
+                    pen.DashStyle = lsTop
+                    .DrawLine(pen, 2, 2 + hc, 2 + xl, 2 + hc)
+                End Using
             End If
 
             If chkLeft.Checked Then
-                Dim pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colLeft)), lw((lwLeft)))
-                pen.DashStyle = lsLeft
-                .DrawLine(pen, 2 + wc, 2, 2 + wc, 2 + yl)
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colLeft)), lw((lwLeft)))
+                    pen.DashStyle = lsLeft
+                    .DrawLine(pen, 2 + wc, 2, 2 + wc, 2 + yl)
+                End Using
             End If
 
             ' Outer lines are drawn last so they lie over the inner and first row or column lines
             ' at the edges.
             If chkOuterUD.Checked Then
-                Dim pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colOuterUD)), lw((lwOuterUD)))
-                pen.DashStyle = lsOuterUD
-                .DrawLine(pen, 2, 2, 2 + xl, 2)
-                .DrawLine(pen, 2, 2 + yl, 2 + xl, 2 + yl)
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colOuterUD)), lw((lwOuterUD)))
+                    pen.DashStyle = lsOuterUD
+                    .DrawLine(pen, 2, 2, 2 + xl, 2)
+                    .DrawLine(pen, 2, 2 + yl, 2 + xl, 2 + yl)
+                End Using
             End If
 
             If chkOuterLR.Checked Then
-                Dim pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colOuterLR)), lw((lwOuterLR)))
-                pen.DashStyle = lsOuterLR
-                .DrawLine(pen, 2, 2, 2, 2 + yl)
-                .DrawLine(pen, 2 + xl, 2, 2 + xl, 2 + yl)
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(CInt(colOuterLR)), lw((lwOuterLR)))
+                    pen.DashStyle = lsOuterLR
+                    .DrawLine(pen, 2, 2, 2, 2 + yl)
+                    .DrawLine(pen, 2 + xl, 2, 2 + xl, 2 + yl)
+                End Using
             End If
 
         End With
