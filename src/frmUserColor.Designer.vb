@@ -284,7 +284,7 @@ Partial Class frmUserColor
         Me.txtRed.Maximum = 264
         Me.txtRed.Name = "txtRed"
         Me.txtRed.Size = New System.Drawing.Size(196, 20)
-        Me.txtRed.TabIndex = 7
+        Me.txtRed.TabIndex = 1
         '
         'txtGreen
         '
@@ -292,7 +292,7 @@ Partial Class frmUserColor
         Me.txtGreen.Maximum = 264
         Me.txtGreen.Name = "txtGreen"
         Me.txtGreen.Size = New System.Drawing.Size(196, 20)
-        Me.txtGreen.TabIndex = 8
+        Me.txtGreen.TabIndex = 3
         '
         'txtBlue
         '
@@ -300,7 +300,7 @@ Partial Class frmUserColor
         Me.txtBlue.Maximum = 264
         Me.txtBlue.Name = "txtBlue"
         Me.txtBlue.Size = New System.Drawing.Size(196, 20)
-        Me.txtBlue.TabIndex = 9
+        Me.txtBlue.TabIndex = 5
         '
         'ColorDialog1
         '
