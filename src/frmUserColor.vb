@@ -178,6 +178,7 @@ Public Class frmUserColor
                         ' focused box does not also paste the raw text. Otherwise the normal paste
                         ' goes ahead.
                         e.Handled = True
+                        e.SuppressKeyPress = True
                     End If
                 End If
             End If
