@@ -301,7 +301,7 @@ Module imgctl
     ''' </summary>
     Public Structure BITMAPINFO
         Public bmiHeader As BITMAPINFOHEADER
-        <VBFixedArray(255)> Public bmiColors() As RGBQUAD
+        <VBFixedArray(255), MarshalAs(UnmanagedType.ByValArray, SizeConst:=256)> Public bmiColors() As RGBQUAD
 
         Public Sub Initialize()
             ReDim bmiColors(255)
@@ -447,7 +447,7 @@ Module imgctl
     Public Const PO_FILTER_UP As Integer = &H20
     Public Const PO_FILTER_AVG As Integer = &H40
     Public Const PO_FILTER_PAETH As Integer = &H80
-    Public Const PO_FILTER_ALL As Boolean = True
+    Public Const PO_FILTER_ALL As Integer = PO_FILTER_NONE Or PO_FILTER_SUB Or PO_FILTER_UP Or PO_FILTER_AVG Or PO_FILTER_PAETH
 
     'PNG GAMA (1/2.2) * 100000 = 45455
     Public Const PO_GAMMA_NORMAL As Integer = 45455
