@@ -105,6 +105,8 @@ Module modButter
             a(i) = b(i)
             b(i) = 0
         Next
+        ' For n=1 no second-order section precedes this one, so the product so far is 1.
+        If n = 1 Then a(0) = 1
         For j = 0 To 1
             For i = 0 To n - 1
                 lenb = i + j

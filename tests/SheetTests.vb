@@ -87,4 +87,16 @@ Public Class SheetTests
         Assert.Equal(0, Stuck)
         Assert.Equal(0.0104, Val(p.Run(Function() x.CellTextEx(3, 0, True))), 4)
     End Sub
+
+    ''' <summary>
+    ''' butter(1, 0.5), a first-order lowpass at half the Nyquist frequency (sin 1, cos 0): numerator
+    ''' b = 1 / 2 twice, denominator a = 1 and (1 - 0 - 1) / 2 = 0. Row 1 holds b and row 2 a.
+    ''' </summary>
+    <Fact>
+    Public Sub ButterworthOfOrderOneGivesItsCoefficients()
+        Dim x = Sheet({"=butter(1,0.5)"})
+        Dim c = p.Run(Function() {x.CellTextEx(0, 0, True), x.CellTextEx(0, 1, True), x.CellTextEx(1, 0, True), x.CellTextEx(1, 1, True)})
+        Assert.Equal(0, Stuck)
+        Assert.Equal({0.5, 0.5, 1, 0}, c.Select(Function(v) Math.Round(Val(v), 6)).ToArray())
+    End Sub
 End Class
