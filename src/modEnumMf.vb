@@ -252,6 +252,9 @@ Module modEnumMf
         PfMode = MfMake.PolyFillConstants.PFM_ALTERNATE
         ndb = 0
         ndp = 0
+        jPen = 0
+        jBrush = 0
+        jFont = 0
         ReDim db(9)
     End Sub
 
@@ -404,8 +407,8 @@ Module modEnumMf
                 ndb += 1
                 If ndb Mod 10 = 0 Then
                     ReDim Preserve db(ndb + 9)
-                    For j = ndp To ndp + 9
-                        dp(j).Initialize()
+                    For j = ndb To ndb + 9
+                        db(j) = New DCBUFFER
                     Next j
                 End If
                 With db(ndb)
@@ -1610,14 +1613,14 @@ Module modEnumMf
                 Else
                     UpdateCP = False
                 End If
-                If i And 6 Then
-                    TextAln = TextAlignConstants.TA_VCENTER
+                If (i And 6) = 6 Then
+                    TextAln = TextAlignConstants.TA_HCENTER
                 ElseIf i And 2 Then
                     TextAln = TextAlignConstants.TA_RIGHT
                 Else
                     TextAln = TextAlignConstants.TA_LEFT
                 End If
-                If i And 24 Then
+                If (i And 24) = 24 Then
                     TextAln = TextAln Or TextAlignConstants.TA_VCENTER
                 ElseIf i And 8 Then
                     TextAln = TextAln Or TextAlignConstants.TA_BOTTOM

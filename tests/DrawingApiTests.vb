@@ -128,4 +128,29 @@ Public Class DrawingApiTests
         Menu(p, "MenuBkgPicture_Clear")
         Assert.Equal({Color.Red.ToArgb(), Color.Blue.ToArgb()}, px)
     End Sub
+
+    ''' <summary>
+    ''' The canvas's EMF with its drawing put inside ten nested SaveDC records (EMR_SAVEDC: type 33,
+    ''' size 8, after the header; the header's size and record count grow with them): its line
+    ''' still comes back.
+    ''' </summary>
+    <Fact>
+    Public Sub MetafileInsideTenSavedDCsGivesItsFigures()
+        DrawLine(p, "MenuToolLine", New Point(20, 20), New Point(120, 40))
+        Menu(p, "MenuToolPointer")
+        Dim file = IO.Path.Combine(dir, "saved.emf")
+        AnswerFile(p, p.Main.SaveFileDialog1, file)
+        Menu(p, "MenuSaveMetafile_Canvas")
+        Dim emf = IO.File.ReadAllBytes(file)
+        Dim head = BitConverter.ToInt32(emf, 4)
+        Dim saves = Enumerable.Repeat(BitConverter.GetBytes(33).Concat(BitConverter.GetBytes(8)), 10).SelectMany(Function(r) r)
+        emf = emf.Take(head).Concat(saves).Concat(emf.Skip(head)).ToArray()
+        BitConverter.GetBytes(emf.Length).CopyTo(emf, 48)
+        BitConverter.GetBytes(BitConverter.ToInt32(emf, 52) + 10).CopyTo(emf, 52)
+        IO.File.WriteAllBytes(file, emf)
+        NewDocument(p)
+        AnswerOwnFile(file)
+        Menu(p, "MenuLoadMetafile")
+        Assert.Equal({"20,20 120,40"}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Select(Function(m) m.StartX & "," & m.StartY & " " & m.TermX & "," & m.TermY).ToArray()))
+    End Sub
 End Class
