@@ -143,13 +143,14 @@ Module modImgExtn
 		Next YY
 		
 		lpPrevObj = SelectObject(hdc3, hbmp3)
-		Call TransparentBltAPI(hdc1, X1, Y1, W1 + 1, H1 + 1, hdc3, 0, 0, W1, H1, TransparentColor)
+		Call TransparentBltAPI(hdc1, X1, Y1, W1, H1, hdc3, 0, 0, W1, H1, TransparentColor)
 		Call SelectObject(hdc3, lpPrevObj)
 		
 		Call DeleteObject(hbmp3)
 		Call DeleteDC(hdc3)
 		Call DeleteObject(hbmp4)
 		Call DeleteDC(hdc4)
+		TransparentBltEx_Adobe = 1
 	End Function
 	
 	
