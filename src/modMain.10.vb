@@ -146,6 +146,8 @@ Partial Module modMain
                 ' A zero-width range would make dx or dy zero, so the routine leaves without
                 ' drawing.
                 If minx = maxx Or miny = maxy Then
+                    AddMfItemBefore(gg, buf)
+                    RemoveMfItem(buf)
                     System.Windows.Forms.Cursor.Current = Cursors.Default
                     Exit Sub
                 End If
@@ -644,6 +646,8 @@ Partial Module modMain
             ' nothing is shown.
             If xminbuf = xmaxbuf Or yminbuf = ymaxbuf Then
                 .DeleteChildren()
+                AddMfItemBefore(gg, buf)
+                RemoveMfItem(buf)
                 System.Windows.Forms.Cursor.Current = Cursors.Default
                 Exit Sub
             End If
@@ -805,6 +809,10 @@ Partial Module modMain
         Exit Sub
 
 L2:     VarClear()
+        If buf IsNot Nothing Then
+            If Not MfCollection(MfPage).Exists(gg.Key) Then AddMfItemBefore(gg, buf)
+            RemoveMfItem(buf)
+        End If
         System.Windows.Forms.Cursor.Current = Cursors.Default
         GMsgBox(Err.Description & "<BR>" & Err.LastDllError)
 
