@@ -158,10 +158,12 @@ Partial Module modMain
         i2 = 0
         tc = vt2.z - zpln
         tn = zpln - vt1.z                  '1-2頂点（頂点2のｚ軸座標-平面ｚ軸座標 - 平面ｚ軸座標-頂点1のｚ軸座標 ）
+        ' An edge lying wholly in the plane (tc=tn=0) is skipped; its corners are found on the
+        ' neighbouring edges.
         ' tc*tn is not negative exactly when zpln lies between the two end heights, ends included,
         ' so a plane through a corner counts for both edges that meet there. Example: z1=0, z2=4,
         ' zpln=1 gives tc=3, tn=1.
-        If tc * tn >= 0 Then             '平面が辺をまたいでいる
+        If tc * tn >= 0 AndAlso tc + tn <> 0 Then             '平面が辺をまたいでいる
             ' tc+tn equals z2-z1, so with the numbers above X = (3*x1 + x2)/4, a quarter of the
             ' way from the first corner.
             vc.X = (vt1.X * tc + vt2.X * tn) / (tc + tn)      '交点座標を計算
@@ -172,7 +174,7 @@ Partial Module modMain
         End If
         tc = vt3.z - zpln
         tn = zpln - vt2.z                    '2-3頂点（頂点3のｚ軸座標-平面ｚ軸座標 - 平面ｚ軸座標-頂点2のｚ軸座標 ）
-        If tc * tn >= 0 Then               '平面が辺をまたいでいる
+        If tc * tn >= 0 AndAlso tc + tn <> 0 Then               '平面が辺をまたいでいる
             vc.X = (vt2.X * tc + vt3.X * tn) / (tc + tn)        '交点座標を計算
             vc.Y = (vt2.Y * tc + vt3.Y * tn) / (tc + tn)
             ContourRect = ContourRect Or 2
@@ -188,7 +190,7 @@ Partial Module modMain
         End If
         tc = vt4.z - zpln
         tn = zpln - vt3.z                    '3-4頂点（頂点4のｚ軸座標-平面ｚ軸座標 - 平面ｚ軸座標-頂点3のｚ軸座標 ）
-        If tc * tn >= 0 Then               '平面が辺をまたいでいる
+        If tc * tn >= 0 AndAlso tc + tn <> 0 Then               '平面が辺をまたいでいる
             vc.X = (vt3.X * tc + vt4.X * tn) / (tc + tn)        '交点座標を計算
             vc.Y = (vt3.Y * tc + vt4.Y * tn) / (tc + tn)
             ContourRect = ContourRect Or 4
@@ -203,7 +205,7 @@ Partial Module modMain
         ' Tested last, this edge can only complete a pair; a single crossing here leads to 0.
         tc = vt1.z - zpln
         tn = zpln - vt4.z                    '4-1頂点（頂点1のｚ軸座標-平面ｚ軸座標 - 平面ｚ軸座標-頂点4のｚ軸座標 ）
-        If tc * tn >= 0 Then               '平面が辺をまたいでいる
+        If tc * tn >= 0 AndAlso tc + tn <> 0 Then               '平面が辺をまたいでいる
             vc.X = (vt4.X * tc + vt1.X * tn) / (tc + tn)        '交点座標を計算
             vc.Y = (vt4.Y * tc + vt1.Y * tn) / (tc + tn)
             ContourRect = ContourRect Or 8
@@ -724,7 +726,7 @@ Partial Module modMain
         End If
         uz = i1 - i0
         ut = i - i0
-        uu = ut / uz
+        If ut = 0 Then uu = 0 Else uu = ut / uz
         If nMode = GradationConstants.NonLinear1 Then
             ' Cosine easing: t=0.25 becomes about 0.146, t=0.5 stays 0.5.
             If 0 < uu AndAlso uu < 1 Then uu = 0.5 * (1 - Math.Cos(uu * C_PI))

@@ -32,7 +32,7 @@ Partial Module modMain
         vp = i1 - i0
         vl = i - i0
         ' Fraction of the way from i0 to i1; i0 = 0, i1 = 10, i = 8 gives 0.8.
-        vn = vl / vp
+        If vl = 0 Then vn = 0 Else vn = vl / vp
 
         Select Case nMode
             Case 0
