@@ -364,7 +364,7 @@ Partial Module modMain
         Dim keyColor As Integer
         ' Reorders the COLORREF bytes (red in the low byte) into DIB pixel order (red in bits 16
         ' to 23). For example, TransparentColor &HFF gives keyColor &HFF0000.
-        keyColor = CShort((TransparentColor And &HFF0000) \ &H10000 + CShort(TransparentColor And &HFF00&)) + CShort(TransparentColor And &HFF) * &H10000
+        keyColor = (TransparentColor And &HFF0000) \ &H10000 + (TransparentColor And &HFF00&) + (TransparentColor And &HFF) * &H10000
         For y = 0 To nHeight - 1
             GetDIBits(mDC1, mBMP1, nHeight - 1 - y, 1, c(0), BMI, DIB_RGB_COLORS)
             For x = 0 To nWidth - 1
@@ -438,7 +438,7 @@ Partial Module modMain
         Dim x As Integer, y As Integer
         Dim keyColor As Integer, ir As Integer, ig As Integer, ib As Integer
         Dim i1 As Integer, i2 As Integer
-        keyColor = CShort((TransparentColor And &HFF0000) \ &H10000 + CShort(TransparentColor And &HFF00&)) + CShort(TransparentColor And &HFF) * &H10000
+        keyColor = (TransparentColor And &HFF0000) \ &H10000 + (TransparentColor And &HFF00&) + (TransparentColor And &HFF) * &H10000
         ' The level sits in bits 16 to 23 of Alpha, so &H800000 gives i1 = 128 and i2 = 127. The
         ' weights sum to 255, so each channel stays within 0 to 255.
         i1 = Alpha \ &H10000
@@ -456,7 +456,7 @@ Partial Module modMain
                     '透過色じゃなかったら
                     '透過色じゃない色の、赤:b、緑:g,青:rを分ける
                     ir = (CShort(c1(x) And &HFF) * i1 + CShort(c2(x) And &HFF) * i2) \ 255
-                    ig = (CShort(c1(x) And &HFF00&) * i1 + CShort(c2(x) And &HFF00&) * i2) \ &HFF00&
+                    ig = ((c1(x) And &HFF00&) * i1 + (c2(x) And &HFF00&) * i2) \ &HFF00&
                     ib = (((c1(x) And &HFF0000) \ &H10000) * i1 + ((c2(x) And &HFF0000) \ &H10000) * i2) \ 255
                     c1(x) = ir + 256 * ig + 65536 * ib
                 End If
@@ -620,8 +620,7 @@ Partial Module modMain
                 Else
                     If x1 <> -1 Then
                         ' RGN stays 0 until the first run is found. If every pixel is key-coloured
-                        ' it stays 0, SelectClipRgn then removes clipping, and the blend covers
-                        ' the whole rectangle.
+                        ' an empty region is used after the scan, so nothing is drawn.
                         If RGN = 0 Then
                             RGN = CreateRectRgn(x1, y, x, y + 1)
                         Else
@@ -645,6 +644,7 @@ Partial Module modMain
         Next y
 
 
+        If RGN = 0 Then RGN = CreateRectRgn(0, 0, 0, 0)
         OffsetRgn(RGN, DstX, DstY)
         SelectClipRgn(DstDC, RGN) 'クリッピングする
         AlphaBlendAPI(DstDC, DstX, DstY, nWidth, nHeight, SrcDC, SrcX, SrcY, nWidth, nHeight, Alpha)
@@ -688,7 +688,9 @@ Partial Module modMain
         mSrcBmpOld = SelectObject(SrcDC, mSrcBMP)
         ' The image covers the whole source bitmap and the drawing below starts at its 0,0. SrcX
         ' and SrcY are not read in this routine.
-        mSrcImage = Image.FromHbitmap(CopyImage(mSrcBmpOld, IMAGE_BITMAP, 0, 0, LR_COPYFROMSOURCE))
+        Dim mCopyBMP As Integer = CopyImage(mSrcBmpOld, IMAGE_BITMAP, 0, 0, LR_COPYFROMSOURCE)
+        mSrcImage = Image.FromHbitmap(mCopyBMP)
+        DeleteObject(mCopyBMP)
         DeleteObject(SelectObject(SrcDC, mSrcBmpOld))
 
         Dim ia As New System.Drawing.Imaging.ImageAttributes
@@ -707,6 +709,7 @@ Partial Module modMain
         g.DrawImage(mSrcImage,
             New System.Drawing.Rectangle(0, 0, nWidth, nHeight),
             0, 0, nWidth, nHeight, GraphicsUnit.Pixel, ia)
+        g.Dispose()
         g = Nothing
         SelectObject(mDC, mBmpOld)
 
@@ -731,9 +734,9 @@ Partial Module modMain
 
         Dim i As Integer
         For i = 0 To nPixels - 1
-            ' dat1 holds pixels as &HAARRGGBB. Where the low 24 bits equal TransparentColor, the
-            ' unblended source pixel replaces the blended one.
-            If (dat1(i) And &HFFFFFF) = TransparentColor Then
+            ' dat1 holds pixels as &HAARRGGBB. Where the low 24 bits equal TransparentColor in
+            ' that byte order, the unblended source pixel replaces the blended one.
+            If (dat1(i) And &HFFFFFF) = (TransparentColor And &HFF) * &H10000 + (TransparentColor And &HFF00&) + (TransparentColor And &HFF0000) \ &H10000 Then
                 dat2(i) = dat1(i)
             End If
         Next i
@@ -753,7 +756,10 @@ Partial Module modMain
         SelectObject(mDC, mBmpOld)
 
         DeleteObject(mTmpBMP)
+        DeleteObject(mBMP)
         DeleteDC(mDC)
+        bmp.Dispose()
+        mSrcImage.Dispose()
 
     End Sub
 

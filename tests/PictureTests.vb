@@ -75,4 +75,19 @@ Public Class PictureTests
         Assert.Equal(Color.Blue.ToArgb(), Canvas(30, 5))
         Assert.True(Color.FromArgb(Canvas(30, 10)).GetBrightness() < 0.3, "the rectangle's edge over the picture")
     End Sub
+
+    ''' <summary>A half see-through picture with red as its transparent colour leaves its red quarter out.</summary>
+    <Fact>
+    Public Sub SeeThroughPictureLeavesItsTransparentColourOut()
+        Assert.True(CBool(p.CallPrivate("DropOnCanvas", png, 300.0F, 200.0F)))
+        Dim m = Figures(p).Single()
+        p.Run(Sub()
+                  m.UseTrpColor = True
+                  m.TrpColor = ColorTranslator.ToOle(Color.Red)
+                  m.AlphaInverse = 128
+                  p.Main.Redraw()
+              End Sub)
+        Assert.Equal(Color.White.ToArgb(), Canvas(325, 225))
+        Assert.NotEqual(Color.White.ToArgb(), Canvas(375, 225))
+    End Sub
 End Class
