@@ -503,6 +503,18 @@ ErrorHandler:
             Next OldObject
         Catch ex As Exception
         End Try
+        For Each OldObject In OldPage
+            If OldObject.hBitmap Then
+                For Each mn In mPage
+                    If mn.IDKey = OldObject.Key Then
+                        If mn.hBitmap Then DeleteObject(mn.hBitmap)
+                        mn.hBitmap = OldObject.hBitmap
+                        OldObject.hBitmap = 0
+                        Exit For
+                    End If
+                Next mn
+            End If
+        Next OldObject
         '元に戻す
         pubPageDrawing = False
         pubRenderScaling = fsx
@@ -615,6 +627,18 @@ ErrorHandler:
             Next OldObject
         Catch ex As Exception
         End Try
+        For Each OldObject In OldPage
+            If OldObject.hBitmap Then
+                For Each mn In mPage
+                    If mn.IDKey = OldObject.Key Then
+                        If mn.hBitmap Then DeleteObject(mn.hBitmap)
+                        mn.hBitmap = OldObject.hBitmap
+                        OldObject.hBitmap = 0
+                        Exit For
+                    End If
+                Next mn
+            End If
+        Next OldObject
         '元に戻す
         pubPageDrawing = False
         pubRenderMetafile = bMeta
