@@ -124,7 +124,7 @@ Partial Module modMain
                 ' Walk the text to find the character count that covers S bytes, then keep going
                 ' from there to E bytes. The difference between the two counts is the selection
                 ' length in characters.
-                k = 1
+                k = 0
                 Do
                     If lstrlenA(sTxt2.Substring(0, k)) >= S Then
                         Exit Do
@@ -269,6 +269,8 @@ Partial Module modMain
             s = Left(s, Len(s) - 1)
         End If
 
+        If s = "" Then s = "0"
+
         Return s
 
     End Function
@@ -401,7 +403,7 @@ Partial Module modMain
                     gv(0).BlueH = (eCol And &HFF0000) \ &H10000
 
                     gv(1).X = X2
-                    gv(1).Y = Y2 \ 2
+                    gv(1).Y = (Y1 + Y2) \ 2
                     gv(1).RedH = BrushColor And &HFF
                     gv(1).GreenH = (BrushColor And &HFF00) \ &H100
                     gv(1).BlueH = (BrushColor And &HFF0000) \ &H10000
@@ -512,7 +514,7 @@ Partial Module modMain
                     gv(0).GreenH = (eCol And &HFF00) \ &H100
                     gv(0).BlueH = (eCol And &HFF0000) \ &H10000
 
-                    gv(1).X = X2 \ 2
+                    gv(1).X = (X1 + X2) \ 2
                     gv(1).Y = Y2
                     gv(1).RedH = BrushColor And &HFF
                     gv(1).GreenH = (BrushColor And &HFF00) \ &H100
@@ -581,13 +583,14 @@ Partial Module modMain
 
         cFont = gFont.ToHfont
         GetObject_Font(cFont, Len(f), f)
-        f.lfWeight = f.lfWidth * fwidth / 100
+        f.lfWidth = f.lfWidth * fwidth / 100
         DeleteObject(cFont)
 
         cFont = CreateFontIndirectA(f.lfHeight)
 
         gFont.Dispose()
         gFont = Font.FromHfont(cFont)
+        DeleteObject(cFont)
 
         Return Nothing
     End Function
@@ -702,9 +705,9 @@ Partial Module modMain
 
         s = im.Width
         sh = im.Height
-        ' Centre the image in the area being repainted.
-        h = (e.ClipRectangle.Width - s) \ 2
-        v = (e.ClipRectangle.Height - sh) \ 2
+        ' Centre the image in the control.
+        h = (c.ClientRectangle.Width - s) \ 2
+        v = (c.ClientRectangle.Height - sh) \ 2
 
         ' A checked radio button, or one pressed with the left mouse button, is drawn one pixel
         ' lower and further right to look pushed in. The source is cut by the same pixel so the
@@ -730,6 +733,7 @@ Partial Module modMain
             ' ControlPaint.DrawImageDisabled makes a greyed copy. Its top-left pixel is then used
             ' as the transparent colour, so the image's corner must be background.
             ControlPaint.DrawImageDisabled(g2, im, 0, 0, SystemColors.ButtonFace)
+            g2.Dispose()
             g2 = Nothing
 
             Dim t As Color
@@ -739,6 +743,7 @@ Partial Module modMain
 
             '指定した位置に作成したイメージを描画
             g.DrawImage(bmp, New Rectangle(h + i, v + i, s - i, sh - i), 0, 0, s - i, sh - i, GraphicsUnit.Pixel, imAttr)
+            bmp.Dispose()
         End If
 
         g = Nothing
@@ -777,6 +782,7 @@ Partial Module modMain
             g2 = System.Drawing.Graphics.FromImage(bmp)
 
             ControlPaint.DrawImageDisabled(g2, im, 0, 0, SystemColors.ButtonFace)
+            g2.Dispose()
             g2 = Nothing
 
             Dim c As Color
@@ -785,6 +791,7 @@ Partial Module modMain
             imAttr.SetColorKey(c, c)
 
             g.DrawImage(bmp, New Rectangle(h + i, v + i, s, sh), 0, 0, s, sh, GraphicsUnit.Pixel, imAttr)
+            bmp.Dispose()
         Else
             g.FillRectangle(SystemBrushes.Window, e.Bounds)
 
@@ -800,6 +807,7 @@ Partial Module modMain
             Dim p As New Pen(SystemColors.WindowText, 1)
             p.DashStyle = Drawing2D.DashStyle.Dot
             g.DrawRectangle(p, r)
+            p.Dispose()
         End If
 
         g = Nothing
