@@ -255,7 +255,7 @@ Partial Module modMain
                             End If
                         End If
                     End If
-                    If BunpuSize > 0 Then
+                    If BunpuSize > 0 AndAlso Len(.BGMark) > 0 Then
                         Dim sGet() As String
                         ' Index 4 is the fifth |-separated field of BGMark, the same position read
                         ' into BunpuSize above, so the read order and this index must stay in
