@@ -129,7 +129,7 @@ Partial Module modMain
                     ' Errors are collected silently here and shown once, together with the
                     ' offending line, after the loop.
                     SetEvalErrorMode(EvalErrorMode.EEM_NoShow)
-                    If st = "TEXT" Then
+                    If st = "TEXT" OrElse st = "LTRB_TEXT" Then
                         For j = 0 To nItemsX - 1
                             ' Every fifth value (index 4, 9, ...) is a caption and is not
                             ' evaluated.
@@ -144,6 +144,7 @@ Partial Module modMain
                         For j = 0 To nItemsX - 1
                             If j <= 5 Then
                                 res(j) = CSng(Eval(ItemsX(j)).Real)
+                                If EvalError() Then Exit For
                             End If
                         Next
                     Else
@@ -914,7 +915,7 @@ Partial Module modMain
                             End If
                         ElseIf nItemsX = 6 Then
                             If (res(2) > 0) AndAlso (res(3) > 0) AndAlso (res(4) <> res(5)) Then
-                                mfc = New MfMake : CopyStyle(mfc, mfStyle)
+                                mfc = New MfMake : CopyStyle(mfc, mfStyle) : If st = "ARC" Then CopyArrowStyle(mfc, mfStyle)
                                 With mfc
                                     .FigType = FigTypeConstants.FIG_FUNC2
                                     .LimX1Str = "-1" : .LimX2Str = "1" : .LimY1Str = "-1" : .LimY2Str = "1"

@@ -415,4 +415,21 @@ Public Class GraphTests
             End If
         End Try
     End Sub
+
+    ''' <summary>A command plot whose corner-form text command has two captions shows both, without a message.</summary>
+    <Fact>
+    Public Sub CornerTextCommandShowsEachCaption()
+        p.Answer(Of frmDrawPlot)(Sub(d)
+                                     d.Command = "$TEXT 10|10|40|40|first one|50|50|90|90|second one"
+                                     d.cmdOK.PerformClick()
+                                 End Sub)
+        Dim n = Told(Sub()
+                         Menu(p, "MenuCmdPlot")
+                         Drag(p, 100, 100, 300, 300)
+                         Menu(p, "MenuToolPointer")
+                     End Sub)
+        Dim g = Figures(p).Last(Function(m) m.NoParent)
+        Assert.Equal(0, n)
+        Assert.Equal("first one second one", p.Run(Function() String.Join(" ", g.Children.Cast(Of MfMake)().Select(Function(c) c.Caption))))
+    End Sub
 End Class
