@@ -99,9 +99,9 @@ Partial Module modMain
         ' Children are deleted only after their styles were read above.
         bg.DeleteChildren(False)
 
-        Using gfx As Graphics = frmMain.picWork.CreateGraphics()
+        Using gfx As Graphics = frmMain.picWork.CreateGraphics(), fnt As New Font(bg.FontName, bg.FontSize, FontStyle.Regular, GraphicsUnit.Point, CByte(bg.FontCharSet))
             ' The height of "A" in bg's font sets the mark offset scale and the label box size.
-            s = gfx.MeasureString("A", New Font(bg.FontName, bg.FontSize, FontStyle.Regular, GraphicsUnit.Point, CByte(bg.FontCharSet)))
+            s = gfx.MeasureString("A", fnt)
         End Using
 
         With bg
