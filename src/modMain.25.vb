@@ -1056,12 +1056,11 @@ nxtjob_2:
         ' and cannot bounce back to gg.
         If Not bNoRecursive Then
             afx = New MfPageObj
-            ' Collects the axis groups on the page. gg itself never qualifies, since its Invisible
-            ' always equals its own.
+            ' Collects the axis groups on the page other than gg.
             For Each a In MfCollection(MfPage)
                 If a.FigType = FigTypeConstants.FIG_GROUP Then
                     If a.FundType = GROUP_AXIS Then
-                        If a.Invisible <> gg.Invisible Then
+                        If a IsNot gg Then
                             afx.Add(a, Nothing, Nothing, Nothing)
                         End If
                     End If
