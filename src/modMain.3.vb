@@ -478,6 +478,7 @@ Partial Module modMain
             With Graphics.FromImage(BIT)
                 .Clear(frmMsgBox.BackColor)
                 .DrawImage(picKey, New Rectangle(0, 0, uSize.Width, uSize.Height), 0, 0, uSize.Width, uSize.Height, GraphicsUnit.Pixel, ia)
+                .Dispose()
             End With
 
             f.Image1.Image = BIT
@@ -612,12 +613,12 @@ Partial Module modMain
         ' Cleared before showing so that a result left from the previous call is not read again.
         f.Tag = ""
 
-        If (Buttons And MsgBoxStyle.DefaultButton2) Then
+        If (Buttons And (MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.DefaultButton3)) = (MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.DefaultButton3) Then
+            f.cmdDefault = Button4
+        ElseIf (Buttons And MsgBoxStyle.DefaultButton2) Then
             f.cmdDefault = Button2
         ElseIf (Buttons And MsgBoxStyle.DefaultButton3) Then
             f.cmdDefault = Button3
-        ElseIf (Buttons And (MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.DefaultButton3)) Then
-            f.cmdDefault = Button4
         Else
             f.cmdDefault = Button1
         End If
@@ -636,6 +637,7 @@ Partial Module modMain
             needbox = g.MeasureString("W", frmMsgBox.Font).Width
 
             needChk = g.MeasureString(sCheck & "WWWWWWW", frmMsgBox.Font).Width
+            g.Dispose()
 
             If Not f.Image1.Image Is Nothing Then
 
