@@ -99,7 +99,7 @@ Partial Module modMain
         Else
             ' Other types fall back to Equals, with no conversion of the items.
             For i = 0 To UBound(pm)
-                If pm(i).Equals(nFindValue) Then
+                If pm(i) IsNot Nothing AndAlso pm(i).Equals(nFindValue) Then
                     nRet = i
                     Exit For
                 End If
