@@ -131,11 +131,15 @@ Partial Module modMain
                     sz.Width = sz1.Width
                 End If
             Next
+            g.Dispose()
             g = Nothing
 
             .SuspendLayout()
             ' Buttons, tooltips and Accept/Cancel assignments from an earlier call are cleared
             ' before building, so none carry over into this dialog.
+            Do While .Controls.Count > 0
+                .Controls(0).Dispose()
+            Loop
             .Controls.Clear()
             .AcceptButton = Nothing
             .CancelButton = Nothing
@@ -362,6 +366,7 @@ Partial Module modMain
 
             szt = g.MeasureString(strCheckTitle, frmChoose.Font)
 
+            g.Dispose()
             g = Nothing
 
             .SuspendLayout()
@@ -369,6 +374,9 @@ Partial Module modMain
             .CancelButton = Nothing
 
             .ToolTip1.RemoveAll()
+            Do While .Controls.Count > 0
+                .Controls(0).Dispose()
+            Loop
             .Controls.Clear()
 
             Dim oButton As Button
