@@ -99,6 +99,7 @@ Partial Module modMain
                 Next
                 szHeight = .MeasureString(MsgPrompt, frmChoose.Font)
                 szHeight.Width = szHeight.Width + szTemati.Width
+                .Dispose()
             End With
             '
             .SuspendLayout()
@@ -107,6 +108,9 @@ Partial Module modMain
             .AcceptButton = Nothing
             .CancelButton = Nothing
             .ToolTip1.RemoveAll()
+            For n = .Controls.Count - 1 To 0 Step -1
+                .Controls(n).Dispose()
+            Next
             .Controls.Clear()
             '
             wid1 = (szHeight.Width - szWide.Width) / 2
@@ -281,12 +285,16 @@ Partial Module modMain
                 Next
                 szHeight = .MeasureString(MsgPrompt, frmChoose.Font)
                 szHeight.Width = szHeight.Width + szTemati.Width
+                .Dispose()
             End With
             '
             .SuspendLayout()
             .AcceptButton = Nothing
             .CancelButton = Nothing
             .ToolTip1.RemoveAll()
+            For n = .Controls.Count - 1 To 0 Step -1
+                .Controls(n).Dispose()
+            Next
             .Controls.Clear()
             '
             wid1 = (szHeight.Width - szWide.Width) / 2
@@ -464,12 +472,16 @@ Partial Module modMain
                 szHeight.Width = szHeight.Width + szTemati.Width
                 szCheck = .MeasureString(stCheck, frmChoose.Font)
                 szCheck.Width = szCheck.Width + szTemati.Width
+                .Dispose()
             End With
             '
             .SuspendLayout()
             .AcceptButton = Nothing
             .CancelButton = Nothing
             .ToolTip1.RemoveAll()
+            For n = .Controls.Count - 1 To 0 Step -1
+                .Controls(n).Dispose()
+            Next
             .Controls.Clear()
             '
             wid1 = (szHeight.Width - szWide.Width) / 2
@@ -604,7 +616,7 @@ Partial Module modMain
         If pos > pos2 Then
             ' An "=" preceded by "=", ">" or "<" is part of "==", ">=" or "<=" and is left as it
             ' is.
-            If InStr("=><", Mid(s, pos - 1, 1)) = 0 Then
+            If pos = 1 OrElse InStr("=><", Mid(s, pos - 1, 1)) = 0 Then
                 s3 = Mid(s, pos + 1)
                 ' A right side of exactly "0" is dropped rather than producing "-(0)".
                 If s3 = "0" Then
