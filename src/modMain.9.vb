@@ -317,7 +317,7 @@ Partial Module modMain
         ' The second probe starts at corner (X1,Y2) and runs toward (X2,Y1). A sign opposite to
         ' v21 cuts off the (X2,Y1) and (X1,Y2) corners instead. found is still False on entry,
         ' since the first loop set it only on the path that exits.
-        wsx = Sqrt((wx2 - X2) ^ 2 + (wy4 - Y2) ^ 2) / wd
+        wsx = Sqrt((wx2 - X1) ^ 2 + (wy3 - Y2) ^ 2) / wd
         For ix = 1 To 7
             t11 = wsx * ix / 10
             xdbl = (1 - t11) * X1 + t11 * X2
@@ -424,12 +424,16 @@ Partial Module modMain
                     ey = Eval(GetParam(ggparam)).Real
                     ' An empty range would give zero-size cells and a zero wd in CreateLinelet.
                     If sx = ex Or sy = ey Then
+                        AddMfItemBefore(gg, ggnew)
+                        RemoveMfItem(ggnew, False)
                         Cursor.Current = Cursors.Default
                         Exit Sub
                     End If
 
                     n = CInt(Eval(.PointStr).Real)
                     If n = 0 Then
+                        AddMfItemBefore(gg, ggnew)
+                        RemoveMfItem(ggnew, False)
                         Cursor.Current = Cursors.Default
                         Exit Sub
                     End If
@@ -704,6 +708,8 @@ Partial Module modMain
             ' Equal limits would divide by zero in the scale below.
             If minx = maxx Or miny = maxy Then
                 .DeleteChildren(False)
+                AddMfItemBefore(gg, ggnew)
+                RemoveMfItem(ggnew, False)
                 'UPGRADE_ISSUE: MousePointer プロパティは検出できませんでした。 アップグレード データ ファイルの 'modMain' を参照してください。
                 Cursor.Current = Cursors.Default
                 Exit Sub
@@ -830,6 +836,11 @@ Partial Module modMain
         End With
 
 ErrHandler:
+        If MfCollection(MfPage).Exists(ggnew.Key) Then
+            gg.DeleteChildren(False)
+            AddMfItemBefore(gg, ggnew)
+            RemoveMfItem(ggnew, False)
+        End If
         VarClear()
         'UPGRADE_ISSUE: MousePointer プロパティは検出できませんでした。 アップグレード データ ファイルの 'modMain' を参照してください。
         Cursor.Current = Cursors.Default

@@ -106,6 +106,27 @@ Public Class CalcTests
         Assert.Equal("1+", text)
     End Sub
 
+    ''' <summary>
+    ''' The implicit function x = 1 over 0..2 × 0..2, with the curve's own range: its lines all
+    ''' lie at x = 1, so the x range is empty and no line is drawn, but the new figure takes its
+    ''' place holder's place on the page.
+    ''' </summary>
+    <Fact>
+    Public Sub ImplicitFunctionOfAVerticalLineKeepsItsFigure()
+        p.Answer(Of frmFuncImp)(Sub(d)
+                                    d.txtFuncXY.Text = "x=1"
+                                    d.txtMinX.Text = "0"
+                                    d.txtMaxX.Text = "2"
+                                    d.txtMinY.Text = "0"
+                                    d.txtMaxY.Text = "2"
+                                    d.txtPoints.Text = "10"
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        DragTool(p.Main.MenuToolFuncImp, 100, 100, 300, 200)
+        Assert.True(p.Run(Function() modMain.MfCollection(modMain.MfPage).Exists(modMain.MfActive)))
+        Assert.Equal(1, p.Run(Function() modMain.MfCollection(modMain.MfPage).Count()))
+    End Sub
+
 End Class
 
 ''' <summary>
