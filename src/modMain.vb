@@ -521,7 +521,7 @@ Partial Module modMain
    ''' </summary>
    Public Declare Ansi Function RegisterTouchWindow Lib "user32" (ByVal hWnd As Integer, ByVal uFlags As Integer) As Integer
    Public Declare Ansi Function UnregisterTouchWindow Lib "user32" (ByVal hWnd As Integer) As Integer
-   Public Declare Ansi Function GetTouchInputInfo Lib "user32" (ByVal hTouchInput As Integer, ByVal cInputs As Integer, ByVal lpInputs As Integer, ByVal cbSize As Integer) As Long
+   Public Declare Ansi Function GetTouchInputInfo Lib "user32" (ByVal hTouchInput As Integer, ByVal cInputs As Integer, ByVal lpInputs As Integer, ByVal cbSize As Integer) As Integer
    Public Declare Ansi Function CloseTouchInputHandle Lib "user32" (ByVal hTouchInput As Integer) As Integer
    Public Declare Ansi Function RegisterGestureHandlerWindow Lib "user32" (ByVal hWnd As Integer, ByVal ulFlags As Integer) As Integer
    Public Declare Ansi Function UnregisterGestureHandlerWindow Lib "user32" (ByVal hWnd As Integer) As Integer
@@ -607,7 +607,7 @@ Partial Module modMain
    Public Declare Ansi Function GetScrollInfo Lib "user32" (ByVal hWnd As Integer, ByVal n As Integer, <MarshalAs(UnmanagedType.Struct)> ByRef lpScrollInfo As SCROLLINFO) As Integer
    Public Declare Ansi Function SetScrollInfo Lib "user32" (ByVal hWnd As Integer, ByVal n As Integer, <MarshalAs(UnmanagedType.Struct)> ByRef lpScrollInfo As SCROLLINFO, ByVal bRedraw As Integer) As Integer
    Private Declare Ansi Function GetWindowThreadProcessId Lib "user32" (ByVal hWnd As Integer, ByRef lpOutID As Integer) As Integer
-   Private Declare Ansi Function GetWindowRect Lib "user" (ByVal hWnd As Integer, ByRef rc As Integer) As Integer
+   Private Declare Ansi Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef rc As Integer) As Integer
    Public Declare Ansi Function IsWindow Lib "user32" (ByVal hWnd As Integer) As Integer
    Public Declare Ansi Function IsIconic Lib "user32" (ByVal hWnd As Integer) As Integer
    Private Declare Ansi Function DestroyWindow Lib "user32" (ByVal hWnd As Integer) As Integer
@@ -619,7 +619,7 @@ Partial Module modMain
    Public Declare Ansi Function FindWindowExA Lib "user32" (ByVal hWndParent As Integer, ByVal hWndAfter As Integer, ByVal lpClassName As Integer, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
    Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hWnd As Integer) As Integer
    Public Declare Ansi Function GetForegroundWindow Lib "user32" () As Integer
-   Private Declare Ansi Function GetAncestor Lib "user32" (ByVal hWnd As Long, ByVal gaFlags As Long) As Long
+   Private Declare Ansi Function GetAncestor Lib "user32" (ByVal hWnd As Integer, ByVal gaFlags As Integer) As Integer
    Private Declare Ansi Function GlobalAddAtomA Lib "kernel32" (<MarshalAs(UnmanagedType.LPStr)> ByVal s As String) As Integer
    Private Declare Ansi Function GlobalDeleteAtom Lib "kernel32" (ByVal hAtom As Integer) As Integer
    ''' <summary>
