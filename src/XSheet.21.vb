@@ -705,7 +705,7 @@ Partial Friend Class XSheet
                 ' eigenvalues gives 3 rows by 2 columns.
                 ReDim X(n, uL)
                 For i = 0 To uL
-                    B = A
+                    B = A.Clone()
                     nN = eigenvector(B, EV(0, i), vEV, nEpsilon, nRepeatNum)
                     ' The first eigenvalue that fails ends the whole call; no partial result is
                     ' returned.
@@ -720,7 +720,7 @@ Partial Friend Class XSheet
             ElseIf uL = 0 Then
                 ReDim X(n, uB)
                 For i = 0 To uB
-                    B = A
+                    B = A.Clone()
                     nN = eigenvector(B, EV(i, 0), vEV, nEpsilon, nRepeatNum)
                     If nN <> 0 Then
                         equMEigVector = NO_CONVERGE
@@ -738,7 +738,7 @@ Partial Friend Class XSheet
             If n = 0 Then
                 ReDim X(uB, nCol)
                 For i = 0 To nCol
-                    B = EV
+                    B = EV.Clone()
                     nN = eigenvector(B, A(0, i), vEV, nEpsilon, nRepeatNum)
                     If nN <> 0 Then
                         equMEigVector = NO_CONVERGE
@@ -751,7 +751,7 @@ Partial Friend Class XSheet
             ElseIf nCol = 0 Then
                 ReDim X(uB, n)
                 For i = 0 To n
-                    B = EV
+                    B = EV.Clone()
                     nN = eigenvector(B, A(i, 0), vEV, nEpsilon, nRepeatNum)
                     If nN <> 0 Then
                         equMEigVector = NO_CONVERGE

@@ -529,6 +529,7 @@ Module modMat
         Next
 
         Dim ip_(n - 1) As Integer
+        Dim a0(,) As Double = CType(a.Clone(), Double(,))
         If (lu_decomp(a, ip_, n) = 0) Then
             Do
                 lu_solve(a, b, ip_, n, c)
@@ -563,15 +564,15 @@ Module modMat
 
             For i = 0 To n - 1
                 For j = 1 To n - 1
-                    If (a(i, j) <> 0.0#) Then Exit For
+                    If (a0(i, j) <> 0.0#) Then Exit For
                 Next
 
                 ' After a For loop ends without Exit For, j equals n. So j < n means the row has a
                 ' nonzero coefficient beyond column 0, which also keeps xx below from being zero.
                 If (j < n) Then
-                    v(0) = -a(i, 0)
+                    v(0) = -a0(i, 0)
                     For k = 1 To n - 1
-                        v(k) = a(i, k)
+                        v(k) = a0(i, k)
                     Next
 
                     xx = 0.0#
@@ -606,7 +607,7 @@ Module modMat
 
             ' Only n-1 distinct rows give a square system for the n-1 unknowns.
             If (m = n - 1) Then
-                Call MatSolve(w)
+                If (MatSolve(w) <> 0) Then eigenvector = 1 : Exit Function
                 xx = 1.0#
 
                 For k = 1 To n - 1

@@ -99,4 +99,31 @@ Public Class SheetTests
         Assert.Equal(0, Stuck)
         Assert.Equal({0.5, 0.5, 1, 0}, c.Select(Function(v) Math.Round(Val(v), 6)).ToArray())
     End Sub
+
+    ''' <summary>
+    ''' [[4,2,2],[2,4,2],[1,1,0]] has the eigenvalue 2 with the eigenvector (1, -1, 0)/√2. Rows 1 and
+    ''' 2 of A − 2I are equal, so its LU factoring meets a zero pivot and the rows of A − 2I are
+    ''' solved with the first component fixed at 1.
+    ''' </summary>
+    <Fact>
+    Public Sub EigenvectorOfAnEigenvalueThatMakesTheMatrixSingular()
+        Dim x = Sheet({"4", "2", "2", "2"}, {"2", "4", "2"}, {"1", "1", "0"}, {"=MEIGENVECTOR(R1C1:R3C3,R1C4)"})
+        Dim v = p.Run(Function() {x.CellTextEx(3, 0, True), x.CellTextEx(4, 0, True), x.CellTextEx(5, 0, True)})
+        Assert.Equal(0, Stuck)
+        Assert.Equal(0.7071, Val(v(0)), 4)
+        Assert.Equal(-0.7071, Val(v(1)), 4)
+        Assert.Equal(0, Val(v(2)), 4)
+    End Sub
+
+    ''' <summary>
+    ''' [[2,1],[1,2]] with its eigenvalues 1 and 3 in one row: each column is worked out from the
+    ''' matrix itself, not from what the previous eigenvalue's factoring left of it.
+    ''' </summary>
+    <Fact>
+    Public Sub EigenvectorsOfTwoEigenvaluesAreEachOfTheGivenMatrix()
+        Dim x = Sheet({"2", "1", "1", "3"}, {"1", "2"}, {"=MEIGENVECTOR(R1C1:R2C2,R1C3:R1C4)"})
+        Dim v = p.Run(Function() {x.CellTextEx(2, 0, True), x.CellTextEx(3, 0, True), x.CellTextEx(2, 1, True), x.CellTextEx(3, 1, True)})
+        Assert.Equal(0, Stuck)
+        Assert.Equal({0.7071, -0.7071, 0.7071, 0.7071}, v.Select(Function(c) Math.Round(Val(c), 4)).ToArray())
+    End Sub
 End Class
