@@ -156,7 +156,7 @@ Friend Module modScaleRec
 		Dim i As Integer
 		bytSize = rdSize + rdSize
 		Select Case rdFunc
-			Case META_LINETO, META_MOVETO, META_OFFSETCLIPRGN
+			Case META_LINETO, META_MOVETO
 				' Records too short for the words touched below are skipped. Returning 1 lets the
 				' enumeration go on.
 				If rdSize < 5 Then Return 1
@@ -170,6 +170,14 @@ Friend Module modScaleRec
 				iArray(4) = (xViewOrg + xScale * (iArray(4) - xWinOrg))
 				' The scaled copy is played. The record behind lpmfr is left as it was.
 				EnumMetaFileProc = PlayMetaFileRecord(hdc, lptable, iArray(0), nObj)
+			Case META_OFFSETCLIPRGN
+				If rdSize < 5 Then Return 1
+				Dim iArrayOffsetClip(rdSize - 1) As Short
+				RtlMoveMemoryShortFromPtr(iArrayOffsetClip(0), lpmfr, bytSize)
+				' The offsets are distances, so they are scaled but not shifted by an origin.
+				iArrayOffsetClip(3) = (yScale * iArrayOffsetClip(3))
+				iArrayOffsetClip(4) = (xScale * iArrayOffsetClip(4))
+				EnumMetaFileProc = PlayMetaFileRecord(hdc, lptable, iArrayOffsetClip(0), nObj)
 			Case META_POLYGON, META_POLYLINE
 				If rdSize < 3 Then Return 1
 				Dim iArrayPoly(rdSize - 1) As Short
@@ -225,12 +233,12 @@ Friend Module modScaleRec
 				If rdSize < 7 Then Return 1
 				Dim iArrayExtTxtOut(rdSize - 1) As Short
 				RtlMoveMemoryShortFromPtr(iArrayExtTxtOut(0), lpmfr, bytSize)
-				' Flag &H4 means a clip rectangle follows in words 7 to 10, so the record must be
+				' Flag &H2 or &H4 means a rectangle follows in words 7 to 10, so the record must be
 				' long enough to hold it before those words are touched.
-				If ((iArrayExtTxtOut(6) And &H4) <> 0) And (rdSize < 11) Then Return 1
+				If ((iArrayExtTxtOut(6) And &H6) <> 0) And (rdSize < 11) Then Return 1
 				iArrayExtTxtOut(3) = (yViewOrg + yScale * (iArrayExtTxtOut(3) - yWinOrg))
 				iArrayExtTxtOut(4) = (xViewOrg + xScale * (iArrayExtTxtOut(4) - xWinOrg))
-				If iArrayExtTxtOut(6) And &H4 Then
+				If iArrayExtTxtOut(6) And &H6 Then
 					' The rectangle is stored left, top, right, bottom, x before y, unlike the
 					' reference point above.
 					iArrayExtTxtOut(7) = (xViewOrg + xScale * (iArrayExtTxtOut(7) - xWinOrg))
@@ -303,11 +311,11 @@ Friend Module modScaleRec
 				iArrayPatBlt(8) = (xViewOrg + xScale * (iArrayPatBlt(8) - xWinOrg))
 				EnumMetaFileProc = PlayMetaFileRecord(hdc, lptable, iArrayPatBlt(0), nObj)
 			Case META_FRAMEREGION
-				If rdSize < 5 Then Return 1
+				If rdSize < 7 Then Return 1
 				Dim iArrayCreateRegion(rdSize - 1) As Short
 				RtlMoveMemoryShortFromPtr(iArrayCreateRegion(0), lpmfr, bytSize)
-				iArrayCreateRegion(3) = (yScale * iArrayCreateRegion(3))
-				iArrayCreateRegion(4) = (xScale * iArrayCreateRegion(4))
+				iArrayCreateRegion(5) = (yScale * iArrayCreateRegion(5))
+				iArrayCreateRegion(6) = (xScale * iArrayCreateRegion(6))
 				EnumMetaFileProc = PlayMetaFileRecord(hdc, lptable, iArrayCreateRegion(0), nObj)
 			Case META_EXTFLOODFILL
 				If rdSize < 8 Then Return 1
