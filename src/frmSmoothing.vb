@@ -211,11 +211,11 @@ Public Class frmSmoothing
 
     Private Sub frmSmoothing_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         With e.Graphics
-            ' The separator is drawn 5 pixels below pnlResampling, across the clip rectangle's
+            ' The separator is drawn 5 pixels below pnlResampling, across the form's client
             ' width.
             Dim y As Integer = pnlResampling.Top + pnlResampling.Height + 5
-            .DrawLine(SystemPens.ControlDark, 0, y, e.ClipRectangle.Width, y)
-            .DrawLine(SystemPens.ControlLightLight, 0, y + 1, e.ClipRectangle.Width, y + 1)
+            .DrawLine(SystemPens.ControlDark, 0, y, Me.ClientSize.Width, y)
+            .DrawLine(SystemPens.ControlLightLight, 0, y + 1, Me.ClientSize.Width, y + 1)
         End With
     End Sub
 
