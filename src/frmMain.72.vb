@@ -332,7 +332,7 @@ Partial Friend Class frmMain
             For bi = 1 To n
                 Dim tmp As String
                 tmp = "P" & bi
-                If InStr(.ParamNotUsed, tmp) > 0 Then
+                If InStr(.ParamNotUsed & "、", tmp & "、") > 0 Then
                     sMsg = sMsg & tmp & " = not used" & vbCrLf
                 Else
                     If .chkFix(bi - 1).Checked Then
