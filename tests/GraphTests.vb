@@ -357,6 +357,31 @@ Public Class GraphTests
         Assert.Equal({20 * sc, 40 * sc, 100 * sc, 50 * sc}, {shape.Left, shape.Top, shape.Width, shape.Height}.Select(Function(v) CSng(Math.Round(v, 1))).ToArray(), New RoundedComparer())
     End Sub
 
+    ''' <summary>
+    ''' Distribution graphs pasted from three columns, the first one blank, on (60,60)-(100,140)
+    ''' at a distance of 100%: the blank column's place stays empty and the others take the next
+    ''' two places along X.
+    ''' </summary>
+    <Fact>
+    Public Sub PastedDistributionsLeaveABlankFirstColumnsPlaceEmpty()
+        Dim dlg As frmBunpuGraph = Nothing, old As Object() = Nothing
+        p.Run(Sub() Clipboard.SetText(vbTab & "1" & vbTab & "2" & vbCrLf & vbTab & "3" & vbTab & "4"))
+        p.Answer(Of frmBunpuGraph)(Sub(d)
+                                       dlg = d : old = {d.chkPasteData.Checked, d.chkSwap.Checked, d.txtDistance.Text}
+                                       d.chkPasteData.Checked = True : d.chkSwap.Checked = False : d.txtDistance.Text = "100"
+                                       d.cmdOK.PerformClick()
+                                   End Sub)
+        p.Answer(Of frmChoose)(Sub(d) d.Controls.OfType(Of Button)().First().PerformClick())
+        Menu(p, "MenuToolBunpu")
+        Drag(p, 60, 60, 100, 140)
+        ' The dialog keeps its settings for the next graph: they are put back.
+        p.Run(Sub()
+                  dlg.chkPasteData.Checked = old(0) : dlg.chkSwap.Checked = old(1) : dlg.txtDistance.Text = old(2)
+              End Sub)
+        Dim g = Figures(p).Last(Function(m) m.NoParent)
+        Assert.Equal({"140,60", "220,60"}, p.Run(Function() g.Children.Cast(Of MfMake)().Select(Function(m) m.MinX & "," & m.MinY).ToArray()))
+    End Sub
+
     Private Class RoundedComparer
         Implements IEqualityComparer(Of Single)
         Public Overloads Function Equals(ByVal a As Single, ByVal b As Single) As Boolean Implements IEqualityComparer(Of Single).Equals
@@ -366,4 +391,45 @@ Public Class GraphTests
             Return 0
         End Function
     End Class
+
+    ''' <summary>
+    ''' Five pasted points split cyclically into 2 series: points 0, 2, 4 and 1, 3, each point once.
+    ''' </summary>
+    <Fact>
+    Public Sub PointsSplitCyclicallyKeepEveryPointOnce()
+        Dim f As frmFile = Nothing
+        p.Run(Sub() Clipboard.SetText("1" & vbCrLf & "2" & vbCrLf & "3" & vbCrLf & "4" & vbCrLf & "5" & vbCrLf))
+        Try
+            Dim g = ReadData("MenuData_Paste", Sub(d)
+                                                   f = d
+                                                   d.chkUserAxis.Checked = False
+                                                   d.chkCount.Checked = True : d.txtCount.Text = "2" : d.chkSkip.Checked = True
+                                               End Sub)
+            ' X 0..4 -> 100..300, Y 1..5 -> 300..100
+            Assert.Equal({"100,300 200,200 300,100", "150,250 250,150"}, Lines(g).Select(Function(m) Points(m)).ToArray())
+        Finally
+            If f IsNot Nothing Then
+                p.Run(Sub()
+                          f.chkCount.Checked = False : f.chkSkip.Checked = False : f.txtCount.Text = "5"
+                      End Sub)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>A command plot whose corner-form text command has two captions shows both, without a message.</summary>
+    <Fact>
+    Public Sub CornerTextCommandShowsEachCaption()
+        p.Answer(Of frmDrawPlot)(Sub(d)
+                                     d.Command = "$TEXT 10|10|40|40|first one|50|50|90|90|second one"
+                                     d.cmdOK.PerformClick()
+                                 End Sub)
+        Dim n = Told(Sub()
+                         Menu(p, "MenuCmdPlot")
+                         Drag(p, 100, 100, 300, 300)
+                         Menu(p, "MenuToolPointer")
+                     End Sub)
+        Dim g = Figures(p).Last(Function(m) m.NoParent)
+        Assert.Equal(0, n)
+        Assert.Equal("first one second one", p.Run(Function() String.Join(" ", g.Children.Cast(Of MfMake)().Select(Function(c) c.Caption))))
+    End Sub
 End Class
