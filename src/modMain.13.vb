@@ -403,6 +403,28 @@ ErrorHandler:
         Return False
     End Function
 
+    ''' <summary>
+    ''' Moves the cached bitmaps that the copy still holds, of objects not drawn or not reached,
+    ''' back to the live page objects.
+    ''' </summary>
+    Private Sub ReturnPageBitmaps(ByVal OldPage As MfPageObj, ByVal mPage As MfPageObj)
+        Dim OldObject As MfMake
+        Dim mn As MfMake
+
+        For Each OldObject In OldPage
+            If OldObject.hBitmap Then
+                For Each mn In mPage
+                    If mn.IDKey = OldObject.Key Then
+                        If mn.hBitmap Then DeleteObject(mn.hBitmap)
+                        mn.hBitmap = OldObject.hBitmap
+                        OldObject.hBitmap = 0
+                        Exit For
+                    End If
+                Next mn
+            End If
+        Next OldObject
+    End Sub
+
     Public Sub DrawPageImageBm(ByVal phdc As Integer, ByRef m As MfMake, Optional ByVal ilx As Integer = 0, Optional ByVal ily As Integer = 0)
         'ビットマップへのページイメージの描画
 
@@ -503,18 +525,7 @@ ErrorHandler:
             Next OldObject
         Catch ex As Exception
         End Try
-        For Each OldObject In OldPage
-            If OldObject.hBitmap Then
-                For Each mn In mPage
-                    If mn.IDKey = OldObject.Key Then
-                        If mn.hBitmap Then DeleteObject(mn.hBitmap)
-                        mn.hBitmap = OldObject.hBitmap
-                        OldObject.hBitmap = 0
-                        Exit For
-                    End If
-                Next mn
-            End If
-        Next OldObject
+        ReturnPageBitmaps(OldPage, mPage)
         '元に戻す
         pubPageDrawing = False
         pubRenderScaling = fsx
@@ -627,18 +638,7 @@ ErrorHandler:
             Next OldObject
         Catch ex As Exception
         End Try
-        For Each OldObject In OldPage
-            If OldObject.hBitmap Then
-                For Each mn In mPage
-                    If mn.IDKey = OldObject.Key Then
-                        If mn.hBitmap Then DeleteObject(mn.hBitmap)
-                        mn.hBitmap = OldObject.hBitmap
-                        OldObject.hBitmap = 0
-                        Exit For
-                    End If
-                Next mn
-            End If
-        Next OldObject
+        ReturnPageBitmaps(OldPage, mPage)
         '元に戻す
         pubPageDrawing = False
         pubRenderMetafile = bMeta
