@@ -300,8 +300,9 @@ Partial Friend Class frmMain
 			r = Math.Abs(m * iCX - iCY + b) / Math.Sqrt(m * m + 1)
 		End If
 		
-		' Collinear vertices put the center on every side, which gives zero.
-		If r = 0 Then
+		' Collinear vertices put the center on every side, which gives zero. Three coinciding
+		' vertices give 0 / 0, which is NaN.
+		If r = 0 Or Double.IsNaN(r) Then
 			GMsgBox("内接円は描けません。", MsgBoxStyle.OkOnly, "", My.Resources.MSG_FAIL, 0)
 			Exit Sub
 		End If
@@ -730,7 +731,7 @@ Partial Friend Class frmMain
 			r = Math.Abs(m * iCX - iCY + b) / Math.Sqrt(m * m + 1)
 		End If
 		
-		If r = 0 Then
+		If r = 0 Or Double.IsNaN(r) Then
 			GMsgBox("内心は描けません。", MsgBoxStyle.OkOnly, "", My.Resources.MSG_FAIL, 0)
 			Exit Sub
 		End If
