@@ -490,6 +490,7 @@ L0:
                 Case MsgBoxResult.Cancel
                     If nShowThumbnail = 0 Then
                         bmpThumbnail(MfPage) = Nothing
+                        bShowFineThumbnail = tsav
                     ElseIf tsav = False Then
                         bShowFineThumbnail = False
                         ThumbnailRender(MfPage)
@@ -534,6 +535,7 @@ L0:
 EndBlock:
         If nShowThumbnail = 0 Then
             bmpThumbnail(MfPage) = Nothing
+            bShowFineThumbnail = tsav
         ElseIf tsav = False Then
             bShowFineThumbnail = False
             ThumbnailRender(MfPage)
