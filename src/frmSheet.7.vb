@@ -133,10 +133,9 @@ Partial Public Class frmSheet
         Lines = Split(frmInfoText.InfoText, vbCrLf)
         i = 0
         k = 0
-        ' The last element of Lines is never read, so the text is expected to end with a line
-        ' break. Parsing stops at the first malformed pair, and only the pairs read so far are
-        ' kept.
-        Do While i + 1 < UBound(Lines)
+        ' The final pair is read whether or not a line break follows it. Parsing stops at the
+        ' first malformed pair, and only the pairs read so far are kept.
+        Do While i + 1 <= UBound(Lines)
             Line1 = Lines(i)
             If Microsoft.VisualBasic.Left(Line1, 1) <> "[" Then Exit Do
             If Microsoft.VisualBasic.Right(Line1, 1) <> "]" Then Exit Do
