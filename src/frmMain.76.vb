@@ -434,7 +434,6 @@ ErrorHandler:
             obj.Operated = False
         Next obj
         For Each obj In funcList
-            obj.Operated = False
             ' This check stops at the first object that fails. The user may still go on, and that
             ' object's cells are then filled from whatever sLines holds.
             If Not obj.CopyComment(sInput, sLines) Then
