@@ -2,7 +2,6 @@ Imports VB = Microsoft.VisualBasic
 Imports System.Math
 Imports System.Drawing.Imaging
 Imports System.Runtime.InteropServices
-Imports MetafileComposer.MapObjectType
 
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
