@@ -270,7 +270,6 @@ Partial Friend Class frmMain
 		Dim ms As MfMake
 		Dim b As Boolean
 		Dim bChild As Boolean
-		Dim bSeleted As Boolean
 		Dim n As Integer
 		Dim tip As System.Windows.Forms.ToolStripItem
 		

@@ -432,7 +432,7 @@ ErrExit:
 
 	Private Sub DoMenuPlaceCircTriPoints()
 		'ガイド線と始点・終点と同一円上にある円を追加する
-		Dim Cx, Cy, X2, Y2, R1, R2, R3 As Double
+		Dim Cx, Cy, X2, Y2, R1, R3 As Double
 		Dim X4, Y4, R4 As Double
 
 		Dim MsgStr As String
@@ -525,10 +525,10 @@ ErrExit2:
 			Exit Sub
 		End If
 		
-		Dim X2, Y2, X4, Y4, R3, R4 As Double
-		Dim Mf, Mf2 As MfMake
-		Dim A, B, C, R1 As Double
-		Dim S1, S2, S3 As Double
+		Dim X2, Y2 As Double
+		Dim Mf As MfMake
+		Dim A, B, C As Double
+		Dim S1 As Double
 		
 		X2 = pubGuideX
 		Y2 = pubGuideY
@@ -591,11 +591,10 @@ ErrExit2:
 		Dim Ori_X, Ori_Y, Ctr_X, Ctr_Y As Double
 		Dim RotateAngle As Double
 		Dim RotRadius As Double
-		Dim RotCount, SrcX, SrcY As Double
+		Dim RotCount As Double
 		Dim CosVal, SinVal As Double
 		Dim CvType As Integer
 		
-		Dim Mf As MfMake
 		Dim mf1 As MfMake
 		
 		With MfActive

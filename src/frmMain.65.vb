@@ -83,7 +83,6 @@ Partial Friend Class frmMain
                 Dim sStr() As String
                 Dim n As Integer
                 Dim nGet As Integer
-                Dim nPage As Integer
                 sTemp = AnalyzePage(sGetPageList)
                 ' Mid$ drops the first and last delimiter of the AnalyzePage result, so Split
                 ' yields only page numbers.
@@ -111,7 +110,6 @@ Partial Friend Class frmMain
                 Dim sStr() As String
                 Dim n As Integer
                 Dim nGet As Integer
-                Dim nPage As Integer
                 sTemp = AnalyzePage(sGetPageList)
                 sTemp = Mid$(sTemp, 2, Len(sTemp) - 2)
                 sStr = Split(sTemp, ",")

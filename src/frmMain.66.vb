@@ -26,10 +26,8 @@ Partial Friend Class frmMain
         'On Error Resume Next
 
         Dim vPos As String
-        Dim vTmp As String
-        Dim vPosX As String, vPosY As String
+        Dim vPosY As String
         Dim nPointer As Integer
-        Dim i As Integer
         Dim MinX As Single
         Dim MinY As Single
         Dim NewX As Single
@@ -91,12 +89,9 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub DoGuideAxis()
         Dim GdAxis As MfMake
-        Dim Radius As Single
-        Dim Distance As Single
         Dim CenterX As Single
         Dim CenterY As Single
         Dim Mf As MfMake
-        Dim IsActive As Boolean
         Dim FigX As Single
         Dim FigY As Single
 
@@ -164,7 +159,6 @@ Partial Friend Class frmMain
         Dim Mf As MfMake
         Dim Mf0 As MfMake
         Dim Num As Long
-        Dim Obj1 As MfMake, Obj2 As MfMake
         Dim Line1 As MfMake, Line2 As MfMake
         Dim LineTemp As MfMake
         Dim FigX As Single
@@ -687,15 +681,8 @@ Continue_LineX_Right2:
         'On Error Resume Next
 
         Dim vPos As String
-        Dim vTmp As String
         Dim vPosX As String, vPosY As String
         Dim nPointer As Integer
-        Dim i As Integer
-        Dim MinX As Single
-        Dim MinY As Single
-        Dim NewX As Single
-        Dim NewY As Single
-        Dim Mf As MfMake
 
         vPos = Narrow(GInputBox(Nothing, _
                                 "キャンバスにおけるガイド線の位置をテキストボックスに表示しています。" _
@@ -745,12 +732,10 @@ Continue_LineX_Right2:
     Private Sub DoFundLines()
         Dim i As Integer
         Dim nLines As Integer
-        Dim Mf As MfMake, MfTemp As MfMake, MfPrev As MfMake, MfNext As MfMake
+        Dim Mf As MfMake, MfTemp As MfMake
         Dim MfPageObj As MfPageObj
         Dim arrLine() As String
         Dim OrgAngle As Single
-        Dim OrgX As Single
-        Dim OrgY As Single
         Dim SizeX As Single
         Dim SizeY As Single
         Dim OldMinX As Single
