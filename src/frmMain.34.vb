@@ -495,9 +495,9 @@ DoneCheckForm:
 
         ' The pole is drawn 100 pixels to the right of the pivot in canvas pixels, with a 6-pixel
         ' dot on the pivot. The model coordinates are scaled by ZoomCanvas.
-        _bmp.DrawLine(_pen, ZoomCanvas * CSng(MoveX), ZoomCanvas * CSng(MoveY), ZoomCanvas * CSng(MoveX) + 100, ZoomCanvas * CSng(MoveY))
-        _bmp.FillEllipse(_brush, ZoomCanvas * CSng(MoveX) - 3, ZoomCanvas * CSng(MoveY) - 3, CSng(6), CSng(6))
-        _bmp.DrawEllipse(_pen, ZoomCanvas * CSng(MoveX) - 3, ZoomCanvas * CSng(MoveY) - 3, CSng(6), CSng(6))
+        _bmp.DrawLine(_pen, ZoomCanvas * MoveX, ZoomCanvas * MoveY, ZoomCanvas * MoveX + 100, ZoomCanvas * MoveY)
+        _bmp.FillEllipse(_brush, ZoomCanvas * MoveX - 3, ZoomCanvas * MoveY - 3, CSng(6), CSng(6))
+        _bmp.DrawEllipse(_pen, ZoomCanvas * MoveX - 3, ZoomCanvas * MoveY - 3, CSng(6), CSng(6))
         _brush.Dispose()
         _pen.Dispose()
         _bmp.Dispose()
@@ -583,7 +583,7 @@ DoneCheckForm:
         StatusBarHelp("クリックして傾斜終了")
         Dim _bmp As Graphics = picCanvas.CreateGraphics
         Dim _pen As Pen = New Pen(ColorTranslator.FromOle(DrawForeColor)) ' 描画色変更
-        _bmp.DrawLine(_pen, ZoomCanvas * CSng(MoveX), ZoomCanvas * CSng(MoveY), ZoomCanvas * CSng(MoveX) + 100, ZoomCanvas * CSng(MoveY))
+        _bmp.DrawLine(_pen, ZoomCanvas * MoveX, ZoomCanvas * MoveY, ZoomCanvas * MoveX + 100, ZoomCanvas * MoveY)
         _pen.Dispose()
         _bmp.Dispose()
         picCanvas.Cursor = curPlgHorz(nCursorMode)
@@ -624,7 +624,7 @@ DoneCheckForm:
         StatusBarHelp("クリックして傾斜終了")
         Dim _bmp As Graphics = picCanvas.CreateGraphics
         Dim _pen As Pen = New Pen(ColorTranslator.FromOle(DrawForeColor)) ' 描画色変更
-        _bmp.DrawLine(_pen, ZoomCanvas * CSng(MoveX), ZoomCanvas * CSng(MoveY), ZoomCanvas * CSng(MoveX) + 100, ZoomCanvas * CSng(MoveY))
+        _bmp.DrawLine(_pen, ZoomCanvas * MoveX, ZoomCanvas * MoveY, ZoomCanvas * MoveX + 100, ZoomCanvas * MoveY)
 
         _pen.Dispose()
         _bmp.Dispose()

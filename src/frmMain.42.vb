@@ -374,8 +374,8 @@ L0:
                 CnvScale = CSng(Eval(.txtFactor.Text).Real)
                 outW = (bmpWidth * CnvScale)
                 outH = (bmpHeight * CnvScale)
-                pWidth = CSng(outW)
-                pHeight = CSng(outH)
+                pWidth = outW
+                pHeight = outH
                 ' Here pWidth equals outW, so the scale is 1 and one pixel is one point. Factor 2
                 ' on a 400 x 300 bitmap gives 800 x 600.
                 calcW = pWidth / outW

@@ -644,8 +644,8 @@ ERROR_HANDLER:
                 .MaxStr = frmParenthesis.txtDepth.Text
                 .MinStr = frmParenthesis.txtWidth.Text
                 ' Option 0 sets both sides, option 1 only LeftPar, option 2 only RightPar.
-                .LeftPar = CBool(frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(1).Checked)
-                .RightPar = CBool(frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(2).Checked)
+                .LeftPar = frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(1).Checked
+                .RightPar = frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(2).Checked
                 ' CheckState 1 is Checked.
                 .ExchangeXY = CBool(frmParenthesis.chkRotate.CheckState = 1)
             End With

@@ -413,7 +413,7 @@ Partial Friend Class frmMain
                     If mgsub.ChildrenCount > 0 Then
                         If mgsub.Children.Item(1).IsLineMarker Then
                             nmColor = mgsub.Children.Item(1).LineColor
-                            nmfm = CInt(mgsub.Children.Item(1).FillColor)
+                            nmfm = mgsub.Children.Item(1).FillColor
                             bfMarker = True
                             If mgsub.Children.Item(1).FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                                 sMarkerFund = mgsub.Children.Item(1).FundType
@@ -527,7 +527,7 @@ Partial Friend Class frmMain
                                 End If
                             Else
                                 If fLineColor Then
-                                    If CInt(.LineColor) <> nColor Then
+                                    If .LineColor <> nColor Then
                                         bfMatch = False
                                     End If
                                 End If
