@@ -504,7 +504,7 @@ Partial Friend Class frmMain
                                 ' Otherwise the bars alternate per point: 2j+1 is the Y error and
                                 ' 2j+2 is the X error.
                                 If nDataCnt <= nCnt Then
-                                    If .Children.Item(1).ArrowStyle = 606 Then
+                                    If .Children.Item(1).ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH Then
                                         zy = 2
                                     Else
                                         zy = 1
@@ -527,12 +527,12 @@ Partial Friend Class frmMain
                                     End If
                                     nCntObj = nCntObj + 1
                                 Else
-                                    If .Children.Item(1).ArrowStyle = 606 Then
+                                    If .Children.Item(1).ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH Then
                                         zx = 2
                                     Else
                                         zx = 1
                                     End If
-                                    If .Children.Item(2).ArrowStyle = 606 Then
+                                    If .Children.Item(2).ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH Then
                                         zy = 2
                                     Else
                                         zy = 1

@@ -595,13 +595,13 @@ ERROR_HANDLER:
                     f.optDir(2).Checked = True
                 End If
                 f.chkRotate.Checked = MfActive.ExchangeXY
-            ElseIf ConvertMode = 0 Then
+            ElseIf ConvertMode = ConvertModeConstants.CONVERT_NEW Then
                 ' A new figure takes its size from the drag rectangle. Example: MoveX = 10, X = 40
                 ' gives width 30.
                 f.SetObjectSize(CInt2(Math.Abs(MoveX - X)), CInt2(Math.Abs(MoveY - Y)))
                 f.SelectParenthesis("(")
                 f.optDir(0).Checked = True
-                f.chkRotate.CheckState = 0
+                f.chkRotate.CheckState = CheckState.Unchecked
                 f.SetDefault()
             End If
             ' Cancel returns False before any undo entry is recorded or the figure is touched.
@@ -610,7 +610,7 @@ ERROR_HANDLER:
             Dim undoObj As MfMake = Nothing
             ' The undo entry is taken before a new figure replaces MfActive.
             SetUndo(undoObj)
-            If ConvertMode = 0 Then
+            If ConvertMode = ConvertModeConstants.CONVERT_NEW Then
                 MfActive = New MfMake
                 With MfActive
                     .FigType = FigTypeConstants.FIG_GROUP
@@ -646,8 +646,7 @@ ERROR_HANDLER:
                 ' Option 0 sets both sides, option 1 only LeftPar, option 2 only RightPar.
                 .LeftPar = frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(1).Checked
                 .RightPar = frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(2).Checked
-                ' CheckState 1 is Checked.
-                .ExchangeXY = CBool(frmParenthesis.chkRotate.CheckState = 1)
+                .ExchangeXY = CBool(frmParenthesis.chkRotate.CheckState = CheckState.Checked)
             End With
         End If
         UpdateParenthesis(MfActive, True)

@@ -146,7 +146,7 @@ Partial Friend Class frmMain
 					.chkLogY.Checked = MfActive.LogY
 					.GVAlign = MfActive.GVAlign
 					.ExchangeXY = MfActive.ExchangeXY
-				ElseIf ConvertMode = 0 Then 
+				ElseIf ConvertMode = ConvertModeConstants.CONVERT_NEW Then 
 					' The sample command is used only when the dialog has no command yet.
 					If Len(cls.Command) = 0 Then cls.Command = "LINE 10|10|90|90<BR>LTRB_BOX 20|20|80|80<BR>CIRCLE 60|60|30"
 					cls.GVAlign = 0
@@ -203,7 +203,7 @@ Partial Friend Class frmMain
 					
 					' New-plot modes build a fresh draw group over the rectangle from MoveX,MoveY
 					' to X,Y, styled from MfTemplate. The other modes edit MfActive in place.
-					If ConvertMode = 0 Or ConvertMode = ConvertModeConstants.CONVERT_NEW_FROMAO Then
+					If ConvertMode = ConvertModeConstants.CONVERT_NEW Or ConvertMode = ConvertModeConstants.CONVERT_NEW_FROMAO Then
 						MfActive = New MfMake
 						With MfActive
 							.FigType = FigTypeConstants.FIG_GROUP

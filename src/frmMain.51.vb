@@ -437,15 +437,15 @@ Chk_VarianceOkY:
                                 Case 0 '下向き
                                     .AddData(x(i), Sum(i))
                                     .ForceAddData(x(i), Sum(i) - RpMean(i))
-                                    .ArrowStyle = 600
+                                    .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
                                 Case 1 '上向き
                                     .AddData(x(i), Sum(i))
                                     .ForceAddData(x(i), Sum(i) + RpMean(i))
-                                    .ArrowStyle = 600
+                                    .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
                                 Case 2 '上下
                                     .AddData(x(i), Sum(i) - RpMean(i))
                                     .ForceAddData(x(i), Sum(i) + RpMean(i))
-                                    .ArrowStyle = 606
+                                    .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
                             End Select
                             .CalcPoints(False)
                             '端末矢印の長さ

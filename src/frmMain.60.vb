@@ -490,7 +490,7 @@ Partial Friend Class frmMain
 
 
                     '新規Mf生成（ダイアログ設定追加後生成）
-                    If CInt(ConvertMode) = 0 Then
+                    If ConvertMode = ConvertModeConstants.CONVERT_NEW Then
                         MfActive = New MfMake    '新規グラフの作成
                         CopyStyle(MfActive, MfTemplate)     'デフォルトスタイルコピー
                         CopyFontStyle(MfActive, MfTemplate) 'フォントをコピー
