@@ -532,15 +532,15 @@ LBL_ERROR:
                 MfCollection(MfPage).PageName = sGetPageName
                 If sGetPageName <> sPage1 Then bEditFlag = True
             Else
-                Dim blame As MsgBoxResult
+                Dim msgAns As MsgBoxResult
                 ' This repeats until the name is unused on other pages or the user accepts the
                 ' duplicate. With duplicates, the lower page number wins as a reference target. An
                 ' empty re-entry or Cancel leaves the name unchanged.
                 Do
                     nn = FindPage(sGetPageName)
                     If nn < 0 Then Exit Do
-                    blame = GMsgBox(sGetPageName & "<BR 2>この名前はすでに" & (nn + 1) & "ページで使われています。<BR>同じページ名が複数あるときは、よりページ番号の小さいページが基本図形の参照先になります。<BR>このまま続行するときは「はい」、ページ名を付け直すときは「いいえ」を選択してください。", MsgBoxStyle.YesNoCancel, "", Nothing, 0)
-                    Select Case blame
+                    msgAns = GMsgBox(sGetPageName & "<BR 2>この名前はすでに" & (nn + 1) & "ページで使われています。<BR>同じページ名が複数あるときは、よりページ番号の小さいページが基本図形の参照先になります。<BR>このまま続行するときは「はい」、ページ名を付け直すときは「いいえ」を選択してください。", MsgBoxStyle.YesNoCancel, "", Nothing, 0)
+                    Select Case msgAns
                         Case MsgBoxResult.Cancel
                             Exit Sub
                         Case MsgBoxResult.Yes

@@ -153,17 +153,17 @@ Partial Friend Class frmMain
 		folder = BrowseForFolder(Me, "ディレクトリを指定してください。", fld)
 		If Len(folder) > 0 Then
 			LastOpenDir = folder
-			Dim weight As Single
+			Dim width As Single
 			' Dialog size is stored as a fraction of the monitor, default 0.8; on a 1920x1080
 			' monitor this gives 1536x864.
-			weight = CSng(GetSetting("メタファイル コンポーザ", "Setting", "FolderDlgWidth", 0.8))
+			width = CSng(GetSetting("メタファイル コンポーザ", "Setting", "FolderDlgWidth", 0.8))
 			Dim height As Single
 			height = CSng(GetSetting("メタファイル コンポーザ", "Setting", "FolderDlgHeight", 0.8))
 			
 			Dim coodList(3) As Integer
 			GetMonitorSize(0, coodList)
 			Dim w As Integer
-			w = CInt2(weight * (coodList(2) - coodList(0)))
+			w = CInt2(width * (coodList(2) - coodList(0)))
 			Dim h As Integer
 			h = CInt2(height * (coodList(3) - coodList(1)))
 			

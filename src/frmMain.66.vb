@@ -743,7 +743,7 @@ Continue_LineX_Right2:
         Dim OldMaxX As Single
         Dim OldMaxY As Single
         Dim bRotated As Boolean
-        Dim FuraRad As Single
+        Dim TextAngle As Single
 
         If Not (MfActive Is Nothing) Then
 
@@ -758,8 +758,8 @@ Continue_LineX_Right2:
                         If Mf.Selected And Mf.NoParent Then
                             If Mf.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                                 If Len(Mf.Caption) > 0 Then
-                                    FuraRad = LimitAngle(Mf.FontEscapement)
-                                    If FuraRad = 0 Or FuraRad = 90 Or FuraRad = 180 Or FuraRad = 270 Then
+                                    TextAngle = LimitAngle(Mf.FontEscapement)
+                                    If TextAngle = 0 Or TextAngle = 90 Or TextAngle = 180 Or TextAngle = 270 Then
                                         MfPageObj.Add(Mf)
                                     Else
                                         bRotated = True
