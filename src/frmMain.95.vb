@@ -4,10 +4,6 @@ Option Explicit On
 Imports System.Runtime.InteropServices.Marshal
 Imports System.Drawing.Drawing2D
 Imports System.Math
-Imports MetafileComposer.Define
-Imports MetafileComposer.Define.Api
-Imports MetafileComposer.Define.Method
-Imports MetafileComposer.Define.GraphicPage.PageMargin
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
