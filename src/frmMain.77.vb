@@ -12,7 +12,6 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Function DoCombineFilesSub() As Boolean
 	
-        Dim sGetFileName As String
         Dim i As Integer
         Dim nPages As Integer
 

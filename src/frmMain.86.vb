@@ -71,10 +71,10 @@ Partial Friend Class frmMain
     ''' left without data are deleted.
     ''' </summary>
     Private Sub ConvertBarGraphValue(ByVal bgg As MfMake, Optional ByVal sGivenData As String = "")
-        Dim bBargraph As Boolean, sLsrc As String, msg As String, s() As String, sDt() As String, bGivenDataCountError As Boolean, mt As MfMake, _
+        Dim bBargraph As Boolean, sLsrc As String, s() As String, sDt() As String, mt As MfMake, _
             buf As MfPageObj, cMax As Integer, r As Integer, c As Integer, imin As Integer, r1 As Integer, c1 As Integer, nCol As Integer, _
-            nRow As Integer, n As Integer, idx As Integer(), varr(,) As String, varr2(,) As String, srcTbl As MfMake, c2 As Integer, snCol As Integer, _
-            bAlreadyUndo As Boolean, intp As Boolean, bAnotherCMethod As Integer, bSetUndo As Boolean, i As Integer, bChange As Boolean, Rng As List(Of String), Dt1() As String, _
+            nRow As Integer, n As Integer, idx As Integer(), varr(,) As String, varr2(,) As String, srcTbl As MfMake, _
+            intp As Boolean, bAnotherCMethod As Integer, i As Integer, bChange As Boolean, Dt1() As String, _
             bExcludeZeroVal As Boolean, m As Integer
         Const ERRMSG As String = "棒グラフを同時に編集することはできません。<BR>グループ解除して個別に編集してください。"
         i = bgg.ChildrenCount
