@@ -646,7 +646,7 @@ EndSub:
 
         ' A marker size of zero falls back to 5.
         If vMarkerSize = 0 Then vMarkerSize = 5
-        strLog = strLog & "CIRCLE " & CSng(vMean) & "|" & CSng(ssum) & "|" & CSng(vMarkerSize) & "<BR>" 'マーカー
+        strLog = strLog & "CIRCLE " & CSng(vMean) & "|" & CSng(ssum) & "|" & vMarkerSize & "<BR>" 'マーカー
 
         mf = New MfMake
         CopyStyle(mf, MfTemplate)

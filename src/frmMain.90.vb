@@ -466,7 +466,7 @@ LineExit1:
         bgg.DeleteChildren(False)
         c1.CopyObject(bgg, False, False)
 
-        With CType(bgg, MfMake)
+        With bgg
             .BGValue = CStr(CSng(svl))
             .BGStd = "0"
             .BGStyle = 1
