@@ -14,7 +14,7 @@ Partial Friend Class frmMain
 		frmArrow.LineWidth = MfT.LineWidth
 		frmArrow.GeometricPen = MfT.GeometricPen
 		frmArrow.ArrowStyle = MfT.ArrowStyle
-		If MfT.ArrowStyle <> 0 Then
+		If MfT.ArrowStyle <> MfMake.ArrowStyleConstants.ARROW_NONE Then
 			L = MfT.ArrowLength
 			w = MfT.ArrowAngle
 			t = MfT.ArrowLineWidth
@@ -92,7 +92,7 @@ Partial Friend Class frmMain
 							.ArrowStyle = frmArrow.ArrowStyle
 							' Style 0 clears all arrow values, so none remain on a figure without
 							' arrows.
-							If .ArrowStyle = 0 Then
+							If .ArrowStyle = MfMake.ArrowStyleConstants.ARROW_NONE Then
 								.ArrowLength = 0
 								.ArrowAngle = 0
 								.ArrowLineWidth = 0

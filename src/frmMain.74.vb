@@ -387,16 +387,16 @@ Partial Friend Class frmMain
 									'上
 									.AddData(ptsTemp(0, i), ptsTemp(j, i))
 									.AddData(ptsTemp(0, i), ptsTemp(j, i) + ptsTemp(j + iErrMeanY, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 2
 									'下
 									.AddData(ptsTemp(0, i), ptsTemp(j, i))
 									.AddData(ptsTemp(0, i), ptsTemp(j, i) - ptsTemp(j + iErrMeanY, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 3
 									.AddData(ptsTemp(0, i), ptsTemp(j, i) - ptsTemp(j + iErrMeanY, i))
 									.AddData(ptsTemp(0, i), ptsTemp(j, i) + ptsTemp(j + iErrMeanY, i))
-									.ArrowStyle = 606
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
 							End Select
 							.CalcPoints(False)
 							.ArrowLength = Eval(frmErrorBar.txtLength.Text).Real
@@ -433,16 +433,16 @@ Partial Friend Class frmMain
 									'右向き
 									.AddData(ptsTemp(0, i), ptsTemp(j, i))
 									.AddData(ptsTemp(0, i) + ptsTemp(j + ierrNeg, i), ptsTemp(j, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 2
 									'左向き
 									.AddData(ptsTemp(0, i), ptsTemp(j, i))
 									.AddData(ptsTemp(0, i) - ptsTemp(j + ierrNeg, i), ptsTemp(j, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 3
 									.AddData(ptsTemp(0, i) - ptsTemp(j + ierrNeg, i), ptsTemp(j, i))
 									.AddData(ptsTemp(0, i) + ptsTemp(j + ierrNeg, i), ptsTemp(j, i))
-									.ArrowStyle = 606
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
 							End Select
 							.CalcPoints(False)
 							.ArrowLength = Eval(frmErrorBar.txtLength.Text).Real
@@ -479,16 +479,16 @@ Partial Friend Class frmMain
 									'上
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i))
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i) + ptsTemp(j + iErrMeanY, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 2
 									'下
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i))
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i) - ptsTemp(j + iErrMeanY, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 3
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i) - ptsTemp(j + iErrMeanY, i))
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i) + ptsTemp(j + iErrMeanY, i))
-									.ArrowStyle = 606
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
 							End Select
 							.CalcPoints(False)
 							.ArrowLength = Eval(frmErrorBar.txtLength.Text).Real
@@ -516,16 +516,16 @@ Partial Friend Class frmMain
 									'右向き
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i))
 									.AddData(ptsTemp(0, i) + ptsTemp(j + ierrNeg, i), ptsTemp(j + iErrMeanX, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 2
 									'左向き
 									.AddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i))
 									.AddData(ptsTemp(0, i) - ptsTemp(j + ierrNeg, i), ptsTemp(j + iErrMeanX, i))
-									.ArrowStyle = 600
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_STOP_END
 								Case 3
 									.AddData(ptsTemp(0, i) - ptsTemp(j + ierrNeg, i), ptsTemp(j + iErrMeanX, i))
 									.AddData(ptsTemp(0, i) + ptsTemp(j + ierrNeg, i), ptsTemp(j + iErrMeanX, i))
-									.ArrowStyle = 606
+									.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_BOTH
 							End Select
 							.CalcPoints(False)
 							.ArrowLength = Eval(frmErrorBar.txtLength.Text).Real
@@ -566,7 +566,7 @@ Partial Friend Class frmMain
 							End If
 							'線を表示しない
 							.LinePitch = 2
-							.LineColor = 0
+							.LineColor = COLOR_BLACK
 							'初期値は黒
 						Else
 							.LineStyle = frmSeries.SeriesStyle(iToggle)

@@ -244,7 +244,7 @@ Partial Friend Class frmMain
                                 MfMarker = New MfMake
                                 With MfMarker
                                     .FigType = FigTypeConstants.FIG_LINE
-                                    .LineColor = &HFF0000
+                                    .LineColor = RGBColor.Blue
                                     .LineStyle = LineStyleConstants.Solid
                                     .LineWidth = 1
                                     .AddData(MfWork(xs), pAxis.MinY)
@@ -256,7 +256,7 @@ Partial Friend Class frmMain
                                 MfMarker = New MfMake
                                 With MfMarker
                                     .FigType = FigTypeConstants.FIG_LINE
-                                    .LineColor = &HFF
+                                    .LineColor = RGBColor.Red
                                     .LineStyle = LineStyleConstants.Solid
                                     .LineWidth = 1
                                     .AddData(MfWork(xs + AverageCount - 1), pAxis.MinY)

@@ -61,7 +61,7 @@ Partial Friend Class frmMain
                         ' An invisible outline would draw nothing, so it is made solid.
                         If .LineStyle = LineStyleConstants.Invisible Then .GroupApply2("LineStyle", LineStyleConstants.Solid)
                         ' A white line on a white page would not show, so it becomes black.
-                        If MfCollection(MfPage).BackColor = &HFFFFFF And .LineColor = &HFFFFFF Then .GroupApply2("LineColor", RGBColor.Black)
+                        If MfCollection(MfPage).BackColor = RGBColor.White And .LineColor = RGBColor.White Then .GroupApply2("LineColor", RGBColor.Black)
                     End If
                 End With
             Next

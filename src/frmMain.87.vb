@@ -294,7 +294,7 @@ Partial Friend Class frmMain
                     .FigType = FigTypeConstants.FIG_LINE
                     .LineStyle = LineStyleConstants.Solid
                     .LineWidth = 1
-                    .LineColor = 0
+                    .LineColor = COLOR_BLACK
                     For i = 0 To Ndata - 1
                         If Len(Trim(ss(j, i))) > 0 Then
                             ' BGMIN maps to BarYMax and BGMAX to BarYMin. With BGMIN=0, BGMAX=100,
