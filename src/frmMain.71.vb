@@ -156,15 +156,15 @@ Partial Friend Class frmMain
         Static bNoConfLogX As Boolean
         Dim vxmin0 As Double, vxmax0 As Double, vymin0 As Double, vymax0 As Double
         Dim bLogX As Boolean, bLogY As Boolean
-        Dim Left As Double, Top As Double, Width As Double, Height As Double
+        Dim pxmin As Double, pymin As Double, pxmax As Double, pymax As Double
         Dim nDataCount As Integer
         Dim aDataX As Double(), aDataY As Double()
         Dim oFuncChild As MfMake
 
-        ' After this call Left, Width, Top and Height hold g's MinX, MaxX, MinY and MaxY, and
+        ' After this call pxmin, pxmax, pymin and pymax hold g's MinX, MaxX, MinY and MaxY, and
         ' these are passed on unchanged to SetDiagonal. nDataCount is 0 after any early exit in
         ' GetDataFromObject.
-        Call GetDataFromObject(g, vxmin0, vxmax0, bLogX, vymin0, vymax0, bLogY, Left, Width, Top, Height, nDataCount, aDataX, aDataY)
+        Call GetDataFromObject(g, vxmin0, vxmax0, bLogX, vymin0, vymax0, bLogY, pxmin, pxmax, pymin, pymax, nDataCount, aDataX, aDataY)
 
         ' This also catches every failed lookup in GetDataFromObject, since the count stays 0
         ' whenever it exits early.
@@ -283,7 +283,7 @@ Partial Friend Class frmMain
                     End If
 
                     oBase.FigType = MetafileComposer.FigTypeConstants.FIG_FUNC1
-                    oBase.SetDiagonal(Left, Top, Width, Height, False)
+                    oBase.SetDiagonal(pxmin, pymin, pxmax, pymax, False)
                     With frmFunc2
                         oBase.MinStr = (.txtMin.Text)
                         oBase.MaxStr = (.txtMax.Text)
@@ -401,7 +401,7 @@ Partial Friend Class frmMain
                     End If
 
                     oBase.FigType = MetafileComposer.FigTypeConstants.FIG_FUNC1
-                    oBase.SetDiagonal(Left, Top, Width, Height, False)
+                    oBase.SetDiagonal(pxmin, pymin, pxmax, pymax, False)
                     With oBase
                         .MinStr = CStr(CSng(vx1))
                         .MaxStr = CStr(CSng(vx2))

@@ -48,15 +48,15 @@ Partial Friend Class frmMain
 		End If
 		
         If Narr >= 100000 Then
-            If Not pk Then
+            If Not bNoConfManyPoints Then
                 frmMsgBox.SetHtmlHelp("minmaxdraw")
                 frmMsgBox.SetFeedback()
                 If GMsgBox("<Red>" & Narr & "個</Col>の頂点を持つ直線オブジェクトを追加しようとしています。<BR>続行しますか。<BR 2>描画が遅いときは直線オブジェクトの描画後に<blue>[編集]→[選択オブジェクトをビットマップに変換]</col>を行うと、ビットマップとして表示できます。", MsgBoxStyle.YesNo, "", Nothing, 0) = MsgBoxResult.No Then
                     Exit Sub
                 End If
-                ' After the user ticks the dialog's check box, pk stays set and this prompt is
+                ' After the user ticks the dialog's check box, bNoConfManyPoints stays set and this prompt is
                 ' skipped on later calls.
-                pk = frmMsgBox.Checked
+                bNoConfManyPoints = frmMsgBox.Checked
             End If
         End If
 
@@ -607,17 +607,17 @@ Partial Friend Class frmMain
 					Next 
 					.KeepNumData((j2 - j1 + 1))
 					If mmax < 0 Then
-						' Once pj is set by the dialog's check box, the question is no longer
-						' asked and the answer kept in pl is reused.
-						If Not pj Then
+						' Once bNoConfDuplicatePoints is set by the dialog's check box, the question is no longer
+						' asked and the answer kept in ansDuplicatePoints is reused.
+						If Not bNoConfDuplicatePoints Then
 							frmMsgBox.SetFeedback()
 							frmMsgBox.SetHtmlHelp("dupdata")
-							pl = GMsgBox("データ点に重複を許しますか。<BR>データ点に重複を許した場合、バージョン11.1以降でないと正しく表示できない場合があります。", MsgBoxStyle.YesNo Or MsgBoxStyle.MsgBoxHelp, "", Nothing, 0)
-							pj = frmMsgBox.Checked
+							ansDuplicatePoints = GMsgBox("データ点に重複を許しますか。<BR>データ点に重複を許した場合、バージョン11.1以降でないと正しく表示できない場合があります。", MsgBoxStyle.YesNo Or MsgBoxStyle.MsgBoxHelp, "", Nothing, 0)
+							bNoConfDuplicatePoints = frmMsgBox.Checked
 						End If
 						' Yes keeps duplicates via ForceAddData; No adds the points through
 						' AddData instead.
-						If pl = MsgBoxResult.Yes Then
+						If ansDuplicatePoints = MsgBoxResult.Yes Then
 							For i = j1 To j2
 								If pteTemp(0, i) * pteTemp(j + iErrMeanX, i) > 0 Then
 									.ForceAddData(ptsTemp(0, i), ptsTemp(j + iErrMeanX, i))

@@ -500,7 +500,7 @@ EndSub:
         Dim DC1 As Integer
         Dim ghdc As IntPtr
         Dim PenL, OldPenL As Integer
-        Dim nLineStyle As Integer
+        Dim nLineColor As Integer
         Dim xBegin, yBegin As Integer
         Dim xEndO, yEndO As Integer
         Dim g As System.Drawing.Graphics
@@ -517,9 +517,9 @@ EndSub:
                         yBegin = CInt2(ZoomCanvas * .MinY)
                         xEndO = CInt2(ZoomCanvas * .MaxX)
                         yEndO = CInt2(ZoomCanvas * .MaxY)
-                        nLineStyle = .LineColor
+                        nLineColor = .LineColor
                     End With
-                    PenL = CreatePen(BS_SOLID, 1, nLineStyle)
+                    PenL = CreatePen(BS_SOLID, 1, nLineColor)
                     OldPenL = SelectObject(DC1, PenL)
                     InitDDA()
                     ' LineDDA calls LineDDAProcSafe for each point, receiving DC1 as its data.

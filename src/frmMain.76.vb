@@ -15,7 +15,7 @@ Partial Friend Class frmMain
         '       備考      : 
         ' ---------------------------------------------------------------
         Static bSwapDataXYMsgChecked As Boolean
-        Dim FromX, To_Renamed, FromY, ToY As Single
+        Dim FromX, ToX, FromY, ToY As Single
         Dim XLogType, YLogType As Boolean
         Dim fMinX As Single
         Dim fMinY As Single
@@ -42,7 +42,7 @@ Partial Friend Class frmMain
                         With axisObj
                             FromX = Eval(.LimX1Str).Real
                             FromY = Eval(.LimY1Str).Real
-                            To_Renamed = Eval(.LimX2Str).Real
+                            ToX = Eval(.LimX2Str).Real
                             ToY = Eval(.LimY2Str).Real
                             XLogType = .LogX
                             YLogType = .LogY
@@ -53,8 +53,8 @@ Partial Friend Class frmMain
             End If
         Next axisObj
         ' If no matching axis was found, all limits stay 0, so this test also catches the missing
-        ' axis. It also stops the division by To_Renamed - FromX further on.
-        If FromX = To_Renamed Then
+        ' axis. It also stops the division by ToX - FromX further on.
+        If FromX = ToX Then
             Call GMsgBox("データのX座標とY座標を交換するには、グループ化された直線オブジェクトと同じ位置に座標軸を配置しておく必要があります。", MsgBoxStyle.Information, "")
             Exit Sub
         End If
@@ -82,11 +82,11 @@ Partial Friend Class frmMain
                         If XLogType Then
                             ' Drawing X runs from fMinX to fMaxX and maps linearly onto
                             ' FromX..To_Renamed; on a log axis the mapping is linear in log space.
-                            ' For example, with fMinX=0, fMaxX=100, FromX=1, To_Renamed=100 and
+                            ' For example, with fMinX=0, fMaxX=100, FromX=1, ToX=100 and
                             ' DataX=50, x = exp(0.5*ln 100) = 10.
-                            x = Math.Exp(Math.Log(FromX) + (.DataX(n) - fMinX) * (Math.Log(To_Renamed) - Math.Log(FromX)) / (fMaxX - fMinX))
+                            x = Math.Exp(Math.Log(FromX) + (.DataX(n) - fMinX) * (Math.Log(ToX) - Math.Log(FromX)) / (fMaxX - fMinX))
                         Else
-                            x = FromX + (.DataX(n) - fMinX) * (To_Renamed - FromX) / (fMaxX - fMinX)
+                            x = FromX + (.DataX(n) - fMinX) * (ToX - FromX) / (fMaxX - fMinX)
                         End If
                         If YLogType Then
                             ' Y is mapped the other way round: fMaxY corresponds to FromY and
@@ -100,9 +100,9 @@ Partial Friend Class frmMain
                             ' The old Y value is placed on the X axis scale, so a value outside
                             ' FromX..To_Renamed lands outside the box. On a log axis it must be
                             ' positive for Math.Log to give a finite result.
-                            .DataX(n) = fMinX + (Math.Log(y) - Math.Log(FromX)) * (fMaxX - fMinX) / (Math.Log(To_Renamed) - Math.Log(FromX))
+                            .DataX(n) = fMinX + (Math.Log(y) - Math.Log(FromX)) * (fMaxX - fMinX) / (Math.Log(ToX) - Math.Log(FromX))
                         Else
-                            .DataX(n) = fMinX + (y - FromX) * (fMaxX - fMinX) / (To_Renamed - FromX)
+                            .DataX(n) = fMinX + (y - FromX) * (fMaxX - fMinX) / (ToX - FromX)
                         End If
                         If YLogType Then
                             .DataY(n) = fMaxY + (Math.Log(x) - Math.Log(FromY)) * (fMinY - fMaxY) / (Math.Log(ToY) - Math.Log(FromY))
@@ -502,7 +502,7 @@ ErrorHandler:
         '       機能説明  : 
         '       備考      : 
         ' ---------------------------------------------------------------
-        Dim str_Renamed, MinStr, MaxStr, PointStr As String
+        Dim sInput, MinStr, MaxStr, PointStr As String
         Dim nPos As Integer
         Dim obj As MfMake
         Dim objActive As MfMake
@@ -516,14 +516,14 @@ ErrorHandler:
 
 ' Input without a separating comma brings the prompt back; empty input cancels.
 lblInput:
-        str_Renamed = "独立変数の最小値と最大値をカンマで区切って入力してください。<BR>3番目の引数で関数の描画点数を指定することもできます。"
+        sInput = "独立変数の最小値と最大値をカンマで区切って入力してください。<BR>3番目の引数で関数の描画点数を指定することもできます。"
         sDummy = ""
-        str_Renamed = Narrow(GInputBox(Nothing, str_Renamed, "", objActive.MinStr & ", " & objActive.MaxStr & ", " & objActive.PointStr, "", sDummy, False))
-        If Len(str_Renamed) = 0 Then Exit Sub
-        nPos = SmartComma(1, str_Renamed)
+        sInput = Narrow(GInputBox(Nothing, sInput, "", objActive.MinStr & ", " & objActive.MaxStr & ", " & objActive.PointStr, "", sDummy, False))
+        If Len(sInput) = 0 Then Exit Sub
+        nPos = SmartComma(1, sInput)
         If nPos <= 0 Then GoTo lblInput
-        MinStr = Strings.Left(str_Renamed, nPos - 1)
-        MaxStr = Mid(str_Renamed, nPos + 1)
+        MinStr = Strings.Left(sInput, nPos - 1)
+        MaxStr = Mid(sInput, nPos + 1)
         nPos = SmartComma(1, MaxStr)
         ' The point count is optional. Without it the active object's current count is kept.
         If nPos > 0 Then

@@ -26,8 +26,8 @@ Partial Friend Class frmMain
         Dim chg As Boolean
         Dim sbgmin As String
         Dim ox1, oy1, sx1, sy1, stx, sty As Single
-        Dim mfafa As MfMake
-        Dim fag As MfMake
+        Dim mfBar As MfMake
+        Dim mfStretch As MfMake
 
         Dim dlg As Form
         Dim dlg1ptn As DLG_VERTPOS
@@ -132,17 +132,17 @@ Partial Friend Class frmMain
             comment = .Children(1).CommentStr
 
             For i = 2 To ic
-                mfafa = .Children(i)
-                If Round(mfafa.SizeX, 3) <> sx Then sx = -1
-                If Round(mfafa.SizeY, 3) <> sy Then sy = -1
+                mfBar = .Children(i)
+                If Round(mfBar.SizeX, 3) <> sx Then sx = -1
+                If Round(mfBar.SizeY, 3) <> sy Then sy = -1
 
-                If mfafa.BGStdWidth <> sdwidth Then sdwidth = vbNullString
-                If (mfafa.BGStyle And 3) <> bgwidth Then bgwidth = -1
-                If (mfafa.BGStyle And 128) <> bgcirc Then bgcirc = -1
-                If (mfafa.BGStyle And 256) <> bgstyle Then bgstyle = -1
-                If (mfafa.BGStyle And 512) <> bg3d Then bg3d = -1
-                If mfafa.BGZukei <> zukei Then zukei = vbNullString
-                If mfafa.CommentStr <> comment Then comment = vbNullString
+                If mfBar.BGStdWidth <> sdwidth Then sdwidth = vbNullString
+                If (mfBar.BGStyle And 3) <> bgwidth Then bgwidth = -1
+                If (mfBar.BGStyle And 128) <> bgcirc Then bgcirc = -1
+                If (mfBar.BGStyle And 256) <> bgstyle Then bgstyle = -1
+                If (mfBar.BGStyle And 512) <> bg3d Then bg3d = -1
+                If mfBar.BGZukei <> zukei Then zukei = vbNullString
+                If mfBar.CommentStr <> comment Then comment = vbNullString
             Next i
         End With
 
@@ -323,13 +323,13 @@ Partial Friend Class frmMain
             Call SetUndo(Nothing)
 
             'グループオブジェクトの設定値の変更
-            For Each mfafa In bgg.Children
+            For Each mfBar In bgg.Children
                 ' Axis minimum and maximum are always written to every bar, because all bars were
                 ' checked to share them.
-                mfafa.BGMin = ValueMin
-                mfafa.BGMax = ValueMax
+                mfBar.BGMin = ValueMin
+                mfBar.BGMax = ValueMax
 
-                With mfafa
+                With mfBar
                     ' An empty width field leaves each bar's own BGStdWidth unchanged.
                     If Len(sdwidth) > 0 Then
                         .BGStdWidth = sdwidth
@@ -340,7 +340,7 @@ Partial Friend Class frmMain
                         .BGZukei = zukei
                         .CommentStr = comment
                     End If
-                    UpdateBarGraph(mfafa)
+                    UpdateBarGraph(mfBar)
                 End With
             Next
 
@@ -357,16 +357,16 @@ Partial Friend Class frmMain
                         ' 5, gap 10 give 10-15, 25-30 and 40-45.
                         stx = .Children(ord1(1)).MinX()
                         For i = 1 To ic
-                            mfafa = .Children(ord1(i))
-                            fag = mfafa
-                            ox1 = fag.MinX() : oy1 = fag.MinY()
-                            sx1 = fag.MaxX() : sy1 = fag.MaxY()
+                            mfBar = .Children(ord1(i))
+                            mfStretch = mfBar
+                            ox1 = mfStretch.MinX() : oy1 = mfStretch.MinY()
+                            sx1 = mfStretch.MaxX() : sy1 = mfStretch.MaxY()
 
-                            fag.StretchGroup(ox1, sx1, oy1, sy1, stx, stx + sx, _
+                            mfStretch.StretchGroup(ox1, sx1, oy1, sy1, stx, stx + sx, _
                                     oy1, sy1, False)
                             stx += sx + ox
 
-                            UpdateBarGraph(mfafa)
+                            UpdateBarGraph(mfBar)
                         Next i
                     Else
                         ' With no distance given, each bar keeps its own MinX and only its width
@@ -376,15 +376,15 @@ Partial Friend Class frmMain
                                 sx = Eval(araidx).Real
 
                                 For i = 1 To ic
-                                    mfafa = .Children(i)
-                                    fag = mfafa
-                                    ox1 = fag.MinX() : oy1 = fag.MinY()
-                                    sx1 = fag.MaxX() : sy1 = fag.MaxY()
+                                    mfBar = .Children(i)
+                                    mfStretch = mfBar
+                                    ox1 = mfStretch.MinX() : oy1 = mfStretch.MinY()
+                                    sx1 = mfStretch.MaxX() : sy1 = mfStretch.MaxY()
 
-                                    fag.StretchGroup(ox1, sx1, oy1, sy1, ox1, ox1 + sx, _
+                                    mfStretch.StretchGroup(ox1, sx1, oy1, sy1, ox1, ox1 + sx, _
                                             oy1, sy1, False)
 
-                                    UpdateBarGraph(mfafa)
+                                    UpdateBarGraph(mfBar)
                                 Next i
                             End If
                         End If
@@ -396,30 +396,30 @@ Partial Friend Class frmMain
                         oy = Eval(distance).Real
                         sty = .Children(ord1(1)).MinY()
                         For i = 1 To ic
-                            mfafa = .Children(ord1(i))
-                            fag = mfafa
-                            ox1 = fag.MinX() : oy1 = fag.MinY()
-                            sx1 = fag.MaxX() : sy1 = fag.MaxY()
+                            mfBar = .Children(ord1(i))
+                            mfStretch = mfBar
+                            ox1 = mfStretch.MinX() : oy1 = mfStretch.MinY()
+                            sx1 = mfStretch.MaxX() : sy1 = mfStretch.MaxY()
 
-                            fag.StretchGroup(ox1, sx1, oy1, sy1, ox1, sx1, sty, sty + sy, False)
+                            mfStretch.StretchGroup(ox1, sx1, oy1, sy1, ox1, sx1, sty, sty + sy, False)
                             sty += sy + oy
 
-                            UpdateBarGraph(mfafa)
+                            UpdateBarGraph(mfBar)
                         Next i
                     Else
                         If Len(araidx) > 0 Then
                             If Eval(araidx).Real <> sy Then
                                 sy = Eval(araidx).Real
                                 For i = 1 To ic
-                                    mfafa = .Children(i)
-                                    fag = mfafa
-                                    ox1 = fag.MinX() : oy1 = fag.MinY()
-                                    sx1 = fag.MaxX() : sy1 = fag.MaxY()
+                                    mfBar = .Children(i)
+                                    mfStretch = mfBar
+                                    ox1 = mfStretch.MinX() : oy1 = mfStretch.MinY()
+                                    sx1 = mfStretch.MaxX() : sy1 = mfStretch.MaxY()
 
-                                    fag.StretchGroup(ox1, sx1, oy1, sy1, ox1, sx1, _
+                                    mfStretch.StretchGroup(ox1, sx1, oy1, sy1, ox1, sx1, _
                                         oy1, oy1 + sy, False)
 
-                                    UpdateBarGraph(mfafa)
+                                    UpdateBarGraph(mfBar)
                                 Next i
                             End If
                         End If

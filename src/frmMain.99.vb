@@ -97,11 +97,11 @@ Partial Friend Class frmMain
     Private jc As Integer         ' ガイド線で分離するときの選択
     Private mt As Rectangle       ' 前回の Resize のときのフォームの位置とサイズ
     Private oa As Boolean         ' 切り取り範囲の説明
-    Private pz As String          ' 頂点間の分割数
+    Private sVertexDivideCount As String ' 頂点間の分割数
     Private pb As Boolean         ' 関数へのクリップボードの貼り付けの説明
-    Private pk As Boolean         ' 10 万点以上のデータの確認
-    Private pj As Boolean         ' データ点の重複の確認
-    Private pl As MsgBoxResult    ' データ点の重複の確認の答え
+    Private bNoConfManyPoints As Boolean ' 10 万点以上のデータの確認
+    Private bNoConfDuplicatePoints As Boolean ' データ点の重複の確認
+    Private ansDuplicatePoints As MsgBoxResult ' データ点の重複の確認の答え
     Private ms As Rectangle       ' 前回の frmDrawPlot の位置とサイズ
 
     ' フォントボタンに表示するフォント名とサイズ、その色
