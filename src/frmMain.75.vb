@@ -519,7 +519,7 @@ EndSub:
                         yEndO = CInt2(ZoomCanvas * .MaxY)
                         nLineColor = .LineColor
                     End With
-                    PenL = CreatePen(BS_SOLID, 1, nLineColor)
+                    PenL = CreatePen(PENSTYLE.PS_SOLID, 1, nLineColor)
                     OldPenL = SelectObject(DC1, PenL)
                     InitDDA()
                     ' LineDDA calls LineDDAProcSafe for each point, receiving DC1 as its data.
