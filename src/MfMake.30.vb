@@ -278,8 +278,6 @@ Partial Friend Class MfMake
         Dim k As Integer
         Dim dmX As Single
         Dim dmY As Single
-        Dim hPn As Integer
-        Dim hPnOld As Integer
         Dim zz(,) As Single
         Dim zzz() As Byte
 
@@ -383,8 +381,6 @@ Partial Friend Class MfMake
         Dim k As Integer
         Dim dmX As Single
         Dim dmY As Single
-        Dim hPn As Integer
-        Dim hPnOld As Integer
         Dim zz(,) As Single
         Dim zzz() As Byte
 

@@ -10,7 +10,6 @@ Partial Friend Class MfMake
 		Dim m_y As Single
 		Dim nx As Single
 		Dim ny As Single
-		Dim d As Single
 
 		' The flag is set before any work. MfPrev and MfNext call back into this figure, and this
 		' check ends that walk. It stays set, so it must be cleared before the figure can be
@@ -442,10 +441,8 @@ Partial Friend Class MfMake
 		FontEscapement = modMain.LimitAngle(FontEscapement + 90)
 
 		Dim fw As Single
-		Dim fa As Single
 		Dim fh As Single
 		Dim ftemp1 As Single
-		Dim ftemp2 As Single
 
 		' Maps (x, y) to (lx - ly + y, ly + ux - x). With ux = lx this is a quarter turn about
 		' (lx, ly). For lx = ux = 10 and ly = 20, point (30, 20) goes to (10, 0).

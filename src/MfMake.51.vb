@@ -23,7 +23,7 @@ Partial Friend Class MfMake
         Dim nw As Integer, n As Integer
         Dim np1 As Integer, np2 As Integer, nbuf As Integer
         Dim n0 As Integer
-        Dim n1 As Integer, lFirstHidden As Boolean
+        Dim lFirstHidden As Boolean
         Dim wx() As Single, wy() As Single
         Dim child As MfMake
         Dim nEdge As Integer
@@ -215,7 +215,6 @@ LeftTrimEnd:
     Public Sub TrimFromStart(ByVal nTrim As Integer, ByVal bSetVector As Boolean, ByVal bStretchX As Boolean)
         Dim n As Integer
         Dim oldFirstX As Single, oldLastX As Single
-        Dim ndelta As Integer
         'end point vectors
 
         If FigType = modMain.FigTypeConstants.FIG_DATASOURCE Then Exit Sub
@@ -378,7 +377,6 @@ LeftTrimEnd:
         Dim nw As Integer, n As Integer
         Dim np1 As Integer, np2 As Integer, nbuf As Integer
         Dim n0 As Integer, n1 As Integer, n2 As Integer, nn1 As Integer
-        Dim nx1 As Integer, ny1 As Integer
         Dim nKeep As Integer
         Dim wx() As Single, wy() As Single
         Dim child As MfMake, nEdge As Integer
@@ -616,7 +614,7 @@ RightDeleteEnd:
         Dim nw As Integer, n As Integer
         Dim np1 As Integer, np2 As Integer, nbuf As Integer
         Dim n0 As Integer
-        Dim n1 As Integer, lFirstHidden As Boolean
+        Dim lFirstHidden As Boolean
         Dim wx() As Single, wy() As Single
         Dim child As MfMake
         Dim nEdge As Integer

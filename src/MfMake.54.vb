@@ -378,7 +378,7 @@ Friend Partial Class MfMake
 
     Public Function RetrieveDataSource() As MfMake
         Dim sx, sy As Single, i As Integer
-        Dim xx, yy, fdx, fdy As Single
+        Dim xx, yy As Single
         Dim m1, m2 As MfMake
         ' Returns Nothing unless this is a function figure whose first child is a data source.
         If FigType <> modMain.FigTypeConstants.FIG_FUNC1 _

@@ -11,7 +11,7 @@ Partial Class MfMake
         '現在のLoopStrからパラメータをコピーする。
         Dim r As String, lpstr As String
         Dim p1 As Integer, nCount As Integer, s() As String = Nothing
-        Dim s1 As String, NeedConvert As Boolean
+        Dim NeedConvert As Boolean
         lpstr = Trim(LoopStr)
         If Left$(lpstr, 1) = "{" Then
             p1 = InStr(lpstr, "}")
@@ -32,7 +32,7 @@ Partial Class MfMake
         End If
         If nCount > 0 Then
             Dim w() As String = New String(nCount - 1) {}
-            Dim p2 As Integer, n As Integer
+            Dim p2 As Integer
             lpstr = Trim(LoopStr)
             If Left$(lpstr, 1) <> "{" Then
                 s = Nothing
@@ -307,7 +307,7 @@ CopyParam_EXIT:
 
 
     Public Sub RenderColorRect(ByVal pic As PictureBox, ByVal Color As Integer)
-        Dim rx2 As Single, x(3) As Integer, PenAlpha As Integer, bOldPen As Integer, bOldBrush As Integer, BrushAlpha As Integer
+        Dim x(3) As Integer, PenAlpha As Integer, bOldPen As Integer, bOldBrush As Integer, BrushAlpha As Integer
         x(0) = dxmin * ZoomCanvas
         x(1) = dymin * ZoomCanvas
         x(2) = dxmax * ZoomCanvas
@@ -528,7 +528,7 @@ CopyParam_EXIT:
         Dim i As Integer
         Dim m As Single, n As Single
         Dim p As Single, q As Single
-        Dim r As Single, s As Single
+        Dim r As Single
         Dim dTmp As Single
 
         ' Operated stops the walk from returning to a figure already done, because each call

@@ -54,9 +54,7 @@ Partial Friend Class MfMake
             Dim x0 As Single
             Dim y0 As Single
             Dim x01 As Single
-            Dim y01 As Single
             Dim x02 As Single
-            Dim y02 As Single
             Dim fw As Single
             ' A missing or unlisted character leaves cd at 0, and that side gets no bracket. For
             ' example, "PAR(" draws only the left one.
