@@ -143,7 +143,7 @@ Partial Friend Class MfMake
 
                 ' Solid and transparent fills, and any fill when pubSWFillStyle is off, use a
                 ' plain GDI brush. Other fills are painted by DrawFill inside a region.
-                If Not pubSWFillStyle OrElse FillStyle = 0 OrElse FillStyle = modMain.FillStyleConstants.FSTransparent Then
+                If Not pubSWFillStyle OrElse FillStyle = FillStyleConstants.FSSolid OrElse FillStyle = modMain.FillStyleConstants.FSTransparent Then
                     SetBkMode(phdc, BkMode)
                     SetBkColor(phdc, BkColor)
                     hPen = SelectPen(phdc, lw, LineStyle, LineColor, hPenOld)
@@ -317,13 +317,13 @@ Partial Friend Class MfMake
                 Call SetPPTFillStyle(oShape, FillStyle, FillColor, BkColor, BkMode, FillWidth, FillAlpha)
             End If
 
-            If Not pubSWFillStyle OrElse FillStyle = 0 OrElse FillStyle = modMain.FillStyleConstants.FSTransparent Then
+            If Not pubSWFillStyle OrElse FillStyle = FillStyleConstants.FSSolid OrElse FillStyle = modMain.FillStyleConstants.FSTransparent Then
                 g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
                 If FillStyle <> modMain.FillStyleConstants.FSTransparent Then
                     Dim b1 As System.Drawing.Brush
                     ' FillStyle 0 is solid. Higher values map onto HatchStyle by subtracting two,
                     ' so FillStyle 2 gives HatchStyle.Horizontal.
-                    If FillStyle = 0 Then
+                    If FillStyle = FillStyleConstants.FSSolid Then
                         b1 = New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(FillColor))
                     Else
                         b1 = New HatchBrush(CType(FillStyle - 2, HatchStyle), System.Drawing.ColorTranslator.FromOle(FillColor), System.Drawing.ColorTranslator.FromOle(BkColor))
@@ -463,7 +463,7 @@ Partial Friend Class MfMake
 
         GeometricPen = modMain.GeometricPenConstants.GPEN_NONE
         ' Background mode 1 is transparent in GDI, so gaps in a styled line are left unpainted.
-        SetBkMode(phdc, 1)
+        SetBkMode(phdc, BkModeConstants.BKM_TRANSPARENT)
         SetBkColor(phdc, m_BkColor)
         hPen = SelectPen(phdc, 1, 2, RGB(255, 0, 0), hPenOld)
         hBrush = SelectBrush(phdc, 1, RGB(0, 0, 0), hBrushOld)

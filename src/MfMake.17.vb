@@ -92,7 +92,7 @@ Partial Class MfMake
                     ' Solid (0) and hollow (1) fills, or any fill while pubSWFillStyle is off, are
                     ' drawn with a device brush. Other styles go through DrawFill on an elliptic
                     ' region below.
-                    If (Not pubSWFillStyle) OrElse m_FillStyle = 0 OrElse m_FillStyle = 1 Then
+                    If (Not pubSWFillStyle) OrElse m_FillStyle = FillStyleConstants.FSSolid OrElse m_FillStyle = FillStyleConstants.FSTransparent Then
                         ' Plain GDI is used when converting to lines, rendering a metafile or not
                         ' writing EMF. Only EMF output gets the smoothed GDI+ drawing.
                         If pubInConvertToLine OrElse pubRenderMetafile OrElse Not pubOutEMF Then
@@ -104,9 +104,9 @@ Partial Class MfMake
                         Else
                             Using gr As Graphics = Graphics.FromHdc(New IntPtr(phdc))
                                 gr.SmoothingMode = SmoothingMode.HighQuality
-                                If m_FillStyle <> 1 Then
+                                If m_FillStyle <> FillStyleConstants.FSTransparent Then
                                     Dim gBrush As Brush
-                                    If m_FillStyle = 0 Then
+                                    If m_FillStyle = FillStyleConstants.FSSolid Then
                                         gBrush = New SolidBrush(ColorTranslator.FromOle(m_FillColor))
                                     Else
                                         ' Fill styles from 2 up map onto HatchStyle by subtracting
@@ -118,10 +118,10 @@ Partial Class MfMake
                                 End If
                                 ' Line style 5 means no outline. Style 6 draws a solid pen inside
                                 ' the bounds, and other values are used directly as a DashStyle.
-                                If m_LineStyle <> 5 Then
+                                If m_LineStyle <> LineStyleConstants.Invisible Then
                                     Using gPen As New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                                         SetGeometricPen(gPen)
-                                        If m_LineStyle = 6 Then
+                                        If m_LineStyle = LineStyleConstants.InsideSolid Then
                                             gPen.Alignment = PenAlignment.Inset
                                         Else
                                             gPen.DashStyle = CType(m_LineStyle, Drawing2D.DashStyle)
@@ -165,7 +165,7 @@ Partial Class MfMake
                         ' stays inside it.
                         If fidEPS Then EPSEllipse(eLeft, eTop, eLeft + eWidth - 1, eTop + eHeight - 1) : PrintLine(fidEPS, "clip")
                         DrawFill(phdc, phRgn, sc)
-                        If m_LineStyle <> 5 Then
+                        If m_LineStyle <> LineStyleConstants.Invisible Then
                             If pubInConvertToLine OrElse pubRenderMetafile OrElse Not pubOutEMF Then
                                 lNewPen = SelectPen(phdc, lw, m_LineStyle, m_LineColor, lOldPen)
                                 ' Brush style 1 paints no interior, so this pass adds only the
@@ -178,7 +178,7 @@ Partial Class MfMake
                                     gr.SmoothingMode = SmoothingMode.HighQuality
                                     Using gPen As New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                                         SetGeometricPen(gPen)
-                                        If m_LineStyle = 6 Then
+                                        If m_LineStyle = LineStyleConstants.InsideSolid Then
                                             gPen.Alignment = PenAlignment.Inset
                                         Else
                                             gPen.DashStyle = CType(m_LineStyle, Drawing2D.DashStyle)
@@ -212,7 +212,7 @@ Partial Class MfMake
         Next
         Dim gPath As GraphicsPath
         ' PolyFillMode 1 gives even-odd filling, and any other value fills by winding.
-        If PolyFillMode = 1 Then
+        If PolyFillMode = PolyFillConstants.PFM_ALTERNATE Then
             gPath = New GraphicsPath(FillMode.Alternate)
         Else
             gPath = New GraphicsPath(FillMode.Winding)
@@ -300,11 +300,11 @@ Partial Class MfMake
                         SetPPTLineStyle(pptShape, lw, LineStyle, LineColor, BkColor, LinePitch)
                         SetPPTFillStyle(pptShape, FillStyle, FillColor, BkColor, BkMode, FillWidth, FillAlpha)
                     End If
-                    If (Not pubSWFillStyle) OrElse m_FillStyle = 0 OrElse m_FillStyle = 1 Then
+                    If (Not pubSWFillStyle) OrElse m_FillStyle = FillStyleConstants.FSSolid OrElse m_FillStyle = FillStyleConstants.FSTransparent Then
                         g.SmoothingMode = SmoothingMode.HighQuality
-                        If m_FillStyle <> 1 Then
+                        If m_FillStyle <> FillStyleConstants.FSTransparent Then
                             Dim gBrush As Brush
-                            If m_FillStyle = 0 Then
+                            If m_FillStyle = FillStyleConstants.FSSolid Then
                                 gBrush = New SolidBrush(ColorTranslator.FromOle(m_FillColor))
                             Else
                                 gBrush = New HatchBrush(m_FillStyle - 2, ColorTranslator.FromOle(m_FillColor), ColorTranslator.FromOle(m_BkColor))
@@ -312,7 +312,7 @@ Partial Class MfMake
                             g.FillEllipse(gBrush, eLeft, eTop, eWidth - 1, eHeight - 1)
                             gBrush.Dispose()
                         End If
-                        If m_LineStyle <> 5 Then
+                        If m_LineStyle <> LineStyleConstants.Invisible Then
                             Dim gPen As Pen
                             ' The pen alpha is 255 minus m_LineAlphaInverse. Example: 55 gives
                             ' alpha 200. Zero or less keeps the colour as converted.
@@ -322,7 +322,7 @@ Partial Class MfMake
                                 gPen = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                             End If
                             SetGeometricPen(gPen)
-                            If m_LineStyle = 6 Then
+                            If m_LineStyle = LineStyleConstants.InsideSolid Then
                                 gPen.Alignment = PenAlignment.Inset
                             Else
                                 gPen.DashStyle = CType(m_LineStyle, Drawing2D.DashStyle)
@@ -348,7 +348,7 @@ Partial Class MfMake
                         Dim phdc As Integer = g.GetHdc.ToInt32
                         DrawFill(phdc, phRgn, sc)
                         g.ReleaseHdc()
-                        If m_LineStyle <> 5 Then
+                        If m_LineStyle <> LineStyleConstants.Invisible Then
                             g.SmoothingMode = SmoothingMode.HighQuality
                             Dim gPen As Pen
                             If m_LineAlphaInverse > 0 Then
@@ -357,7 +357,7 @@ Partial Class MfMake
                                 gPen = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                             End If
                             SetGeometricPen(gPen)
-                            If m_LineStyle = 6 Then
+                            If m_LineStyle = LineStyleConstants.InsideSolid Then
                                 gPen.Alignment = PenAlignment.Inset
                             Else
                                 gPen.DashStyle = CType(m_LineStyle, Drawing2D.DashStyle)

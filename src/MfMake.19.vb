@@ -275,7 +275,7 @@ Partial Friend Class MfMake
         End If
         ' Solid (0) and transparent (1) fills, or any fill when pubSWFillStyle is off, take one
         ' brush pass. Other styles go through clipping and DrawFill.
-        If Not pubSWFillStyle OrElse m_FillStyle = 0 OrElse m_FillStyle = 1 Then
+        If Not pubSWFillStyle OrElse m_FillStyle = FillStyleConstants.FSSolid OrElse m_FillStyle = FillStyleConstants.FSTransparent Then
             If pubInConvertToLine OrElse pubRenderMetafile OrElse Not pubOutEMF Then
                 ' These are set first because GDI hatch brushes paint their gaps with the
                 ' background mode and colour.
@@ -290,9 +290,9 @@ Partial Friend Class MfMake
                 Using dc As Graphics = Graphics.FromHdc(phdc)
                     dc.SmoothingMode = SmoothingMode.HighQuality
 
-                    If m_FillStyle <> 1 Then
+                    If m_FillStyle <> FillStyleConstants.FSTransparent Then
                         Dim fillBrush As Brush
-                        If m_FillStyle = 0 Then
+                        If m_FillStyle = FillStyleConstants.FSSolid Then
                             fillBrush = New SolidBrush(ColorTranslator.FromOle(m_FillColor))
                         Else
                             ' Fill styles from 2 upward map to HatchStyle values counted from 0.
@@ -304,10 +304,10 @@ Partial Friend Class MfMake
 
                     ' Style 5 draws no outline and 6 keeps the pen inside the shape. Other styles
                     ' are cast straight to DashStyle.
-                    If m_LineStyle <> 5 Then
+                    If m_LineStyle <> LineStyleConstants.Invisible Then
                         Using linePen As New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                             SetGeometricPen(linePen)
-                            If m_LineStyle = 6 Then
+                            If m_LineStyle = LineStyleConstants.InsideSolid Then
                                 linePen.Alignment = PenAlignment.Inset
                             Else
                                 linePen.DashStyle = CType(m_LineStyle, DashStyle)
@@ -358,7 +358,7 @@ Partial Friend Class MfMake
             End If
             DrawFill(phdc, hrgn, sc)
             ' The outline is drawn last so it sits on top of the fill.
-            If m_LineStyle <> 5 Then
+            If m_LineStyle <> LineStyleConstants.Invisible Then
                 If pubInConvertToLine OrElse pubRenderMetafile OrElse Not pubOutEMF Then
                     usePen = SelectPen(phdc, lw, m_LineStyle, m_LineColor, xBr)
                     useBrush = SelectBrush(phdc, 1, 0, iAux)
@@ -370,7 +370,7 @@ Partial Friend Class MfMake
                         dc.SmoothingMode = SmoothingMode.HighQuality
                         Using linePen As New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                             SetGeometricPen(linePen)
-                            If m_LineStyle = 6 Then
+                            If m_LineStyle = LineStyleConstants.InsideSolid Then
                                 linePen.Alignment = PenAlignment.Inset
                             Else
                                 linePen.DashStyle = CType(m_LineStyle, DashStyle)

@@ -148,11 +148,11 @@ Partial Friend Class MfMake
         End If
         ' Solid fill (0) and no fill (1) are always drawn with GDI+. Other styles go through the
         ' region fill when pubSWFillStyle is set.
-        If pubSWFillStyle = False Or m_FillStyle = 0 Or m_FillStyle = 1 Then
+        If pubSWFillStyle = False Or m_FillStyle = FillStyleConstants.FSSolid Or m_FillStyle = FillStyleConstants.FSTransparent Then
             g.SmoothingMode = SmoothingMode.HighQuality
-            If Not m_FillStyle = 1 Then
+            If Not m_FillStyle = FillStyleConstants.FSTransparent Then
                 Dim fbrush As Brush
-                If m_FillStyle = 0 Then
+                If m_FillStyle = FillStyleConstants.FSSolid Then
                     fbrush = New SolidBrush(ColorTranslator.FromOle(m_FillColor))
                 Else
                     ' Fill styles from 2 upward map onto HatchStyle shifted by two, so style 2
@@ -165,7 +165,7 @@ Partial Friend Class MfMake
 
             ' Line style 5 means no outline. Style 6 draws a solid pen inside the shape, and other
             ' values are cast straight to DashStyle.
-            If Not m_LineStyle = 5 Then
+            If Not m_LineStyle = LineStyleConstants.Invisible Then
                 Dim Pn As Pen
                 If m_LineAlphaInverse > 0 Then
                     ' An inverse alpha of 64 gives an alpha of 191.
@@ -174,7 +174,7 @@ Partial Friend Class MfMake
                     Pn = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                 End If
                 SetGeometricPen(Pn)
-                If m_LineStyle = 6 Then
+                If m_LineStyle = LineStyleConstants.InsideSolid Then
                     Pn.Alignment = PenAlignment.Inset
                 Else
                     Pn.DashStyle = CType(m_LineStyle, DashStyle)
@@ -200,7 +200,7 @@ Partial Friend Class MfMake
             DrawFill(g.GetHdc.ToInt32, rgn, sc)
             g.ReleaseHdc()
             'じゃらじゃら円の弱点を補う
-            If Not m_LineStyle = 5 Then
+            If Not m_LineStyle = LineStyleConstants.Invisible Then
                 g.SmoothingMode = SmoothingMode.HighQuality
                 Dim Pn As Pen
                 If m_LineAlphaInverse > 0 Then
@@ -209,7 +209,7 @@ Partial Friend Class MfMake
                     Pn = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                 End If
                 SetGeometricPen(Pn)
-                If m_LineStyle = 6 Then
+                If m_LineStyle = LineStyleConstants.InsideSolid Then
                     Pn.Alignment = PenAlignment.Inset
                 Else
                     Pn.DashStyle = CType(m_LineStyle, DashStyle)
@@ -249,7 +249,7 @@ Partial Friend Class MfMake
         Dim h, w, cx, cy, dx, dy As Single
 
         ' Fill style 1 keeps the full box even when Isotropic is set.
-        If Isotropic And Not m_FillStyle = 1 Then
+        If Isotropic And Not m_FillStyle = FillStyleConstants.FSTransparent Then
             w = (x2 - x1) / 2
             ' h is the vertical midpoint and w is half the width, so h − w centres a square as
             ' wide as the box.

@@ -71,7 +71,7 @@ Partial Friend Class MfMake
 
         ' Solid (0) and transparent (1) fills, or any fill when pubSWFillStyle is off, go through
         ' a single brush. Other styles fill through a region with DrawFill below.
-        If pubSWFillStyle = False Or m_FillStyle = 0 Or m_FillStyle = 1 Then
+        If pubSWFillStyle = False Or m_FillStyle = FillStyleConstants.FSSolid Or m_FillStyle = FillStyleConstants.FSTransparent Then
             ' Plain GDI is used when converting to lines, rendering a metafile or not writing EMF.
             ' Otherwise GDI+ draws on the same DC for antialiased output.
             If pubInConvertToLine Or pubRenderMetafile Or pubOutEMF = False Then
@@ -94,9 +94,9 @@ Partial Friend Class MfMake
                 Dim g As Graphics = Graphics.FromHdc(phdc)
                 g.SmoothingMode = SmoothingMode.HighQuality
 
-                If m_FillStyle <> 1 Then
+                If m_FillStyle <> FillStyleConstants.FSTransparent Then
                     Dim br As Brush
-                    If m_FillStyle = 0 Then 'fsSolid
+                    If m_FillStyle = FillStyleConstants.FSSolid Then 'fsSolid
                         br = New SolidBrush(ColorTranslator.FromOle(m_FillColor))
                     Else
                         ' Fill styles from 2 up map onto HatchStyle by subtracting 2, so style 2
@@ -107,11 +107,11 @@ Partial Friend Class MfMake
                     br.Dispose()
                 End If
 
-                If m_LineStyle <> 5 Then 'psInvisible
+                If m_LineStyle <> LineStyleConstants.Invisible Then 'psInvisible
                     Dim p As Pen
                     p = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                     SetGeometricPen(p)
-                    If m_LineStyle = 6 Then 'psInsideFrame
+                    If m_LineStyle = LineStyleConstants.InsideSolid Then 'psInsideFrame
                         p.Alignment = PenAlignment.Inset
                     Else
                         ' Styles 0 to 4 line up with DashStyle Solid, Dash, Dot, DashDot and
@@ -176,7 +176,7 @@ Partial Friend Class MfMake
             '-draw fill
             DrawFill(phdc, hrgn, sc)
 
-            If m_LineStyle <> 5 Then 'psInvisible
+            If m_LineStyle <> LineStyleConstants.Invisible Then 'psInvisible
                 If pubInConvertToLine Or pubRenderMetafile Or pubOutEMF = False Then
                     hpen = SelectPen(phdc, lw, m_LineStyle, m_LineColor, hgdiobj1)
                     ' Brush style 1 is hollow, so the outline pass leaves the fill untouched.
@@ -199,7 +199,7 @@ Partial Friend Class MfMake
                     Dim p As Pen
                     p = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                     SetGeometricPen(p)
-                    If m_LineStyle = 6 Then 'psInsideFrame
+                    If m_LineStyle = LineStyleConstants.InsideSolid Then 'psInsideFrame
                         p.Alignment = PenAlignment.Inset
                     Else
                         p.DashStyle = CType(m_LineStyle, DashStyle)
@@ -291,12 +291,12 @@ Finish:
             pts(j) = New PointF(trg(j, 0), trg(j, 1))
         Next j
 
-        If pubSWFillStyle = False OrElse m_FillStyle = 0 OrElse m_FillStyle = 1 Then
+        If pubSWFillStyle = False OrElse m_FillStyle = FillStyleConstants.FSSolid OrElse m_FillStyle = FillStyleConstants.FSTransparent Then
             g.SmoothingMode = SmoothingMode.HighQuality
 
-            If m_FillStyle <> 1 Then
+            If m_FillStyle <> FillStyleConstants.FSTransparent Then
                 Dim br As Brush
-                If m_FillStyle = 0 Then 'fsSolid
+                If m_FillStyle = FillStyleConstants.FSSolid Then 'fsSolid
                     br = New SolidBrush(ColorTranslator.FromOle(m_FillColor))
                 Else
                     br = New HatchBrush(CType(m_FillStyle - 2, HatchStyle), ColorTranslator.FromOle(m_FillColor), ColorTranslator.FromOle(m_BkColor))
@@ -305,7 +305,7 @@ Finish:
                 br.Dispose()
             End If
 
-            If m_LineStyle <> 5 Then 'psInvisible
+            If m_LineStyle <> LineStyleConstants.Invisible Then 'psInvisible
                 Dim p As Pen
                 ' Alpha is 255 minus m_LineAlphaInverse. A value of 0 leaves the pen opaque, and
                 ' 64 gives alpha 191.
@@ -315,7 +315,7 @@ Finish:
                     p = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                 End If
                 SetGeometricPen(p)
-                If m_LineStyle = 6 Then 'psInsideFrame
+                If m_LineStyle = LineStyleConstants.InsideSolid Then 'psInsideFrame
                     p.Alignment = PenAlignment.Inset
                 Else
                     p.DashStyle = CType(m_LineStyle, DashStyle)
@@ -340,7 +340,7 @@ Finish:
             '-draw fill
             DrawFill(g, rgn, sc)
 
-            If m_LineStyle <> 5 Then 'psInvisible
+            If m_LineStyle <> LineStyleConstants.Invisible Then 'psInvisible
                 g.SmoothingMode = SmoothingMode.HighQuality
                 Dim p As Pen
                 If m_LineAlphaInverse > 0 Then
@@ -349,7 +349,7 @@ Finish:
                     p = New Pen(ColorTranslator.FromOle(m_LineColor), lw)
                 End If
                 SetGeometricPen(p)
-                If m_LineStyle = 6 Then 'psInsideFrame
+                If m_LineStyle = LineStyleConstants.InsideSolid Then 'psInsideFrame
                     p.Alignment = PenAlignment.Inset
                 Else
                     p.DashStyle = CType(m_LineStyle, DashStyle)

@@ -40,11 +40,11 @@ Partial Friend Class MfMake
     Private Sub Class_Initialize_Renamed()
         PointStr = "200"
         m_LineColor = 0
-        m_LineStyle = 0
+        m_LineStyle = LineStyleConstants.Solid
         m_FillColor = &H80FFFF
-        m_FillStyle = 0
-        m_PolyFillMode = 1
-        m_BkMode = 1
+        m_FillStyle = FillStyleConstants.FSSolid
+        m_PolyFillMode = PolyFillConstants.PFM_ALTERNATE
+        m_BkMode = BkModeConstants.BKM_TRANSPARENT
         m_BkColor = &HFFFFFF
         m_LineWidth = 1.0!
         m_LinePitch = 2.0!

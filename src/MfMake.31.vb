@@ -30,7 +30,7 @@ Partial Friend Class MfMake
 	'=========================================================
 
 	Public Function NearPoint(ByVal X As Single, ByVal Y As Single) As Integer
-		If FigType < 3 Then
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then
 			Dim i As Integer
 			Dim nearest As Integer = -1
 			Dim dist As Single, ddx As Single, ddy As Single
@@ -254,7 +254,7 @@ Partial Friend Class MfMake
 				Next
 				CanDeleteFirstData = True
 			End If
-		ElseIf FigType < 3 AndAlso dn > 2 Then
+		ElseIf FigType < FigTypeConstants.FIG_FUNDAMENTAL AndAlso dn > 2 Then
 			' A Bezier curve needs more than 4 points before it can give up an anchor.
 			If FundType <> "bezier" OrElse dn > 4 Then
 				CanDeleteFirstData = True
@@ -289,7 +289,7 @@ Partial Friend Class MfMake
 					Next
 				End If
 			End If
-		ElseIf FigType < 3 Then
+		ElseIf FigType < FigTypeConstants.FIG_FUNDAMENTAL Then
 			' For an open plain spline with bSetVector, SplineCut takes the place of the
 			' deletion. Without bSetVector, only the VECTOR_END_TOLINE bits of UseVector are
 			' kept.
@@ -327,7 +327,7 @@ Partial Friend Class MfMake
 	End Sub
 
 	Public Sub DeleteData(ByVal nIndex As Integer)
-		If FigType < 3 Then
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then
 			If dn <= 2 Then
 				GMsgBox(CANNOT_DELETE_MORE, MsgBoxStyle.Information, "", Nothing, 0)
 				pubErrorOccurred = True
@@ -406,7 +406,7 @@ Partial Friend Class MfMake
 	End Sub
 
 	Public Function CanDeleteData(ByVal nIndex As Integer) As Boolean
-		If FigType < 3 AndAlso dn > 2 Then
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL AndAlso dn > 2 Then
 			If FundType <> "bezier" OrElse (dn > 4 AndAlso nIndex Mod 3 = 0) Then
 				CanDeleteData = True
 			End If
@@ -423,7 +423,7 @@ Partial Friend Class MfMake
 				Next
 				CanDeleteLastData = True
 			End If
-		ElseIf FigType < 3 AndAlso dn > 2 Then
+		ElseIf FigType < FigTypeConstants.FIG_FUNDAMENTAL AndAlso dn > 2 Then
 			Dim nLast As Integer = dn - 1
 			If FundType <> "bezier" OrElse (dn > 4 AndAlso nLast Mod 3 = 0) Then
 				CanDeleteLastData = True
@@ -458,7 +458,7 @@ Partial Friend Class MfMake
 					Next
 				End If
 			End If
-		ElseIf FigType < 3 Then
+		ElseIf FigType < FigTypeConstants.FIG_FUNDAMENTAL Then
 			' With two points left, this figure is removed and the previous one becomes
 			' active. This check runs before the spline handling.
 			If dn <= 2 Then
@@ -516,7 +516,7 @@ Partial Friend Class MfMake
 	End Sub
 
 	Public Function CanInsertData(ByVal nIndex As Integer, ByVal X As Single, ByVal Y As Single) As Boolean
-		If FigType < 3 AndAlso nIndex <= dn Then
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL AndAlso nIndex <= dn Then
 			' Insertion is refused when the point exactly equals the point at nIndex or the
 			' one before it. nIndex equal to dn appends.
 			If nIndex >= dn OrElse dx(nIndex) <> X OrElse dy(nIndex) <> Y Then
@@ -528,7 +528,7 @@ Partial Friend Class MfMake
 	End Function
 
 	Public Sub InsertData(ByVal nIndex As Integer, ByVal X As Single, ByVal Y As Single)
-		If FigType < 3 AndAlso nIndex <= dn Then
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL AndAlso nIndex <= dn Then
 			' This is the same duplicate test, but with a tolerance of 0.0001 on each
 			' coordinate.
 			If nIndex >= dn OrElse Not (Math.Abs(dx(nIndex) - X) < 0.0001) OrElse Not (Math.Abs(dy(nIndex) - Y) < 0.0001) Then
@@ -598,7 +598,7 @@ Partial Friend Class MfMake
 
 	Public Sub InsertDataNoChange(ByVal nIndex As Integer, ByVal X As Single, ByVal Y As Single)
 		Dim i As Integer, best As Integer
-		If FigType < 3 AndAlso nIndex <= dn Then
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL AndAlso nIndex <= dn Then
 			If nIndex >= dn OrElse Not (Math.Abs(dx(nIndex) - X) < 0.0001 And Math.Abs(dy(nIndex) - Y) < 0.0001) Then
 				If nIndex <= 0 OrElse Not (Math.Abs(dx(nIndex - 1) - X) < 0.0001 And Math.Abs(dy(nIndex - 1) - Y) < 0.0001) Then
 					If FigType = FigTypeConstants.FIG_CURVE Then

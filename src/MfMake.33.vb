@@ -11,7 +11,7 @@ Partial Class MfMake
         ' -99 stands for the last vertex; linked neighbours use it to move their end point.
         If nIndex = -99 Then nIndex = dn - 1
         If dx(nIndex) = X And dy(nIndex) = Y Then Exit Sub
-        If FigType >= 3 Then        ' 矩形系
+        If FigType >= FigTypeConstants.FIG_FUNDAMENTAL Then        ' 矩形系
             ' A dragged handle sets the size, so auto-sizing is switched to WRAP_NOFOLD.
             If WrapMode = WrapModeConstants.WRAP_AUTOSIZE Then WrapMode = WrapModeConstants.WRAP_NOFOLD
             Dim lx, ux, ly, uy As Single
@@ -95,11 +95,11 @@ Partial Class MfMake
                         ' In a closed chain the start point is shared with the tail's last point.
                         ' A rectangle-type tail cannot follow, so the move is refused before any
                         ' vertex here changes.
-                        If (MfTail.FigType < 3) Then MfTail.MovePoint(-99, X, Y, True) Else _
+                        If (MfTail.FigType < FigTypeConstants.FIG_FUNDAMENTAL) Then MfTail.MovePoint(-99, X, Y, True) Else _
                             GMsgBox("この点は関数の端点と結合されているので移動できません。", MsgBoxStyle.Information, "", Nothing, 0) : pubErrorOccurred = True : Exit Sub ' Add 24.04.06
                     End If
                 Else
-                    If (MfPrev.FigType < 3) Then MfPrev.MovePoint(-99, X, Y, True) Else _
+                    If (MfPrev.FigType < FigTypeConstants.FIG_FUNDAMENTAL) Then MfPrev.MovePoint(-99, X, Y, True) Else _
                         GMsgBox("この点は関数の端点と結合されているので移動できません。", MsgBoxStyle.Information, "", Nothing, 0) : pubErrorOccurred = True : Exit Sub ' Add 24.04.06
                 End If
             End If
@@ -111,11 +111,11 @@ Partial Class MfMake
                         Exit Sub
                     End If
                     If MfHead.Closed Then
-                        If (MfHead.FigType < 3) Then MfHead.MovePoint(0, X, Y, True) Else _
+                        If (MfHead.FigType < FigTypeConstants.FIG_FUNDAMENTAL) Then MfHead.MovePoint(0, X, Y, True) Else _
                             GMsgBox("この点は関数の端点と結合されているので移動できません。", MsgBoxStyle.Information, "", Nothing, 0) : pubErrorOccurred = True : Exit Sub    ' Add 24.04.06
                     End If
                 Else
-                    If (MfNext.FigType < 3) Then MfNext.MovePoint(0, X, Y, True) Else _
+                    If (MfNext.FigType < FigTypeConstants.FIG_FUNDAMENTAL) Then MfNext.MovePoint(0, X, Y, True) Else _
                         GMsgBox("この点は関数の端点と結合されているので移動できません。", MsgBoxStyle.Information, "", Nothing, 0) : pubErrorOccurred = True : Exit Sub    ' Add 24.04.06
                 End If
             End If

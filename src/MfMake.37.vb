@@ -28,7 +28,7 @@ readfig:
 
                 If FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                     If FundType = "rectarea" Or FundType = "pagearea" Then
-                        m_FillStyle = 1
+                        m_FillStyle = FillStyleConstants.FSTransparent
                         Exit Sub
                     End If
                 End If

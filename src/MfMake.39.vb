@@ -155,7 +155,7 @@ Partial Friend Class MfMake
 
         ' Relies on the enum order: types below 3 keep dn points, and all others have exactly four
         ' corners.
-        If FigType < 3 Then 'SYMBOL TO FIGCURVE
+        If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then 'SYMBOL TO FIGCURVE
 
 			For i = 0 To dn - 1
 				dx(i) = cx + kx * (dx(i) - cx)
@@ -233,7 +233,7 @@ Partial Friend Class MfMake
 
 		End If
 
-		If FigType < 3 Then 'SYMBOL TO FIGCURVE
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then 'SYMBOL TO FIGCURVE
 
 			For i = 0 To dn - 1
 				' Scales about the origin, not about a centre, then shifts. Example: kZoomX = 2,
@@ -301,7 +301,7 @@ Partial Friend Class MfMake
 			Next
         End If
 
-        If FigType < 3 Then
+        If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then
 
             For i = 0 To dn - 1
                 dy(i) = cy + ky * (dy(i) - cy)
@@ -367,7 +367,7 @@ Partial Friend Class MfMake
 			Next
         End If
 
-        If FigType < 3 Then
+        If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then
 
             For i = 0 To dn - 1
                 dx(i) = cx + kx * (dx(i) - cx)
@@ -449,7 +449,7 @@ Partial Friend Class MfMake
 		fw = lx - ly
 		fh = ly + ux
 
-		If FigType < 3 Then 'SYMBOL TO FIGCURVE
+		If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then 'SYMBOL TO FIGCURVE
 
 			For i = 0 To dn - 1
 				ftemp1 = dx(i)

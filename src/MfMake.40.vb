@@ -41,7 +41,7 @@ Partial Friend Class MfMake
         ' = 0, uy = 10 the point (2, 3) becomes (7, 2).
         Dim sx As Single = ly - lx
         Dim sy As Single = lx + uy
-        If FigType < 3 Then
+        If FigType < FigTypeConstants.FIG_FUNDAMENTAL Then
             For i = 0 To dn - 1
                 cx = dx(i)
                 dx(i) = sy - dy(i)
@@ -370,7 +370,7 @@ Partial Friend Class MfMake
             Dim tLineWidth As Single = .m_LineWidth
             ' Drawing with a thin plain line and no fill makes the recorded path an outline
             ' only.
-            .m_LineStyle = 0
+            .m_LineStyle = LineStyleConstants.Solid
             .m_FillStyle = FillStyleConstants.FSTransparent
             .m_LineWidth = 1
             Dim tScale As Single = pubRenderScaling

@@ -432,7 +432,7 @@ Partial Friend Class MfMake
             ' A two-point curve without vector settings only toggles VECTOR_BACKWARD and swaps its
             ' two points. It then returns before the general reversal.
             If dn = 2 AndAlso (UseVector And VectorStyleConstants.VECTOR_MASK) = 0 Then
-                If UseVector = 0 Then
+                If UseVector = VectorStyleConstants.VECTOR_NONE Then
                     UseVector = VectorStyleConstants.VECTOR_BACKWARD
                 Else
                     UseVector = VectorStyleConstants.VECTOR_NONE

@@ -48,7 +48,7 @@ Partial Friend Class MfMake 'Figure Make
                 If DropShadowMode > 0 Then
                     If FillStyle <> 8 Then
                         DropShadowPolyPolygonBorder(phdc, ppt, nptPolyPolygon, numPolyPolygon, sc, lw, DropShadowMode, DropShadowWidth, DropShadowColor, DropShadowDistance, DropShadowAngle, True, PolyFillMode)
-                    ElseIf LineStyle <> 5 Then
+                    ElseIf LineStyle <> LineStyleConstants.Invisible Then
                         DropShadowPolyPolygonBorder(phdc, ppt, nptPolyPolygon, numPolyPolygon, sc, lw, DropShadowMode, DropShadowWidth, DropShadowColor, DropShadowDistance, DropShadowAngle, False, PolyFillConstants.PFM_WINDING)
                     End If
                 End If
@@ -90,7 +90,7 @@ Partial Friend Class MfMake 'Figure Make
                                     Dim ba As Brush = Nothing
 
                                     If FillStyle <> 8 Then
-                                        If FillStyle = 0 Then
+                                        If FillStyle = FillStyleConstants.FSSolid Then
                                             ba = New SolidBrush(ColorTranslator.FromOle(FillColor))
                                         ElseIf FillStyle <> FillStyleConstants.FSTransparent Then
                                             ' Fill style minus 2 is the HatchStyle, so style 2
@@ -99,13 +99,13 @@ Partial Friend Class MfMake 'Figure Make
                                             ba = New HatchBrush(FillStyle - 2, ColorTranslator.FromOle(FillColor), ColorTranslator.FromOle(BkColor))
                                         End If
                                     End If
-                                    If LineStyle <> 5 Then
+                                    If LineStyle <> LineStyleConstants.Invisible Then
                                         p = New Pen(ColorTranslator.FromOle(LineColor), lw) 'LineWidth
                                         SetGeometricPen(p)
                                         ' Style 6 keeps the stroke inside the outline instead of
                                         ' dashing it. Other styles are used directly as a
                                         ' DashStyle.
-                                        If LineStyle = 6 Then
+                                        If LineStyle = LineStyleConstants.InsideSolid Then
                                             p.Alignment = PenAlignment.Inset
                                         Else
                                             p.DashStyle = LineStyle
@@ -190,7 +190,7 @@ Partial Friend Class MfMake 'Figure Make
                                     g.SmoothingMode = SmoothingMode.HighQuality
                                     Using p As Pen = New Pen(ColorTranslator.FromOle(LineColor), lw)
                                         SetGeometricPen(p)
-                                        If LineStyle = 6 Then
+                                        If LineStyle = LineStyleConstants.InsideSolid Then
                                             p.Alignment = PenAlignment.Inset
                                         Else
                                             p.DashStyle = LineStyle

@@ -264,7 +264,7 @@ Friend Partial Class MfMake
 
     Public Function IsDataSameAs(ByVal m As MfMake) As Boolean
 
-        If FigType > 2 Then Exit Function
+        If FigType > FigTypeConstants.FIG_CURVE Then Exit Function
         If m.DataCount <> dn Then Exit Function
         For i As Integer = 0 To dn - 1
             ' Points must match in both X and Y within 0.00001.
@@ -282,7 +282,7 @@ Friend Partial Class MfMake
         If cn < 2 Then Exit Function
         Dim m1 As MfMake
         For Each m1 In Children
-            If m1.FigType > 2 Then Exit Function
+            If m1.FigType > FigTypeConstants.FIG_CURVE Then Exit Function
         Next
         ' Children.Item is 1-based; every later child is compared with the first.
         m1 = Children.Item(1)
@@ -305,7 +305,7 @@ Friend Partial Class MfMake
         Dim cn As Integer = ChildrenCount()
         If cn < 2 Then Exit Function
         For Each m As MfMake In Children
-            If m.FigType > 2 Then Exit Function
+            If m.FigType > FigTypeConstants.FIG_CURVE Then Exit Function
         Next
         Dim n0 As Integer = Children.Item(1).DataCount
         For i As Integer = 2 To cn

@@ -129,8 +129,8 @@ Partial Friend Class MfMake
             ' With pubTransparentIfFilled set and FillStyle above 1, the background mode is forced
             ' to 1 (TRANSPARENT) whatever m_BkMode says.
             If pubTransparentIfFilled Then
-                If FillStyle > 1 Then
-                    oldBkMode = SetBkMode(hdc, 1)
+                If FillStyle > FillStyleConstants.FSTransparent Then
+                    oldBkMode = SetBkMode(hdc, BkModeConstants.BKM_TRANSPARENT)
                 Else
                     oldBkMode = SetBkMode(hdc, m_BkMode)
                 End If
@@ -954,84 +954,84 @@ Partial Friend Class MfMake
                                         bkColor = 255
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKBLUE"
                                         bkColor = 16711680
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKGREEN"
                                         bkColor = 32768
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKYELLOW"
                                         bkColor = 65535
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKBLACK"
                                         bkColor = 0
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKWHITE"
                                         bkColor = 16777215
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKCYAN"
                                         bkColor = 16776960
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKMAGENTA"
                                         bkColor = 16711935
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKGRAY"
                                         bkColor = 8421504
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKLGREEN"
                                         bkColor = 65280
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKLGRAY"
                                         bkColor = 12632256
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKDGRAY"
                                         bkColor = 4210752
                                         bkMode = 2
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 2)
+                                            SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                             SetBkColor(hdc, bkColor)
                                         End If
                                     Case "BKNULL"
@@ -1039,7 +1039,7 @@ Partial Friend Class MfMake
                                         ' value.
                                         bkMode = 1
                                         If hdc <> 0 Then
-                                            SetBkMode(hdc, 1)
+                                            SetBkMode(hdc, BkModeConstants.BKM_TRANSPARENT)
                                         End If
                                     Case Else
                                         If tagName Like "BKCOL0X*" Then
@@ -1050,7 +1050,7 @@ Partial Friend Class MfMake
                                             bkColor = CInt(Val("&H" & Mid(tagName, 8) & "&"))
                                             bkMode = 2
                                             If hdc <> 0 Then
-                                                SetBkMode(hdc, 2)
+                                                SetBkMode(hdc, BkModeConstants.BKM_OPAQUE)
                                                 SetBkColor(hdc, bkColor)
                                             End If
                                         End If
