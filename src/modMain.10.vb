@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports MetafileComposer.modBytecode
 Imports System.Drawing.Drawing2D
 Imports System.Windows
 

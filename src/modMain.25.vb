@@ -1,10 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports MetafileComposer.modFormatConversionTools
-Imports MetafileComposer.modTeX
-Imports MetafileComposer.modVB6
-
 Partial Module modMain
 
     ''' <summary>
