@@ -565,7 +565,6 @@ Partial Module modMain
         ' The memory DC is compatible with the screen and exists only for this render, and it is
         ' deleted right after it.
         Dim hdc As Integer = CreateCompatibleDC(0)
-        Dim sres As String
         Dim pPnts(,) As Single
         Dim pTypes() As Byte
         Dim ptsCount As Integer

@@ -29,7 +29,6 @@ Partial Module modMain
 		Dim tag2 As String
 		Dim cr As String
 		Dim Tag As String
-		Dim Idx As Integer
 		Const Title As String = "タグの挿入"
 
 		' This sentence tail follows a tag name in the messages. It tells the user the tag needs
