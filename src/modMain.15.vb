@@ -154,7 +154,7 @@ Partial Module modMain
         ' Groups with a FundType and empty groups give no marker. Otherwise only the first child
         ' (Children is 1-based) is followed, recursively.
         If m.FigType = FigTypeConstants.FIG_GROUP Then
-            If CStr(m.FundType) <> "" Then Return Nothing
+            If m.FundType <> "" Then Return Nothing
             If m.ChildrenCount = 0 Then Return Nothing
             Return GetLineMarker(m.Children(1))
         ElseIf (m.FigType = FigTypeConstants.FIG_LINE Or m.FigType = FigTypeConstants.FIG_CURVE) AndAlso m.ChildrenCount() = 1 AndAlso m.Children(1).IsLineMarker AndAlso m.Children(1).FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -173,7 +173,7 @@ Partial Module modMain
     Public Function GetLineColor(m As MfMake) As Integer
         If Not m Is Nothing Then
             If m.FigType = FigTypeConstants.FIG_GROUP Then
-                If CStr(m.FundType) <> "" Then Return frmMain.MfTemplate.LineColor
+                If m.FundType <> "" Then Return frmMain.MfTemplate.LineColor
                 If m.ChildrenCount = 0 Then Return frmMain.MfTemplate.LineColor
                 Return GetLineColor(m.Children(1))
             ElseIf m.FigType = FigTypeConstants.FIG_LINE OrElse m.FigType = FigTypeConstants.FIG_CURVE Then
@@ -186,7 +186,7 @@ Partial Module modMain
     Public Function GetLineStyle(m As MfMake) As LineStyleConstants
         If Not m Is Nothing Then
             If m.FigType = FigTypeConstants.FIG_GROUP Then
-                If CStr(m.FundType) <> "" Then Return frmMain.MfTemplate.LineStyle
+                If m.FundType <> "" Then Return frmMain.MfTemplate.LineStyle
                 If m.ChildrenCount = 0 Then Return frmMain.MfTemplate.LineStyle
                 Return GetLineStyle(m.Children(1))
             ElseIf m.FigType = FigTypeConstants.FIG_LINE OrElse m.FigType = FigTypeConstants.FIG_CURVE Then
@@ -199,7 +199,7 @@ Partial Module modMain
     Public Function GetLineWidth(m As MfMake) As Single
         If Not m Is Nothing Then
             If m.FigType = FigTypeConstants.FIG_GROUP Then
-                If CStr(m.FundType) <> "" Then Return frmMain.MfTemplate.LineWidth
+                If m.FundType <> "" Then Return frmMain.MfTemplate.LineWidth
                 If m.ChildrenCount = 0 Then Return frmMain.MfTemplate.LineWidth
                 Return GetLineWidth(m.Children(1))
             ElseIf m.FigType = FigTypeConstants.FIG_LINE OrElse m.FigType = FigTypeConstants.FIG_CURVE Then

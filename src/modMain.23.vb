@@ -132,7 +132,7 @@ Partial Module modMain
 			Case Is > 0
 				LogStr = "1" & StrDup(i, "0")
 			Case Is < 0
-				LogStr = "0." & StrDup(CInt(0 - i - 1), "0") & "1"
+				LogStr = "0." & StrDup(0 - i - 1, "0") & "1"
 			Case Else
 				LogStr = "1"
 		End Select

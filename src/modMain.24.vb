@@ -289,9 +289,9 @@ Partial Module modMain
             Else
                 ' Example: min 0, max 100, barval 40, xcenter 0, bwid 200 gives xzero 80. yinc and
                 ' xinc are the upper and lower error ends on the same axis.
-                xzero = CSng(xcenter + (bwid - xcenter) * (barval - minval) / (maxval - minval))
-                yinc = CSng(xcenter + (bwid - xcenter) * (barval + stdval - minval) / (maxval - minval))
-                xinc = CSng(xcenter + (bwid - xcenter) * (barval - stdval - minval) / (maxval - minval))
+                xzero = xcenter + (bwid - xcenter) * (barval - minval) / (maxval - minval)
+                yinc = xcenter + (bwid - xcenter) * (barval + stdval - minval) / (maxval - minval)
+                xinc = xcenter + (bwid - xcenter) * (barval - stdval - minval) / (maxval - minval)
             End If
             yzero = CSng(0.5 * (ycenter + t))
             ' thk is half of stdwid percent of the thickness: thickness 40 and stdwid 50 give thk
@@ -486,8 +486,8 @@ Partial Module modMain
                     ' thickness across and centred on the value. ycenter 0 and t 40 give a box
                     ' from 10 to 30.
                     rad = CSng(0.25 * (t - ycenter))
-                    .SetDiagonal(CSng(xzero - rad), CSng(ycenter + rad), _
-                                  CSng(xzero + rad), CSng(t - rad), False)
+                    .SetDiagonal(xzero - rad, ycenter + rad, _
+                                  xzero + rad, t - rad, False)
                     .CalcPoints(False)
                 End With
 
@@ -565,9 +565,9 @@ Partial Module modMain
             Else
 
                 ' Example: t 300, ycenter 100, min 0, max 100, barval 25 gives yzero 250.
-                yzero = CSng(t + (ycenter - t) * (barval - minval) / (maxval - minval))
-                yinc = CSng(t + (ycenter - t) * (barval + stdval - minval) / (maxval - minval))
-                xinc = CSng(t + (ycenter - t) * (barval - stdval - minval) / (maxval - minval))
+                yzero = t + (ycenter - t) * (barval - minval) / (maxval - minval)
+                yinc = t + (ycenter - t) * (barval + stdval - minval) / (maxval - minval)
+                xinc = t + (ycenter - t) * (barval - stdval - minval) / (maxval - minval)
             End If
             ' thk, ovl and und are scaled by the bar width here.
             xzero = CSng(0.5 * (xcenter + bwid))
@@ -744,10 +744,10 @@ Partial Module modMain
                     ' The marker box is half the bar width across and centred on the bar value.
                     rad = CSng(0.25 * (bwid - xcenter))
 
-                    .SetDiagonal(CSng(xcenter + rad), _
-                                 CSng(yzero + rad), _
-                                 CSng(bwid - rad), _
-                                 CSng(yzero - rad), False)
+                    .SetDiagonal(xcenter + rad, _
+                                 yzero + rad, _
+                                 bwid - rad, _
+                                 yzero - rad, False)
                     .CalcPoints(False)
                 End With
 

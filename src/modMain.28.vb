@@ -68,7 +68,7 @@ Partial Module modMain
                     ' An unnamed function object that is the only child of its parent answers to
                     ' the parent's name.
                     If Len(s) = 0 AndAlso m.HasParent AndAlso m.MfParent.ChildrenCount = 1 Then s = m.MfParent.ObjectName
-                    If UCase(CStr(s)) = f1 Then
+                    If UCase(s) = f1 Then
                         s = Trim(m.LoopStr)
                         ' LoopStr must start with "{" and contain "}". The text between them has
                         ' every space removed and is split on ":" into name=value pairs, so names

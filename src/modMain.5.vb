@@ -56,18 +56,18 @@ Partial Module modMain
             ' MaxStr "30" and MinStr "10" give an outer edge 3 away, an inner edge 2 away and a
             ' thickness of 1. When scalYinv exceeds scalY the inner edge falls inside the figure's
             ' bounds.
-            Dim scalY As Single = Eval(CStr(.MaxStr)).Real / 100.0!
-            Dim scalYinv As Single = Eval(CStr(.MinStr)).Real / 100.0!
+            Dim scalY As Single = Eval(.MaxStr).Real / 100.0!
+            Dim scalYinv As Single = Eval(.MinStr).Real / 100.0!
             ' These angle and length settings are used only by the curved "(" and "{" shapes. The
             ' straight-line shapes ignore them. The angles are added to 90, 180, 270 and 360, so
             ' they are in degrees. In "(" the ArPar/ArParl pair shapes the inner curve and the
             ' ArxPar/ArxParl pair the outer one.
-            Dim ArxPar As Single = Eval(CStr(.LimX1Str)).Real
-            Dim ArxParl As Single = Eval(CStr(.LimX2Str)).Real
-            Dim ArPar As Single = Eval(CStr(.LimY1Str)).Real
-            Dim ArParl As Single = Eval(CStr(.LimY2Str)).Real
+            Dim ArxPar As Single = Eval(.LimX1Str).Real
+            Dim ArxParl As Single = Eval(.LimX2Str).Real
+            Dim ArPar As Single = Eval(.LimY1Str).Real
+            Dim ArParl As Single = Eval(.LimY2Str).Real
             ' There is no Case Else, so an unknown LoopStr draws nothing.
-            Select Case CStr(.LoopStr)
+            Select Case .LoopStr
                 Case "("
                     ' Not swapped: the brackets stand at MinX (LeftPar) and MaxX (RightPar), span
                     ' the full height, and their reach is measured in dY. Swapped: they lie along

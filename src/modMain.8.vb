@@ -157,13 +157,13 @@ Partial Module modMain
             Next
             .ResumeLayout()
             '
-            formWidth = CInt(.Width - .ClientSize.Width)
+            formWidth = .Width - .ClientSize.Width
             If wid1 > 0 Then
                 .Width = 16 + szHeight.Width + formWidth
             Else
                 .Width = 16 + szWide.Width + formWidth
             End If
-            formHeight = CInt(.Height - .ClientSize.Height)
+            formHeight = .Height - .ClientSize.Height
             ' The client height ends 8 px below the last button. Example: prompt height 30 and
             ' three buttons (nMaxButtonCmd 2) put the last button at 16 + 30 + 52 = 98. Its bottom
             ' is at 120, so the client height is 24 + 30 + 52 + 22 = 128.
@@ -333,13 +333,13 @@ Partial Module modMain
             Next
             .ResumeLayout()
             '
-            formWidth = CInt(.Width - .ClientSize.Width)
+            formWidth = .Width - .ClientSize.Width
             If wid1 > 0 Then
                 .Width = 16 + szHeight.Width + formWidth
             Else
                 .Width = 16 + szWide.Width + formWidth
             End If
-            formHeight = CInt(.Height - .ClientSize.Height)
+            formHeight = .Height - .ClientSize.Height
             .Height = 24 + szHeight.Height + 26 * nMaxButtonCmd +
                 22 + formHeight
 
@@ -536,13 +536,13 @@ Partial Module modMain
             '
             .ResumeLayout()
             '
-            formWidth = CInt(.Width - .ClientSize.Width)
+            formWidth = .Width - .ClientSize.Width
             If wid1 > 0 Then
                 .Width = 16 + szHeight.Width + formWidth
             Else
                 .Width = 16 + szWide.Width + formWidth
             End If
-            formHeight = CInt(.Height - .ClientSize.Height)
+            formHeight = .Height - .ClientSize.Height
             .Height = 24 + szHeight.Height + 26 * (nMaxButtonCmd + 1) _
                 + 22 + formHeight
 
