@@ -193,18 +193,18 @@ Partial Module modMain
         ' pixels.
         oBC1 = SetBkColor(SrcDC, TransparentColor)
 
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HCC0020)
-        BitBlt(mDC2, 0, 0, nWidth, nHeight, mDC1, 0, 0, &H330008)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcCopy)
+        BitBlt(mDC2, 0, 0, nWidth, nHeight, mDC1, 0, 0, RasterOpConstants.NotSrcCopy)
         ' A monochrome-to-colour BitBlt uses the destination DC's colours: 0 maps to the text
         ' colour (black) and 1 maps to the background colour (white).
         SetBkColor(SrcDC, ColorTranslator.ToOle(Color.White))
         ' This ANDs black into the key-coloured pixels of the source itself, and SrcDC keeps that
         ' change after return.
-        BitBlt(SrcDC, SrcX, SrcY, nWidth, nHeight, mDC2, 0, 0, &H8800C6)
+        BitBlt(SrcDC, SrcX, SrcY, nWidth, nHeight, mDC2, 0, 0, RasterOpConstants.SrcAnd)
         oBC2 = SetBkColor(DstDC, ColorTranslator.ToOle(Color.White))
         ' Clears the destination to black where the source is opaque and leaves it alone where the
         ' source is key-coloured.
-        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, &H8800C6)
+        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, RasterOpConstants.SrcAnd)
         ' XOR with the prepared source: opaque pixels land on black and show as they are, while
         ' key pixels are black and leave the destination unchanged. This step needs both previous
         ' steps to run first.
@@ -249,7 +249,7 @@ Partial Module modMain
         mBmpOld = SelectObject(mDC1, mBMP)
         oFC = SetTextColor(SrcDC, ColorTranslator.ToOle(Color.Black))
         oBC = SetBkColor(SrcDC, TransparentColor)
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HCC0020)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcCopy)
         ' GetDIBits needs the bitmap not to be selected into any DC, so the mask is deselected
         ' before the reads below.
         SelectObject(mDC1, mBmpOld)
@@ -351,7 +351,7 @@ Partial Module modMain
         oBC2 = SetBkColor(DstDC, ColorTranslator.ToOle(Color.White))
         SetBkColor(mDC1, ColorTranslator.ToOle(Color.White))
 
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HCC0020)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcCopy)
         ' Deselected so GetDIBits and SetDIBits can use it, then selected again before the blend.
         SelectObject(mDC1, mBmpOld1)
 
@@ -423,8 +423,8 @@ Partial Module modMain
         SetBkColor(mDC1, ColorTranslator.ToOle(Color.White))
         SetBkColor(mDC2, ColorTranslator.ToOle(Color.White))
 
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HCC0020)
-        BitBlt(mDC2, 0, 0, nWidth, nHeight, DstDC, DstX, DstY, &HCC0020)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcCopy)
+        BitBlt(mDC2, 0, 0, nWidth, nHeight, DstDC, DstX, DstY, RasterOpConstants.SrcCopy)
         ' Both copies are deselected for GetDIBits and SetDIBits. mBMP2 shares BMI because it has
         ' the same size and format.
         SelectObject(mDC1, mBmpOld1)
@@ -465,7 +465,7 @@ Partial Module modMain
         Next y
 
         SelectObject(mDC1, mBMP1)
-        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, &HCC0020)
+        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, RasterOpConstants.SrcCopy)
 
         SetTextColor(SrcDC, oFC1)
         SetTextColor(DstDC, oFC2)
@@ -505,13 +505,13 @@ Partial Module modMain
         mBMP2 = CreateCompatibleBitmap(DstDC, nWidth, nHeight)
         mBmpOld2 = SelectObject(mDC2, mBMP2)
         r(2) = nWidth : r(3) = nHeight
-        ' Stock object 4 is BLACK_BRUSH, so the shadow is black. r holds left, top, right, bottom.
-        FillRect(mDC2, r(0), GetStockObject(4))
+        ' BLACK_BRUSH makes the shadow black. r holds left, top, right, bottom.
+        FillRect(mDC2, r(0), GetStockObject(BLACK_BRUSH))
 
         '透過したい色を黒に変換しておく
         oFC = SetTextColor(SrcDC, ColorTranslator.ToOle(Color.Black))
         oBC = SetBkColor(SrcDC, TransparentColor)
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HCC0020)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcCopy)
         SelectObject(mDC1, mBmpOld1)
 
         Dim BMI As tagBITMAPINFOHEADER
@@ -609,7 +609,7 @@ Partial Module modMain
         mBmpOld1 = SelectObject(mDC1, mBMP1)
         oFC = SetTextColor(SrcDC, ColorTranslator.ToOle(Color.Black))
         oBC = SetBkColor(SrcDC, TransparentColor)
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HCC0020)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcCopy)
         Dim x As Integer, y As Integer
         For y = 0 To nHeight - 1
             x1 = -1
@@ -676,7 +676,7 @@ Partial Module modMain
         mDC = CreateCompatibleDC(DstDC)
         mBMP = CreateCompatibleBitmap(DstDC, nWidth, nHeight)
         mBmpOld = SelectObject(mDC, mBMP)
-        BitBlt(mDC, 0, 0, nWidth, nHeight, DstDC, DstX, DstY, &HCC0020)
+        BitBlt(mDC, 0, 0, nWidth, nHeight, DstDC, DstX, DstY, RasterOpConstants.SrcCopy)
 
         Dim mSrcBMP As Integer, mSrcBmpOld As Integer
         Dim mSrcImage As System.Drawing.Bitmap
@@ -790,26 +790,26 @@ Partial Module modMain
         oFC1 = SetTextColor(SrcDC, ColorTranslator.ToOle(Color.Black))
         oFC2 = SetTextColor(DstDC, ColorTranslator.ToOle(Color.Black))
         oBC1 = SetBkColor(SrcDC, RGB(0, 0, 0))
-        ' &HEE0086 is SRCPAINT (OR). Each pass adds a 1 wherever the source equals the current
+        ' SrcPaint is an OR. Each pass adds a 1 wherever the source equals the current
         ' background colour, so the mask ends as 1 on pixels in any of the six colours.
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&HFF, 0, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&H80, 0, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&HFF, &HFF, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&H80, &H80, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(0, 0, &H80))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         oBC2 = SetBkColor(DstDC, RGB(&HFF, &HFF, &HFF))
 
         'マスク部分の背景を白くする
-        BitBlt(DstDC, DstX + 1, DstY + 1, nWidth - 1, nHeight - 1, mDC1, 0, 0, &HEE0086)
+        BitBlt(DstDC, DstX + 1, DstY + 1, nWidth - 1, nHeight - 1, mDC1, 0, 0, RasterOpConstants.SrcPaint)
 
         'マスクして描画
-        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, &HEE0086)
+        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, RasterOpConstants.SrcPaint)
         '同じ色で描画して暗くする
         SetBkColor(DstDC, &H808080)
         ' &H220326 ANDs the destination with the inverted, mapped mask. A 1 maps to &H808080,
@@ -847,24 +847,24 @@ Partial Module modMain
         oFC1 = SetTextColor(SrcDC, ColorTranslator.ToOle(Color.Black))
         oFC2 = SetTextColor(DstDC, ColorTranslator.ToOle(Color.Black))
         oBC1 = SetBkColor(SrcDC, RGB(0, 0, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&HFF, 0, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&H80, 0, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&HFF, &HFF, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(&H80, &H80, 0))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         SetBkColor(SrcDC, RGB(0, 0, &H80))
-        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, &HEE0086)
+        BitBlt(mDC1, 0, 0, nWidth, nHeight, SrcDC, SrcX, SrcY, RasterOpConstants.SrcPaint)
         oBC2 = SetBkColor(DstDC, RGB(&HFF, &HFF, &HFF))
 
         'マスク部分の背景を白くする
-        BitBlt(DstDC, DstX + 1, DstY + 1, nWidth - 1, nHeight - 1, mDC1, 0, 0, &HEE0086)
+        BitBlt(DstDC, DstX + 1, DstY + 1, nWidth - 1, nHeight - 1, mDC1, 0, 0, RasterOpConstants.SrcPaint)
 
         'マスクして描画
-        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, &HEE0086)
+        BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, RasterOpConstants.SrcPaint)
         '同じ色で描画して暗くする
         SetBkColor(DstDC, &H808080)
         BitBlt(DstDC, DstX, DstY, nWidth, nHeight, mDC1, 0, 0, &H220326)

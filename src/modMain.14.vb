@@ -280,7 +280,7 @@ Partial Module modMain
         AlphaBlend = AlphaBlendAPI(hDC1, X1, Y1, W1, h1, hDC2, X2, Y2, w2, h2, Blend)
 
         'エラーの場合は通常描画
-        If AlphaBlend = 0 Then StretchBlt(hDC1, X1, Y1, W1, h1, hDC2, X2, Y2, w2, h2, &HCC0020)
+        If AlphaBlend = 0 Then StretchBlt(hDC1, X1, Y1, W1, h1, hDC2, X2, Y2, w2, h2, RasterOpConstants.SrcCopy)
     End Function
 
     '背景の描画
@@ -599,8 +599,8 @@ Partial Module modMain
     Public Function CreateFontFromDC(hdc As Integer, Degrees As Single, fwidth As Single) As Long
         Dim LF As LOGFONT
 
-        ' Object type 6 is OBJ_FONT, the font currently selected into hdc.
-        GetObject_Font(GetCurrentObject(hdc, 6), Len(LF), LF)
+        ' OBJ_FONT asks for the font currently selected into hdc.
+        GetObject_Font(GetCurrentObject(hdc, OBJ_FONT), Len(LF), LF)
         ' lfEscapement is in tenths of a degree, so 30.5° becomes 305. Setting lfOrientation to
         ' the same value turns each glyph along with the baseline.
         LF.lfEscapement = CInt(10 * Degrees)
@@ -659,7 +659,7 @@ Partial Module modMain
 
     Public Function GetFontRotation(hdc As Integer) As Single
         Dim f As LOGFONT
-        GetObject_Font(GetCurrentObject(hdc, 6), Len(f), f)
+        GetObject_Font(GetCurrentObject(hdc, OBJ_FONT), Len(f), f)
 
         ' Tenths of a degree are converted to degrees.
         Return f.lfEscapement / 10

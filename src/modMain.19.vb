@@ -116,7 +116,7 @@ Partial Module modMain
         Dim hWndChild As Integer
         Dim pidNotepad As Integer
 
-        hWndNotepad = GetWindow(GetDesktopWindow(), 5)
+        hWndNotepad = GetWindow(GetDesktopWindow(), GW_CHILD)
         Do While hWndNotepad
             If IsWindowVisible(hWndNotepad) Then
                 GetWindowThreadProcessId(hWndNotepad, pidNotepad)
@@ -125,7 +125,7 @@ Partial Module modMain
                     Exit Do
                 End If
             End If
-            hWndNotepad = GetWindow(hWndNotepad, 2)
+            hWndNotepad = GetWindow(hWndNotepad, GW_HWNDNEXT)
         Loop
         Return hWndChild
 

@@ -334,7 +334,7 @@ Partial Module modMain
                                 CopyArrowStyle(mfStyle, gg)
                             Else
                                 ' A single style applies to both ends: 2 gives 2 + 100 * 2 = 202.
-                                mfStyle.ArrowStyle = 101 * res(0)
+                                mfStyle.ArrowStyle = MfMake.ArrowStyleConstants.ARROW_START_END_MUL * res(0)
                                 ' Unset arrow size, angle and width get defaults so the chosen
                                 ' style is visible.
                                 If mfStyle.ArrowLength <= 0 Then mfStyle.ArrowLength = 15
@@ -346,7 +346,7 @@ Partial Module modMain
                                 ' The first value goes in the units and the second in the
                                 ' hundreds: 2|3 gives 302. The command is ignored if either value
                                 ' is negative.
-                                mfStyle.ArrowStyle = res(0) + 100 * res(1)
+                                mfStyle.ArrowStyle = res(0) + MfMake.ArrowStyleConstants.ARROW_END_MUL * res(1)
                                 If mfStyle.ArrowLength <= 0 Then mfStyle.ArrowLength = 15
                                 If mfStyle.ArrowAngle = 0 Then mfStyle.ArrowAngle = 25
                                 If mfStyle.ArrowLineWidth <= 0 Then mfStyle.ArrowLineWidth = 1
@@ -382,15 +382,15 @@ Partial Module modMain
                             ElseIf res(0) <= 2 Then
                                 ' Keeps bits 4 and 8 of gg's alignment and replaces the low part.
                                 ' Example: gg = 9 and value 2 give 8 Or 2 = 10.
-                                mfStyle.TextAlign = (gg.TextAlign And 12) Or CLng(res(0))
+                                mfStyle.TextAlign = (gg.TextAlign And TextAlignConstants.TA_VERT_MASK) Or CLng(res(0))
                             End If
                         ElseIf nItemsX = 2 Then
                             ' Two values are horizontal|vertical, with vertical in 0..2 stored as
                             ' 4 * vertical. Example: 1|2 gives 1 Or 8 = 9. A horizontal value of 3
-                            ' uses 17 in its place.
+                            ' uses TA_BOTH (17) in its place.
                             If ((0 <= res(1)) And (res(1) <= 2)) Then
                                 If res(0) = 3 Then
-                                    mfStyle.TextAlign = 17 Or CLng(4 * res(1))
+                                    mfStyle.TextAlign = TextAlignConstants.TA_BOTH Or CLng(4 * res(1))
                                 ElseIf ((0 <= res(0)) And (res(0) <= 2)) Then
                                     mfStyle.TextAlign = CLng(res(0)) Or CLng(4 * res(1))
                                 End If
