@@ -699,11 +699,11 @@ Partial Module modMain
         b = v
     End Sub
 
-    Dim ui As Integer, uj As Integer
-    Dim ul As Integer, uk As Integer, um As Integer
-    Dim uo As Integer, un As Integer, up As Integer
-    Dim ur As Integer, uq As Integer, us As Integer
-    Dim uw As Double, uu As Double, ut As Double, uz As Double
+    Dim interpCol1 As Integer, interpCol2 As Integer
+    Dim interpR1 As Integer, interpG1 As Integer, interpB1 As Integer
+    Dim interpR2 As Integer, interpG2 As Integer, interpB2 As Integer
+    Dim interpR As Integer, interpG As Integer, interpB As Integer
+    Dim interpOneMinusT As Double, interpT As Double, interpPos As Double, interpSpan As Double
     ''' <summary>
     ''' Blends Col1 toward Col2 by t = (i-i0)/(i1-i0), clamped to [0, 1], so i at or before i0 gives
     ''' Col1 and at or after i1 gives Col2. Example: red &amp;HFF to blue &amp;HFF0000 with i0=0,
@@ -712,40 +712,40 @@ Partial Module modMain
     Public Function ColorInterp(Col1 As Integer, Col2 As Integer, i0 As Integer, i1 As Integer, i As Integer, Optional nMode As GradationConstants = GradationConstants.Linear) As Integer
         ' The channels of each colour are cached in module fields and split again only when the
         ' colour changes; the fields start at 0, which already matches colour 0.
-        If ui <> Col1 Then
-            ui = Col1
-            ul = ui And &HFF
-            uk = (ui And &HFF00&) \ &H100&
-            um = (ui And &HFF0000) \ &H10000
+        If interpCol1 <> Col1 Then
+            interpCol1 = Col1
+            interpR1 = interpCol1 And &HFF
+            interpG1 = (interpCol1 And &HFF00&) \ &H100&
+            interpB1 = (interpCol1 And &HFF0000) \ &H10000
         End If
-        If uj <> Col2 Then
-            uj = Col2
-            uo = uj And &HFF
-            un = (uj And &HFF00&) \ &H100&
-            up = (uj And &HFF0000) \ &H10000
+        If interpCol2 <> Col2 Then
+            interpCol2 = Col2
+            interpR2 = interpCol2 And &HFF
+            interpG2 = (interpCol2 And &HFF00&) \ &H100&
+            interpB2 = (interpCol2 And &HFF0000) \ &H10000
         End If
-        uz = i1 - i0
-        ut = i - i0
-        If ut = 0 Then uu = 0 Else uu = ut / uz
+        interpSpan = i1 - i0
+        interpPos = i - i0
+        If interpPos = 0 Then interpT = 0 Else interpT = interpPos / interpSpan
         If nMode = GradationConstants.NonLinear1 Then
             ' Cosine easing: t=0.25 becomes about 0.146, t=0.5 stays 0.5.
-            If 0 < uu AndAlso uu < 1 Then uu = 0.5 * (1 - Math.Cos(uu * C_PI))
+            If 0 < interpT AndAlso interpT < 1 Then interpT = 0.5 * (1 - Math.Cos(interpT * C_PI))
         ElseIf nMode = GradationConstants.NonLinear2 Then
             ' With u = 1-2t the open-interval test keeps 1-u*u above 0. t=0.25 gives u=0.5 and
             ' about 0.313; the curve runs from 0 near t=0 through 0.5 to 1 near t=1.
-            If 0 < uu AndAlso uu < 1 Then
-                uu = 1 - 2 * uu
-                uu = 0.5 - Math.Atan(uu / (1 - uu * uu)) / (C_PI)
+            If 0 < interpT AndAlso interpT < 1 Then
+                interpT = 1 - 2 * interpT
+                interpT = 0.5 - Math.Atan(interpT / (1 - interpT * interpT)) / (C_PI)
             End If
         End If
-        If uu < 0 Then uu = 0
-        If uu > 1 Then uu = 1
-        uw = 1 - uu
+        If interpT < 0 Then interpT = 0
+        If interpT > 1 Then interpT = 1
+        interpOneMinusT = 1 - interpT
         ' Assigning to Integer rounds to nearest with ties to even: 191.25 gives 191, 63.75 gives
         ' 64.
-        ur = uw * ul + uu * uo
-        uq = uw * uk + uu * un
-        us = uw * um + uu * up
-        Return RGB(ur, uq, us)
+        interpR = interpOneMinusT * interpR1 + interpT * interpR2
+        interpG = interpOneMinusT * interpG1 + interpT * interpG2
+        interpB = interpOneMinusT * interpB1 + interpT * interpB2
+        Return RGB(interpR, interpG, interpB)
     End Function
 End Module

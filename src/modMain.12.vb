@@ -12,91 +12,91 @@ Partial Module modMain
 
         ' Static values persist between calls, so the channel split of each colour is redone only
         ' when that colour differs from the previous call.
-        Static va As Integer, vb As Integer, vc As Integer, vd As Integer, ve As Integer, vf As Integer, vg As Integer, vh As Integer
-        Static vi As Integer, vj As Integer, vk As Integer
-        Static vl As Integer, vn As Double, vo As Double, vp As Integer
+        Static lastCol1 As Integer, lastCol2 As Integer, g1 As Integer, r1 As Integer, b1 As Integer, g2 As Integer, r2 As Integer, b2 As Integer
+        Static g As Integer, r As Integer, b As Integer
+        Static pos As Integer, w1 As Double, w2 As Double, span As Integer
 
-        If va <> Col1 Then
-            va = Col1
-            vd = (va And &HFF)
-            vc = (va And &HFF00&) \ &H100
-            ve = (va And &HFF0000) \ &H10000
+        If lastCol1 <> Col1 Then
+            lastCol1 = Col1
+            r1 = (lastCol1 And &HFF)
+            g1 = (lastCol1 And &HFF00&) \ &H100
+            b1 = (lastCol1 And &HFF0000) \ &H10000
         End If
-        If vb <> Col2 Then
-            vb = Col2
-            vg = (vb And &HFF)
-            vf = (vb And &HFF00&) \ &H100
-            vh = (vb And &HFF0000) \ &H10000
+        If lastCol2 <> Col2 Then
+            lastCol2 = Col2
+            r2 = (lastCol2 And &HFF)
+            g2 = (lastCol2 And &HFF00&) \ &H100
+            b2 = (lastCol2 And &HFF0000) \ &H10000
         End If
 
-        vp = i1 - i0
-        vl = i - i0
+        span = i1 - i0
+        pos = i - i0
         ' Fraction of the way from i0 to i1; i0 = 0, i1 = 10, i = 8 gives 0.8.
-        If vl = 0 Then vn = 0 Else vn = vl / vp
+        If pos = 0 Then w1 = 0 Else w1 = pos / span
 
         Select Case nMode
             Case 0
                 ' Triangle curve with weight 0 at i0 and i1 and weight 1 halfway. 0.8 becomes 1.6,
                 ' then 0.4, so 40 % Col1.
-                vn = 2# * vn
-                If vn > 1# Then vn = 2# - vn
+                w1 = 2# * w1
+                If w1 > 1# Then w1 = 2# - w1
             Case 1
                 ' Outside the open range 0 to 1 the curved modes give weight 0, so positions at or
                 ' beyond either end return Col2.
-                If 0 < vn And vn < 1 Then
-                    vn = 0.5 * (1 - Cos(C_PI2 * vn))
+                If 0 < w1 And w1 < 1 Then
+                    w1 = 0.5 * (1 - Cos(C_PI2 * w1))
                 Else
-                    vn = 0
+                    w1 = 0
                 End If
             Case 2
-                If 0 < vn And vn < 1 Then
-                    vn = Sin(C_PI * vn)
+                If 0 < w1 And w1 < 1 Then
+                    w1 = Sin(C_PI * w1)
                 Else
-                    vn = 0
+                    w1 = 0
                 End If
             Case 3
                 ' Modes 3 and 6 run the curves of modes 4 and 5 from the i1 end.
-                vn = 1 - vn
-                If 0 < vn And vn < 1 Then
-                    vn = 0.5 * (1 - Cos(C_PI2 * vn * vn))
+                w1 = 1 - w1
+                If 0 < w1 And w1 < 1 Then
+                    w1 = 0.5 * (1 - Cos(C_PI2 * w1 * w1))
                 Else
-                    vn = 0
+                    w1 = 0
                 End If
             Case 4
-                If 0 < vn And vn < 1 Then
-                    vn = 0.5 * (1 - Cos(C_PI2 * vn * vn))
+                If 0 < w1 And w1 < 1 Then
+                    w1 = 0.5 * (1 - Cos(C_PI2 * w1 * w1))
                 Else
-                    vn = 0
+                    w1 = 0
                 End If
             Case 5
-                If 0 < vn And vn < 1 Then
-                    vn = 0.5 * (1 - Cos(C_PI2 * Sqrt(vn)))
+                If 0 < w1 And w1 < 1 Then
+                    w1 = 0.5 * (1 - Cos(C_PI2 * Sqrt(w1)))
                 Else
-                    vn = 0
+                    w1 = 0
                 End If
             Case 6
-                vn = 1 - vn
-                If 0 < vn And vn < 1 Then
-                    vn = 0.5 * (1 - Cos(C_PI2 * Sqrt(vn)))
+                w1 = 1 - w1
+                If 0 < w1 And w1 < 1 Then
+                    w1 = 0.5 * (1 - Cos(C_PI2 * Sqrt(w1)))
                 Else
-                    vn = 0
+                    w1 = 0
                 End If
             Case Else
-                vn = 2# * vn
-                If vn > 1# Then vn = 2# - vn
+                w1 = 2# * w1
+                If w1 > 1# Then w1 = 2# - w1
         End Select
 
         ' The clamp also catches mode 0 and unknown modes outside i0 to i1. For example, fraction
         ' 1.5 becomes -1 and then 0.
-        If vn < 0 Then vn = 0
-        If vn > 1 Then vn = 1
-        vo = 1 - vn
-        ' vd, vc, ve are the red, green and blue of Col1, and vg, vf, vh those of Col2. Assigning
+        If w1 < 0 Then w1 = 0
+        If w1 > 1 Then w1 = 1
+        w2 = 1 - w1
+        ' r1, g1, b1 are the red, green and blue of Col1, and r2, g2, b2 those of Col2. Assigning
         ' a Double to an Integer rounds.
-        vj = vn * vd + vo * vg
-        vi = vn * vc + vo * vf
-        vk = vn * ve + vo * vh
-        Return RGB(vj, vi, vk)
+        r = w1 * r1 + w2 * r2
+        g = w1 * g1 + w2 * g2
+        b = w1 * b1 + w2 * b2
+        Return RGB(r, g, b)
 
     End Function
 
