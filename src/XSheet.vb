@@ -1,10 +1,6 @@
 Imports FC = System.Windows.Forms.Control
 Imports System.Drawing.Drawing2D
 Imports TS = System.Windows.Forms.ToolStripMenuItem
-Imports CELLS = MetafileComposer.XSheet.darrCel
-Imports C = MetafileComposer.XSheet.CelProperty
-Imports COLS = MetafileComposer.XSheet.darrCol
-Imports R = MetafileComposer.XSheet.RowProperty
 
 Partial Class XSheet
     Inherits System.Windows.Forms.UserControl
