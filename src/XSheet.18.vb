@@ -23,7 +23,6 @@ Partial Friend Class XSheet
                              nDepth As Integer) As String
 
         Dim b As Integer
-        Dim n As Integer
         Dim kRow, kCol As Integer
         Dim st As String
 
@@ -94,7 +93,6 @@ Partial Friend Class XSheet
                               nMode As Integer) As String
 
         Dim b As Integer
-        Dim n As Integer
         Dim nRows, nCols As Integer
         Dim st As String
         Dim mtx(,) As Double
@@ -328,7 +326,6 @@ Partial Friend Class XSheet
         Dim t1 As Integer   ' 2番目の範囲の開始行
         Dim t2 As Integer   ' 2番目の範囲の終了行
         Dim N1 As Integer
-        Dim N2 As Integer
         Dim c1 As Integer
         Dim c2 As Integer
         Dim kRow As Integer
@@ -337,7 +334,7 @@ Partial Friend Class XSheet
         Dim cMax As Integer
         Dim st As String
 
-        Dim p1 As Integer, p2 As Integer
+        Dim p1 As Integer
         Dim opt As Integer  ' オプション
         Dim stOpt As String  ' オプション
 

@@ -14,7 +14,6 @@ Partial Friend Class XSheet
     ''' </summary>
     Private Function equIsEmpty(tt As String, nIndexC As Integer, nIndexR As Integer, nDepth As Integer) As String
         Dim f As String, cl As Integer, rw As Integer
-        Dim er As String
 
         If 0 <> FindComma(tt) Then
             Return PARAM_TOOMANY
@@ -46,16 +45,13 @@ Partial Friend Class XSheet
 
         ' Values are held as Single, about seven significant digits, while equPercentile uses
         ' Double.
-        Dim y As Single, qa() As Single, n As Integer
-        Dim q1 As Single, med As Single, q3 As Single, sMin As Single, sMax As Single, count As Integer
+        Dim qa() As Single, n As Integer
+        Dim q1 As Single, med As Single, q3 As Single, sMin As Single, sMax As Single
         Dim vMin As Single, vMax As Single
         Dim rc As Integer
         Dim wk As String, ps As Integer, st As String
-        Dim UL As Integer
         Dim vn(,) As Double, bl(,) As Byte
         Dim b As Integer
-        Dim l As Integer
-        Dim er As String
 
         f = FindComma(tt)
         If 0 = f Then
@@ -208,11 +204,8 @@ Partial Friend Class XSheet
         Dim rc As Integer
         Dim wk As String
         Dim ps As Integer, st As String
-        Dim UL As Integer
         Dim vn(,) As Double, bl(,) As Byte
         Dim b As Integer
-        Dim l As Integer
-        Dim er As String
 
         f = FindComma(tt)
         If 0 = f Then
@@ -322,7 +315,7 @@ Partial Friend Class XSheet
 
     Private Function equSumProdDev(tt As String, ByVal nIndexC As Integer, ByVal nIndexR As Integer, nDepth As Integer) As String
         Dim f As Integer, ft As Integer
-        Dim u As Integer, v As Integer, w As Integer, t As Integer
+        Dim u As Integer, v As Integer, t As Integer
         Dim y As String, cp As Integer
         Dim b As Integer, b1 As Integer, b2 As Integer, b3 As Integer
         Dim cn As Integer
@@ -333,10 +326,9 @@ Partial Friend Class XSheet
         Dim db(,) As Integer
         Dim vn(,) As Double
         Dim bl(,) As Byte
-        Dim aa As Integer, de As Integer
+        Dim aa As Integer
         Dim ss As Double, stmp As Double
         Dim ssn As Integer
-        Dim er As String
 
         comi = 0
         Do
@@ -513,7 +505,6 @@ Partial Friend Class XSheet
         Dim y As String
         Dim b As Integer, cp As Integer
         Dim wr As String
-        Dim er As String
 
         Do
             cp = FindComma(tt)
@@ -572,7 +563,6 @@ Partial Friend Class XSheet
         Dim f As Integer, ft As Integer
         Dim w As String
         Dim y(,) As Double, bl(,) As Byte
-        Dim er As String
 
         If 0 < InStrComma2(1, t) Then
             Return PARAM_TOOMANY
@@ -598,15 +588,13 @@ Partial Friend Class XSheet
     End Function
 
     Private Function equMMul(tt As String, ByVal nIndexC As Integer, ByVal nIndexR As Integer, nDepth As Integer) As String
-        Dim f As Integer
-        Dim u As Integer, w As Integer
-        Dim a(,) As Double, au As Integer, av As Integer
-        Dim b(,) As Double, bu As Integer, bv As Integer
+        Dim u As Integer
+        Dim a(,) As Double, av As Integer
+        Dim b(,) As Double, bv As Integer
         Dim ans(,) As Double
         Dim sx As Integer, px As Integer, cn As Integer
-        Dim wk As String, wr As String
+        Dim wk As String
         Dim bn(,) As Byte
-        Dim cou As Integer
         Dim er As String
 
         Do
@@ -674,7 +662,6 @@ Partial Friend Class XSheet
         Dim z(,) As Double
         Dim w As Integer
         Dim wr As String
-        Dim er As String
 
         If 0 < InStrComma2(1, t) Then
             Return PARAM_TOOMANY
