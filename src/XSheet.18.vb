@@ -474,8 +474,8 @@ Partial Friend Class XSheet
         End If
 
         If bIsColS Then
-            rMax = CInt(r2 - r1)
-            cMax = CInt(c2 - c1)
+            rMax = r2 - r1
+            cMax = c2 - c1
             If UBound(pColS, 1) <> rMax OrElse
                UBound(pColS, 2) <> cMax Then
                 equTwoRangeFuncs = PARAM_INVALID
@@ -484,8 +484,8 @@ Partial Friend Class XSheet
             GoTo RangeKnown
         End If
 
-        rMax = CInt(r2 - r1)
-        cMax = CInt(c2 - c1)
+        rMax = r2 - r1
+        cMax = c2 - c1
         If t2 - t1 <> rMax OrElse k2 - k1 <> cMax Then
             equTwoRangeFuncs = PARAM_INVALID
             Exit Function

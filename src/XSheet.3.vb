@@ -669,7 +669,7 @@ Partial Friend Class XSheet
         toY = CInt(nRowTop + Int((Shape1.Top + nCellHeight / 3 - nCellHeight) / nCellHeight))
         ' The Ctrl state is read when the mouse is released. If Ctrl is held the drag copies, and
         ' if not it moves and clears the source.
-        Ctrl = CBool(GetAsyncKeyState(System.Windows.Forms.Keys.ControlKey) < 0)
+        Ctrl = GetAsyncKeyState(System.Windows.Forms.Keys.ControlKey) < 0
         GetRange(X2, Y2, X3, Y3, False)
         cx = X3 - X2
         cy = Y3 - Y2
