@@ -172,7 +172,7 @@ ErrorHandler:
                     If nStartY + idxy < nRowCount And nStartX + 2 * idxx < nColCount Then
                         ' In text mode even empty strings are stored and flagged as filled.
                         dt(nStartX + 2 * idxx, nStartY + idxy) = strs(idxx, idxy)
-                        de(nStartX + 2 * idxx, nStartY + idxy) = 1
+                        de(nStartX + 2 * idxx, nStartY + idxy) = CellState.NORMAL
                     End If
                 Next idxy
             Next idxx
@@ -185,10 +185,10 @@ ErrorHandler:
                         ' not a number is stored as 0 but counted as filled.
                         If Len(strs(idxx, idxy)) Then
                             dv(nStartX + 2 * idxx, nStartY + idxy) = Val(strs(idxx, idxy))
-                            de(nStartX + 2 * idxx, nStartY + idxy) = 1
+                            de(nStartX + 2 * idxx, nStartY + idxy) = CellState.NORMAL
                         Else
                             dv(nStartX + 2 * idxx, nStartY + idxy) = 0.0!
-                            de(nStartX + 2 * idxx, nStartY + idxy) = 0
+                            de(nStartX + 2 * idxx, nStartY + idxy) = CellState.EMPTY_U
                         End If
                     End If
                 Next idxy
@@ -260,7 +260,7 @@ ErrorHandler:
                 For idxy = 0 To ah - 1
                     If nStartY + 2 * idxy < nRowCount And nStartX + idxx < nColCount Then
                         dt(nStartX + idxx, nStartY + 2 * idxy) = strs(idxx, idxy)
-                        de(nStartX + idxx, nStartY + 2 * idxy) = 1
+                        de(nStartX + idxx, nStartY + 2 * idxy) = CellState.NORMAL
                     End If
                 Next idxy
             Next idxx
@@ -270,10 +270,10 @@ ErrorHandler:
                     If nStartY + 2 * idxy < nRowCount And nStartX + idxx < nColCount Then
                         If Len(strs(idxx, idxy)) Then
                             dv(nStartX + idxx, nStartY + 2 * idxy) = Val(strs(idxx, idxy))
-                            de(nStartX + idxx, nStartY + 2 * idxy) = 1
+                            de(nStartX + idxx, nStartY + 2 * idxy) = CellState.NORMAL
                         Else
                             dv(nStartX + idxx, nStartY + 2 * idxy) = 0.0!
-                            de(nStartX + idxx, nStartY + 2 * idxy) = 0
+                            de(nStartX + idxx, nStartY + 2 * idxy) = CellState.EMPTY_U
                         End If
                     End If
                 Next idxy
@@ -366,12 +366,12 @@ ErrorHandler:
         ' filled instead. The first row is marked separately, and the loop below covers the rest.
         If bPadWithZero Or bTextMode Then
             For idxx = 0 To nColCount - 1
-                de(idxx, 0) = 1
+                de(idxx, 0) = CellState.NORMAL
             Next idxx
             If nRowCount > 1 Then
                 For idxy = 1 To nRowCount - 1
                     For idxx = 0 To nColCount - 1
-                        de(idxx, idxy) = 1
+                        de(idxx, idxy) = CellState.NORMAL
                     Next idxx
                 Next idxy
             End If
@@ -506,7 +506,7 @@ ErrorHandler:
         If bPadWithZero Or bTextMode Then
             For idxy = 0 To nRows - 1
                 For idxx = 0 To nCols - 1
-                    de(idxx, idxy) = 1
+                    de(idxx, idxy) = CellState.NORMAL
                 Next idxx
             Next idxy
         End If
@@ -625,7 +625,7 @@ ErrorHandler:
         If bTextMode Then
             For idxy = 0 To nRows - 1
                 For idxx = 0 To nCols - 1
-                    de(idxx, idxy) = 1
+                    de(idxx, idxy) = CellState.NORMAL
                 Next idxx
             Next idxy
         End If
@@ -680,7 +680,7 @@ ErrorHandler:
         Threading.Tasks.Parallel.For(0, nColCount, Sub(ii)
                                                        For jj = 0 To nRowCount - 1
                                                            dv(ii, jj) = lpS(jj, ii)
-                                                           de(ii, jj) = 1
+                                                           de(ii, jj) = CellState.NORMAL
                                                        Next
                                                    End Sub)
         nSelStartX = 0
@@ -708,7 +708,7 @@ ErrorHandler:
 
         For idxx = 0 To nColCount - 1
             For idxy = 0 To nRowCount - 1
-                de(idxx, idxy) = 1
+                de(idxx, idxy) = CellState.NORMAL
             Next idxy
         Next idxx
         nSelStartX = 0
@@ -753,7 +753,7 @@ ErrorHandler:
         For idxx = 0 To nColCount - 1
             For idxy = 0 To nRowCount - 1
                 dv(idxx, idxy) = lpS(idxy, idxx)
-                de(idxx, idxy) = 1
+                de(idxx, idxy) = CellState.NORMAL
             Next idxy
         Next idxx
         nSelStartX = 0

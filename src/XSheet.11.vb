@@ -302,15 +302,15 @@ Errcal:
                 For iLine = 0 To r - 1
                     ' Only entered cells (de non-zero) are averaged. A group with no entered cell
                     ' in a column becomes an empty cell holding 0.
-                    If de(j, myStart + iLine) = 0 Then Continue For
+                    If de(j, myStart + iLine) = CellState.EMPTY_U Then Continue For
                     tmp += If(bTextMode, Val(CellEval(dt(j, myStart + iLine), j, myStart + iLine, 0)), dv(j, myStart + iLine))
                     Cnt += 1
                 Next iLine
                 If Cnt <> 0 Then
-                    de(j, i) = 1
+                    de(j, i) = CellState.NORMAL
                     If bTextMode Then dt(j, i) = CStr(CSng(tmp / Cnt)) Else dv(j, i) = tmp / Cnt
                 Else
-                    de(j, i) = 0
+                    de(j, i) = CellState.EMPTY_U
                     If bTextMode Then dt(j, i) = Nothing Else dv(j, i) = 0
                 End If
             Next j
@@ -535,7 +535,7 @@ ErrCull:
             '最小のものを見つける
             For j = 0 To nRowCount - 1
                 ' Matching looks only at the column at nSelEndX, and only at its entered cells.
-                If de(nSelEndX, j) <> 0 Then
+                If de(nSelEndX, j) <> CellState.EMPTY_U Then
                     dTest = Math.Abs(dv(nSelEndX, j) - a(i))
                     If dTest < dDiffTmp Then
                         dDiffTmp = dTest
@@ -546,7 +546,7 @@ ErrCull:
 
             '同じ値のもの
             For j = 0 To nRowCount - 1
-                If de(nSelEndX, j) <> 0 Then
+                If de(nSelEndX, j) <> CellState.EMPTY_U Then
                     If dv(nSelEndX, j) = dv(nSelEndX, nRec) Then
                         f(j) = True
                     End If
@@ -571,7 +571,7 @@ ErrCull:
         Next i
         For i = nColShift To nRowCount - 1
             For j = 0 To nColCount - 1
-                de(j, i) = 0
+                de(j, i) = CellState.EMPTY_U
                 dv(j, i) = 0
             Next j
         Next i
@@ -636,7 +636,7 @@ ErrExtract:
         ' After the loop, iLine equals iEnd - iStart + 1, which is the first row to clear.
         For Col = 0 To nColCount - 1
             For i = iLine To nRowCount - 1
-                de(Col, i) = 0
+                de(Col, i) = CellState.EMPTY_U
                 If bTextMode Then dt(Col, i) = Nothing Else dv(Col, i) = 0
             Next i
         Next Col
@@ -658,20 +658,20 @@ SelErr:
         If bBeginEdit Then
             If bTextMode Then
                 If Len(Text1.Text) Then
-                    de(nSelX, nSelY) = 1
+                    de(nSelX, nSelY) = CellState.NORMAL
                     dt(nSelX, nSelY) = Text1.Text
                 Else
-                    de(nSelX, nSelY) = 0
+                    de(nSelX, nSelY) = CellState.EMPTY_U
                     dt(nSelX, nSelY) = ""
                 End If
             Else
                 If Len(Text1.Text) Then
-                    de(nSelX, nSelY) = 1
+                    de(nSelX, nSelY) = CellState.NORMAL
                     ' Val reads only the leading number, so "12abc" becomes 12 and text with no
                     ' leading number becomes 0.
                     dv(nSelX, nSelY) = Val(Text1.Text)
                 Else
-                    de(nSelX, nSelY) = 0
+                    de(nSelX, nSelY) = CellState.EMPTY_U
                     dv(nSelX, nSelY) = 0
                 End If
             End If

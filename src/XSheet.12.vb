@@ -97,7 +97,7 @@ Partial Friend Class XSheet
                     If de(jj, ii) Then
                         Dim tt As String = dt(jj, ii)
                         If Len(tt) <> 0 Then
-                            de(jj, ii) = 1
+                            de(jj, ii) = CellState.NORMAL
                             If IsNumeric(tt) Then
                                 Eval("X=" & tt)
                                 dt(jj, ii) = Eval(Equation).Real
@@ -106,12 +106,12 @@ Partial Friend Class XSheet
                                 dt(jj, ii) = Eval(Equation).Real
                             End If
                         ElseIf b Then
-                            de(jj, ii) = 1
+                            de(jj, ii) = CellState.NORMAL
                             Eval("X=0")
                             dt(jj, ii) = Eval(Equation).Real
                         End If
                     ElseIf b Then
-                        de(jj, ii) = 1
+                        de(jj, ii) = CellState.NORMAL
                         Eval("X=0")
                         dt(jj, ii) = Eval(Equation).Real
                     End If
@@ -123,11 +123,11 @@ Partial Friend Class XSheet
                 For jj = i To ix
                     c = jj
                     If de(jj, ii) Then
-                        de(jj, ii) = 1
+                        de(jj, ii) = CellState.NORMAL
                         Eval("X=" & dv(jj, ii))
                         dv(jj, ii) = Eval(Equation).Real
                     ElseIf b Then
-                        de(jj, ii) = 1
+                        de(jj, ii) = CellState.NORMAL
                         Eval("X=0")
                         dv(jj, ii) = Eval(Equation).Real
                     End If
@@ -683,7 +683,7 @@ Partial Friend Class XSheet
                 If bTextMode = 0 Then
                     dv(j, i) = Rnd * Sgn(Rnd - 0.5)
                 End If
-                de(j, i) = 1
+                de(j, i) = CellState.NORMAL
             Next
         Next
 

@@ -211,7 +211,7 @@ Partial Friend Class XSheet
                                     Else
                                         dt(nIndexC + nH, nIndexR + nG) = "=MAT(=R" & nIndexR + 1 & "C" & nIndexC + 1 & ")" & sA
                                     End If
-                                    de(nIndexC + nH, nIndexR + nG) = 1
+                                    de(nIndexC + nH, nIndexR + nG) = CellState.NORMAL
                                 End If
                             End If
 
@@ -230,7 +230,7 @@ Partial Friend Class XSheet
                                     Else
                                         dt(nIndexC + nH, nIndexR + nG) = "=MAT(=R" & nIndexR + 1 & "C" & nIndexC + 1 & ")" & sA.Substring(0, nF - 1)
                                     End If
-                                    de(nIndexC + nH, nIndexR + nG) = 1
+                                    de(nIndexC + nH, nIndexR + nG) = CellState.NORMAL
                                 End If
                             End If
 
@@ -1442,7 +1442,7 @@ Rprocn:
                             Else
                                 dt(nIndexC + nH, nIndexR + nG) = "=MAT(=R" & nIndexR + 1 & "C" & nIndexC + 1 & ")" & sSeg
                             End If
-                            de(nIndexC + nH, nIndexR + nG) = 1
+                            de(nIndexC + nH, nIndexR + nG) = CellState.NORMAL
                         End If
 
                         Exit Do
@@ -1464,7 +1464,7 @@ Rprocn:
                                 Else
                                     dt(nIndexC + nH, nIndexR + nG) = "=MAT(=R" & nIndexR + 1 & "C" & nIndexC + 1 & ")" & sA
                                 End If
-                                de(nIndexC + nH, nIndexR + nG) = 1
+                                de(nIndexC + nH, nIndexR + nG) = CellState.NORMAL
                             End If
                         End If
 

@@ -167,7 +167,7 @@ Partial Friend Class XSheet
                         ' In text and table mode every copied cell is marked as having data,
                         ' whether or not it had data before. New columns keep 0. Only value mode
                         ' copies de as it was.
-                        de(iCol, iRow) = 1
+                        de(iCol, iRow) = CellState.NORMAL
                         dt(iCol, iRow) = tt(iCol, iRow)
                         dAlign(iCol, iRow) = talign(iCol, iRow)
                         dBold(iCol, iRow) = tb(iCol, iRow)
@@ -187,7 +187,7 @@ Partial Friend Class XSheet
                 ReDim dAlign(Value - 1, nRowCount - 1)
                 For iCol = 0 To nMin - 1
                     For iRow = 0 To nRowCount - 1
-                        de(iCol, iRow) = 1
+                        de(iCol, iRow) = CellState.NORMAL
                         dt(iCol, iRow) = tt(iCol, iRow)
                         dAlign(iCol, iRow) = talign(iCol, iRow)
                     Next
@@ -261,7 +261,7 @@ Partial Friend Class XSheet
 					'data text
 					dt(nColIndex, nRowIndex) = Value
 					'information
-					de(nColIndex, nRowIndex) = 1
+					de(nColIndex, nRowIndex) = CellState.NORMAL
 				Catch ex As Exception
 				End Try
 			End If
@@ -278,7 +278,7 @@ Partial Friend Class XSheet
                 End If
                 ' Only a HasData result of exactly 1 counts as a filled cell. Any other cell gives
                 ' "".
-                If HasData(nColIndex, nRowIndex) = 1 Then
+                If HasData(nColIndex, nRowIndex) = CellState.NORMAL Then
                     s = dt(nColIndex, nRowIndex)
                     'step모드이면
                     If bTableMode = True Then
@@ -311,7 +311,7 @@ Partial Friend Class XSheet
         Set(ByVal Value As Single)
             Try
                 dv(nColIndex, nRowIndex) = Value
-                de(nColIndex, nRowIndex) = 1
+                de(nColIndex, nRowIndex) = CellState.NORMAL
             Catch ex As Exception
             End Try
         End Set
@@ -937,14 +937,14 @@ Partial Friend Class XSheet
                     For posY = nSelStartY To nSelEndY Step stepY
                         For posX = nSelStartX To nSelEndX Step stepX
                             dt(posX, posY) = Value
-                            de(posX, posY) = 1
+                            de(posX, posY) = CellState.NORMAL
                         Next posX
                     Next posY
                 Else
                     For posY = nSelStartY To nSelEndY Step stepY
                         For posX = nSelStartX To nSelEndX Step stepX
                             dv(posX, posY) = Value
-                            de(posX, posY) = 1
+                            de(posX, posY) = CellState.NORMAL
                         Next posX
                     Next posY
                 End If

@@ -31,7 +31,7 @@ Partial Friend Class XSheet
                 ' an empty cell opens a blank editor. Any other HasData result, and any multi-cell
                 ' selection, falls through to Delete.
                 If nSelStartX = nSelEndX And nSelStartY = nSelEndY Then
-                    If HasData(nSelEndX, nSelEndY) = 1 Then
+                    If HasData(nSelEndX, nSelEndY) = CellState.NORMAL Then
                         If bTextMode Then
                             Text1.Text = dt(nSelEndX, nSelEndY)
                         Else
@@ -39,7 +39,7 @@ Partial Friend Class XSheet
                         End If
                         BeginEditDelete(False)
                         Exit Sub
-                    ElseIf HasData(nSelEndX, nSelEndY) = 0 Then
+                    ElseIf HasData(nSelEndX, nSelEndY) = CellState.EMPTY_U Then
                         BeginEdit("")
                         Exit Sub
                     End If
@@ -117,7 +117,7 @@ Partial Friend Class XSheet
                                 Loop
                             Else
                                 '数値の場合
-                                Do Until de(i, nSelStartY) <> 0
+                                Do Until de(i, nSelStartY) <> CellState.EMPTY_U
                                     i -= 1
                                     If i = nSelEndX Then
                                         i = nColCount - 1 : Exit Do
@@ -169,7 +169,7 @@ Partial Friend Class XSheet
                                 Loop
                             Else
                                 '数値の場合
-                                Do Until de(i, nSelStartY) <> 0
+                                Do Until de(i, nSelStartY) <> CellState.EMPTY_U
                                     i += 1
                                     If i = nSelStartX Then
                                         i = 0 : Exit Do
@@ -222,7 +222,7 @@ Partial Friend Class XSheet
                                 Loop
                             Else
                                 '数値の場合
-                                Do Until de(nSelStartX, j) <> 0
+                                Do Until de(nSelStartX, j) <> CellState.EMPTY_U
                                     j += 1
                                     If j = nSelStartY Then
                                         j = 0 : Exit Do
@@ -274,7 +274,7 @@ Partial Friend Class XSheet
                                 Loop
                             Else
                                 '数値の場合
-                                Do Until de(nSelStartX, j) <> 0
+                                Do Until de(nSelStartX, j) <> CellState.EMPTY_U
                                     j -= 1
                                     If j = nSelEndY Then
                                         j = nRowCount - 1 : Exit Do
@@ -317,7 +317,7 @@ Partial Friend Class XSheet
                 End If
 
             Case 113  'F2
-                If HasData(nSelEndX, nSelEndY) = 1 Then
+                If HasData(nSelEndX, nSelEndY) = CellState.NORMAL Then
                     If bTextMode Then
                         ' While a range entry is pending, F2 commits it instead of opening the
                         ' editor.
@@ -329,7 +329,7 @@ Partial Friend Class XSheet
                     Else
                         BeginEdit(dv(nSelX, nSelY))
                     End If
-                ElseIf HasData(nSelEndX, nSelEndY) = 0 Then
+                ElseIf HasData(nSelEndX, nSelEndY) = CellState.EMPTY_U Then
                     BeginEdit("")
                 End If
 

@@ -362,7 +362,7 @@ abort:
 				nEndX = nColCount - 1
 				nStartY = 0
 				nEndY = nRowCount - 1
-			ElseIf HasData(nStartX, nStartY) = 0 Then 
+			ElseIf HasData(nStartX, nStartY) = CellState.EMPTY_U Then 
 				Cursor = o
 				Exit Sub
 			End If
@@ -399,7 +399,7 @@ abort:
 					End If
 					nCount(i) += 1
 					For c = nStartX To nEndX
-						If HasData(c, j) = 1 Then
+						If HasData(c, j) = CellState.NORMAL Then
 							sCell = dt(c, j)
 							' Only text mode can copy formula results; numeric mode always copies
 							' dv.
@@ -438,7 +438,7 @@ abort:
 					End If
 					nCount(i) += 1
 					For c = nStartX To nEndX
-						If HasData(c, j) = 1 Then
+						If HasData(c, j) = CellState.NORMAL Then
 							If c < nEndX Then
 								sb(i).Append(dv(c, j) & vbTab)
 							Else
@@ -521,7 +521,7 @@ ErrorHandler:
 			If bTextMode Then
 				For r = nStartY To nEndY
 					For c = nStartX To nEndX
-						If HasData(c, r) = 1 Then
+						If HasData(c, r) = CellState.NORMAL Then
 							s = dt(c, r)
 							If Len(s) > 0 Then
 								' Formulas are always evaluated here. Empty cells are skipped, and
@@ -552,7 +552,7 @@ ErrorHandler:
 					For c = nStartX To nEndX
 						' In numeric mode only cells with de = 1 count, so empty cells do not pull
 						' the mean toward zero.
-						If de(c, r) = 1 Then
+						If de(c, r) = CellState.NORMAL Then
 							dSum = dSum + dv(c, r)
 							nCount = nCount + 1
 						End If
@@ -602,7 +602,7 @@ ErrorHandler:
 				nEndX = nColCount - 1
 				nStartY = 0
 				nEndY = nRowCount - 1
-			ElseIf HasData(nStartX, nStartY) = 0 Then 
+			ElseIf HasData(nStartX, nStartY) = CellState.EMPTY_U Then 
 				Cursor = o
 				Exit Sub
 			End If
@@ -635,7 +635,7 @@ ErrorHandler:
 					' Each column is built as one tab-separated line, which is why the text goes
 					' through SwapRowColText before reaching the clipboard.
 					For r = nStartY To nEndY
-						If HasData(c, r) = 1 Then
+						If HasData(c, r) = CellState.NORMAL Then
 							sCell = dt(c, r)
 							If bAsValue Then
 								If IsStartWithEqual(sCell) Then
@@ -670,7 +670,7 @@ ErrorHandler:
 					End If
 					nCount(i) += 1
 					For r = nStartY To nEndY
-						If HasData(c, r) = 1 Then
+						If HasData(c, r) = CellState.NORMAL Then
 							If r < nEndY Then
 								sb(i).Append(dv(c, r) & vbTab)
 							Else

@@ -93,7 +93,7 @@ Partial Friend Class XSheet
             For i = 0 To p - 1
                 ' In number mode, a de of 0 marks a blank cell. A blank in the key column stops
                 ' the sort and leaves the sheet unchanged.
-                If Me.de(iCol, l + i) = 0 Then GMsgBox("基準となる列に空白があるときは並べ替えできません。", MsgBoxStyle.OkOnly, "", Nothing, 0) : SortRows = True : Exit Function
+                If Me.de(iCol, l + i) = CellState.EMPTY_U Then GMsgBox("基準となる列に空白があるときは並べ替えできません。", MsgBoxStyle.OkOnly, "", Nothing, 0) : SortRows = True : Exit Function
                 z(i).Value = Me.dv(iCol, l + i)
             Next
 

@@ -688,7 +688,7 @@ Partial Friend Class XSheet
                 y = toY + yy
                 For xx = 0 To cx
                     x = toX + xx
-                    If Me.de(x, y) <> 0 AndAlso VB.Len(Me.dt(x, y)) <> 0 Then
+                    If Me.de(x, y) <> CellState.EMPTY_U AndAlso VB.Len(Me.dt(x, y)) <> 0 Then
                         bExist = True
                         Exit For
                     End If
@@ -718,7 +718,7 @@ Partial Friend Class XSheet
                     algn(xx, yy) = Me.de(x, y)
                     If Not Ctrl Then
                         Me.dt(x, y) = ""
-                        Me.de(x, y) = 0
+                        Me.de(x, y) = CellState.EMPTY_U
                     End If
                 Next
             Next
@@ -778,7 +778,7 @@ Partial Friend Class XSheet
                 y = toY + yy
                 For xx = 0 To cx
                     x = toX + xx
-                    If Me.de(x, y) <> 0 Then
+                    If Me.de(x, y) <> CellState.EMPTY_U Then
                         bExist = True
                         Exit For
                     End If
@@ -803,7 +803,7 @@ Partial Friend Class XSheet
                     algn(xx, yy) = Me.de(x, y)
                     If Not Ctrl Then
                         Me.dv(x, y) = 0
-                        Me.de(x, y) = 0
+                        Me.de(x, y) = CellState.EMPTY_U
                     End If
                 Next
             Next

@@ -539,7 +539,7 @@ Partial Friend Class XSheet
                                 Else
                                     dv(xx, yy) = dv(xx, yy - dy) + delta
                                 End If
-                                de(xx, yy) = 1
+                                de(xx, yy) = CellState.NORMAL
                             Next
                         Else
                             ' No constant step was found, so try a constant ratio. For example, 3,
@@ -584,7 +584,7 @@ Partial Friend Class XSheet
                                     Else
                                         dv(xx, yy) = dv(xx, yy - dy) * delta
                                     End If
-                                    de(xx, yy) = 1
+                                    de(xx, yy) = CellState.NORMAL
                                 Next
                             End If
                         End If
@@ -696,7 +696,7 @@ Partial Friend Class XSheet
                                 Else
                                     dv(xx, yy) = dv(xx - dx, yy) + delta
                                 End If
-                                de(xx, yy) = 1
+                                de(xx, yy) = CellState.NORMAL
                             Next
                         Else
                             ' Try a constant ratio when no constant step exists. A zero in the
@@ -739,7 +739,7 @@ Partial Friend Class XSheet
                                     Else
                                         dv(xx, yy) = dv(xx - dx, yy) * delta
                                     End If
-                                    de(xx, yy) = 1
+                                    de(xx, yy) = CellState.NORMAL
                                 Next
                             End If
                         End If

@@ -34,10 +34,10 @@ Partial Friend Class XSheet
                 s = Text1.Text
                 If bTextMode Then
                     If VB.Len(s) Then
-                        de(nSelX, nSelY) = 1
+                        de(nSelX, nSelY) = CellState.NORMAL
                         dt(nSelX, nSelY) = s
                     Else
-                        de(nSelX, nSelY) = 0
+                        de(nSelX, nSelY) = CellState.EMPTY_U
                         dt(nSelX, nSelY) = ""
                     End If
                 Else
@@ -54,21 +54,21 @@ Partial Friend Class XSheet
 
                         '文字列に変わった場合
                         If bTextMode Then
-                            de(nSelX, nSelY) = 1
+                            de(nSelX, nSelY) = CellState.NORMAL
                             dt(nSelX, nSelY) = s
                         Else
-                            de(nSelX, nSelY) = 0
+                            de(nSelX, nSelY) = CellState.EMPTY_U
                             dv(nSelX, nSelY) = 0
                         End If
                     Else
                         If VB.Len(s) Then
-                            de(nSelX, nSelY) = 1
+                            de(nSelX, nSelY) = CellState.NORMAL
                             ' Val reads only a leading number, so text such as "abc" is stored as
                             ' 0 while de still marks the cell as filled. The Double result is
                             ' narrowed to Single.
                             dv(nSelX, nSelY) = Val(s)
                         Else
-                            de(nSelX, nSelY) = 0
+                            de(nSelX, nSelY) = CellState.EMPTY_U
                             dv(nSelX, nSelY) = 0
                         End If
                     End If

@@ -42,8 +42,8 @@ Partial Friend Class XSheet
 
     Private Function HasData(ByVal ix As Integer, ByVal iy As Integer) As Integer
         ' Outside the grid the result is -1. Callers test for = 1, so such cells count as blank.
-        If ix < 0 OrElse iy < 0 Then Return (-1)
-        If ix >= nColCount OrElse iy >= nRowCount Then Return (-1)
+        If ix < 0 OrElse iy < 0 Then Return CellState.EMPTY_V
+        If ix >= nColCount OrElse iy >= nRowCount Then Return CellState.EMPTY_V
         Return de(ix, iy)
     End Function
 
@@ -302,7 +302,7 @@ PROC_ERR:
                     ' come only between rows. A blank last cell adds nothing, so that row ends at
                     ' its last tab.
                     If cx < ixx Then
-                        If de(cx, cy) = 1 Then
+                        If de(cx, cy) = CellState.NORMAL Then
                             s = dt(cx, cy)
                             ' In text mode, bAsValue replaces a formula starting with "=" by its
                             ' evaluated result. Numeric mode always copies dv.
@@ -312,7 +312,7 @@ PROC_ERR:
                             sbRow.Append(ControlChars.Tab)
                         End If
                     Else
-                        If de(cx, cy) = 1 Then
+                        If de(cx, cy) = CellState.NORMAL Then
                             s = dt(cx, cy)
                             If bAsValue AndAlso IsStartWithEqual(s) Then s = CellEval(s, cx, cy, 0)
                             sbRow.Append(s)
@@ -330,13 +330,13 @@ PROC_ERR:
                 sbRow.Clear()
                 For cx = ix To ixx
                     If cx < ixx Then
-                        If de(cx, cy) = 1 Then
+                        If de(cx, cy) = CellState.NORMAL Then
                             sbRow.Append(CStr(dv(cx, cy)) & ControlChars.Tab)
                         Else
                             sbRow.Append(ControlChars.Tab)
                         End If
                     Else
-                        If de(cx, cy) = 1 Then
+                        If de(cx, cy) = CellState.NORMAL Then
                             sbRow.Append(dv(cx, cy))
                         End If
                     End If
@@ -416,14 +416,14 @@ PROC_ERR:
                 sRow.Clear()
                 For cx = ix To ixx
                     If cx < ixx Then
-                        If Me.HasData(cx, cy) = 1 Then
+                        If Me.HasData(cx, cy) = CellState.NORMAL Then
                             s = dt(cx, cy)
                             sRow.Append(s & m1)
                         Else
                             sRow.Append(m1)
                         End If
                     Else
-                        If Me.HasData(cx, cy) = 1 Then
+                        If Me.HasData(cx, cy) = CellState.NORMAL Then
                             sRow.Append(dt(cx, cy))
                         End If
                     End If
@@ -439,13 +439,13 @@ PROC_ERR:
                 sRow.Clear()
                 For cx = ix To ixx
                     If cx < ixx Then
-                        If de(cx, cy) = 1 Then
+                        If de(cx, cy) = CellState.NORMAL Then
                             sRow.Append(CStr(dv(cx, cy)) & m1)
                         Else
                             sRow.Append(m1)
                         End If
                     Else
-                        If de(cx, cy) = 1 Then
+                        If de(cx, cy) = CellState.NORMAL Then
                             sRow.Append(dv(cx, cy))
                         End If
                     End If
@@ -505,7 +505,7 @@ PROC_ERR:
                     q = 0
                     q2 = 0
                     For cy = iy To iyy
-                        If Me.HasData(cx, cy) = 1 Then
+                        If Me.HasData(cx, cy) = CellState.NORMAL Then
                             ixy = dt(cx, cy)
                             If IsStartWithEqual(ixy) Then ixy = CellEval(ixy, cx, cy, 0)
                             ' Val reads only a leading number, so text such as "abc" counts as 0
@@ -546,7 +546,7 @@ PROC_ERR:
                     q = 0
                     q2 = 0
                     For cy = iy To iyy
-                        If Me.HasData(cx, cy) = 1 Then
+                        If Me.HasData(cx, cy) = CellState.NORMAL Then
                             pvtArray(q) = dv(cx, cy)
                             q2 = q2 + pvtArray(q)
                             q = q + 1
@@ -606,7 +606,7 @@ PROC_ERR:
         If bTextMode Then
             For cy = iy To iyy
                 For cx = ix To ixx
-                    If HasData(cx, cy) = 1 Then
+                    If HasData(cx, cy) = CellState.NORMAL Then
                         s = dt(cx, cy)
                         If bAsValue AndAlso IsStartWithEqual(s) Then s = CellEval(s, cx, cy, 0)
                         sLine.Append(s & ControlChars.Tab)
@@ -618,7 +618,7 @@ PROC_ERR:
         Else
             For cy = iy To iyy
                 For cx = ix To ixx
-                    If HasData(cx, cy) = 1 Then
+                    If HasData(cx, cy) = CellState.NORMAL Then
                         sLine.Append(CStr(dv(cx, cy)) & ControlChars.Tab)
                     Else
                         sLine.Append(ControlChars.Tab)
@@ -675,7 +675,7 @@ PROC_ERR:
         For cy = iy To iyy Step istep
             sLine.Clear()
             For cx = ix To ixx
-                If HasData(cx, cy) = 1 Then
+                If HasData(cx, cy) = CellState.NORMAL Then
                     If bTextMode Then
                         ixy = dt(cx, cy)
                         ' Formulas are always evaluated here, whereas Copy evaluates them only
@@ -806,7 +806,7 @@ PROC_ERR:
             ' Column-major: each cell goes on its own line, down each column before moving right.
             For cx = ix To ixx
                 For cy = iy To iyy
-                    If HasData(cx, cy) = 1 Then
+                    If HasData(cx, cy) = CellState.NORMAL Then
                         s = dt(cx, cy)
                         If bAsValue AndAlso IsStartWithEqual(s) Then s = CellEval(s, cx, cy, 0)
                         sLine.AppendLine(s)
@@ -818,7 +818,7 @@ PROC_ERR:
         Else
             For cx = ix To ixx
                 For cy = iy To iyy
-                    If HasData(cx, cy) = 1 Then
+                    If HasData(cx, cy) = CellState.NORMAL Then
                         sLine.AppendLine(CStr(dv(cx, cy)))
                     Else
                         sLine.Append(ControlChars.NewLine)
@@ -873,7 +873,7 @@ PROC_ERR:
                 sLine.Clear()
                 For cy = iy To iyy
                     If cy < iyy Then
-                        If HasData(cx, cy) = 1 Then
+                        If HasData(cx, cy) = CellState.NORMAL Then
                             s = dt(cx, cy)
                             If bAsValue AndAlso IsStartWithEqual(s) Then s = CellEval(s, cx, cy, 0)
                             sLine.Append(s & ControlChars.Tab)
@@ -881,7 +881,7 @@ PROC_ERR:
                             sLine.Append(ControlChars.Tab)
                         End If
                     Else
-                        If HasData(cx, cy) = 1 Then
+                        If HasData(cx, cy) = CellState.NORMAL Then
                             s = dt(cx, cy)
                             If bAsValue AndAlso IsStartWithEqual(s) Then s = CellEval(s, cx, cy, 0)
                             sLine.Append(s)
@@ -899,13 +899,13 @@ PROC_ERR:
                 sLine.Clear()
                 For cy = iy To iyy
                     If cy < iyy Then
-                        If de(cx, cy) = 1 Then
+                        If de(cx, cy) = CellState.NORMAL Then
                             sLine.Append(CStr(dv(cx, cy)) & ControlChars.Tab)
                         Else
                             sLine.Append(ControlChars.Tab)
                         End If
                     Else
-                        If de(cx, cy) = 1 Then sLine.Append(dv(cx, cy))
+                        If de(cx, cy) = CellState.NORMAL Then sLine.Append(dv(cx, cy))
                     End If
                 Next cy
                 If cx < ixx Then

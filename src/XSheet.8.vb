@@ -386,7 +386,7 @@ Partial Friend Class XSheet
                     For j = q To k
                         For i = m To n
                             dt(i, j) = sd
-                            de(i, j) = 1
+                            de(i, j) = CellState.NORMAL
                         Next i
                     Next j
                     Me.UpdateSheet()
@@ -417,7 +417,7 @@ Partial Friend Class XSheet
                                 sd = LTrim(Mid(p, xn + 1))
                             End If
                             dt(m + i, q + j) = PasteCell(sd)
-                            de(m + i, q + j) = 1
+                            de(m + i, q + j) = CellState.NORMAL
                             i = i + 1
                         Loop Until p3 = 0 Or m + i >= nColCount
                         j = j + 1
@@ -451,13 +451,13 @@ Partial Friend Class XSheet
                             sd = LTrim(Mid(s, xn + 1))
                         End If
                         dt(m + i, q) = PasteCell(sd)
-                        de(m + i, q) = 1
+                        de(m + i, q) = CellState.NORMAL
                         i = i + 1
                     Loop Until p3 = 0 Or m + i >= nColCount
                     For j = 1 To r - 1
                         For xn = 0 To i - 1
                             dt(m + xn, q + j) = dt(m + xn, q)
-                            de(m + xn, q + j) = 1
+                            de(m + xn, q + j) = CellState.NORMAL
                         Next xn
                     Next j
                     Me.nSelStartX = m
@@ -482,13 +482,13 @@ Partial Friend Class XSheet
                             sd = LTrim(Mid(s, p2 + 1))
                         End If
                         dt(m, q + j) = PasteCell(sd)
-                        de(m, q + j) = 1
+                        de(m, q + j) = CellState.NORMAL
                         j = j + 1
                     Loop Until p1 = 0 Or q + j >= nRowCount
                     For xn = 1 To l - 1
                         For p2 = 0 To j - 1
                             dt(m + xn, q + p2) = dt(m, q + p2)
-                            de(m + xn, q + p2) = 1
+                            de(m + xn, q + p2) = CellState.NORMAL
                         Next p2
                     Next xn
                     Me.nSelStartX = m
@@ -525,7 +525,7 @@ Partial Friend Class XSheet
                 For j = q To k
                     For i = m To n
                         dv(i, j) = v
-                        de(i, j) = 1
+                        de(i, j) = CellState.NORMAL
                     Next i
                 Next j
             End If

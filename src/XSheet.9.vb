@@ -129,7 +129,7 @@ Partial Friend Class XSheet
                 For j = jmin To jmax
                     For i = imin To imax
                         dt(i, j) = dText
-                        de(i, j) = 1
+                        de(i, j) = CellState.NORMAL
                     Next
                 Next
 
@@ -165,7 +165,7 @@ Partial Friend Class XSheet
                             cText = CStr(Eval(Equation).Real)
                         End If
                         dt(imin + i, jmin + j) = cText
-                        de(imin + i, jmin + j) = 1
+                        de(imin + i, jmin + j) = CellState.NORMAL
                     Else
                         cText = LTrim(Mid(dText, nCount + 1, (nTabPos - nCount) - 1))
                         If Len(cText) <> 0 Then
@@ -173,7 +173,7 @@ Partial Friend Class XSheet
                             cText = CStr(Eval(Equation).Real)
                         End If
                         dt(imin + i, jmin + j) = cText
-                        de(imin + i, jmin + j) = 1
+                        de(imin + i, jmin + j) = CellState.NORMAL
                         nCount = nTabPos
                     End If
                     i = i + 1
@@ -205,7 +205,7 @@ Partial Friend Class XSheet
                     For j = jmin To jmax
                         For i = imin To imax
                             dv(i, j) = sValue
-                            de(i, j) = 1
+                            de(i, j) = CellState.NORMAL
                         Next
                     Next
                 End If
@@ -379,7 +379,7 @@ ERR_EXEC:
                 For j = jmin To jmax
                     For i = imin To imax
                         dt(i, j) = pText
-                        de(i, j) = 1
+                        de(i, j) = CellState.NORMAL
                     Next
                 Next
                 UpdateSheet()
@@ -393,7 +393,7 @@ ERR_EXEC:
                         ' to the pasted block.
                         If jmin + i < nRowCount And imin + j < nColCount Then
                             dt(imin + j, jmin + i) = tcells(i, j)
-                            de(imin + j, jmin + i) = 1
+                            de(imin + j, jmin + i) = CellState.NORMAL
                         End If
                     Next
                 Next
@@ -411,7 +411,7 @@ ERR_EXEC:
                         ' is dropped and the selection is kept.
                         If jmin + i <= jmax And imin + j <= imax Then
                             dt(imin + j, jmin + i) = tcells(i, j)
-                            de(imin + j, jmin + i) = 1
+                            de(imin + j, jmin + i) = CellState.NORMAL
                         End If
                     Next
                 Next
@@ -429,7 +429,7 @@ ERR_EXEC:
                 For j = jmin To jmax
                     For i = imin To imax
                         dv(i, j) = dblText
-                        de(i, j) = 1
+                        de(i, j) = CellState.NORMAL
                     Next
                 Next
                 UpdateSheet()
@@ -444,10 +444,10 @@ ERR_EXEC:
                             ' skipped.
                             If Len(tcells(i, j)) <> 0 Then
                                 dv(imin + j, jmin + i) = Val(tcells(i, j))
-                                de(imin + j, jmin + i) = 1
+                                de(imin + j, jmin + i) = CellState.NORMAL
                             Else
                                 dv(imin + j, jmin + i) = 0.0#
-                                de(imin + j, jmin + i) = 0
+                                de(imin + j, jmin + i) = CellState.EMPTY_U
                             End If
                         End If
                     Next
@@ -465,10 +465,10 @@ ERR_EXEC:
                         If jmin + i <= jmax And imin + j <= imax Then
                             If Len(tcells(i, j)) <> 0 Then
                                 dv(imin + j, jmin + i) = Val(tcells(i, j))
-                                de(imin + j, jmin + i) = 1
+                                de(imin + j, jmin + i) = CellState.NORMAL
                             Else
                                 dv(imin + j, jmin + i) = 0.0#
-                                de(imin + j, jmin + i) = 0
+                                de(imin + j, jmin + i) = CellState.EMPTY_U
                             End If
                         End If
                     Next
@@ -552,7 +552,7 @@ ERR_EXEC:
             For j = 0 To xsize - 1
                 For cc = 0 To ysize - 1
                     dt(imin, jmin + k) = tcells(j, cc)
-                    de(imin, jmin + k) = 1
+                    de(imin, jmin + k) = CellState.NORMAL
                     k = k + 1
                     ' Exit For leaves only the inner loop, and the matching test after it ends the
                     ' outer loop too. k then equals the number of cells written.
@@ -570,10 +570,10 @@ ERR_EXEC:
                 For cc = 0 To ysize - 1
                     If Len(tcells(j, cc)) > 0 Then
                         dv(imin, jmin + k) = Val(tcells(j, cc))
-                        de(imin, jmin + k) = 1
+                        de(imin, jmin + k) = CellState.NORMAL
                     Else
                         dv(imin, jmin + k) = 0.0#
-                        de(imin, jmin + k) = 0
+                        de(imin, jmin + k) = CellState.EMPTY_U
                     End If
                     k = k + 1
                     If jmin + k >= nRowCount Then
@@ -669,7 +669,7 @@ ERR_COPYCOL:
             For cc = 0 To ysize - 1
                 For j = 0 To xsize - 1
                     dt(imin + k, jmin) = tcells(j, cc)
-                    de(imin + k, jmin) = 1
+                    de(imin + k, jmin) = CellState.NORMAL
                     k = k + 1
                     If imin + k >= nColCount Then
                         Exit For
@@ -685,10 +685,10 @@ ERR_COPYCOL:
                 For j = 0 To xsize - 1
                     If Len(tcells(j, cc)) > 0 Then
                         dv(imin + k, jmin) = Val(tcells(j, cc))
-                        de(imin + k, jmin) = 1
+                        de(imin + k, jmin) = CellState.NORMAL
                     Else
                         dv(imin + k, jmin) = 0.0#
-                        de(imin + k, jmin) = 0
+                        de(imin + k, jmin) = CellState.EMPTY_U
                     End If
                     k = k + 1
                     If imin + k >= nColCount Then
@@ -882,10 +882,10 @@ ERR_PASTEROW:
                             ' and 1 cells and clear the last 2 cells.
                             If cc < nsize Then
                                 dt(imin + i, jmin + j) = tcells(cc)
-                                de(imin + i, jmin + j) = 1
+                                de(imin + i, jmin + j) = CellState.NORMAL
                             Else
                                 dt(imin + i, jmin + j) = ""
-                                de(imin + i, jmin + j) = 0
+                                de(imin + i, jmin + j) = CellState.EMPTY_U
                             End If
                         End If
                         ' cc advances even for positions outside the table. A clipped position
@@ -899,10 +899,10 @@ ERR_PASTEROW:
                         If jmin + j < nRowCount AndAlso imin + i < nColCount Then
                             If cc < nsize Then
                                 dt(imin + i, jmin + j) = tcells(cc)
-                                de(imin + i, jmin + j) = 1
+                                de(imin + i, jmin + j) = CellState.NORMAL
                             Else
                                 dt(imin + i, jmin + j) = ""
-                                de(imin + i, jmin + j) = 0
+                                de(imin + i, jmin + j) = CellState.EMPTY_U
                             End If
                         End If
                         cc = cc + 1
@@ -923,14 +923,14 @@ ERR_PASTEROW:
                             ' past the end of the list.
                             If Len(tcells(cc)) <> 0 Then
                                 dv(imin + i, jmin + j) = Val(tcells(cc))
-                                de(imin + i, jmin + j) = 1
+                                de(imin + i, jmin + j) = CellState.NORMAL
                             Else
                                 dv(imin + i, jmin + j) = 0.0#
-                                de(imin + i, jmin + j) = 0
+                                de(imin + i, jmin + j) = CellState.EMPTY_U
                             End If
                         Else
                             dv(imin + i, jmin + j) = 0.0#
-                            de(imin + i, jmin + j) = 0
+                            de(imin + i, jmin + j) = CellState.EMPTY_U
                         End If
                     End If
                     cc = cc + 1
@@ -943,14 +943,14 @@ ERR_PASTEROW:
                         If cc < nsize Then
                             If Len(tcells(cc)) <> 0 Then
                                 dv(imin + i, jmin + j) = Val(tcells(cc))
-                                de(imin + i, jmin + j) = 1
+                                de(imin + i, jmin + j) = CellState.NORMAL
                             Else
                                 dv(imin + i, jmin + j) = 0.0#
-                                de(imin + i, jmin + j) = 0
+                                de(imin + i, jmin + j) = CellState.EMPTY_U
                             End If
                         Else
                             dv(imin + i, jmin + j) = 0.0#
-                            de(imin + i, jmin + j) = 0
+                            de(imin + i, jmin + j) = CellState.EMPTY_U
                         End If
                     End If
                     cc = cc + 1
