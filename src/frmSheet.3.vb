@@ -7,8 +7,8 @@ Imports System.Text
 
 Partial Public Class frmSheet
     Inherits DialogForm
-    ' sw turns True at the end of the first activation (see frmSheet_Activated).
-    Private sw As Boolean
+    ' bActivatedOnce turns True at the end of the first activation (see frmSheet_Activated).
+    Private bActivatedOnce As Boolean
 #Region "Form Frame"
     Private Sub frmSheet_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' The message is cleared before it is shown, so it appears only once even if showing the
@@ -20,10 +20,10 @@ Partial Public Class frmSheet
         End If
         If MenuTopMost.Checked Then Me.TopMost = True
         Timer1.Enabled = True            'オートセーブの前にこっちを実行
-        ' sw is False only on the first activation. On later activations, a pointer strictly
+        ' bActivatedOnce is False only on the first activation. On later activations, a pointer strictly
         ' inside the client area sets bPreventEdit, so the click that reactivates the window need
         ' not start a cell edit.
-        If sw Then
+        If bActivatedOnce Then
             Dim pt As Point = PointToClient(System.Windows.Forms.Control.MousePosition)
             If 0 < pt.X Then
                 If pt.X < Me.ClientSize.Width Then
@@ -35,7 +35,7 @@ Partial Public Class frmSheet
                 End If
             End If
         End If
-        sw = True
+        bActivatedOnce = True
     End Sub
 
     Private Sub frmSheet_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -495,28 +495,28 @@ Partial Public Class frmSheet
             GMsgBox(s, MsgBoxStyle.OkOnly, "", Nothing, 0)
         End If
 	End Sub
-    Private td As Boolean
+    Private bCopyAfterSelect As Boolean
 	Private Sub MenuSelectRange_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuSelectRange.Click
 		Dim imin As Integer, imax As Integer
 		Dim jmin As Integer, jmax As Integer
 		Dim currentString As String
 		On Error Resume Next
 		currentString = GetCurrentRange()
-        ' A previous copy request is offered again by appending ", C". td is cleared because
+        ' A previous copy request is offered again by appending ", C". bCopyAfterSelect is cleared because
         ' GetInputRange only sets it.
-        If td Then
+        If bCopyAfterSelect Then
             currentString = currentString & ", C"
-            td = False
+            bCopyAfterSelect = False
         End If
 
 		' The arguments are passed crosswise, so imin/imax receive the rows and jmin/jmax the
 		' columns, matching SetRange's row-first order.
-		If Not GetInputRange("1から始まる行列番号を使って、選択範囲を<BR>「開始行:終了行, 開始列:終了列」<BR>の形式で入力してください。<BR 2>「10:20, 2:3」<BR>2列から3列までの、10行から20行までを選択します。<BR 2>「100:200, 5」<BR>5列の、100行から200行までを選択します。<BR 2>最後に「,C」を指定すると、範囲を選択した後、クリップボードにコピーします。", currentString, jmin, imin, jmax, imax, td) Then
+		If Not GetInputRange("1から始まる行列番号を使って、選択範囲を<BR>「開始行:終了行, 開始列:終了列」<BR>の形式で入力してください。<BR 2>「10:20, 2:3」<BR>2列から3列までの、10行から20行までを選択します。<BR 2>「100:200, 5」<BR>5列の、100行から200行までを選択します。<BR 2>最後に「,C」を指定すると、範囲を選択した後、クリップボードにコピーします。", currentString, jmin, imin, jmax, imax, bCopyAfterSelect) Then
 			Exit Sub
         End If
         With XSheet1
             .SetRange(imin - 1, imax - 1, jmin - 1, jmax - 1)
-            If td Then
+            If bCopyAfterSelect Then
                 .CopyAsValue()
             End If
         End With

@@ -3,13 +3,13 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Public Class frmSheet
 	Inherits DialogForm
-	' te is the last choice of the sort-range box in DoSort, offered again next time. tg is
-	' the last 0-based key column of a row sort. ti is the foreground window handle last seen
-	' by Timer1. tj is the last column separator typed for "copy with separator".
-	Private te As Integer
-	Private tg As Integer
-	Private ti As Integer
-	Private tj As String
+	' nLastSortRange is the last choice of the sort-range box in DoSort, offered again next time. nLastSortKeyCol is
+	' the last 0-based key column of a row sort. hLastForeground is the foreground window handle last seen
+	' by Timer1. sLastSeparator is the last column separator typed for "copy with separator".
+	Private nLastSortRange As Integer
+	Private nLastSortKeyCol As Integer
+	Private hLastForeground As Integer
+	Private sLastSeparator As String
 	
     Private Sub MenuCopyToPages_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuCopyToPages.Click
         Dim c As Integer
@@ -340,18 +340,18 @@ ErrorHandler:
 		If c1 = c2 Then
 			' k is 0 for the selected column only, 1 for the whole sheet and 2 for cancel. It is
 			' passed to SortRows as its mode.
-			k = ChooseBox2(te, "行データの並べ替え", "選択した列だけを並べ替える(&C)", "並べ替えをシート全体に拡張(&S)", "キャンセル#")
+			k = ChooseBox2(nLastSortRange, "行データの並べ替え", "選択した列だけを並べ替える(&C)", "並べ替えをシート全体に拡張(&S)", "キャンセル#")
 			If k = 2 Then Exit Sub
 			If Not .SortRows(k, Index) Then
 				Call GMsgBox(st, MsgBoxStyle.OkOnly, "", Nothing, 0)
 			End If
 		Else
-			' tg keeps the last 0-based key column as the default. It resets to the selection's
+			' nLastSortKeyCol keeps the last 0-based key column as the default. It resets to the selection's
 			' first column when it falls outside the selection.
-			If tg < c1 Or tg > c2 Then tg = c1
-			grp = CInt(Eval(Narrow(GInputBox(Nothing, "並べ替えの基準となる列をシートの列番号（C1なら1）で指定してください。<BR>これは選択範囲の中での列番号ではありません。", "行データの並べ替え", tg + 1, "", "", False))).Real)
+			If nLastSortKeyCol < c1 Or nLastSortKeyCol > c2 Then nLastSortKeyCol = c1
+			grp = CInt(Eval(Narrow(GInputBox(Nothing, "並べ替えの基準となる列をシートの列番号（C1なら1）で指定してください。<BR>これは選択範囲の中での列番号ではありません。", "行データの並べ替え", nLastSortKeyCol + 1, "", "", False))).Real)
 			If grp <= 0 Or grp > .ColCount Then Exit Sub
-			tg = grp - 1
+			nLastSortKeyCol = grp - 1
 			' A negative first argument carries the 1-based key column, which keeps it apart from
 			' modes 0 and 1 used above.
 			If Not .SortRows(-grp, Index) Then
@@ -699,10 +699,10 @@ ErrorHandler:
 		Dim k As Integer
 		Dim b As Boolean
 		Try
-			' Acts only when the foreground window changes. ti holds the last seen handle.
+			' Acts only when the foreground window changes. hLastForeground holds the last seen handle.
 			k = GetForegroundWindow
-			If k = ti Then Exit Sub
-			ti = k
+			If k = hLastForeground Then Exit Sub
+			hLastForeground = k
 			If MenuTopMost.Checked Then
 				' While this sheet is topmost, the message, choice and input dialogs are made
 				' topmost too, so they are not hidden behind it.
@@ -735,9 +735,9 @@ ErrorHandler:
 		Dim s As String
 		' The input is a column separator, optionally followed by a comma and a line-end string.
 		' For example, "=,;" separates with "=" and ends each line with ";".
-		s = GInputBox(Nothing, "列の区切り文字列を入力してください。カンマで区切って各行末に追加する文字列を指定できます。<BR 2>＜例＞<BR>,<LTEXT 5>カンマ区切りでコピー<BR>=,;<LTEXT 5>イコールで区切って行末にセミコロンを追加", "", tj, ",", "", False)
+		s = GInputBox(Nothing, "列の区切り文字列を入力してください。カンマで区切って各行末に追加する文字列を指定できます。<BR 2>＜例＞<BR>,<LTEXT 5>カンマ区切りでコピー<BR>=,;<LTEXT 5>イコールで区切って行末にセミコロンを追加", "", sLastSeparator, ",", "", False)
 		If VB.Len(s) = 0 Then Exit Sub
-		tj = s
+		sLastSeparator = s
 		XSheet1.CopyDelim(s)
 	End Sub
 	

@@ -1,10 +1,10 @@
 Partial Public Class frmSheet
     Inherits DialogForm
 
-    Private tk As Boolean
-    Private tl As Boolean
-    Private tm As Boolean
-    Private tn As Boolean
+    Private bLastPageNum As Boolean
+    Private bLastNoInsertSpace As Boolean
+    Private bLastColMatch As Boolean
+    Private bLastRowMatch As Boolean
     Private [to] As Boolean
 
     '積分
@@ -143,15 +143,15 @@ Partial Public Class frmSheet
             formCopyCells.chkInsertSpace.Checked = False
             formCopyCells.chkInsertSpace.Enabled = False
         Else
-            formCopyCells.chkPageNum.Checked = tk
+            formCopyCells.chkPageNum.Checked = bLastPageNum
             formCopyCells.chkPageNum.Enabled = True
-            ' tl holds the inverse of the check box, so its default of False shows the box
+            ' bLastNoInsertSpace holds the inverse of the check box, so its default of False shows the box
             ' checked.
-            formCopyCells.chkInsertSpace.Checked = Not tl
+            formCopyCells.chkInsertSpace.Checked = Not bLastNoInsertSpace
             formCopyCells.chkInsertSpace.Enabled = True
         End If
         If j1 <> j2 Then
-            formCopyCells.chkColMatch.Checked = tm
+            formCopyCells.chkColMatch.Checked = bLastColMatch
             formCopyCells.chkColMatch.Enabled = True
         Else
             formCopyCells.chkColMatch.Checked = False
@@ -159,7 +159,7 @@ Partial Public Class frmSheet
 
         End If
         If i1 <> i2 Then
-            formCopyCells.chkRowMatch.Checked = tn
+            formCopyCells.chkRowMatch.Checked = bLastRowMatch
             formCopyCells.chkRowMatch.Enabled = True
         Else
             formCopyCells.chkRowMatch.Checked = False
@@ -187,16 +187,16 @@ Partial Public Class frmSheet
             ' Remembered choices are updated only from enabled boxes, so a box forced off for a
             ' block does not overwrite them.
             If formCopyCells.chkPageNum.Enabled Then
-                tk = formCopyCells.chkPageNum.Checked
+                bLastPageNum = formCopyCells.chkPageNum.Checked
             End If
             If formCopyCells.chkInsertSpace.Enabled Then
-                tl = Not formCopyCells.chkInsertSpace.Checked
+                bLastNoInsertSpace = Not formCopyCells.chkInsertSpace.Checked
             End If
             If formCopyCells.chkColMatch.Enabled Then
-                tm = formCopyCells.chkColMatch.Checked
+                bLastColMatch = formCopyCells.chkColMatch.Checked
             End If
             If formCopyCells.chkRowMatch.Enabled Then
-                tn = formCopyCells.chkRowMatch.Checked
+                bLastRowMatch = formCopyCells.chkRowMatch.Checked
             End If
             frmMain.sGetPageList = Narrow(formCopyCells.txtPages.Text)
             bCopyAsValue = formCopyCells.chkCopyAsValue.Checked
