@@ -6,8 +6,8 @@ Imports System.Text
 Partial Friend Class XSheet
 	Inherits System.Windows.Forms.UserControl
 	
-	Private xb As Integer
-	Private xc As Integer
+	Private nCopyRowsChoice As Integer
+	Private nCopyColsChoice As Integer
 	
 	'<  sgolay(<次数>, <フレーム数>, <行数>)  > ... v6.4
 	Private Function equSGolay(ByVal tt As String, ByVal nIndexC As Integer, ByVal nIndexR As Integer, ByVal nDepth As Integer) As String
@@ -459,7 +459,7 @@ abort:
 		For i = 1 To nQty - 1
 			If nCount(i) > 0 Then
 				frmChoose.SetHtmlHelp("copysamerows")
-				Select Case ChooseBox2(xb, "行のコピー", "すべての行を先頭セルごとにまとめる(&S)", "上端の行と先頭セルが一致する行だけを抽出(&E)", "キャンセル#")
+				Select Case ChooseBox2(nCopyRowsChoice, "行のコピー", "すべての行を先頭セルごとにまとめる(&S)", "上端の行と先頭セルが一致する行だけを抽出(&E)", "キャンセル#")
 					Case 0
 						cr = True
 					Case 1
@@ -688,7 +688,7 @@ ErrorHandler:
 		For i = 1 To nQty - 1
 			If nCount(i) > 0 Then
 				frmChoose.SetHtmlHelp("copysamecols")
-				Select Case ChooseBox2(xc, "列のコピー", "すべての列を先頭セルごとにまとめる(&S)", "左端の列と先頭セルが一致する列だけを抽出(&E)", "キャンセル#")
+				Select Case ChooseBox2(nCopyColsChoice, "列のコピー", "すべての列を先頭セルごとにまとめる(&S)", "左端の列と先頭セルが一致する列だけを抽出(&E)", "キャンセル#")
 					Case 0
 						cr = True
 					Case 1

@@ -7,7 +7,7 @@ Partial Friend Class XSheet
 
     '条件付き書式コレクション
 
-    Private xe As Integer
+    Private nSortTypeChoice As Integer
 
     Public Function SortRows(ByVal iCol As Long, ByVal iDir As Long) As Boolean
         Dim i As Integer
@@ -65,7 +65,7 @@ Partial Friend Class XSheet
         bSortInv = (iDir = 1)
 
         If Me.bTextMode Then
-            Select Case ChooseBox2(xe, "並べ替え", "文字列として並べ替え(&S)|[20]が[1000]よりも大きくなります。", _
+            Select Case ChooseBox2(nSortTypeChoice, "並べ替え", "文字列として並べ替え(&S)|[20]が[1000]よりも大きくなります。", _
                     "数値として並べ替え(&N)|[20]が[1000]よりも小さくなります。", "キャンセル#")
                 Case 0
                     For i = 0 To p - 1
