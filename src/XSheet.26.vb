@@ -582,7 +582,7 @@ Partial Class XSheet
         Dim nSecond As Integer = 0
         Dim nRepeated As Integer = 0
         Dim ttag As String = ""
-        Dim nUnnecessarily As String = ""
+        Dim g1tag As String = ""
         Dim rttag As String = ""
         Dim sttag As String = ""
         Dim data(,) As Double   '検定データ
@@ -608,7 +608,7 @@ Partial Class XSheet
             tt = tt.Substring(0, n - 1).Trim()
             n = FindComma(ttag)
             If n <> 0 Then
-                nUnnecessarily = ttag.Substring(n).Trim()
+                g1tag = ttag.Substring(n).Trim()
                 ttag = ttag.Substring(0, n - 1).Trim()
             End If
             If n = 0 AndAlso String.IsNullOrEmpty(ttag) Then Return PARAM_LACK
@@ -616,10 +616,10 @@ Partial Class XSheet
             If Not IsNumeric(ttag) Then Return PARAM_INVALID
             nFirst = Val(ttag)
             If n <> 0 Then
-                n = FindComma(nUnnecessarily)
+                n = FindComma(g1tag)
                 If n = 0 Then Return PARAM_LACK
-                rttag = nUnnecessarily.Substring(n).Trim()
-                nUnnecessarily = nUnnecessarily.Substring(0, n - 1).Trim()
+                rttag = g1tag.Substring(n).Trim()
+                g1tag = g1tag.Substring(0, n - 1).Trim()
                 n = FindComma(rttag)
                 If n <> 0 Then
                     sttag = rttag.Substring(n).Trim()
@@ -630,15 +630,15 @@ Partial Class XSheet
                     If Not IsNumeric(sttag) Then Return PARAM_INVALID
                     nRepeated = Val(sttag)
                 End If
-                If String.IsNullOrEmpty(nUnnecessarily) AndAlso String.IsNullOrEmpty(rttag) Then
+                If String.IsNullOrEmpty(g1tag) AndAlso String.IsNullOrEmpty(rttag) Then
                     If String.IsNullOrEmpty(sttag) Then Return PARAM_LACK
-                ElseIf String.IsNullOrEmpty(nUnnecessarily) OrElse String.IsNullOrEmpty(rttag) Then
+                ElseIf String.IsNullOrEmpty(g1tag) OrElse String.IsNullOrEmpty(rttag) Then
                     Return PARAM_LACK
                 Else
-                    nUnnecessarily = CellEval("=" & nUnnecessarily, nIndexC, nIndexR, nDepth)
+                    g1tag = CellEval("=" & g1tag, nIndexC, nIndexR, nDepth)
                     rttag = CellEval("=" & rttag, nIndexC, nIndexR, nDepth)
-                    If Not IsNumeric(nUnnecessarily) OrElse Not IsNumeric(rttag) Then Return PARAM_INVALID
-                    nSecond = Val(nUnnecessarily)
+                    If Not IsNumeric(g1tag) OrElse Not IsNumeric(rttag) Then Return PARAM_INVALID
+                    nSecond = Val(g1tag)
                     nSecondSens = Val(rttag)
                     ' Group numbers are 1-based and must differ. The upper limit is checked once
                     ' the group count is known.
