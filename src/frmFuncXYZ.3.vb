@@ -7,7 +7,7 @@ Partial Friend Class frmFuncXYZ
 	
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         Dim Str0 As String
-        Dim ret, i As Integer
+        Dim ret As Integer
 
         If FuncZMinMax(False) = False Then Exit Sub
 
