@@ -81,7 +81,7 @@ Partial Friend Class frmFunc2
 			If CheckBlank(txtXFunc, nStr) = True Then Exit Function
 			' X must be defined before F(X) is evaluated, or the undefined-name mode raises. It
 			' takes the value of the minimum.
-			NumSet("X", CDbl(Eval(txtMin.Text).Real))
+			NumSet("X", Eval(txtMin.Text).Real)
 			strBuf = txtXFunc.Text
 			a = Eval(strBuf)
 			nRet = EvalError()
@@ -132,7 +132,7 @@ Partial Friend Class frmFunc2
 			nStr = "関数X=F(T)"
 			If CheckBlank(txtXFunc, nStr) = True Then Exit Function
 			' T is set once to the minimum and serves both X=F(T) and Y=G(T).
-			NumSet("T", CDbl(Eval(txtMin.Text).Real))
+			NumSet("T", Eval(txtMin.Text).Real)
 			strBuf = txtXFunc.Text
 			a = Eval(strBuf)
 			nRet = EvalError()

@@ -373,12 +373,12 @@ Partial Friend Class frmFuncXYZ
                     ReDim DATA(rows - 1, cols - 1)
                     .GetExist(DATA(0, 0))
                     oldrows = .RowCount - 1
-                    iSamples = CShort(DATA(oldrows, 0) + DATA(oldrows, 1) + DATA(oldrows, 2))
+                    iSamples = DATA(oldrows, 0) + DATA(oldrows, 1) + DATA(oldrows, 2)
                     If iSamples <> 0 Then GoTo Finished
 
                     While oldrows > 0
                         oldrows -= 1
-                        iSamples = CShort(DATA(oldrows, 0) + DATA(oldrows, 1) + DATA(oldrows, 2))
+                        iSamples = DATA(oldrows, 0) + DATA(oldrows, 1) + DATA(oldrows, 2)
                         If iSamples > 0 Then
                             oldrows += 1 : Exit While
                         End If
