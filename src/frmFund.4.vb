@@ -12,7 +12,6 @@ Partial Friend Class frmFund
 
 #Region "キーストロークによるタグや文字効果の挿入"
     Public Sub HTMLKeyDown(ByVal tbox As System.Windows.Forms.TextBox, ByVal KeyCode As System.Windows.Forms.Keys, ByVal ControlKeyDown As Boolean)
-        Dim ss As String
 
         If ControlKeyDown Then
             Select Case KeyCode
@@ -37,8 +36,7 @@ Partial Friend Class frmFund
                 Case Keys.R
                     ' Unlike the other shortcuts, this only appends "<GT>" after the selection;
                     ' with nothing selected it inserts "<GT>" alone.
-                    ss = tbox.SelectedText & "<GT>"
-                    tbox.Paste(ss)
+                    tbox.Paste(tbox.SelectedText & "<GT>")
                     KeyCancel = True
             End Select
         End If
