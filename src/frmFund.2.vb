@@ -62,9 +62,9 @@ Partial Friend Class frmFund
         ' shown as plain right or left.
         If (TextAlign And TextAlignConstants.TA_BOTH) = TextAlignConstants.TA_BOTH Then
             optTHAlignBoth.Checked = True
-        ElseIf (TextAlign And 2) > 0 Then
+        ElseIf (TextAlign And TextAlignConstants.TA_RIGHT) > 0 Then
             optTHAlignRight.Checked = True
-        ElseIf (TextAlign And 1) > 0 Then
+        ElseIf (TextAlign And TextAlignConstants.TA_LEFT) > 0 Then
             optTHAlignLeft.Checked = True
         Else
             optTHAlignCenter.Checked = True
@@ -72,9 +72,9 @@ Partial Friend Class frmFund
 
         ' Bit 8 means bottom and bit 4 means top. If neither bit is set, the text is centred
         ' vertically.
-        If (TextAlign And 8) > 0 Then
+        If (TextAlign And TextAlignConstants.TA_BOTTOM) > 0 Then
             optTVAlignBottom.Checked = True
-        ElseIf (TextAlign And 4) > 0 Then
+        ElseIf (TextAlign And TextAlignConstants.TA_TOP) > 0 Then
             optTVAlignTop.Checked = True
         Else
             optTVAlignCenter.Checked = True

@@ -408,8 +408,8 @@ Partial Friend Class frmFund
             If i = 0 Then Exit Do
             If i = 2 Then MenuPasteBMP.Enabled = True
             If i = 8 Then MenuPasteBMP.Enabled = True
-            If i = 3 Then MenuPasteEMF.Enabled = True
-            If i = 14 Then MenuPasteEMF.Enabled = True
+            If i = CF_METAFILEPICT Then MenuPasteEMF.Enabled = True
+            If i = CF_ENHMETAFILE Then MenuPasteEMF.Enabled = True
         Loop
         CloseClipboard()
 
