@@ -111,14 +111,15 @@ Partial Friend Class frmFund
         End Select
     End Sub
 
-    ' eu: the first load has set up txtCaption; ew: the first paste has raised the bitmap type.
-    Private eu, ew As Boolean
+    ' bCaptionSetUp: the first load has set up txtCaption; bFirstPasteDone: the first paste has
+    ' raised the bitmap type.
+    Private bCaptionSetUp, bFirstPasteDone As Boolean
 
     Private Sub frmFund_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This runs on the first load only. txtCaption1 becomes the active box, and txtCaption2 is
         ' moved onto the same spot so the two can be swapped.
-        If Not eu Then
-            eu = True
+        If Not bCaptionSetUp Then
+            bCaptionSetUp = True
             txtCaption = txtCaption1
             txtCaption2.Location = txtCaption1.Location
             txtCaption.Visible = True
@@ -131,10 +132,10 @@ Partial Friend Class frmFund
     End Sub
 
     Sub PasteFirstTime()
-        If Not ew Then
+        If Not bFirstPasteDone Then
             ' A bitmap type of 0 is raised to 1, but only on the first paste.
             If nBitmapType = 0 Then nBitmapType = 1
-            ew = True
+            bFirstPasteDone = True
         End If
     End Sub
 

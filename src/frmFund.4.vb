@@ -7,8 +7,8 @@ Partial Friend Class frmFund
 
     ' その他
 
-    Private ex As String
-    Private ey As Integer
+    Private sLastPicFile As String
+    Private nLastPicFilter As Integer
 
 #Region "キーストロークによるタグや文字効果の挿入"
     Public Sub HTMLKeyDown(ByVal tbox As System.Windows.Forms.TextBox, ByVal KeyCode As System.Windows.Forms.Keys, ByVal ControlKeyDown As Boolean)
@@ -318,24 +318,24 @@ Partial Friend Class frmFund
                     .Filter = "メタファイル(*.emf;*.wmf)|*.emf;*.wmf|ビットマップ(*.bmp;*.dib)|*.bmp;*.dib|PNG(*.png)|*.png|GIF(*.gif)|*.gif|JPG(*.jpg;*.jpeg)|*.jpg;*.jpeg|TIFF(*.tif;*.tiff)|*.tif;*.tiff|すべて(*.*)|*.*"
                     ' The last file and filter index are kept between calls so the dialog reopens
                     ' where the user left off.
-                    .FilterIndex = ey
-                    .FileName = ex
+                    .FilterIndex = nLastPicFilter
+                    .FileName = sLastPicFile
                     If .ShowDialog(Me) = System.Windows.Forms.DialogResult.Cancel Then
                         Exit Sub
                     End If
-                    ex = .FileName
-                    ey = .FilterIndex
+                    sLastPicFile = .FileName
+                    nLastPicFilter = .FilterIndex
                 End With
                 Application.DoEvents()
-                If Len(ex) = 0 Then
+                If Len(sLastPicFile) = 0 Then
                     Exit Sub
                 End If
                 pic = New MfPicture()
-                pic.LoadFile(ex, "")
+                pic.LoadFile(sLastPicFile, "")
             Case 3
-                ex = DragName
+                sLastPicFile = DragName
                 pic = New MfPicture()
-                pic.LoadFile(ex, "")
+                pic.LoadFile(sLastPicFile, "")
         End Select
 
         ' The collection is keyed by picture name, so an existing key must be resolved before Add.

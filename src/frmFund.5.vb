@@ -11,10 +11,11 @@ Imports System.Math
 
 Partial Friend Class frmFund
     Inherits System.Windows.Forms.Form
-    ' ez, fa, fb, fe, fg and fi keep the last answer of each bitmap operation's prompt; fj blocks
+    ' sLastContrast, sLastRotation, sLastReplaceFrom, sLastReplaceTo, sLastTransparent and
+    ' sLastRandomDots keep the last answer of each bitmap operation's prompt; bInTextChanged blocks
     ' nested TextChanged events.
-    Private ez, fa, fb, fe, fg, fi As String
-    Private fj As Boolean
+    Private sLastContrast, sLastRotation, sLastReplaceFrom, sLastReplaceTo, sLastTransparent, sLastRandomDots As String
+    Private bInTextChanged As Boolean
 
 #Region "表示モード初期化処理"
     'ビットマップ変換
@@ -57,15 +58,15 @@ Partial Friend Class frmFund
                     Cursor.Current = Cursors.WaitCursor
                     ans = Mf.GrayPicture
                 Case 1
-                    i = CInt2(Eval(Narrow(GInputBox(Nothing, "コントラストを上げるときは1～255、下げるときは-1～-255で値を入力してください。", , ez, "10"))).Real)
+                    i = CInt2(Eval(Narrow(GInputBox(Nothing, "コントラストを上げるときは1～255、下げるときは-1～-255で値を入力してください。", , sLastContrast, "10"))).Real)
                     ' Zero is rejected because it would change nothing. The last value is kept in
-                    ' ez only after it passes this range check.
+                    ' sLastContrast only after it passes this range check.
                     If i = 0 Or i < -255 Or i > 255 Then Exit Sub
-                    ez = i
+                    sLastContrast = i
                     Cursor.Current = Cursors.WaitCursor
                     ans = Mf.Contrast(i)
                 Case 2
-                    sAns = Narrow(GInputBox(Nothing, "回転角度（-360.000～360.000）を入力してください。<BR>角度が正のときは時計回り、負ののときは反時計回りに回転させます。<BR 2>回転で元のサイズの範囲外になる画像を削除するときは、<BR>回転角度に続いて、カンマで区切って 1 を指定してください。", , fa, "10.0"))
+                    sAns = Narrow(GInputBox(Nothing, "回転角度（-360.000～360.000）を入力してください。<BR>角度が正のときは時計回り、負ののときは反時計回りに回転させます。<BR 2>回転で元のサイズの範囲外になる画像を削除するときは、<BR>回転角度に続いて、カンマで区切って 1 を指定してください。", , sLastRotation, "10.0"))
                     iMove = InStr(sAns, ",")
                     If iMove > 0 Then
                         fRotate = Eval(Strings.Left(sAns, iMove - 1)).Real
@@ -77,15 +78,15 @@ Partial Friend Class frmFund
                     ' 0 and whole turns of plus or minus 360 are rejected because they leave the
                     ' picture unchanged.
                     If fRotate = 0 Or fRotate <= -360! Or fRotate >= 360! Then Exit Sub
-                    fa = sAns
+                    sLastRotation = sAns
                     Cursor.Current = Cursors.WaitCursor
                     ans = Mf.Rotate(fRotate, MfCollection(MfPage).BackColor, bRemain)
                 Case 3
                     cb = frmInput.ColButton1
-                    ' fb remembers the last answer. Codes 1 to 4 preselect the matching corner
-                    ' colour on the shared colour button, and anything else is read as an R,G,B
-                    ' value.
-                    Select Case fb
+                    ' sLastReplaceFrom remembers the last answer. Codes 1 to 4 preselect the
+                    ' matching corner colour on the shared colour button, and anything else is read
+                    ' as an R,G,B value.
+                    Select Case sLastReplaceFrom
                         Case "1", ""
                             cb.Color = Mf.GetColor(0, 0)
                         Case "2"
@@ -95,35 +96,35 @@ Partial Friend Class frmFund
                         Case "4"
                             cb.Color = Mf.GetColor(-1, -1)
                         Case Else
-                            cb.Color = ToColor(fb)
+                            cb.Color = ToColor(sLastReplaceFrom)
                     End Select
                     cb.Visible = True
                     cb = Nothing
                     sFind = Narrow(GInputBox(Nothing, "どの色を元に置換するか指定してください。<BR 2>" _
                             & "1.左上隅の点<BR>2.左下隅の点<BR>3.右上隅の点<BR>4.右下隅の点<BR 2>" _
-                            & "置換前の色を直接指定するときはR(赤)G(緑)B(青)の値(0～255)をカンマで区切って入力するか、色ボタンで選択してください。", , fb, "1"))
+                            & "置換前の色を直接指定するときはR(赤)G(緑)B(青)の値(0～255)をカンマで区切って入力するか、色ボタンで選択してください。", , sLastReplaceFrom, "1"))
                     ' The button on the shared frmInput is hidden after each prompt so it does not
                     ' stay visible for later uses of that form.
                     frmInput.ColButton1.Visible = False
                     If Len(sFind) = 0 Then Exit Sub
-                    fb = sFind
-                    frmInput.ColButton1.Color = ToColor(fe)
+                    sLastReplaceFrom = sFind
+                    frmInput.ColButton1.Color = ToColor(sLastReplaceTo)
                     frmInput.ColButton1.Visible = True
-                    sReplace = Narrow(GInputBox(Nothing, "置換後のR(赤)G(緑)B(青)の値(0～255)をカンマで区切って入力するか、色ボタンで選択してください", , fe, "255,255,255"))
+                    sReplace = Narrow(GInputBox(Nothing, "置換後のR(赤)G(緑)B(青)の値(0～255)をカンマで区切って入力するか、色ボタンで選択してください", , sLastReplaceTo, "255,255,255"))
                     frmInput.ColButton1.Visible = False
                     If Len(sReplace) = 0 Then Exit Sub
-                    fe = sReplace
+                    sLastReplaceTo = sReplace
                     Cursor.Current = Cursors.WaitCursor
                     ans = Mf.ReplaceColor(sFind, sReplace)
                 Case 4
                     cb = frmInput.ColButton1
-                    ' When transparency is already on, its colour is preselected, and fg is
-                    ' rewritten as R,G,B so the prompt shows that colour.
+                    ' When transparency is already on, its colour is preselected, and
+                    ' sLastTransparent is rewritten as R,G,B so the prompt shows that colour.
                     If UseTransparent Then
                         cb.Color = TransparentColor
-                        fg = ToRGB(TransparentColor)
+                        sLastTransparent = ToRGB(TransparentColor)
                     Else
-                        Select Case fg
+                        Select Case sLastTransparent
                             Case "1", ""
                                 cb.Color = Mf.GetColor(0, 0)
                             Case "2"
@@ -134,7 +135,7 @@ Partial Friend Class frmFund
                                 cb.Color = Mf.GetColor(-1, -1)
                             Case Else
                                 cb.Color = TransparentColor
-                                fg = ToRGB(TransparentColor)
+                                sLastTransparent = ToRGB(TransparentColor)
                         End Select
                     End If
                     cb.Visible = True
@@ -142,10 +143,10 @@ Partial Friend Class frmFund
                     sFind = Narrow(GInputBox(Nothing, "どの色を透明化するか指定してください。<BR 2>" _
                             & "<BLUE>0.透明色解除</COL><BR>" _
                             & "1.左上隅の点<BR>2.左下隅の点<BR>3.右上隅の点<BR>4.右下隅の点<BR 2>" _
-                            & "透明化する色を直接指定するときは、R(赤)G(緑)B(青)の値(0～255)をカンマで区切って入力するか、色ボタンで選択してください。", , fg, "1"))
+                            & "透明化する色を直接指定するときは、R(赤)G(緑)B(青)の値(0～255)をカンマで区切って入力するか、色ボタンで選択してください。", , sLastTransparent, "1"))
                     frmInput.ColButton1.Visible = False
                     If Len(sFind) = 0 Then Exit Sub
-                    fg = sFind
+                    sLastTransparent = sFind
                     ' "0" turns transparency off. The colour is reset so that no stale value is
                     ' kept.
                     Select Case Trim(sFind)
@@ -217,7 +218,7 @@ Partial Friend Class frmFund
                     sAns = Narrow(GInputBox(Nothing, "ランダムドット化の程度を現在の色に対するパーセントで設定してください。<BR>" _
                                 & "特定の色要素だけをランダムドット化するにはパーセント設定に引き続いて、カンマで区切ってRGBに対応する桁を0または1で指定してください。<BR 2>" _
                                 & "100 － 赤のみ調整<BR>010 － 緑のみ調整<BR>101 － 赤と青を調整<BR>" _
-                                , , fi, "10"))
+                                , , sLastRandomDots, "10"))
                     If Len(sAns) = 0 Then Exit Sub
                     iMove = InStr(sAns, ",")
                     If iMove > 0 Then
@@ -230,7 +231,7 @@ Partial Friend Class frmFund
                     ' The strength must be above 0 and at most 100 percent. Without a comma all
                     ' three components are changed.
                     If fRotate <= 0! Or fRotate > 100! Then Exit Sub
-                    fi = sAns
+                    sLastRandomDots = sAns
                     Cursor.Current = Cursors.WaitCursor
                     Using gr As Graphics = frmMain.CreateGraphics
                         ' The mask takes one weight per digit of the RGB flags: red 255, green
@@ -464,9 +465,9 @@ Partial Friend Class frmFund
     End Sub
 
     Private Sub txtCaption_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCaption.TextChanged
-        ' fj blocks nested TextChanged events while the preview updates.
-        If Not fj Then
-            fj = True
+        ' bInTextChanged blocks nested TextChanged events while the preview updates.
+        If Not bInTextChanged Then
+            bInTextChanged = True
             If chkImmediate.Visible Then
                 If chkImmediate.Checked Then
                     If MfActive IsNot Nothing Then
@@ -491,7 +492,7 @@ Partial Friend Class frmFund
                     End If
                 End If
             End If
-            fj = False
+            bInTextChanged = False
         End If
     End Sub
 

@@ -5,7 +5,7 @@ Partial Friend Class frmFund
 	
 	
 #Region "Local Variables"
-    Private fl As String
+    Private sLastUnicodeStart As String
 
 #End Region
 	
@@ -282,7 +282,7 @@ Partial Friend Class frmFund
 		Dim nc As Integer 'Unicodeコード
 		Dim v As Collection
 		
-		If Len(fl) = 0 Then fl = "0391"
+		If Len(sLastUnicodeStart) = 0 Then sLastUnicodeStart = "0391"
 		v = New Collection
 		v.Add("")
 		v.Add("")
@@ -294,7 +294,7 @@ Partial Friend Class frmFund
 		' The collection supplies the preset choices for this single input box. It is cleared
 		' straight after, so later input boxes do not show these presets.
 		frmInput.InputCollection = v
-		cs = GInputBox(Nothing, "Unicodeの表示開始文字を16進数で入力してください。<BR><BR>＜例＞<TAB>0391: <times><0u0391></font>, greek capital letter alpha<BR><TAB>0100: <times><0u0100></font>, latin capital letter with macron<BR><TAB>2013: <times><0u2013></font>, en dash and dagger<BR><TAB>2190: <times><0u2190></font>, arrow and mathematical operation<BR><TAB>2713: <times><0u2713></font>, check marks", "", fl, "", "", False)
+		cs = GInputBox(Nothing, "Unicodeの表示開始文字を16進数で入力してください。<BR><BR>＜例＞<TAB>0391: <times><0u0391></font>, greek capital letter alpha<BR><TAB>0100: <times><0u0100></font>, latin capital letter with macron<BR><TAB>2013: <times><0u2013></font>, en dash and dagger<BR><TAB>2190: <times><0u2190></font>, arrow and mathematical operation<BR><TAB>2713: <times><0u2713></font>, check marks", "", sLastUnicodeStart, "", "", False)
 		frmInput.InputCollection = Nothing
 		' An empty entry turns the character chart off and hides the paging buttons.
 		If Len(cs) = 0 Then
@@ -325,9 +325,9 @@ Partial Friend Class frmFund
 		cmdCodeNext.Visible = True
 		cmdCodePrev.Visible = True
 		
-		' fl keeps the text as the user typed it, so it becomes the default the next time the
-		' prompt opens.
-		fl = cs
+		' sLastUnicodeStart keeps the text as the user typed it, so it becomes the default the
+		' next time the prompt opens.
+		sLastUnicodeStart = cs
 		nUnicode = nc
 		bUnicode = True
 		pnlCode.Refresh()
