@@ -7,22 +7,22 @@ Partial Friend Class frmFunc2
         Const DEF_TEXT As String = "12, 0.4, 0.3"
         Dim Buff As String, Buff2 As String
         Dim NumRadials As Integer, TargetDist As Single, RateH As Single
-        Dim COpacity As Integer, CSpan As Integer
+        Dim CommaPos1 As Integer, CommaPos2 As Integer
 
         'エレメント数の取得
         Buff2 = ""
         Buff = Narrow(GInputBox(Nothing, PROMPT1, TITLE_TEXT, DEF_TEXT, "", Buff2, False))
         ' The first comma separates n from the rest of the input. Any missing trailing value falls
         ' back to k=0.4 and h=0.3, which match the default text.
-        COpacity = InStr(Buff, ",")
-        If COpacity > 0 Then
+        CommaPos1 = InStr(Buff, ",")
+        If CommaPos1 > 0 Then
             ' Only the real part of the evaluated value is used.
-            NumRadials = CInt2(Eval(Strings.Left(Buff, COpacity - 1)).Real)
-            Buff = Mid$(Buff, COpacity + 1)
-            CSpan = InStr(Buff, ",")
-            If CSpan > 0 Then
-                TargetDist = CSng(Eval(Strings.Left(Buff, CSpan - 1)).Real)
-                RateH = CSng(Eval(Mid$(Buff, CSpan + 1)).Real)
+            NumRadials = CInt2(Eval(Strings.Left(Buff, CommaPos1 - 1)).Real)
+            Buff = Mid$(Buff, CommaPos1 + 1)
+            CommaPos2 = InStr(Buff, ",")
+            If CommaPos2 > 0 Then
+                TargetDist = CSng(Eval(Strings.Left(Buff, CommaPos2 - 1)).Real)
+                RateH = CSng(Eval(Mid$(Buff, CommaPos2 + 1)).Real)
             Else
                 TargetDist = CSng(Eval(Buff).Real)
                 RateH = 0.3

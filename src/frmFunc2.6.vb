@@ -3,8 +3,8 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Friend Class frmFunc2
 	Inherits System.Windows.Forms.Form
-	' er: the user chose not to see the two-rows-or-columns message again.
-	Private er As Boolean
+	' bHideTwoRowsMsg: the user chose not to see the two-rows-or-columns message again.
+	Private bHideTwoRowsMsg As Boolean
 	
 	''' <summary>
 	''' Returns True when the caller must stop (cancelled or failed). It returns False when
@@ -116,10 +116,10 @@ Partial Friend Class frmFunc2
 					c_DataCount = c_DataCount + 1
 				Loop Until bSpc 
 			Else
-				If Not er Then
+				If Not bHideTwoRowsMsg Then
 					frmMsgBox.SetFeedback()
 					GMsgBox("関数オブジェクトには2行または2列のデータしか読み込めません。<BR>不要な行または列を選択して削除してください。", MsgBoxStyle.Information, "", Nothing, 0)
-					er = frmMsgBox.Checked
+					bHideTwoRowsMsg = frmMsgBox.Checked
 				End If
 				' Tells PopupMenuDataSheet that a sheet has already been shown here, so it does
 				' not open a second one.
