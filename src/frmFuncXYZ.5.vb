@@ -5,9 +5,10 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Friend Class frmFuncXYZ
 	Inherits System.Windows.Forms.Form
-	' es and et keep the previously checked index of the two data type option groups;
-	' bTypeChange lets a change of plot kind go ahead after the confirmation.
-	Private es, et As Integer
+	' nPrevTypeOnClick and nPrevTypeOnCheck keep the previously checked data type index, one for the
+	' Click handler and one for the CheckedChanged handler; bTypeChange lets a change of plot kind go
+	' ahead after the confirmation.
+	Private nPrevTypeOnClick, nPrevTypeOnCheck As Integer
 	Private bTypeChange As Boolean = True
 	Public Sub New()
 		
@@ -455,16 +456,16 @@ Partial Friend Class frmFuncXYZ
 		Next
 		If Me.Visible Then
 			' Same rule as optDataType_CheckedChanged, but this handler keeps its own previous
-			' index in es, separate from et.
-			If (Index = 0 And es > 0) Or (Index > 0 And es = 0) Then
-				' With bTypeChange False, a change across the boundary exits here. es keeps the
-				' old index and UpdateControls is not called.
+			' index in nPrevTypeOnClick, separate from nPrevTypeOnCheck.
+			If (Index = 0 And nPrevTypeOnClick > 0) Or (Index > 0 And nPrevTypeOnClick = 0) Then
+				' With bTypeChange False, a change across the boundary exits here. nPrevTypeOnClick
+				' keeps the old index and UpdateControls is not called.
 				If bTypeChange = False Then Exit Sub
 				If DataObj Is Nothing = False Then
 					If GMsgBox("プロットの種類を変更すると既存のデータは破棄されます。", MsgBoxStyle.OkCancel, "", Nothing, 0) = MsgBoxResult.Cancel Then
-						' On Cancel the previous option is checked again, the data is kept and es
-						' is not updated.
-						optDataType(es).Checked = True
+						' On Cancel the previous option is checked again, the data is kept and
+						' nPrevTypeOnClick is not updated.
+						optDataType(nPrevTypeOnClick).Checked = True
 						Exit Sub
 					Else
 						DataObj = Nothing
@@ -472,7 +473,7 @@ Partial Friend Class frmFuncXYZ
 				End If
 			End If
 		End If
-		es = Index
+		nPrevTypeOnClick = Index
 		UpdateControls()
 	End Sub
 	
@@ -706,15 +707,15 @@ Partial Friend Class frmFuncXYZ
 		If Me.Visible Then
 			' Only a move across the boundary between type 0 and types 1-2 counts as a change of
 			' kind. Switching between 1 and 2 never prompts and never discards DataObj.
-			If (Index = 0 And et > 0) Or (Index > 0 And et = 0) Then
-				' With bTypeChange False, a change across the boundary exits here. et keeps the
-				' old index and UpdateControls is not called.
+			If (Index = 0 And nPrevTypeOnCheck > 0) Or (Index > 0 And nPrevTypeOnCheck = 0) Then
+				' With bTypeChange False, a change across the boundary exits here. nPrevTypeOnCheck
+				' keeps the old index and UpdateControls is not called.
 				If bTypeChange = False Then Exit Sub
 				If DataObj Is Nothing = False Then
 					If GMsgBox("プロットの種類を変更すると既存のデータは破棄されます。", MsgBoxStyle.OkCancel, "", Nothing, 0) = MsgBoxResult.Cancel Then
-						' On Cancel the previous option is checked again, the data is kept and et
-						' is not updated.
-						optDataType(et).Checked = True
+						' On Cancel the previous option is checked again, the data is kept and
+						' nPrevTypeOnCheck is not updated.
+						optDataType(nPrevTypeOnCheck).Checked = True
 						Exit Sub
 					Else
 						DataObj = Nothing
@@ -722,7 +723,7 @@ Partial Friend Class frmFuncXYZ
 				End If
 			End If
 		End If
-		et = Index
+		nPrevTypeOnCheck = Index
 		UpdateControls()
 	End Sub
 End Class
