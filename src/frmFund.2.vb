@@ -318,10 +318,10 @@ Partial Friend Class frmFund
         txtEscapement.Text = CStr(n)
 
         Dim S As String = txtCaption.Text
-        ' An unclosed tag is detected when the last "<" comes after the last ">". For "a<b", rt is
-        ' 2 and lt is 0.
-        Dim rt As Integer = InStrRev(S, "<"), lt As Integer = InStrRev(S, ">")
-        If rt > lt Then
+        ' An unclosed tag is detected when the last "<" comes after the last ">". For "a<b",
+        ' nLastOpen is 2 and nLastClose is 0.
+        Dim nLastOpen As Integer = InStrRev(S, "<"), nLastClose As Integer = InStrRev(S, ">")
+        If nLastOpen > nLastClose Then
             GMsgBox("書式タグの始まり (<LT>) に対応する書式タグの終わり (<RT>) がありません。<BR 2>左右の大小記号を文字として表示するには、<LT>LT<GT> と <LT>GT<RT> を使ってください。<BR 2>これらは Ctrl+L と Ctrl+R でキーボード入力することも可能です。", MsgBoxStyle.Information, "", Nothing, 0)
             ' bInternal is cleared before every early exit so that Activated works again when the
             ' form regains focus.
