@@ -5,7 +5,6 @@ Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Imports Microsoft.VisualBasic
-Imports MetafileComposer.ImportMetafile
 
 Imports System.Math
 #End Region
