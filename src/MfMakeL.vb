@@ -9,10 +9,6 @@ Partial Friend Class MfMake
     Private Sub SetLine(ByRef dx() As Single, ByRef dy() As Single, ByVal dn As Integer)
         Dim i As Integer
         Dim j As Integer
-        Dim k As Integer
-        Dim n As Integer
-        Dim p As Integer
-        Dim v As Integer
         Dim d As Double
         Dim dd As Double
         Dim dl As Double
@@ -20,12 +16,10 @@ Partial Friend Class MfMake
         Dim Len_Renamed As Double
         Dim CouldBeOn As Boolean
         Dim uw As Boolean
-        Dim t As Double
         Dim pdt() As Double
         Dim pdv() As Double
         Dim pdw() As Double
 
-        Dim np As Double
         Dim ip As Integer
         Dim lsave As Integer
 
@@ -336,10 +330,6 @@ ccc3:
         Dim t1 As Single
         Dim t2 As Single
         Dim t As Single
-        Dim TT As Single
-        Dim t3 As Single
-        Dim t22 As Single
-        Dim t4 As Single
         Dim B1 As Single
         Dim B2 As Single
         Dim B3 As Single

@@ -51,7 +51,6 @@ Module fft_ifft
         Dim j As Integer
         Dim k As Integer
         Dim M As Integer
-        Dim theta As Double
         Dim wr, wi As Double
         Dim treal, timag As Double
         Dim temp As Double

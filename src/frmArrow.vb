@@ -73,7 +73,6 @@ Public Class frmArrow
             ArrowStyle = m_ArrowStyle
         End Get
         Set(ByVal Value As Integer)
-            Dim cboIndex As Double
             Dim bVersion As Integer
 
             With ComboBox1
@@ -535,7 +534,6 @@ Public Class frmArrow
     Private Sub PictureBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
         Dim h As Integer, w As Integer
         Dim fig As MfMake
-        Dim BrushID As Integer
 
         ' These shared render settings are set on every paint before the preview figure is drawn.
         pubRenderScaling = 1

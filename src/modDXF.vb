@@ -1610,7 +1610,7 @@ Module modDXF
 	''' </summary>
 	Private Function BSpline2(ByVal X() As Double, ByVal Y() As Double, ByVal n As Integer, ByVal t As Double) As Double
 		Dim i As Integer
-		Dim w As Double, a As Double, b As Double, c As Double
+		Dim w As Double, c As Double
 		
 		i = 0
 		Do

@@ -63,7 +63,6 @@ Module modImgExtn
 		Const SRCCOPY As Integer = &HCC0020
 		Const oldmode As Integer = COLORONCOLOR
 		Dim newmode As Integer
-		Dim i As Integer
 		Dim Flag As Integer
 		
 		' Every failure exit below releases only the DCs and bitmaps created before it, in the
