@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' Data and line-graph jobs (issue 24): function range and parameters; fit data, comment
+''' Data and line-graph jobs: function range and parameters; fit data, comment
 ''' variables, f(X) and r2; swap, transform and remap; connecting lines and centres and tracing;
 ''' equal spacing, unifying X, decimating, interpolating and snapping; the mean and error of Y
 ''' and of XY. Each runs through its menu item on lines made in the test.

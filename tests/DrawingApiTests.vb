@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' Jobs that lean on the Windows API's drawing side (issue 17): the font-size list, importing an
+''' Jobs that lean on the Windows API's drawing side: the font-size list, importing an
 ''' EMF/WMF as figures, Copy as bitmap and pasting a background picture from the clipboard.
 ''' </summary>
 <Collection("program")>

@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' File and edit jobs (issue 24): open with preview, append and combine files, save as, header
+''' File and edit jobs: open with preview, append and combine files, save as, header
 ''' and footer, character type and text size, deleting outliers and duplicates, the eyedropper
 ''' and the parenthesis tool, each run through its menu item on input made in the test.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 Imports MetafileComposer
 
 ''' <summary>
-''' Graphs, data and statistics (issue 20): the 3-D plot, axis scaling, reading, pasting and
+''' Graphs, data and statistics: the 3-D plot, axis scaling, reading, pasting and
 ''' saving line data, Fourier series, the bisector, regression bands, the worksheet's row
 ''' commands and the PowerPoint export, each from its menu item, checked against a hand
 ''' calculation.

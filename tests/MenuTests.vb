@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' The main window's menu items joined in issue 12 (edit, analysis, vertex, align, copy, save,
+''' The main window's menu items (edit, analysis, vertex, align, copy, save,
 ''' page list) and the object and page commands beside them, each run through its menu item.
 ''' </summary>
 <Collection("program")>

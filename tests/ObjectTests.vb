@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' Vertices, colours and text (issue 21) and the order, group and move commands (issue 23) on
+''' Vertices, colours and text and the order, group and move commands on
 ''' figures drawn with the tools.
 ''' </summary>
 <Collection("program")>

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports MetafileComposer
 
 ''' <summary>
-''' The canvas scrolls through the scroll bars that the user sees on the drawing area (issue 15):
+''' The canvas scrolls through the scroll bars that the user sees on the drawing area:
 ''' the program's own Scroll handler moves the canvas to the position it sets on the bar.
 ''' </summary>
 <Collection("program")>

@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' The settings and help menus (issue 24): program options, metafile options, user colours and
+''' The settings and help menus: program options, metafile options, user colours and
 ''' the .mfx association, the shortcut list and version, starting another composer and erasing
 ''' the composer's settings. Every setting a test changes is set back.
 ''' </summary>

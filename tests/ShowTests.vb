@@ -1,8 +1,8 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' Pages and the full-screen show (issue 22): thumbnails turned on after pages were added, the
-''' slide transition effects, and the show's build steps (with their animations, issue 28), pointer,
+''' Pages and the full-screen show: thumbnails turned on after pages were added, the
+''' slide transition effects, and the show's build steps (with their animations), pointer,
 ''' panel fit and timer bar.
 ''' </summary>
 <Collection("program")>

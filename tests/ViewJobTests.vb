@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' The view settings (issue 24): zoom, grid and snap, guide lines, the full-screen show started
+''' The view settings: zoom, grid and snap, guide lines, the full-screen show started
 ''' and ended from its menu item, and canvas trimming, each run through its menu items.
 ''' </summary>
 <Collection("program")>

@@ -1,11 +1,11 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' The main window and the dialogs that end themselves with Hide() (issue 15): after each the main
+''' The main window and the dialogs that end themselves with Hide(): after each the main
 ''' window takes input again, the table tool's format dialog gives OK back, and the marker button
 ''' follows its setting from the start.
 ''' The table's worksheet: its display format shows on the page's table, and its colour picker
-''' closed with the close box changes nothing (issue 29).
+''' closed with the close box changes nothing.
 ''' </summary>
 <Collection("program")>
 Public Class WindowTests

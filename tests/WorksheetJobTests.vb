@@ -1,7 +1,7 @@
 Imports MetafileComposer
 
 ''' <summary>
-''' The worksheet's analysis menus (issue 24): statistics of the selection, the histogram, the
+''' The worksheet's analysis menus: statistics of the selection, the histogram, the
 ''' Savitzky-Golay filter and outliers, each on a range selected in the worksheet.
 ''' </summary>
 <Collection("program")>
