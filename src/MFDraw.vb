@@ -571,7 +571,7 @@ Friend Class MFDraw
 		If m_FontItalic = True Then myFontStyle = myFontStyle Or FontStyle.Italic
 		If m_FontStrikethru = True Then myFontStyle = myFontStyle Or FontStyle.Strikeout
 		If m_FontUnderline = True Then myFontStyle = myFontStyle Or FontStyle.Underline
-		Dim dev_Font As Font = New Font(m_FontName, CType(m_FontSize, Single), CType(myFontStyle, FontStyle), GraphicsUnit.Point, CType(m_CharSet, Byte))
+		Dim dev_Font As Font = New Font(m_FontName, CType(m_FontSize, Single), myFontStyle, GraphicsUnit.Point, m_CharSet)
 		
 		' The font is built in points and turned into an HFONT only to read back its LOGFONT; the
 		' temporary handle is deleted at once.

@@ -541,7 +541,7 @@ Public Class frmLeastSq
 				' subY, the variables passed to NumShared.
 				DataX = cx(i)
 				DataY = cy(i)
-				sum = sum + CDbl(Eval(nls_Function).Real)
+				sum = sum + Eval(nls_Function).Real
 			Next i
 
 			If bSigmoid2 Then
@@ -549,7 +549,7 @@ Public Class frmLeastSq
 				For i = 0 To cn - 2
 					DataX = 0.5 * (cx(i) + cx(i + 1))
 					DataY = 0.5 * (cy(i) + cy(i + 1))
-					sum = sum + 0.5 * CDbl(Eval(nls_Function).Real)
+					sum = sum + 0.5 * Eval(nls_Function).Real
 				Next i
 
 				' Adds a penalty pulling P1+P4 toward ymax and P4 toward ymin; p is indexed from 1

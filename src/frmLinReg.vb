@@ -888,8 +888,8 @@ ErrHandler:
                     Call Eval(xstr)
                     y = NumGet("Y")
                     If y > 0 Then
-                        newx = xx * (CDbl(Math.Log(x)) - Math.Log(xmin)) / (Math.Log(xmax) - Math.Log(xmin))
-                        newy = yy * (CDbl(Math.Log(y)) - Math.Log(ymxty)) / (Math.Log(ymity) - Math.Log(ymxty))
+                        newx = xx * (Math.Log(x) - Math.Log(xmin)) / (Math.Log(xmax) - Math.Log(xmin))
+                        newy = yy * (Math.Log(y) - Math.Log(ymxty)) / (Math.Log(ymity) - Math.Log(ymxty))
                         ' bFirstTime turns True after the first plotted sample; before that there
                         ' is no previous point to draw from.
                         If bFirstTime Then g.DrawLine(LogPen, CSng(xpoint), CSng(ypoint), CSng(newx), CSng(newy))
@@ -911,8 +911,8 @@ ErrHandler:
                     NumSet("X", x)
                     Call Eval(xstr)
                     y = NumGet("Y")
-                    newx = xx * (CDbl(Math.Log(x)) - Math.Log(xmin)) / (Math.Log(xmax) - Math.Log(xmin))
-                    newy = yy * (CDbl(y) - ymxty) / (ymity - ymxty)
+                    newx = xx * (Math.Log(x) - Math.Log(xmin)) / (Math.Log(xmax) - Math.Log(xmin))
+                    newy = yy * (y - ymxty) / (ymity - ymxty)
                     If bFirstTime Then g.DrawLine(LogPen, CSng(xpoint), CSng(ypoint), CSng(newx), CSng(newy))
                     xpoint = newx
                     ypoint = newy
@@ -932,7 +932,7 @@ ErrHandler:
                 y = NumGet("Y")
                 If y > 0 Then
                     newx = xx * (x - xmin) / (xmax - xmin)
-                    newy = yy * (CDbl(Math.Log(y)) - Math.Log(ymxty)) / (Math.Log(ymity) - Math.Log(ymxty))
+                    newy = yy * (Math.Log(y) - Math.Log(ymxty)) / (Math.Log(ymity) - Math.Log(ymxty))
                     If bFirstTime Then g.DrawLine(LogPen, CSng(xpoint), CSng(ypoint), CSng(newx), CSng(newy))
                     xpoint = newx
                     ypoint = newy
@@ -950,7 +950,7 @@ ErrHandler:
                 NumSet("X", x)
                 Call Eval(xstr)
                 y = NumGet("Y")
-                newx = xx * (CDbl(x) - xmin) / (xmax - xmin)
+                newx = xx * (x - xmin) / (xmax - xmin)
                 newy = yy * (y - ymxty) / (ymity - ymxty)
                 If bFirstTime Then g.DrawLine(LogPen, CSng(xpoint), CSng(ypoint), CSng(newx), CSng(newy))
                 xpoint = newx
