@@ -336,11 +336,11 @@ Module DDEModule
 		
 		Dim f As Integer
 		Do
-			' Enumeration starts from 0 and ends when 0 comes back. 14 is CF_ENHMETAFILE; without
-			' it the result stays False.
+			' Enumeration starts from 0 and ends when 0 comes back. Without CF_ENHMETAFILE
+			' the result stays False.
 			f = EnumClipboardFormats(f)
 			If f = 0 Then Exit Do
-			If f = 14 Then
+			If f = CF_ENHMETAFILE Then
                 ClipboardGetFormatEMF = True
                 Exit Do
             End If

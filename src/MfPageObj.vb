@@ -282,9 +282,8 @@ Friend Class MfPageObj
                 Dim hbmThumbnail As Integer = CreateBitmap24(tw, th)
                 Dim mDC2 As Integer = CreateCompatibleDC(mDC)
                 Dim oldBitmap2 As Integer = SelectObject(mDC2, hbmThumbnail)
-                ' Mode 4 is HALFTONE and &HCC0020 is SRCCOPY.
-                SetStretchBltMode(mDC2, 4)
-                StretchBlt(mDC2, 0, 0, tw, th, mDC, 0, 0, w, h, &HCC0020)
+                SetStretchBltMode(mDC2, HALFTONE)
+                StretchBlt(mDC2, 0, 0, tw, th, mDC, 0, 0, w, h, SRCCOPY)
                 SelectObject(mDC, oldBitmap)
                 DeleteDC(mDC)
                 SelectObject(mDC2, oldBitmap2)

@@ -472,7 +472,7 @@ Friend Module StdPictureCreator
 						' Mapping mode 8 is MM_ANISOTROPIC, whose extents are in 0.01 mm; dividing
 						' by 2.54 turns them into 1/1000 inch to match units per inch 1000, so
 						' 21000 (210 mm) becomes 8267.
-						If tMeta.mm = 8 Then
+						If tMeta.mm = MM_ANISOTROPIC Then
 							WMFRecord(5) = Int(tMeta.xExt / 2.54)
 							WMFRecord(6) = Int(tMeta.yExt / 2.54)
 						End If

@@ -57,11 +57,11 @@ Public Class frmPageView
 
     Private Sub frmPageView_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim hWnd As Integer = Panel1.Handle.ToInt32
-        ' Index -16 is GWL_STYLE and &H200000 is WS_VSCROLL. This gives the panel a native
+        ' Setting WS_VSCROLL gives the panel a native
         ' vertical bar, which is driven through SCROLLINFO.
-        Dim exStyle As Integer = GetWindowLongA(hWnd, -16)
+        Dim exStyle As Integer = GetWindowLongA(hWnd, GWL_STYLE)
 
-        SetWindowLongA(hWnd, -16, exStyle Or &H200000)
+        SetWindowLongA(hWnd, GWL_STYLE, exStyle Or WS_VSCROLL)
     End Sub
 
     Sub DrawPages()
