@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports Metafile2
-
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 

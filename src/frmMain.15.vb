@@ -2,11 +2,6 @@
 Imports System.Math
 Imports VB = Microsoft.VisualBasic
 Imports Microsoft.Win32
-Imports MetafileComposer.MfFile
-Imports MetafileComposer.MfInhouse
-Imports MetafileComposer.frmZUnits
-Imports MetafileComposer.ILI
-Imports MetafileComposer.csMfUtilities
 #End Region
 
 Partial Friend Class frmMain

@@ -5,12 +5,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Runtime.InteropServices
 Imports System.Threading.Tasks
 Imports MetafileComposer.modMain
-Imports MetafileComposer.modGDIPlus
-Imports MetafileComposer.modCoordinate
-Imports MetafileComposer.modFile
-Imports MetafileComposer.modEdit
-Imports MetafileComposer.modThreeD
-Imports MetafileComposer.modImage
 Imports System.Drawing.Text
 
 Partial Friend Class frmMain

@@ -6,11 +6,6 @@ Imports System.Drawing.Imaging
 Imports SysInfo = System.Environment
 Imports Log = System.Diagnostics.Trace
 
-Imports Browser
-Imports _MessageFilter
-Imports EnhMetaFileDrawing
-Imports PrintControl
-
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
 

@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Math
-Imports MetafileComposer.CPimg
 
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
