@@ -398,7 +398,7 @@ Partial Friend Class frmMain
         Dim intResult As MsgBoxResult
         Dim GrpDraw As MfPageObj
         Dim GrpBar As MfPageObj
-        Dim bMarkerOn, bAppliedPen As Boolean
+        Dim bMarkerOn As Boolean
 
         ' Both parts start from nGeometricPen, so a branch that changes only one of them keeps the
         ' other as it was.

@@ -236,10 +236,10 @@ failed:
     End Function
 
     Private Function ModifyObjname(t As String, mpo As MfPageObj) As String
-        Dim it As Integer, itt As Integer
+        Dim it As Integer
         Dim fCount As Integer
         Dim xCount As Integer
-        Dim tt As String, m As Integer
+        Dim tt As String
         Dim mt As String
         Dim ut As String
         Dim mf As MfMake

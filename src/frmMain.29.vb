@@ -653,7 +653,7 @@ Partial Friend Class frmMain
         End If
         Dim s As String = Clipboard.GetText
         Dim ss() As String
-        Dim i, j, k As Integer
+        Dim i, j As Integer
         ' At least one tab must come before a line break. Otherwise nothing is pasted and the
         ' function returns False.
         If s Like "*" + vbTab + "*" + vbCrLf + "*" Then

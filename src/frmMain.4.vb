@@ -42,7 +42,7 @@ Partial Friend Class frmMain
 		
 ContinueOpen: 
 		
-		Dim i, j, k As Integer
+		Dim i, j As Integer
 		Dim ReturnVal As String
 		Dim HeaderVal, Cmt As HeaderFooter
 		Dim HeadFotIns As New HeaderFooter
