@@ -20,7 +20,7 @@ Partial Friend Class frmMain
         Next i
 
         '線の間隔のラジオボタン
-        Dim lp As Integer = CInt(ChooseRevSafe(3, MfA.LinePitch, 0.7, 1.0, 1.5, 2.0, 3.0))
+        Dim lp As Integer = ChooseRevSafe(3, MfA.LinePitch, 0.7, 1.0, 1.5, 2.0, 3.0)
         For i As Integer = 0 To 4
             MenuRadioCheck(PopupMenuLinePitches(i), lp = i)
         Next i
@@ -706,7 +706,7 @@ Partial Friend Class frmMain
                 ' prompt tells the user.
                 Dim nMinX As Single = MfA.MinX2, nMinY As Single = MfA.MinY2
                 Dim nMaxX As Single = MfA.MaxX2, nMaxY As Single = MfA.MaxY2
-                MfA.Trapezoid(nMinX, nMinY, nMaxX, nMaxY, Index, CSng(kPercent / 100), Index2)
+                MfA.Trapezoid(nMinX, nMinY, nMaxX, nMaxY, Index, kPercent / 100, Index2)
                 bEditFlag = True
             End If
         Next

@@ -523,7 +523,7 @@ Partial Friend Class frmMain
                     Else
                         s = FontDialog1.Font.Name
                     End If
-                    cs = CType(FontDialog1.Font.GdiCharSet, Byte)
+                    cs = FontDialog1.Font.GdiCharSet
                     ' Any change of size, style or colour in the dialog asks whether to apply
                     ' them. If only the name changed, SizeStyle stays False and just the name and
                     ' charset are applied.

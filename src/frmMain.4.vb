@@ -412,7 +412,7 @@ ContinueOpen:
 									' The value is read as Object and passed through Val, so both
 									' numeric and text forms are accepted. Any value above 0
 									' checks the box.
-									f.chkEqMargin.Checked = CBool(prt_EqMargin > 0)
+									f.chkEqMargin.Checked = prt_EqMargin > 0
 								Case "PRINTWIDTH"
 									Input(FileNo, prt_Width)
 									f.txtWidth.Text = prt_Width

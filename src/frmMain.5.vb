@@ -601,7 +601,7 @@ Partial Friend Class frmMain
         '直線の始点と重なる直線はその終点に結合
         With MfCollection(MfPage)
             For i = .Count To 1 Step -1
-                p = .Item(CInt(i))
+                p = .Item(i)
                 With p
                     If .IsHead Then
                         If Not .Closed Then

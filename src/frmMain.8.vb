@@ -68,13 +68,13 @@ Partial Friend Class frmMain
 
         ' A picture size of 0 turns picture sizing off. Otherwise the mode is 100 plus the
         ' alignment, so alignment 2 gives mode 102.
-        If CSng(fund.PicSizePercent) = CSng(0.0#) Then
+        If fund.PicSizePercent = CSng(0.0#) Then
             m.PicSizeMode = 0
             m.PicSizePercent = 0
             m.PicSizeClip = 0
         Else
             m.PicSizePercent = fund.PicSizePercent
-            m.PicSizeMode = CInt2(100 + fund.PicSizeAlign)
+            m.PicSizeMode = 100 + fund.PicSizeAlign
             m.PicSizeClip = fund.PicSizeClip
         End If
 
