@@ -219,7 +219,7 @@ Partial Friend Class frmMain
         PopupMenuFillGradationEllipse.Checked = (fs = FillStyleConstants.FSGradationEllipse)
 
         ' Mode 1 is shown as Alternate. Any other value is shown as Winding.
-        If MfA.PolyFillMode = 1 Then
+        If MfA.PolyFillMode = MfMake.PolyFillConstants.PFM_ALTERNATE Then
             PopupMenuPolyFillAlternate.Checked = True
             PopupMenuPolyFillWinding.Checked = False
         Else

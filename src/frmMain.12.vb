@@ -430,7 +430,7 @@ Partial Friend Class frmMain
 
                             ' Bit 2 of Shift is Ctrl. It selects the copy cursor even when the
                             ' position is locked.
-                            If (Shift And 2) = 2 Then
+                            If (Shift And vbCtrlMask) = vbCtrlMask Then
                                 picCanvas.Cursor = curCopy(nCursorMode)
                             ElseIf bPositionLocked Then
                                 picCanvas.Cursor = curMoveLocked(nCursorMode)

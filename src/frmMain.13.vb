@@ -46,7 +46,7 @@ Partial Friend Class frmMain
                     ' Bit 2 of Shift overrides PosLocked. It is the same bit that selects the copy
                     ' cursor below, so locked objects can still be moved or copied while it is
                     ' held.
-                    If (isLocked = False OrElse (Shift And 2) = 2) Then
+                    If (isLocked = False OrElse (Shift And vbCtrlMask) = vbCtrlMask) Then
                         ' Only the first move event after a press rebuilds the canvas image from
                         ' hbmCanvas. The previous Image is disposed first so its bitmap is
                         ' released. Later events reuse this image.
@@ -77,7 +77,7 @@ Partial Friend Class frmMain
                             If m.Selected = True Then
                                 ' Locked selected objects are previewed only when bit 2 of Shift
                                 ' is set, which matches the rule for the active object above.
-                                If (m.PosLocked = False) OrElse (Shift And 2) = 2 Then
+                                If (m.PosLocked = False) OrElse (Shift And vbCtrlMask) = vbCtrlMask Then
                                     m.ShowOffset(g, pen, br, KyoriX, KyoriY)
                                 End If
                             End If
@@ -119,7 +119,7 @@ Partial Friend Class frmMain
             ' area, and trash once it leaves. Each change is guarded so the cursor is not
             ' reassigned on every move.
             With picCanvas
-                If Shift And 2 Then
+                If Shift And vbCtrlMask Then
                     If .Cursor IsNot curCopy(nCursorMode) Then
                         .Cursor = curCopy(nCursorMode)
                     End If
@@ -228,7 +228,7 @@ Partial Friend Class frmMain
             Else
                 ' A table reaching here without column or row move set gets no preview, because
                 ' only non-table types of FigType 3 and above are aligned.
-                If MfActive.FigType >= 3 Then 'function,table,axis
+                If MfActive.FigType >= FigTypeConstants.FIG_FUNDAMENTAL Then 'function,table,axis
                     If MfActive.FundType <> "table" Then
                         MfActive.AlignPoint(nPointIndex, X, Y)
                         picCanvas.Refresh()
@@ -445,7 +445,7 @@ Partial Friend Class frmMain
                                 CellSelect(MfActive, nCellColStart, nCellRowStart, nCellColIndex, nCellRowIndex)
                             End If
                             Exit Sub
-                        ElseIf Shift = 1 Then
+                        ElseIf Shift = vbShiftMask Then
                             'Table Cell Copy Mode
                             If MfActive.Hit(X, Y, False, False) Then
                                 If picCanvas.Cursor Is Cursors.Default Then
@@ -484,7 +484,7 @@ Partial Friend Class frmMain
                         If MfActive.VertexLocked Then
                             picCanvas.Cursor = curPointMoveLocked(nCursorMode)
                         Else
-                            If MfActive.FigType >= 3 Then 'function,table,axis
+                            If MfActive.FigType >= FigTypeConstants.FIG_FUNDAMENTAL Then 'function,table,axis
                                 ' For types 3 and above, handles 4 and 5 show the NS cursor and
                                 ' handles 6 and 7 show the EW cursor.
                                 Select Case nPointIndex
@@ -560,7 +560,7 @@ Partial Friend Class frmMain
 
                     ' Children, closed figures and FigType above 5 are never joined. The first
                     ' match in collection order wins because the loop exits.
-                    If Not ((.HasParent) OrElse (.FigType > 5) OrElse (.IsClosed())) Then
+                    If Not ((.HasParent) OrElse (.FigType > FigTypeConstants.FIG_FUNC2) OrElse (.IsClosed())) Then
                         X = .TermX : Y = .TermY
                         MfActive.MfPrev = m
                         .MfNext = MfActive

@@ -107,7 +107,7 @@ Partial Friend Class frmMain
         Dim Draws As MfPageObj = Nothing, Barg As MfPageObj = Nothing
         ' Undo is taken before any attribute changes so that it holds the old values. If no object
         ' is selected, only MfTemplate changes and no undo step is recorded.
-        If (pubUndoLevel And 2) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then
             SetUndoIfGroupSelected()
         End If
         Select Case WhichColor
@@ -395,7 +395,7 @@ Partial Friend Class frmMain
     Private Sub LetTransparent()
         Dim m As MfMake, LineColor0 As Boolean, BackColor0 As Boolean
         Dim Plots As MfPageObj = Nothing, Bunpu As MfPageObj = Nothing, Draws As MfPageObj = Nothing
-        If (pubUndoLevel And 2) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then
             SetUndoIfGroupSelected()
         End If
         Select Case WhichColor
@@ -550,7 +550,7 @@ Partial Friend Class frmMain
                 End If
             End With
         End If
-        If (pubUndoLevel And 2) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then
             SetUndoIfGroupSelected()
         End If
         Dim Draws As New MfPageObj

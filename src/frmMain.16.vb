@@ -146,7 +146,7 @@ Partial Friend Class frmMain
             End If
         End If
         ' Runs before the loop writes any figure.
-        If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then SetUndoIfGroupSelected()
         For Each Fig In MfCollection(MfPage)
             If Fig.GroupSelected Or Fig.SelectedAnyPart Then
                 Select Case Fig.FigType
@@ -266,7 +266,7 @@ Partial Friend Class frmMain
         Dim bTable, bZeroDraw As Boolean
         Dim GrpDraw As New MfPageObj
 
-        If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then SetUndoIfGroupSelected()
         For Each Fig In MfCollection(MfPage)
             With Fig
                 If .GroupSelected Or .SelectedAnyPart Then
@@ -320,7 +320,7 @@ Partial Friend Class frmMain
             + "[間隔優先]なら点線が頂点座標からずれることを許して、できるだけ正確な間隔で点線を描きます。", vbInformation)
             bPitchNoticeShown = frmMsgBox.Checked()
         End If
-        If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then SetUndoIfGroupSelected()
         For Each Fig In MfCollection(MfPage)
             With Fig
                 If .GroupSelected Or .SelectedAnyPart Then
@@ -360,7 +360,7 @@ Partial Friend Class frmMain
 
         ' This separate pass makes SetUndo run at most once, and only if some figure in the next
         ' pass will change.
-        If (pubUndoLevel And 2) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then
             For Each Fig In MfCollection(MfPage)
                 If Fig.GroupSelected Then
                     If Fig.FigType = FigTypeConstants.FIG_LINE Or Fig.FigType = FigTypeConstants.FIG_CURVE Or Fig.FigType = FigTypeConstants.FIG_FUNC1 Or Fig.FigType = FigTypeConstants.FIG_FUNC2 Then
@@ -444,7 +444,7 @@ Partial Friend Class frmMain
         ' loop starts.
         System.Windows.Forms.Application.DoEvents()
         UseWaitCursor = True
-        If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then SetUndoIfGroupSelected()
         GrpDraw = New MfPageObj
         GrpBar = New MfPageObj
         For Each Fig In MfCollection(MfPage)
@@ -555,13 +555,13 @@ Partial Friend Class frmMain
         If Not pubSWDottedLine Then
             If lw > 1 Then
                 If Not MfActive Is Nothing Then
-                    If MfActive.LineStyle >= 1 And MfActive.LineStyle <= 4 Then
+                    If MfActive.LineStyle >= LineStyleConstants.Dash And MfActive.LineStyle <= LineStyleConstants.DashDotDot Then
                         AlertLineStyle()
                     End If
                 End If
             End If
         End If
-        If (pubUndoLevel And 2) > 0 Then SetUndoIfGroupSelected()
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then SetUndoIfGroupSelected()
         ' The tooltip shows the last width chosen, whether or not anything was selected.
         btnLineWidth.ToolTipText = "線の幅:" + CStr(lw)
 

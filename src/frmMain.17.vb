@@ -61,7 +61,7 @@ Partial Friend Class frmMain
 
 		' Bit 2 of pubUndoLevel turns on an undo snapshot. It must run before any shape is
 		' modified so the snapshot holds the old values.
-		If pubUndoLevel And 2 Then SetUndoIfGroupSelected()
+		If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP Then SetUndoIfGroupSelected()
 
 		Dim MfEnum As MfMake
         Dim mm As MfMake
@@ -207,7 +207,7 @@ Partial Friend Class frmMain
 		Dim MfEnum As MfMake
 		Dim mfDraw As New MfPageObj
 
-		If pubUndoLevel And 2 Then SetUndoIfGroupSelected()
+		If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP Then SetUndoIfGroupSelected()
 
 		For Each MfEnum In MfCollection(MfPage)
 			' This uses GroupSelected, not GroupSelectedDontCare, so the set of shapes affected
@@ -254,7 +254,7 @@ Partial Friend Class frmMain
 			GMsgBox("非対象グラデーションは「左右グラデーション」または「上下グラデーション」の塗りつぶしスタイルを選択したときのみ効果が現れます。", MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxHelp, "", Nothing, 0)
 		End If
 
-		If pubUndoLevel And 2 Then SetUndoIfGroupSelected()
+		If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP Then SetUndoIfGroupSelected()
 
 		Dim MfEnum As MfMake
 		Dim mfGraph As New MfPageObj
@@ -388,7 +388,7 @@ Partial Friend Class frmMain
 		Dim mfGraph As New MfPageObj
 		Dim mfDraw As New MfPageObj
 
-		If pubUndoLevel And 2 Then SetUndoIfGroupSelected()
+		If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP Then SetUndoIfGroupSelected()
 
 		For Each MfEnum In MfCollection(MfPage)
 			With MfEnum
@@ -450,7 +450,7 @@ Partial Friend Class frmMain
 		Dim mfGraph As New MfPageObj
 		Dim mfDraw As New MfPageObj
 
-		If pubUndoLevel And 2 Then SetUndoIfGroupSelected()
+		If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP Then SetUndoIfGroupSelected()
 
 		For Each MfEnum In MfCollection(MfPage)
 			With MfEnum
@@ -507,7 +507,7 @@ Partial Friend Class frmMain
 	Private Sub LetTextHorzAlign(ByVal ta As modMain.TextAlignConstants)
 		Dim MfEnum As MfMake
 
-		If pubUndoLevel And 2 Then SetUndoIfGroupSelected()
+		If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP Then SetUndoIfGroupSelected()
 
 		Dim mfDraw As New MfPageObj
 
@@ -569,7 +569,7 @@ Partial Friend Class frmMain
 
 	Private Sub LetTextVertAlign(ByVal ta As modMain.TextAlignConstants)
 
-		If pubUndoLevel And 2 Then SetUndoIfGroupSelected()
+		If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP Then SetUndoIfGroupSelected()
 
 		Dim bMfTable As Boolean
 		Dim MfEnum As MfMake

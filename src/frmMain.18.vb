@@ -59,7 +59,7 @@ Partial Friend Class frmMain
         mf1 = MfCollection(MfPage).Item(i)
 		
         ' Undo is recorded only when bit 0 of pubUndoLevel is set.
-        If (pubUndoLevel And 1) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_MOVE) > 0 Then
             SetUndo(Nothing)
         End If
 		
@@ -111,7 +111,7 @@ Partial Friend Class frmMain
         End If
 		
         ' Undo is recorded only when bit 0 of pubUndoLevel is set.
-        If (pubUndoLevel And 1) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_MOVE) > 0 Then
             SetUndo(Nothing)
         End If
 		
@@ -185,7 +185,7 @@ Partial Friend Class frmMain
 		
         mf1 = MfCollection(MfPage).Item(i)
 		
-        If (pubUndoLevel And 1) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_MOVE) > 0 Then
             SetUndo(Nothing)
         End If
 		
@@ -234,7 +234,7 @@ Partial Friend Class frmMain
             Return
         End If
 		
-        If (pubUndoLevel And 1) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_MOVE) > 0 Then
             SetUndo(Nothing)
         End If
 		

@@ -59,9 +59,9 @@ Partial Friend Class frmMain
 
         ' Modifier mask passed on to the nudge routines: Shift=1, Ctrl=2, Alt=4. Ctrl+Shift gives
         ' 3. Insert and Enter test it for one exact combination.
-        If e.Shift Then n += 1
-        If e.Control Then n += 2
-        If e.Alt Then n += 4
+        If e.Shift Then n += vbShiftMask
+        If e.Control Then n += vbCtrlMask
+        If e.Alt Then n += vbAltMask
 
         ' Alt alone swallows every key except the arrows, which go on to nudge with n=4. Alt
         ' together with Ctrl or Shift is processed normally.

@@ -173,7 +173,7 @@ Partial Class frmMain
             M = New MfPageObj
             ' Bit 2 of pubUndoLevel gates the undo for font changes. One snapshot is taken before
             ' any object changes, so the whole batch undoes as one step.
-            If (pubUndoLevel And 2) > 0 Then SetUndo(Nothing)
+            If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_PROP) > 0 Then SetUndo(Nothing)
             For Each mg In MfCollection(MfPage)
                 With mg
                     If .GroupSelected Then
@@ -203,7 +203,7 @@ Partial Class frmMain
     ''' </summary>
     Private Sub SetUndoMove(ByRef n As Integer)
         Dim dn As Integer
-        If (pubUndoLevel And 1) > 0 Then
+        If (pubUndoLevel And UndoLevelConstants.UNDOLEVEL_MOVE) > 0 Then
             dn = GetTickCount
             ' Integer subtraction is checked in VB, so widely separated tick values can raise
             ' OverflowException. The Catch absorbs it, no undo is recorded, and n is still
@@ -222,7 +222,7 @@ Partial Class frmMain
         Static lastTick As Integer
         Dim mg As MfMake, dx As Single, c As Boolean
         ' Shift multiplies the step by ten.
-        If (Shift And 1) > 0 Then 'shift
+        If (Shift And vbShiftMask) > 0 Then 'shift
             dx = -10 * MoveStep
         Else
             dx = -MoveStep
@@ -235,7 +235,7 @@ Partial Class frmMain
         ' Alt moves every top-level object on the right of the guide leftward, toward the guide.
         ' Ctrl moves the objects on the left of the guide, away from it. Without a visible guide,
         ' neither key moves anything, not even the selection.
-        If (Shift And 4) > 0 Then 'with alt key
+        If (Shift And vbAltMask) > 0 Then 'with alt key
             If pubGuideShow Then
                 Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
@@ -266,7 +266,7 @@ Partial Class frmMain
                     End If
                 End If
             End If
-        ElseIf (Shift And 2) > 0 Then 'with Ctrl key
+        ElseIf (Shift And vbCtrlMask) > 0 Then 'with Ctrl key
             If pubGuideShow Then
                 For Each mg In MfCollection(MfPage)
                     With mg
@@ -329,7 +329,7 @@ Partial Class frmMain
         Static lastTick As Integer
         Dim mg As MfMake, dx As Single, c As Boolean
 
-        If (Shift And 1) > 0 Then 'shift
+        If (Shift And vbShiftMask) > 0 Then 'shift
             dx = 10 * MoveStep
         Else
             dx = MoveStep
@@ -339,7 +339,7 @@ Partial Class frmMain
         Dim mx As Single, mmx As Single = 1.0E+33
         ' This is mirrored from DoMoveLeft: Alt moves the objects left of the guide toward it, and
         ' Ctrl moves the objects right of it, away.
-        If (Shift And 4) > 0 Then 'with alt key
+        If (Shift And vbAltMask) > 0 Then 'with alt key
             If pubGuideShow Then
                 Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
@@ -367,7 +367,7 @@ Partial Class frmMain
                     End If
                 End If
             End If
-        ElseIf (Shift And 2) > 0 Then 'with Ctrl key
+        ElseIf (Shift And vbCtrlMask) > 0 Then 'with Ctrl key
             If pubGuideShow Then
                 For Each mg In MfCollection(MfPage)
                     With mg
@@ -429,7 +429,7 @@ Partial Class frmMain
         Static lastTick As Integer
         Dim mg As MfMake, dy As Single, c As Boolean
 
-        If (Shift And 1) > 0 Then 'shift
+        If (Shift And vbShiftMask) > 0 Then 'shift
             dy = 10 * MoveStep
         Else
             dy = MoveStep
@@ -439,7 +439,7 @@ Partial Class frmMain
         Dim my As Single, mmy As Single = 1.0E+33
         ' Alt moves the objects above the guide down toward it, and Ctrl moves the objects below
         ' it, away.
-        If (Shift And 4) > 0 Then 'with alt key
+        If (Shift And vbAltMask) > 0 Then 'with alt key
             If pubGuideShow Then
                 Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
@@ -469,7 +469,7 @@ Partial Class frmMain
             End If
 
 
-        ElseIf (Shift And 2) > 0 Then 'with Ctrl key
+        ElseIf (Shift And vbCtrlMask) > 0 Then 'with Ctrl key
             If pubGuideShow Then
                 For Each mg In MfCollection(MfPage)
                     With mg
@@ -531,7 +531,7 @@ Partial Class frmMain
         Static lastTick As Integer
         Dim mg As MfMake, dy As Single, c As Boolean
 
-        If (Shift And 1) > 0 Then 'shift
+        If (Shift And vbShiftMask) > 0 Then 'shift
             dy = -10 * MoveStep
         Else
             dy = -MoveStep
@@ -541,7 +541,7 @@ Partial Class frmMain
         Dim my As Single, mmy As Single = 1.0E+33
         ' Alt moves the objects below the guide up toward it, and Ctrl moves the objects above it,
         ' away.
-        If (Shift And 4) > 0 Then 'with alt key
+        If (Shift And vbAltMask) > 0 Then 'with alt key
             If pubGuideShow Then
                 Dim moved As New System.Collections.Generic.List(Of MfMake)
                 For Each mg In MfCollection(MfPage)
@@ -569,7 +569,7 @@ Partial Class frmMain
                     End If
                 End If
             End If
-        ElseIf (Shift And 2) > 0 Then 'with Ctrl key
+        ElseIf (Shift And vbCtrlMask) > 0 Then 'with Ctrl key
             If pubGuideShow Then
                 For Each mg In MfCollection(MfPage)
                     With mg
@@ -633,9 +633,9 @@ Partial Class frmMain
     ''' </summary>
     Private Function ShiftMask() As Integer
         ShiftMask = 0
-        If GetAsyncKeyState(Keys.ShiftKey) < 0 Then ShiftMask = ShiftMask Or 1
-        If GetAsyncKeyState(Keys.Menu) < 0 Then ShiftMask = ShiftMask Or 4
-        If GetAsyncKeyState(Keys.ControlKey) < 0 Then ShiftMask = ShiftMask Or 2
+        If GetAsyncKeyState(Keys.ShiftKey) < 0 Then ShiftMask = ShiftMask Or vbShiftMask
+        If GetAsyncKeyState(Keys.Menu) < 0 Then ShiftMask = ShiftMask Or vbAltMask
+        If GetAsyncKeyState(Keys.ControlKey) < 0 Then ShiftMask = ShiftMask Or vbCtrlMask
     End Function
 
     Private Sub btnMoveLeft_Click(sender As Object, e As EventArgs) Handles btnMoveLeft.Click

@@ -168,7 +168,7 @@ Partial Friend Class frmMain
 					Dim nMf As MfMake = Nothing
 					SetUndo(nMf)
 					
-					If (ConvertMode = 0 AndAlso .Tag = "PASTE") Then
+					If (ConvertMode = ConvertModeConstants.CONVERT_NEW AndAlso .Tag = "PASTE") Then
 						Dim bUseData As Boolean
 						
 						bUseData = .chkUseData.Checked
@@ -545,7 +545,7 @@ Partial Friend Class frmMain
 							bEditFlag = True
 						End If
 					Else
-						If (ConvertMode = 0) Then
+						If (ConvertMode = ConvertModeConstants.CONVERT_NEW) Then
 							nMf = New MfMake
 							With nMf
 								.FigType = FigTypeConstants.FIG_GROUP

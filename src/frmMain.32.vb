@@ -28,7 +28,7 @@ Partial Friend Class frmMain
             Exit Sub
         End If
         ' Only figure types up to 2 are handled here; anything higher leaves the page untouched.
-        If MfActive.FigType > 2 Then
+        If MfActive.FigType > FigTypeConstants.FIG_CURVE Then
             Exit Sub
         End If
         '種類による分岐

@@ -606,7 +606,7 @@ Partial Friend Class frmMain
                     If .IsHead Then
                         If Not .Closed Then
                             If .NoParent Then
-                                If .FigType <= 5 Then
+                                If .FigType <= FigTypeConstants.FIG_FUNC2 Then
                                     ' The active line can join only its own start, closing itself,
                                     ' when it has at least 3 points. Other open, parentless head
                                     ' figures with FigType 5 or lower qualify if their start is

@@ -83,7 +83,7 @@ Partial Friend Class frmMain
 
         ' A right click is ignored while a move, rotation, free transform, drawing, or column, row
         ' or cell operation is in progress.
-        If Button = 2 Then
+        If Button = vbRightButton Then
             If bMoveFlag Then Exit Sub
             If bPointMove Then Exit Sub
             If nRotateFlag > 0 Then Exit Sub

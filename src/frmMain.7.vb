@@ -192,7 +192,7 @@ Partial Friend Class frmMain
                         With Canvas
                             If .MfNext Is Nothing And Not .Closed Then
                                 If .NoParent Then
-                                    If .FigType <= 5 Then
+                                    If .FigType <= FigTypeConstants.FIG_FUNC2 Then
                                         If Dist(.TermX - CurrentX, .TermY - CurrentY) < 5 Then
                                             ' The cursor is switched only from the plain line
                                             ' cursor, so a different cursor set elsewhere is kept.
@@ -267,7 +267,7 @@ Partial Friend Class frmMain
                         End Using
 
                         'Draw guide line
-                        If FundExtra >= 10 Then
+                        If FundExtra >= FundExtraConstants.FUND_EX_SHOWGUIDE Then
                             Dim penB As New Pen(Color.Black)
                             Dim penW As New Pen(Color.White)
                             Dim cx As Integer = CInt2(ZoomCanvas * CurrentX)
@@ -328,7 +328,7 @@ Partial Friend Class frmMain
 					PosSize((MoveX), (MoveY), (CurrentX), (CurrentY))
 					Exit Sub
                 Else
-                    If FundExtra >= 10 Then
+                    If FundExtra >= FundExtraConstants.FUND_EX_SHOWGUIDE Then
                         'Make sure current point stays on grid
                         AdjustToGrid(CurrentX, CurrentY)
 
@@ -360,7 +360,7 @@ Partial Friend Class frmMain
                                     g.DrawString("  " & CoordFormat(CurrentX) & "," & CoordFormat(CurrentY), lblCanvas.Font, fgbrush, ZoomCanvas * CurrentX, ZoomCanvas * CurrentY - CoordHeight)
 
                                     'Left mouse button down
-                                    If Button = 1 Then
+                                    If Button = vbLeftButton Then
                                         'Draw length of rectangle's sides
                                         Dim sLen = CoordFormat(Math.Abs(MoveX - CurrentX))
                                         Dim tSizeF = g.MeasureString(sLen, lblCanvas.Font)
@@ -407,7 +407,7 @@ Partial Friend Class frmMain
 		On Error Resume Next
 		
 		'Exit sub if right button was pressed (right button inactive)
-		If Button = 2 Then Exit Sub
+		If Button = vbRightButton Then Exit Sub
 		
 		'Transformation works differently from all other functions
 		If nXTransform > 0 Then Exit Sub
@@ -602,7 +602,7 @@ Partial Friend Class frmMain
             'If a picture was newly assigned, make the fill transparent so that the picture shows
             If selCount = 1 Then
                 If Len(tPictureName) = 0 And Len(frmFund.PictureName) > 0 Then
-                    If (MfObj.FillStyle = FillStyleConstants.FSSolid) Or (MfObj.FillStyle >= 8) Then
+                    If (MfObj.FillStyle = FillStyleConstants.FSSolid) Or (MfObj.FillStyle >= FillStyleConstants.FSGray) Then
                         MfObj.FillStyle = FillStyleConstants.FSTransparent
                         MfObj.BkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
                         GMsgBox("ピクチャーを表示するために塗りつぶし色を透明に変更します。", MsgBoxStyle.OkOnly, "", Nothing, 0)
@@ -688,19 +688,19 @@ Partial Friend Class frmMain
                         nBkMode = MfObj.BkMode
                         ' Only the local copy nBkMode and the flags change here. Nothing on the
                         ' figure changes until the user agrees to the message below.
-                        If nBkMode = 2 Then
-                            If MfObj.TextColor = MfObj.BkColor And nBkMode = 2 Then
-                                nBkMode = 1
+                        If nBkMode = MfMake.BkModeConstants.BKM_OPAQUE Then
+                            If MfObj.TextColor = MfObj.BkColor And nBkMode = MfMake.BkModeConstants.BKM_OPAQUE Then
+                                nBkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
                                 LostBackError = True
                             End If
-                            If MfObj.FillStyle > 1 Then
+                            If MfObj.FillStyle > FillStyleConstants.FSTransparent Then
                                 If pubTransparentIfFilled Then
-                                    nBkMode = 1
+                                    nBkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
                                     MakeTransparentBack = True
                                 End If
                             End If
                         End If
-                        If nBkMode = 1 Then
+                        If nBkMode = MfMake.BkModeConstants.BKM_TRANSPARENT Then
                             If (MfObj.TextColor = MfObj.FillColor) And (MfObj.FillStyle = FillStyleConstants.FSSolid) Then
                                 SameColorError = True
                             End If
@@ -720,39 +720,39 @@ Partial Friend Class frmMain
                 'Set text background opacity
                 If Len(.Caption) > 0 Then
                     nBkMode = .BkMode
-                    If nBkMode = 2 Then
-                        If .TextColor = .BkColor And nBkMode = 2 Then
-                            nBkMode = 1
+                    If nBkMode = MfMake.BkModeConstants.BKM_OPAQUE Then
+                        If .TextColor = .BkColor And nBkMode = MfMake.BkModeConstants.BKM_OPAQUE Then
+                            nBkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
                             LostBackError = True
-                        ElseIf .FillStyle > 1 AndAlso pubTransparentIfFilled Then
-                            nBkMode = 1
+                        ElseIf .FillStyle > FillStyleConstants.FSTransparent AndAlso pubTransparentIfFilled Then
+                            nBkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
                             MakeTransparentBack = True
                         End If
                     End If
-                    If nBkMode = 1 Then
+                    If nBkMode = MfMake.BkModeConstants.BKM_TRANSPARENT Then
                         If (.TextColor = .FillColor) And (.FillStyle = FillStyleConstants.FSSolid) Then
                             SameColorError = True
                         End If
                     End If
 
                     'Check for double-byte characters in a font without Japanese character set
-                    If lstrlenA(.Caption) > Len(.Caption) AndAlso .FontCharSet = 0 AndAlso Not frmFind.JpnFontTag(.Caption) Then
+                    If lstrlenA(.Caption) > Len(.Caption) AndAlso .FontCharSet = FontCharSetConstants.ANSI_CHARSET AndAlso Not frmFind.JpnFontTag(.Caption) Then
                         frmMsgBox.SetHtmlHelp("char2bytes")
                         If GMsgBox("文字列の中に2バイト文字が含まれます。<BR>2バイト文字は英文フォントでは正しく表示できません。<BR 2>日本語フォントに変換しますか。", MsgBoxStyle.YesNo Or MsgBoxStyle.MsgBoxHelp, "", Nothing, 0) = MsgBoxResult.Yes Then
                             ' The template's font is reused when it already has charset 128.
                             ' Otherwise Arial and Tahoma map to the gothic face and all other
                             ' fonts to the mincho face.
-                            If MfTemplate.FontCharSet = 128 Then
+                            If MfTemplate.FontCharSet = FontCharSetConstants.SHIFTJIS_CHARSET Then
                                 .FontName = MfTemplate.FontName
-                                .FontCharSet = 128
+                                .FontCharSet = FontCharSetConstants.SHIFTJIS_CHARSET
                             Else
                                 Select Case .FontName
                                     Case "Arial", "Tahoma"
                                         .FontName = "ＭＳ ゴシック"
-                                        .FontCharSet = 128
+                                        .FontCharSet = FontCharSetConstants.SHIFTJIS_CHARSET
                                     Case Else
                                         .FontName = "ＭＳ 明朝"
-                                        .FontCharSet = 128
+                                        .FontCharSet = FontCharSetConstants.SHIFTJIS_CHARSET
                                 End Select
                             End If
                         End If
@@ -790,7 +790,7 @@ Partial Friend Class frmMain
                                     If .BkMode = MfMake.BkModeConstants.BKM_OPAQUE Then
                                         If .TextColor = .BkColor Then
                                             .BkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
-                                        ElseIf .FillStyle > 1 Then
+                                        ElseIf .FillStyle > FillStyleConstants.FSTransparent Then
                                             If pubTransparentIfFilled Then .BkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
                                         End If
                                     End If
@@ -818,7 +818,7 @@ Partial Friend Class frmMain
                         If .BkMode = MfMake.BkModeConstants.BKM_OPAQUE Then
                             If .TextColor = .BkColor Then
                                 .BkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
-                            ElseIf .FillStyle > 1 Then
+                            ElseIf .FillStyle > FillStyleConstants.FSTransparent Then
                                 If pubTransparentIfFilled Then .BkMode = MfMake.BkModeConstants.BKM_TRANSPARENT
                             End If
                         End If

@@ -549,7 +549,7 @@ Partial Friend Class frmMain
                                     If .MinY = vy Or .MaxY = sizy Then
                                         HorizontalLine.Add(m, Nothing, Nothing, Nothing)
                                     End If
-                                Case Is >= 3  '問題あり
+                                Case Is >= FigTypeConstants.FIG_FUNDAMENTAL  '問題あり
                                     ' A horizontal active line (height 0) pulls shapes of the same
                                     ' width, and a vertical one pulls shapes of the same height.
                                     If Vheight = 0 Then
@@ -565,7 +565,7 @@ Partial Friend Class frmMain
                             End Select
                         End With
                     Next m
-                ElseIf .FigType >= 3 Then
+                ElseIf .FigType >= FigTypeConstants.FIG_FUNDAMENTAL Then
                     For Each m In MfCollection(MfPage)
                         If Not m.NoParent Then
                             Continue For
@@ -590,7 +590,7 @@ Partial Friend Class frmMain
                                             End If
                                         End If
                                     End If
-                                Case Is >= 3
+                                Case Is >= FigTypeConstants.FIG_FUNDAMENTAL
                                     If .SizeX = Vwidth Then
                                         HorizontalVirtualLine.Add(m, Nothing, Nothing, Nothing)
                                     End If
@@ -618,7 +618,7 @@ Partial Friend Class frmMain
                             AdjustToGrid(X, Y)
                         End If
                     End If
-                ElseIf .FigType >= 3 Then
+                ElseIf .FigType >= FigTypeConstants.FIG_FUNDAMENTAL Then
                     If ShiftKeyDown() Or CtrlKeyDown() Then
                         AdjustToGrid(X, Y)
                         .AlignPoint(nPointIndex, X, Y)
@@ -638,7 +638,7 @@ Partial Friend Class frmMain
                 ' An undo snapshot is taken only when undo level bit 0 is set and the point
                 ' actually changes, so a click without movement adds no undo step. It is taken
                 ' before MovePoint, so it holds the old shape.
-                If pubUndoLevel And 1 Then
+                If pubUndoLevel And UndoLevelConstants.UNDOLEVEL_MOVE Then
                     If nPointIndex >= 0 Then
                         If Not (.DataX(nPointIndex) = X) Or Not (.DataY(nPointIndex) = Y) Then
                             SetUndo(Nothing)
