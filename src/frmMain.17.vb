@@ -56,7 +56,7 @@ Partial Friend Class frmMain
             GMsgBox("グラデーションまたは半透明の塗りつぶしを有効にするには[設定]メニューの[メタファイルのオプション]→[拡張スタイルで塗りつぶす]をチェックしてください。", MsgBoxStyle.Information, "", Nothing, 0)
             SWMsgShown = frmMsgBox.Checked()
         End If
-		Dim bMfGragh As Boolean
+		Dim bAloneString As Boolean
 		Dim bMfTable As Boolean
 
 		' Bit 2 of pubUndoLevel turns on an undo snapshot. It must run before any shape is
@@ -94,7 +94,7 @@ Partial Friend Class frmMain
                             mfDraw.Add(MfEnum, Nothing, Nothing, Nothing)
                         Case "string"
                             'グループ化された文字は対象としない
-                            If .MfParent Is Nothing Then bMfGragh = True
+                            If .MfParent Is Nothing Then bAloneString = True
                         Case "table"
                             If .MfParent Is Nothing Then bMfTable = True
                     End Select
@@ -117,7 +117,7 @@ Partial Friend Class frmMain
             Next mm
 		End If
 
-		If bMfGragh Then Call AlertStringAlone("塗りつぶしのスタイル")
+		If bAloneString Then Call AlertStringAlone("塗りつぶしのスタイル")
 		If bMfTable Then Call AlertTable2("塗りつぶしのスタイル")
 
 		'実線のときはManLineToolでも設定しているため、

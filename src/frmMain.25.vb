@@ -82,7 +82,7 @@ Partial Friend Class frmMain
 		
 		If ClipCollection.Count = 0 Then Exit Sub
 		
-		Dim aaa As MfMake
+		Dim mfClip As MfMake
 		Dim strSourceName As String
 		Dim blnSameNameExist As Boolean
 		Dim SourceColl As Collection
@@ -92,10 +92,10 @@ Partial Friend Class frmMain
 		' A pasted table whose name matches a table on this page, ignoring case, is renamed.
 		' Clipboard lines linked to the old name are re-pointed to the new one. LinkSource is
 		' compared with the upper-cased name, so only an upper-case LinkSource matches.
-		For	Each aaa In ClipCollection
-			If aaa.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-				If aaa.FundType = "table" Then
-					strSourceName = aaa.ObjectName
+		For	Each mfClip In ClipCollection
+			If mfClip.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
+				If mfClip.FundType = "table" Then
+					strSourceName = mfClip.ObjectName
 					If Len(strSourceName) > 0 Then
 						blnSameNameExist = False
 						For Each mf1 In MfCollection(MfPage)
@@ -110,17 +110,17 @@ Partial Friend Class frmMain
                         Next mf1
 
                         If blnSameNameExist Then
-                            aaa.ObjectName = ModifyObjname(strSourceName, ClipCollection)
+                            mfClip.ObjectName = ModifyObjname(strSourceName, ClipCollection)
                             For Each mf1 In ClipCollection
                                 If mf1.FigType = FigTypeConstants.FIG_LINE Then
-                                    If mf1.LinkSource = UCase(strSourceName) Then mf1.LinkReplace(aaa.ObjectName)
+                                    If mf1.LinkSource = UCase(strSourceName) Then mf1.LinkReplace(mfClip.ObjectName)
                                 End If
                             Next mf1
                         End If
                     End If
                 End If
             End If
-        Next aaa
+        Next mfClip
 		
 		' This runs after renaming. It lists pasted table names, upper-cased, that an object
 		' already on the page links to, each table at most once.

@@ -202,11 +202,11 @@ Partial Friend Class frmMain
         End While
         FileClose(nFile4)
 
-        Dim figEE As MfMake
+        Dim mfClip As MfMake
 
         ' Points are calculated only after all links and groups exist.
-        For Each figEE In ClipCollection
-            figEE.CalcPoints(False)
+        For Each mfClip In ClipCollection
+            mfClip.CalcPoints(False)
         Next
         If nFileD > 0 Then
             ' Pictures are read until LoadObject returns False.

@@ -407,12 +407,12 @@ Partial Friend Class frmMain
 
         If MfItem.IsSpline AndAlso Not ga Then
             frmMsgBox.SetFeedback()
-            Dim mArret = GMsgBox("分離したスプライン曲線の形状が変わらないように、始点ベクトルと終点ベクトルを設定しますか。", vbYesNoCancel Or vbQuestion, "", Nothing, 0)
-            If mArret = vbYes Then
+            Dim resp = GMsgBox("分離したスプライン曲線の形状が変わらないように、始点ベクトルと終点ベクトルを設定しますか。", vbYesNoCancel Or vbQuestion, "", Nothing, 0)
+            If resp = vbYes Then
                 gb = True
-            ElseIf mArret = vbNo Then
+            ElseIf resp = vbNo Then
                 gb = False
-            ElseIf mArret = vbCancel Then
+            ElseIf resp = vbCancel Then
                 ' Cancel returns before the figure is changed.
                 Return Nothing
             End If
