@@ -657,7 +657,6 @@ Partial Friend Class frmMain
         Dim Index2 As Integer, a As String, p As Integer
 
         If bUsePercent Then
-            kPercent = kPercent
             ' When called with a percentage, the alignment mode comes from nTrapezoidFlag: 1 gives
             ' 1, 2 gives 0, 4 gives 2, and any other flag leaves 0.
             Select Case nTrapezoidFlag
