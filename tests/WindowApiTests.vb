@@ -91,7 +91,7 @@ Public Class WindowApiTests
                           End Sub)
                 Loop Until p.Run(Function() item.Available) OrElse sw.Elapsed.TotalSeconds > 90
                 Assert.Equal(GetTitle(file) & " ", p.Run(Function() item.Text))
-                ' this window in front first, as the program brings it (frmMain.4.vb), then the choice
+                ' this window in front first, as the program brings it (frmMain.OpenCollection.vb), then the choice
                 Dim own = p.Run(Function() p.Main.Handle.ToInt32())
                 p.Run(Sub() SetForegroundWindow(own))
                 Assert.Equal(own, p.Run(Function() GetForegroundWindow()))

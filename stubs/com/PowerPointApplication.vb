@@ -1,7 +1,9 @@
 ' Stand-in for the COM host "PowerPoint.Application" (Microsoft PowerPoint), which the export to
-' PowerPoint (frmMain.81 DoMenuPowerPoint, modMain.16 GetPresentation, used by frmMain.44/.45 and
-' the shapes' drawing code with outPPTSlide) creates late-bound. There is no COM here:
-' CreateObject finds this class by its ProgId. It is a plain stand-in, no presentation program:
+' PowerPoint (frmMain.PowerPointExportAndObjectNames DoMenuPowerPoint,
+' modMain.RegressionAndCirclePoints GetPresentation, used by frmMain.SaveBitmapFiles,
+' frmMain.SaveMetafileFiles and the shapes' drawing code with outPPTSlide) creates late-bound.
+' There is no COM here: CreateObject finds this class by its ProgId. It is a plain stand-in,
+' no presentation program:
 ' it keeps the slides and shapes the export makes as plain objects in memory (one open
 ' presentation, 960 x 540 points), with only the members the program calls.
 Option Strict On

@@ -1,5 +1,5 @@
 ' Stand-in for the COM host "Word.Application" (Microsoft Word), which the spell check
-' (frmMain.63 CreateWordObject, frmMain.64 DoSpellCheck) creates late-bound. There is no COM
+' (frmMain.StartEndVertexAndPreview CreateWordObject, frmMain.SpellCheckAndCopyAppend DoSpellCheck) creates late-bound. There is no COM
 ' here: CreateObject finds this class by its ProgId. Only the members the program calls are
 ' written: Documents (Count, Add), CheckSpelling, GetSpellingSuggestions (Count, For Each,
 ' Name) and Quit. The spelling itself is done by the NuGet package WeCantSpell.Hunspell with

@@ -4,7 +4,7 @@
  *   AlphaBlendFill     (modImgExtn.vb:25, called by ImgEx_AlphaBlendFill)
  *   StretchBltEx       (modImgExtn.vb:26, called by MfPicture.PictureRender)
  *   TransparentAlphaEx (MfPicture.vb:88,  called by MfPicture.PictureRender)
- *   RectTransform2     (frmMain.57.vb:16, called by EndXTransformBmp)
+ *   RectTransform2     (frmMain.BitmapImageCut.vb:16, called by EndXTransformBmp)
  * Written from those callers (and the VB fallback ImgEx_AlphaBlendFill, whose
  * fill shapes AlphaBlendFill draws the same way).
  *
@@ -257,7 +257,7 @@ EXPORT int64_t TransparentAlphaEx(int32_t DstDC, int32_t DstX, int32_t DstY, int
 /* Perspective correction: fills (x1, y1, w1, h1) of hDC1 with the
  * quadrilateral of hDC2 whose corners are (u1,v1) (u2,v2) (u3,v3) (u4,v4),
  * mapped projectively onto the rectangle's top-left, bottom-left,
- * bottom-right and top-right corners (the order in which frmMain.58's crop
+ * bottom-right and top-right corners (the order in which frmMain.ResolutionFullScreenClickCount's crop
  * frame lists them: (minx,miny) (minx,maxy) (maxx,maxy) (maxx,miny)).
  * sm = 0 samples bilinearly, other values take the nearest pixel.  Points
  * outside the source come out white.  Nonzero on success, 0 when out of

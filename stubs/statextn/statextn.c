@@ -1,7 +1,7 @@
 /*
  * Stand-in for statextn.dll, the native statistics extension of the worksheet
- * (declared in src/XSheet.Designer.vb, called from XSheet.27.vb equTukey and
- * XSheet.28.vb equDunnett). Only the seven entry points the program calls are
+ * (declared in src/XSheet.Designer.vb, called from XSheet.Tukey.vb equTukey and
+ * XSheet.DunnettAndAnovaHelpers.vb equDunnett). Only the seven entry points the program calls are
  * written here; Mono loads this as libstatextn.so through the dllmap in
  * app.config.
  *

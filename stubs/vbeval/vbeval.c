@@ -1,6 +1,6 @@
 /*
  * Stand-in for VbEval.dll, the native expression evaluator the program calls
- * (declarations: src/modMain.vb "VbEval.dll" and src/modMain.16.vb).
+ * (declarations: src/modMain.vb "VbEval.dll" and src/modMain.RegressionAndCirclePoints.vb).
  * Built as libvbeval.so; the program's .exe.config maps "VbEval.dll" to it.
  * Written from the callers only. The statistics functions are handed on to
  * Debian's r-mathlib (libRmath).
@@ -36,7 +36,7 @@ typedef struct { double Real, Imag; } Complex;
 typedef Complex (*EvalCallbackFn)(char **name, short *npara, Complex *x1, Complex *x2, Complex *x3);
 
 /* Error codes returned by EvalError(): the numbers follow the caller's table
-   (src/MfMake.57.VB EvalErrorMessage) */
+   (src/MfMake.DataSheet.vb EvalErrorMessage) */
 enum { ERR_NONE = 0, ERR_SYNTAX = 2, ERR_PAREN = 3, ERR_UNDEF_FUNC = 5, ERR_ARGS = 7,
        ERR_DIV_ZERO = 8, ERR_DOMAIN = 8, ERR_UNDEF_VAR = 11 };
 

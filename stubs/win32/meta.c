@@ -6,7 +6,7 @@
  * GdipGetHemfFromMetafile so that System.Drawing.Imaging.Metafile meets these
  * handles.  Record layouts follow the published EMF/WMF file format specs.
  * Written from the callers in src/ (MFDraw.vb, MfPicture.vb, StdPictureCreator.vb,
- * modEnumMf.vb, modScaleRec.vb, frmMain.41/43.vb).
+ * modEnumMf.vb, modScaleRec.vb, frmMain.PrintPages.vb and frmMain.PasteEmfAndConvertToBitmap.vb).
  */
 #define _GNU_SOURCE   /* process_vm_readv */
 #include <stdio.h>
