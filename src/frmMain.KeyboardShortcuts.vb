@@ -204,7 +204,7 @@ Partial Friend Class frmMain
                 Case Keys.O
                     MenuOpen.PerformClick() '開く
 
-                Case Keys.P     'OSDoc#068
+                Case Keys.P
                     If MfActive IsNot Nothing Then
                         ' FigType is compared by its numeric order, so every kind at or below
                         ' FIG_CURVE qualifies. Reordering FigTypeConstants changes which objects
@@ -217,7 +217,7 @@ Partial Friend Class frmMain
                         End If
                     End If
 
-                Case Keys.Q     'OSDoc#068
+                Case Keys.Q
                     If MfActive IsNot Nothing Then
                         If MfActive.FigType <= FigTypeConstants.FIG_CURVE Or MfActive.IsGroupLineOrCurveOrError() Then
                             MenuVertexEnd_Delete.Enabled = True
@@ -284,14 +284,14 @@ Partial Friend Class frmMain
                             Or CData1 = FigTypeConstants.FIG_FUNC1 _
                             Or CData1 = FigTypeConstants.FIG_FUNC2 Then
                                 MenuVertexBindStartEnd.Enabled = True
-                                MenuVertexBindStartEnd.PerformClick() 'OSDoc#068
+                                MenuVertexBindStartEnd.PerformClick()
                             Else
                                 Exit Select
                             End If
                         Else
                             If CData1 <= FigTypeConstants.FIG_CURVE Or MfActive.CanSwapEx() Then
                                 MenuVertexSwapNormal.Enabled = True
-                                MenuVertexSwapNormal.PerformClick() 'OSDoc#068
+                                MenuVertexSwapNormal.PerformClick()
                             Else
                                 Exit Select
                             End If
@@ -312,7 +312,7 @@ Partial Friend Class frmMain
         Select Case e.KeyCode
             ' Applies only to a table fundamental under the last recorded mouse position (OldX,
             ' OldY). Exit Sub skips the numpad guide block.
-            Case Keys.ShiftKey 'OSDoc#070
+            Case Keys.ShiftKey
                 If MfActive IsNot Nothing Then
                     If MfActive.FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                         If MfActive.FundType = "table" Then
@@ -712,7 +712,7 @@ Partial Friend Class frmMain
                     End If
                 End If
 
-            Case Keys.F7    'OSDoc#030
+            Case Keys.F7
                 If MfActive IsNot Nothing Then
                     ' Shift+Ctrl is tested first because the Shift-only and Ctrl-only branches
                     ' would also match it. Alt is excluded from ShiftCtrl, so Ctrl+Alt falls to
@@ -741,7 +741,7 @@ Partial Friend Class frmMain
                     End If
                 End If
 
-            Case Keys.F10   'OSDoc#034
+            Case Keys.F10
                 If SHIFT_MASK Then
                     '総合メニューの表示
                     RightMenuPopup()
