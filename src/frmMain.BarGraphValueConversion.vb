@@ -5,7 +5,7 @@ Partial Friend Class frmMain
     ''' Last normal-state bounds of the data sheet (left, top, width, height), kept between
     ''' openings.
     ''' </summary>
-    Private rh As Integer, rj As Integer, rl As Integer, rm As Integer
+    Private nBarSheetLeft As Integer, nBarSheetTop As Integer, nBarSheetWidth As Integer, nBarSheetHeight As Integer
     ''' <summary>
     ''' Applies one error measure to every bar of the group, all of which must be computed from
     ''' source data.
@@ -355,11 +355,11 @@ Partial Friend Class frmMain
         Else
             Dim frm As New frmSheet
             With frm
-                ' rl > 0 means an earlier opening saved the bounds; otherwise the sheet uses its
+                ' nBarSheetWidth > 0 means an earlier opening saved the bounds; otherwise the sheet uses its
                 ' default placement.
-                If rl > 0 Then
+                If nBarSheetWidth > 0 Then
                     .StartPosition = FormStartPosition.Manual
-                    .SetBounds(rh, rj, rl, rm)
+                    .SetBounds(nBarSheetLeft, nBarSheetTop, nBarSheetWidth, nBarSheetHeight)
                     .Centered = True
                 End If
                 CenterAlign(frm, DLG_VERTPOS.DVP_Center)
@@ -396,10 +396,10 @@ Partial Friend Class frmMain
                 ' Bounds are kept only from the normal window state, so a maximized or minimized
                 ' sheet does not overwrite them.
                 If .WindowState = FormWindowState.Normal Then
-                    rh = .Left
-                    rj = .Top
-                    rl = .Width
-                    rm = .Height
+                    nBarSheetLeft = .Left
+                    nBarSheetTop = .Top
+                    nBarSheetWidth = .Width
+                    nBarSheetHeight = .Height
                 End If
                 With .XSheet1
                     nCol = .RowCount - 1
