@@ -3,7 +3,7 @@ Imports System.IO
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private rx As Boolean, ry As Boolean, rz As Integer, sa As Integer, sd As Integer, se As Integer, sf As Integer, sh As Integer
+    Private bNoConfPasteBunpu As Boolean, bNoConfPasteBarGraph As Boolean, rz As Integer, sa As Integer, sd As Integer, se As Integer, sf As Integer, sh As Integer
 
 
     ''' <summary>
@@ -191,12 +191,12 @@ Partial Friend Class frmMain
             Exit Sub
         End If
 
-        ' rx holds the dialog's Checked state. Once it is true, the notice is not shown again
+        ' bNoConfPasteBunpu holds the dialog's Checked state. Once it is true, the notice is not shown again
         ' while this form lives.
-        If rx = False Then
+        If bNoConfPasteBunpu = False Then
             frmMsgBox.SetFeedback()
             GMsgBox("クリップボードの値を貼り付けて分布グラフを更新します。", MsgBoxStyle.Information, "", Nothing, 0)
-            rx = frmMsgBox.Checked
+            bNoConfPasteBunpu = frmMsgBox.Checked
         End If
         Call ConvertBunpuGraphValue(gTarget, t)
     End Sub
@@ -220,8 +220,8 @@ Partial Friend Class frmMain
             Exit Sub
         End If
 
-        ' Same rule as rx, kept separately for bar graphs.
-        If ry = False Then
+        ' Same rule as bNoConfPasteBunpu, kept separately for bar graphs.
+        If bNoConfPasteBarGraph = False Then
             frmMsgBox.SetFeedback()
             ' A LoopStr starting with "1" is in the form written by ConvLoopStr. Other forms get
             ' the message about values with errors.
@@ -230,7 +230,7 @@ Partial Friend Class frmMain
             Else
                 GMsgBox("クリップボードからグラフの値と誤差を貼り付けて棒グラフを更新します。", MsgBoxStyle.Information, "", Nothing, 0)
             End If
-            ry = frmMsgBox.Checked
+            bNoConfPasteBarGraph = frmMsgBox.Checked
         End If
         Call ConvertBarGraphValue(gTarget, t)
     End Sub
