@@ -3,7 +3,7 @@ Imports System.IO
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private bNoConfPasteBunpu As Boolean, bNoConfPasteBarGraph As Boolean, rz As Integer, sa As Integer, sd As Integer, se As Integer, sf As Integer, sh As Integer
+    Private bNoConfPasteBunpu As Boolean, bNoConfPasteBarGraph As Boolean, nLastTwoLineCopy As Integer, nNoConfCopyDirection As Integer, nNoConfCopyStackOrder As Integer, nCopyDirection As Integer, nCopyStackOrder As Integer, sh As Integer
 
 
     ''' <summary>
@@ -478,7 +478,7 @@ Partial Friend Class frmMain
                 End If
             Next i
 
-            icase = ChooseBox2(rz, "", New Object() {
+            icase = ChooseBox2(nLastTwoLineCopy, "", New Object() {
                 "(&A) Y1, Y2|2つのオブジェクトのY座標をXYデータとしてコピー",
                 "(&B) X1, X2|2つのオブジェクトのX座標をXYデータとしてコピー",
                 "(&C) X1, Y2|1つ目のオブジェクトのX座標と2つ目のオブジェクトのY座標をXYデータとしてコピー",
@@ -556,13 +556,13 @@ Partial Friend Class frmMain
 
             ' np 0 means ordering by position and asks for the direction. np 2 means all objects
             ' are at one position, as the message states. Any other value goes straight to the
-            ' sort with the stored se.
+            ' sort with the stored nCopyDirection.
             np = CheckPositions(gs)
             Select Case np
                 Case 0
-                    ' When sa is nonzero the dialog is skipped and the stored se is reused.
-                    If sa = 0 Then
-                        icase = ChooseBoxExCheck2(se, "", nc & "個のオブジェクトのXY座標をコピーします。", "", sa, New Object() {
+                    ' When nNoConfCopyDirection is nonzero the dialog is skipped and the stored nCopyDirection is reused.
+                    If nNoConfCopyDirection = 0 Then
+                        icase = ChooseBoxExCheck2(nCopyDirection, "", nc & "個のオブジェクトのXY座標をコピーします。", "", nNoConfCopyDirection, New Object() {
                             "縦方向にコピー(&V)|上から下に処理した後、右の列に移る",
                             "横方向にコピー(&H)|左から右に処理した後、下の行に移る",
                             "キャンセル#"})
@@ -574,15 +574,15 @@ Partial Friend Class frmMain
                         Call CopyAppend2(gs)
                         Exit Sub
                     End If
-                    If sd = 0 Then
-                        icase = ChooseBoxExCheck2(sf, "", nc & "個のオブジェクトのXY座標をコピーします。\nすべてのオブジェクトの位置が同じです。", "", sd, New Object() {
+                    If nNoConfCopyStackOrder = 0 Then
+                        icase = ChooseBoxExCheck2(nCopyStackOrder, "", nc & "個のオブジェクトのXY座標をコピーします。\nすべてのオブジェクトの位置が同じです。", "", nNoConfCopyStackOrder, New Object() {
                             "背面から前面に向かって処理(&B)",
                             "前面から背面に向かって処理(&F)",
                             "キャンセル#"})
                         If icase <> 0 AndAlso icase <> 1 Then Exit Sub
                     End If
-                    ' sf 0 keeps collection order, back to front. Otherwise the list is reversed.
-                    If sf = 0 Then
+                    ' nCopyStackOrder 0 keeps collection order, back to front. Otherwise the list is reversed.
+                    If nCopyStackOrder = 0 Then
                         Call CopyAppend2(gs)
                         Exit Sub
                     End If
@@ -599,14 +599,14 @@ Partial Friend Class frmMain
                 g.Operated = False
             Next
             ' Selection sort. Each pass picks the unplaced object with the smallest MinX, ties
-            ' broken by MinY (column-wise, se 0), or the reverse for se 1. Coordinates are
+            ' broken by MinY (column-wise, nCopyDirection 0), or the reverse for nCopyDirection 1. Coordinates are
             ' compared after multiplying by 10 and converting with CInt2, so values converting to
             ' the same integer count as a tie. The loop ends when every object is placed.
             Do
                 nx = 1000000000
                 ny = 1000000000
                 g1 = Nothing
-                If se = 0 Then
+                If nCopyDirection = 0 Then
                     For Each g In gs
                         If Not g.Operated Then
                             If CInt2(10 * g.MinX) < nx Then
