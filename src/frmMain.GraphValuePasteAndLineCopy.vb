@@ -3,7 +3,7 @@ Imports System.IO
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private bNoConfPasteBunpu As Boolean, bNoConfPasteBarGraph As Boolean, nLastTwoLineCopy As Integer, nNoConfCopyDirection As Integer, nNoConfCopyStackOrder As Integer, nCopyDirection As Integer, nCopyStackOrder As Integer, sh As Integer
+    Private bNoConfPasteBunpu As Boolean, bNoConfPasteBarGraph As Boolean, nLastTwoLineCopy As Integer, nNoConfCopyDirection As Integer, nNoConfCopyStackOrder As Integer, nCopyDirection As Integer, nCopyStackOrder As Integer, nLastTableCopy As Integer
 
 
     ''' <summary>
@@ -658,16 +658,16 @@ Partial Friend Class frmMain
             xs.SetRange(nIndexR1, nIndexR2, nIndexC1, nIndexC2)
 
             Dim sMenu() As String = {"コピー(&C)", "値をコピー(&V)", "行/列を入れ替えて値をコピー(&T)", "キャンセル#"}
-            ' sh remembers the last choice, and that entry is marked with "*". An unset or
+            ' nLastTableCopy remembers the last choice, and that entry is marked with "*". An unset or
             ' cancelled value marks plain copy instead.
-            If 0 <= sh AndAlso sh <= 2 Then
-                sMenu(sh) &= "*"
+            If 0 <= nLastTableCopy AndAlso nLastTableCopy <= 2 Then
+                sMenu(nLastTableCopy) &= "*"
             Else
                 sMenu(0) &= "*"
             End If
             frmChoose.SetHtmlHelp("tablecopy")
-            sh = ChooseBox("", sMenu)
-            Select Case sh
+            nLastTableCopy = ChooseBox("", sMenu)
+            Select Case nLastTableCopy
                 Case 0
                     xs.Copy(False)
                 Case 1
@@ -681,7 +681,7 @@ Partial Friend Class frmMain
             xs.Clear(1, 1, False)
             ' The source is recorded as page|key|c1|r1|c2|r2, and only for the two untransposed
             ' copies.
-            If sh = 0 OrElse sh = 1 Then pubCopySource = MfPage & "|" & m.Key & "|" & nIndexC1 & "|" & nIndexR1 & "|" & nIndexC2 & "|" & nIndexR2
+            If nLastTableCopy = 0 OrElse nLastTableCopy = 1 Then pubCopySource = MfPage & "|" & m.Key & "|" & nIndexC1 & "|" & nIndexR1 & "|" & nIndexC2 & "|" & nIndexR2
         End If
     End Sub
 
