@@ -2,7 +2,7 @@ Public Class frmPickup
 
     Public Centered As Boolean
     Private iLastLineIndex As Integer, iLastTextIndex As Integer
-    Private sk As Boolean
+    Private bInChkObjectsClick As Boolean
 
     Public ReadOnly Property chkObjects(nIndex As Integer) As CheckBox
         Get
@@ -206,19 +206,19 @@ Public Class frmPickup
 
         Dim i As Integer
 
-        ' sk blocks re-entry while the loop below rewrites the Checked state of all nine boxes.
-        If sk Then Exit Sub
+        ' bInChkObjectsClick blocks re-entry while the loop below rewrites the Checked state of all nine boxes.
+        If bInChkObjectsClick Then Exit Sub
 
         ' An armed Button1 (any back colour other than Control) or a held Shift makes this click
         ' exclusive: only the clicked box stays checked, and Button1 is disarmed so the mode lasts
         ' for one click.
         If ShiftKeyDown() Or Button1.BackColor <> System.Drawing.SystemColors.Control Then
-            sk = True
+            bInChkObjectsClick = True
             For i = 0 To 8
                 chkObjects(i).Checked = chkObjects(i) Is sender
             Next
             cmdOK.Enabled = True
-            sk = False
+            bInChkObjectsClick = False
             Button1.BackColor = System.Drawing.SystemColors.Control
             Button1.UseVisualStyleBackColor = True
         Else
