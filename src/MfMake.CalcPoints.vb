@@ -80,19 +80,19 @@ Partial Friend Class MfMake
         Dim yShift As Single
 
         ' Data-source figures have no outline, and with no control points there is nothing to
-        ' compute. Both cases return before vu is touched.
+        ' compute. Both cases return before bInCalcPoints is touched.
         If FigType = modMain.FigTypeConstants.FIG_DATASOURCE Then Exit Sub
         If dn = 0 Then Exit Sub
 
-        ' Any run-time error jumps to L6, which only clears vu, so later calls are not locked out.
+        ' Any run-time error jumps to L6, which only clears bInCalcPoints, so later calls are not locked out.
         ' No error reaches the caller.
         On Error GoTo L6
 
-        ' vu marks a calculation in progress. A nested call that arrives while it is set returns
+        ' bInCalcPoints marks a calculation in progress. A nested call that arrives while it is set returns
         ' at once, so a call that comes back to this figure during the neighbour updates at the
         ' end does nothing. Every exit path below clears it again.
-        If vu Then Exit Sub
-        vu = True
+        If bInCalcPoints Then Exit Sub
+        bInCalcPoints = True
 
         IsBroken = False
 
@@ -179,7 +179,7 @@ Partial Friend Class MfMake
                     ' returns with an empty outline, since zn is already 0, and skips the
                     ' neighbour joins.
                     If total = 0 Then
-                        vu = False
+                        bInCalcPoints = False
                         Exit Sub
                     End If
 
@@ -298,7 +298,7 @@ Partial Friend Class MfMake
                         ' All points coincide, so the method returns with an empty outline and no
                         ' neighbour joins.
                         If total = 0 Then
-                            vu = False
+                            bInCalcPoints = False
                             Exit Sub
                         End If
 
@@ -1483,7 +1483,7 @@ Partial Friend Class MfMake
 
         ' With NoParent False, the method returns here without moving any neighbour ends.
         If NoParent = False Then
-            vu = False
+            bInCalcPoints = False
             Exit Sub
         End If
 
@@ -1507,10 +1507,10 @@ Partial Friend Class MfMake
             End If
         End If
 
-' This point is reached both by falling through and from the error handler, and vu is cleared
+' This point is reached both by falling through and from the error handler, and bInCalcPoints is cleared
 ' either way.
 L6:
-        vu = False
+        bInCalcPoints = False
 
     End Sub
 End Class

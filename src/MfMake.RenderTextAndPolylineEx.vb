@@ -10,7 +10,7 @@ Partial Friend Class MfMake
     ''' Set while CalcPoints works on this figure, so a call that comes back to the same figure
     ''' from a neighbour returns at once.
     ''' </summary>
-    Private vu As Boolean
+    Private bInCalcPoints As Boolean
 
     ''' <summary>
     ''' Draws Caption in the figure's box on phdc: the text is laid out once (measuring pass) into
