@@ -6,7 +6,7 @@ Imports System.Math
 Partial Friend Class MfMake
 
 
-    Private wg As Integer
+    Private nLastColWidthMode As Integer
 
 
 
@@ -426,7 +426,7 @@ lblGMsgBox:
                         Dim modeS As String = "1列目を除いてすべての列幅を均等に変更(&S)"
                         If Not bRetry Then
                             If X > ptsW(nIndex - 1) Then
-                                wg = ChooseBoxEx("", msgMode, _
+                                nLastColWidthMode = ChooseBoxEx("", msgMode, _
                                                 modeOL, _
                                                 modeA, _
                                                 modeS, _
@@ -436,18 +436,18 @@ lblGMsgBox:
                                 ' column only" choice is not offered. Adding 1 maps the returned
                                 ' index onto the same case numbers as the three-choice box, so the
                                 ' first choice becomes case 1.
-                                wg = 1 + ChooseBoxEx("", msgMode, _
+                                nLastColWidthMode = 1 + ChooseBoxEx("", msgMode, _
                                                 modeA & "*", _
                                                 modeS, _
                                                 "キャンセル#")
                             End If
                         End If
 
-                        ' wg is a field, so a retry with bRetry True skips the dialog and reuses
+                        ' nLastColWidthMode is a field, so a retry with bRetry True skips the dialog and reuses
                         ' the earlier choice. Any index outside 0 to 2 (the cancel entry, or a
                         ' negative result) leaves both strings unchanged.
-                        If wg < 0 Or wg > 2 Then Return
-                        Select Case wg
+                        If nLastColWidthMode < 0 Or nLastColWidthMode > 2 Then Return
+                        Select Case nLastColWidthMode
                             Case 0 ''一番右の列（最終列）のX座標を左にずらす
                                 ptW = X - ptsW(nIndex - 1)
                                 If ptW < BaseCol Then
