@@ -245,16 +245,16 @@ Partial Friend Class MfMake
     ''' Index and Index+1. For example, the line (0,0) to (1,1) and the point (1,0) give 1/sqrt(2) =
     ''' 0.707. A vertical segment uses the horizontal distance.
     ''' </summary>
-    Private Function ah(Index As Integer, p As Single, q As Single) As Single
+    Private Function DistanceToLine(Index As Integer, p As Single, q As Single) As Single
         Dim a As Single
         Dim b As Single
 
         If dx(Index) = dx(Index + 1) Then
-            ah = Abs(dx(Index) - p)
+            DistanceToLine = Abs(dx(Index) - p)
         Else
             a = (dy(Index + 1) - dy(Index)) / (dx(Index + 1) - dx(Index))
             b = dy(Index) - a * dx(Index)
-            ah = Abs(a * p - q + b) / Sqrt(1 + a * a)
+            DistanceToLine = Abs(a * p - q + b) / Sqrt(1 + a * a)
         End If
     End Function
 
@@ -265,7 +265,7 @@ Partial Friend Class MfMake
 
         ' With zn below 2 there are no segments, and the result is 0.
         For i = 0 To zn - 2
-            buff = ah(i, X, Y)
+            buff = DistanceToLine(i, X, Y)
             If i = 0 OrElse buff < th Then
                 th = buff
             End If
