@@ -570,12 +570,12 @@ Partial Friend Class frmMain
 
         If bUseTan = False Then
             Dim a As Single, sTan As String
-            ' The last entry is kept in gi and offered as the default next time. An empty answer
-            ' cancels.
-            sTan = Narrow(GInputBox(My.Resources.PLGHORZ, "傾斜角度を入力してください。" & DeformInfo(), "", gi, "45", "", False))
+            ' The last entry is kept in sPlgHorzAngle and offered as the default next time.
+            ' An empty answer cancels.
+            sTan = Narrow(GInputBox(My.Resources.PLGHORZ, "傾斜角度を入力してください。" & DeformInfo(), "", sPlgHorzAngle, "45", "", False))
             If Len(sTan) = 0 Then Exit Sub
-            gi = sTan
-            a = LimitAngle(CSng(Eval(gi).Real))
+            sPlgHorzAngle = sTan
+            a = LimitAngle(CSng(Eval(sPlgHorzAngle).Real))
             ' A zero angle is a no-op, so no undo step is created.
             If a = 0 Then Exit Sub
             TanR = CSng(Math.Tan(a * (Math.PI / 180)))
@@ -615,12 +615,12 @@ Partial Friend Class frmMain
 
         If bUseTan = False Then
             Dim a As Single, sTan As String
-            ' The last entry is kept in gj and offered as the default next time. An empty answer
-            ' cancels.
-            sTan = Narrow(GInputBox(My.Resources.PLGVERT, "傾斜角度を入力してください。" & DeformInfo(), "", gj, "45", "", False))
+            ' The last entry is kept in sPlgVertAngle and offered as the default next time.
+            ' An empty answer cancels.
+            sTan = Narrow(GInputBox(My.Resources.PLGVERT, "傾斜角度を入力してください。" & DeformInfo(), "", sPlgVertAngle, "45", "", False))
             If Len(sTan) = 0 Then Exit Sub
-            gj = sTan
-            a = LimitAngle(CSng(Eval(gj).Real))
+            sPlgVertAngle = sTan
+            a = LimitAngle(CSng(Eval(sPlgVertAngle).Real))
             If a = 0 Then Exit Sub
             TanR = CSng(Math.Tan(a * (Math.PI / 180)))
         End If
@@ -671,19 +671,19 @@ Partial Friend Class frmMain
             Select Case Index
                 Case 0
                     Prompt1 = "上側の辺の長さを下側" & Prompt2 & Prompt3 & Prompt5
-                    a = Narrow(GInputBox(Nothing, Prompt1, "", gk, "50", "", False))
+                    a = Narrow(GInputBox(Nothing, Prompt1, "", sTrapezoidRatio, "50", "", False))
                 Case 1
                     Prompt1 = "下側の辺の長さを上側" & Prompt2 & Prompt3 & Prompt5
-                    a = Narrow(GInputBox(Nothing, Prompt1, "", gk, "50", "", False))
+                    a = Narrow(GInputBox(Nothing, Prompt1, "", sTrapezoidRatio, "50", "", False))
                 Case 2
                     Prompt1 = "左側の辺の長さを右側" & Prompt2 & Prompt4 & Prompt5
-                    a = Narrow(GInputBox(Nothing, Prompt1, "", gk, "50", "", False))
+                    a = Narrow(GInputBox(Nothing, Prompt1, "", sTrapezoidRatio, "50", "", False))
                 Case 3
                     Prompt1 = "右側の辺の長さを左側" & Prompt2 & Prompt4 & Prompt5
-                    a = Narrow(GInputBox(Nothing, Prompt1, "", gk, "50", "", False))
+                    a = Narrow(GInputBox(Nothing, Prompt1, "", sTrapezoidRatio, "50", "", False))
             End Select
             If Len(a) = 0 Then Exit Sub
-            gk = a
+            sTrapezoidRatio = a
 
             ' The input is "percent[,mode]". For example, "50,1" gives kPercent 50 and Index2 1,
             ' passed on as a factor of 0.5.

@@ -85,9 +85,9 @@ Partial Friend Class frmMain
 
 #Region "Fields"
     ' 一度チェックボックスをオンにしたら表示しないメッセージのフラグ、前回の入力値
-    Private gk As String          ' 台形変形の割合
-    Private gi As String          ' 水平傾斜角度
-    Private gj As String          ' 垂直傾斜角度
+    Private sTrapezoidRatio As String ' 台形変形の割合
+    Private sPlgHorzAngle As String ' 水平傾斜角度
+    Private sPlgVertAngle As String ' 垂直傾斜角度
     Private gh As Boolean         ' ガイドを基準に回転の確認
     Private gf As Boolean         ' グリッドサイズ 5 の説明
     Private ge As Boolean         ' マウスホイールの再入防止
