@@ -74,12 +74,12 @@ Partial Friend Class frmMain
         End With
 
         If Mfi.FigType = FigTypeConstants.FIG_FUNC1 OrElse Mfi.FigType = FigTypeConstants.FIG_FUNC2 Then
-            ' pb keeps the check state of the notice box; once it is checked, the notice is not
-            ' shown again.
-            If Not pb Then
+            ' bNoConfFuncPaste keeps the check state of the notice box; once it is checked, the
+            ' notice is not shown again.
+            If Not bNoConfFuncPaste Then
                 frmMsgBox.SetFeedback()
                 GMsgBox("関数オブジェクトのループ前処理に記述した各変数にクリップボードの値を貼り付けて、関数を更新します。<BR 2>前処理に記述がないときは貼り付けできません。<BR 2>関数オブジェクトのコメント欄は削除されます。", vbInformation)
-                pb = frmMsgBox.Checked
+                bNoConfFuncPaste = frmMsgBox.Checked
             End If
 
             ' Counts selected top-level function objects, unwrapping a plain group with one child,

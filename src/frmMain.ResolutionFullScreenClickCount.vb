@@ -18,14 +18,14 @@ Partial Friend Class frmMain
         MfActive = mmRange
         Call Redraw(False)
 
-        ' oa holds the dialog's check box state from an earlier call that was not cancelled. Once
-        ' it is checked, this hint is no longer shown.
-        If oa Then GoTo label
+        ' bNoConfImageRect holds the dialog's check box state from an earlier call that was not
+        ' cancelled. Once it is checked, this hint is no longer shown.
+        If bNoConfImageRect Then GoTo label
 
         Call frmMsgBox.SetHtmlHelp("")
         Call frmMsgBox.SetFeedback()
         If GMsgBox("赤い点線の四角形を変形して切り取り範囲を指定した後、リターンキーを押してください。 ", MsgBoxStyle.OKCancel Or MsgBoxStyle.MsgBoxHelp) <> MsgBoxResult.Cancel Then
-            oa = frmMsgBox.Checked
+            bNoConfImageRect = frmMsgBox.Checked
         End If
 
 label:

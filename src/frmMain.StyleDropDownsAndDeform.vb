@@ -408,9 +408,9 @@ Partial Friend Class frmMain
                 MsgNoGuide(2)
                 Exit Sub
             End If
-            ' Once the user ticks the feedback check box, gh is set and later guide rotations skip
-            ' this confirmation.
-            If gh = False Then
+            ' Once the user ticks the feedback check box, bNoConfRotateAtGuide is set and later guide
+            ' rotations skip this confirmation.
+            If bNoConfRotateAtGuide = False Then
                 frmMsgBox.SetFeedback()
                 Dim sHoushiki As String
                 Select Case Index
@@ -419,7 +419,7 @@ Partial Friend Class frmMain
                     Case 2 : sHoushiki = "180"
                 End Select
                 If GMsgBox("ガイド線を基準にオブジェクトを" & sHoushiki & "°回転します。", MsgBoxStyle.OkCancel, "", Choose(Index + 1, My.Resources.MSG_LEFTROTATE, My.Resources.MSG_RIGHTROTATE), 0) = MsgBoxResult.Cancel Then Exit Sub
-                gh = frmMsgBox.Checked
+                bNoConfRotateAtGuide = frmMsgBox.Checked
             End If
         End If
 

@@ -283,10 +283,10 @@ Partial Friend Class frmMain
                 .TextCharacterExtra = fFunc2.ExtraSpacing
                 If fFunc2.OrgDataCount > 0 Then
                     ' The hint shows only when a data-source child is first created and the user
-                    ' has not ticked the box that suppresses it. hq records that box.
-                    If .ChildrenCount = 0 And hq = False Then
+                    ' has not ticked the box that suppresses it. bNoConfFitSource records that box.
+                    If .ChildrenCount = 0 And bNoConfFitSource = False Then
                         frmMsgBox.SetFeedback()
-                        GMsgBox("関数近似の元データを表示するには、[編集]メニューの[頂点の図形]→[編集]コマンドを利用してください。", vbInformation, "", Nothing, 0) : hq = frmMsgBox.Checked
+                        GMsgBox("関数近似の元データを表示するには、[編集]メニューの[頂点の図形]→[編集]コマンドを利用してください。", vbInformation, "", Nothing, 0) : bNoConfFitSource = frmMsgBox.Checked
                     End If
                     If .ChildrenCount = 0 Then
                         MfData = New MfMake

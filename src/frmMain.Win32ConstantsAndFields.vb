@@ -88,17 +88,17 @@ Partial Friend Class frmMain
     Private sTrapezoidRatio As String ' 台形変形の割合
     Private sPlgHorzAngle As String ' 水平傾斜角度
     Private sPlgVertAngle As String ' 垂直傾斜角度
-    Private gh As Boolean         ' ガイドを基準に回転の確認
-    Private gf As Boolean         ' グリッドサイズ 5 の説明
+    Private bNoConfRotateAtGuide As Boolean ' ガイドを基準に回転の確認
+    Private bNoConfGridSize5 As Boolean ' グリッドサイズ 5 の説明
     Private ge As Boolean         ' マウスホイールの再入防止
     Private fq As Boolean         ' ZoomUp の再入防止
     Private fu As Boolean         ' ZoomDown の再入防止
-    Private hq As Boolean         ' 関数近似の元データの説明
+    Private bNoConfFitSource As Boolean ' 関数近似の元データの説明
     Private jc As Integer         ' ガイド線で分離するときの選択
     Private mt As Rectangle       ' 前回の Resize のときのフォームの位置とサイズ
-    Private oa As Boolean         ' 切り取り範囲の説明
+    Private bNoConfImageRect As Boolean ' 切り取り範囲の説明
     Private sVertexDivideCount As String ' 頂点間の分割数
-    Private pb As Boolean         ' 関数へのクリップボードの貼り付けの説明
+    Private bNoConfFuncPaste As Boolean ' 関数へのクリップボードの貼り付けの説明
     Private bNoConfManyPoints As Boolean ' 10 万点以上のデータの確認
     Private bNoConfDuplicatePoints As Boolean ' データ点の重複の確認
     Private ansDuplicatePoints As MsgBoxResult ' データ点の重複の確認の答え

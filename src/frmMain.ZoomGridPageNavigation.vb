@@ -396,12 +396,12 @@ Partial Friend Class frmMain
 		
 		nGridSize = 5
 		If Me.Visible Then 
-			' The grid-size-5 explanation is shown only while the form is visible, and not once gf
-			' has been set from the message box check.
-			If Not gf Then 
+			' The grid-size-5 explanation is shown only while the form is visible, and not once
+			' bNoConfGridSize5 has been set from the message box check.
+			If Not bNoConfGridSize5 Then 
 				frmMsgBox.SetFeedback()
 				GMsgBox("グリッドサイズが5単位のとき、微調整を可能にするためにカーソルキーによるオブジェクトの移動は1ピクセル（画面表示倍率がn倍のときは1/nピクセル）になります。<BR>グリッドサイズが10単位以上のときは、カーソルキーによるオブジェクトの移動はグリッドサイズの1/2になります。<BR>なお、オブジェクトをドラッグしたときはグリッドに合わせて整列されます。", MsgBoxStyle.OkOnly, "", Nothing, 0)
-				gf = frmMsgBox.Checked()
+				bNoConfGridSize5 = frmMsgBox.Checked()
 			End If
 		End If
 		If nGridShow = 0 Then nGridShow = 1
