@@ -913,8 +913,8 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub ZoomUp()
         Dim idx As Integer, nn As Integer, stitem As String
-        If Not fq Then
-            fq = 1
+        If Not bInZoomUp Then
+            bInZoomUp = 1
             With PopupMenuZoom
 
                 nn = -1
@@ -932,7 +932,7 @@ Partial Friend Class frmMain
                 End If
                 .Items.Item(nn).PerformClick()
             End With
-            fq = 0
+            bInZoomUp = 0
         End If
     End Sub
 
@@ -942,8 +942,8 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub ZoomDown()
         Dim idx As Integer, nn As Integer, stitem As String
-        If Not fu Then
-            fu = 1
+        If Not bInZoomDown Then
+            bInZoomDown = 1
             With PopupMenuZoom
                 nn = 0
                 For idx = .Items.Count - 2 To 0 Step -1 'Sub-menuでカウントを戻す
@@ -957,7 +957,7 @@ Partial Friend Class frmMain
                 Next
                 .Items.Item(nn).PerformClick()
             End With
-            fu = 0
+            bInZoomDown = 0
         End If
     End Sub
 End Class

@@ -90,9 +90,9 @@ Partial Friend Class frmMain
     Private sPlgVertAngle As String ' 垂直傾斜角度
     Private bNoConfRotateAtGuide As Boolean ' ガイドを基準に回転の確認
     Private bNoConfGridSize5 As Boolean ' グリッドサイズ 5 の説明
-    Private ge As Boolean         ' マウスホイールの再入防止
-    Private fq As Boolean         ' ZoomUp の再入防止
-    Private fu As Boolean         ' ZoomDown の再入防止
+    Private bInMouseWheel As Boolean ' マウスホイールの再入防止
+    Private bInZoomUp As Boolean ' ZoomUp の再入防止
+    Private bInZoomDown As Boolean ' ZoomDown の再入防止
     Private bNoConfFitSource As Boolean ' 関数近似の元データの説明
     Private jc As Integer         ' ガイド線で分離するときの選択
     Private mt As Rectangle       ' 前回の Resize のときのフォームの位置とサイズ

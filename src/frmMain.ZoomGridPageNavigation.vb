@@ -99,9 +99,10 @@ Partial Friend Class frmMain
 		Dim nTemp As Integer
 		Dim bk As Integer
 		
-		' ge is a re-entrancy guard. A wheel event arriving while one is being handled is dropped.
-		If ge Then Exit Sub
-		ge = True
+		' bInMouseWheel is a re-entrancy guard. A wheel event arriving while one is being handled
+		' is dropped.
+		If bInMouseWheel Then Exit Sub
+		bInMouseWheel = True
 		
 		If CtrlKeyDown() Then 
 			If eventArgs.Delta < 0 Then 
@@ -167,7 +168,7 @@ Partial Friend Class frmMain
 			End If
 		End If
 		
-		ge = False
+		bInMouseWheel = False
 		
 	End Sub
 	
