@@ -39,7 +39,7 @@ Partial Friend Class frmMain
                 ' cancelling leaves it at 0.
                 GuideXFlag = 1
                 Redraw(False)
-                rc = ChooseBoxEx2(jc, Nothing, "水平ガイド線の上下でオブジェクトを分離します。", _
+                rc = ChooseBoxEx2(nDivGuideChoice, Nothing, "水平ガイド線の上下でオブジェクトを分離します。", _
                                 {"分離して上下別に接続(&C)|オブジェクトを分離して、上下でそれぞれ接続します。", _
                                 "分離して上下別にグループ化(&G)|オブジェクトを分離して、上下でそれぞれグループ化します。", _
                                 "分離のみ(&S)|オブジェクトの分離だけを行います。", "キャンセル#"})
@@ -445,7 +445,7 @@ Partial Friend Class frmMain
                 ' and Y swapped throughout.
                 GuideYFlag = 1
                 Redraw(False)
-                rc = ChooseBoxEx2(jc, Nothing, "垂直ガイド線の左右でオブジェクトを分離します。", _
+                rc = ChooseBoxEx2(nDivGuideChoice, Nothing, "垂直ガイド線の左右でオブジェクトを分離します。", _
                                 {"分離して左右別に接続((&C)|オブジェクトを分離して、左右でそれぞれ接続します。", _
                                 "分離して左右別にグループ化(&G)|オブジェクトを分離して、左右でそれぞれグループ化します。", _
                                 "分離のみ(&S)|オブジェクトの分離だけを行います。", "キャンセル#"})

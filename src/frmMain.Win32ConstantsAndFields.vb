@@ -94,7 +94,7 @@ Partial Friend Class frmMain
     Private bInZoomUp As Boolean ' ZoomUp の再入防止
     Private bInZoomDown As Boolean ' ZoomDown の再入防止
     Private bNoConfFitSource As Boolean ' 関数近似の元データの説明
-    Private jc As Integer         ' ガイド線で分離するときの選択
+    Private nDivGuideChoice As Integer ' ガイド線で分離するときの選択
     Private mt As Rectangle       ' 前回の Resize のときのフォームの位置とサイズ
     Private bNoConfImageRect As Boolean ' 切り取り範囲の説明
     Private sVertexDivideCount As String ' 頂点間の分割数
