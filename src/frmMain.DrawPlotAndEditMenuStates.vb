@@ -22,9 +22,9 @@ Partial Friend Class frmMain
 			
 			cls = New frmDrawPlot
 			' A zero width means no earlier dialog bounds were kept, so default placement is used.
-			If Me.ms.Width > 0 Then
+			If Me.rectDrawPlot.Width > 0 Then
 				cls.StartPosition = System.Windows.Forms.FormStartPosition.Manual
-				cls.Bounds = Me.ms
+				cls.Bounds = Me.rectDrawPlot
 				cls.Centered = True
 			End If
 			CenterAlign(cls, DLG_VERTPOS.DVP_Center)
@@ -185,7 +185,7 @@ Partial Friend Class frmMain
 				' Bounds are kept only in the normal state, so a minimized or maximized size is
 				' not reused next time.
 				If cls.WindowState = System.Windows.Forms.FormWindowState.Normal Then
-					Me.ms = cls.Bounds
+					Me.rectDrawPlot = cls.Bounds
 				End If
 				' Only OK writes back to the remembered limits and the plot. Cancel leaves both
 				' untouched.

@@ -758,8 +758,8 @@ Partial Friend Class frmMain
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
         ' Resize only records the new bounds and starts the timer, so the layout runs once per
         ' change and not on every Resize event. Unchanged bounds are ignored.
-        If Me.Bounds.Equals(mt) Then Exit Sub
-        mt = Me.Bounds
+        If Me.Bounds.Equals(rectLastFormBounds) Then Exit Sub
+        rectLastFormBounds = Me.Bounds
         timResize.Enabled = True
     End Sub
 

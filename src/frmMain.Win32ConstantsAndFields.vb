@@ -95,14 +95,14 @@ Partial Friend Class frmMain
     Private bInZoomDown As Boolean ' ZoomDown の再入防止
     Private bNoConfFitSource As Boolean ' 関数近似の元データの説明
     Private nDivGuideChoice As Integer ' ガイド線で分離するときの選択
-    Private mt As Rectangle       ' 前回の Resize のときのフォームの位置とサイズ
+    Private rectLastFormBounds As Rectangle ' 前回の Resize のときのフォームの位置とサイズ
     Private bNoConfImageRect As Boolean ' 切り取り範囲の説明
     Private sVertexDivideCount As String ' 頂点間の分割数
     Private bNoConfFuncPaste As Boolean ' 関数へのクリップボードの貼り付けの説明
     Private bNoConfManyPoints As Boolean ' 10 万点以上のデータの確認
     Private bNoConfDuplicatePoints As Boolean ' データ点の重複の確認
     Private ansDuplicatePoints As MsgBoxResult ' データ点の重複の確認の答え
-    Private ms As Rectangle       ' 前回の frmDrawPlot の位置とサイズ
+    Private rectDrawPlot As Rectangle ' 前回の frmDrawPlot の位置とサイズ
 
     ' フォントボタンに表示するフォント名とサイズ、その色
     Private sButtonFontName As String
