@@ -408,20 +408,21 @@ Partial Friend Class frmMain
                 Mfk.PasteData(rx2, ry2, nd1, xmin, ymin, xmax, ymax, x0, y0, x1, y1, logx, logy)
                 bEditFlag = True : Redraw()
             ElseIf nop = 2 And nd1 = 2 Then
-                ' The choice is asked only while bxOpeq is unset; after it takes the dialog's
-                ' check value, bxOx is reused without asking. Results other than 0 or 1 mean
-                ' cancel. The same pattern holds for bxOpeq2 to bxOpeq5.
-                If Not bxOpeq Then
+                ' The choice is asked only while bNoConfPasteDirection is unset; after it takes the
+                ' dialog's check value, nPasteDirection is reused without asking. Results other than 0
+                ' or 1 mean cancel. The same pattern holds for bNoConfPasteDirection2 to
+                ' bNoConfPasteDirection5.
+                If Not bNoConfPasteDirection Then
                     bx_code = 0
-                    bxOx = ChooseBoxExCheck("データの貼り付け", "貼り付けるデータが2行2列です。", "", bx_code, _
+                    nPasteDirection = ChooseBoxExCheck("データの貼り付け", "貼り付けるデータが2行2列です。", "", bx_code, _
                                              t2 & "第1列→Xデータ, 第2列→Yデータ", _
                                              u2 & "第1行→Xデータ, 第2行→Yデータ", "キャンセル#")
-                    If bxOx < 0 Or bxOx > 1 Then Exit Sub
-                    bxOpeq = bx_code
+                    If nPasteDirection < 0 Or nPasteDirection > 1 Then Exit Sub
+                    bNoConfPasteDirection = bx_code
                 End If
                 ' 0 reads column 1 as X and the last column as Y, one point per row; otherwise row
                 ' 1 is X and the last row is Y.
-                If bxOx = 0 Then
+                If nPasteDirection = 0 Then
                     ReDim rx2(nop - 1), ry2(nop - 1)
                     For ii = 0 To nop - 1
                         clipVV = Split(clipV(ii), vbTab)
@@ -451,15 +452,15 @@ Partial Friend Class frmMain
                 ' Reached only with three or more rows and three or more columns, and the middle
                 ' series are ignored. Example: 10 rows by 4 columns in column mode gives 10
                 ' points, with X from column 1 and Y from column 4.
-                If Not bxOpeq2 Then
+                If Not bNoConfPasteDirection2 Then
                     bx_code = 0
-                    bxOx2 = ChooseBoxExCheck("データの貼り付け", "選択されたグループは直線オブジェクトを1つしか含んでいないので、貼り付けるデータの系列数が過剰です。" & vbCrLf & "最初の系列と最後の系列を使ってデータを貼り付けることが可能です。", "", bx_code, _
+                    nPasteDirection2 = ChooseBoxExCheck("データの貼り付け", "選択されたグループは直線オブジェクトを1つしか含んでいないので、貼り付けるデータの系列数が過剰です。" & vbCrLf & "最初の系列と最後の系列を使ってデータを貼り付けることが可能です。", "", bx_code, _
                                              t2 & "第1列→Xデータ, 最終列→Yデータ", _
                                              u2 & "第1行→Xデータ, 最終行→Yデータ", "キャンセル#")
-                    If bxOx2 < 0 Or bxOx2 > 1 Then Exit Sub
-                    bxOpeq2 = bx_code
+                    If nPasteDirection2 < 0 Or nPasteDirection2 > 1 Then Exit Sub
+                    bNoConfPasteDirection2 = bx_code
                 End If
-                If bxOx2 = 0 Then
+                If nPasteDirection2 = 0 Then
                     ReDim rx2(nop - 1), ry2(nop - 1)
                     For ii = 0 To nop - 1
                         clipVV = Split(clipV(ii), vbTab)
@@ -495,35 +496,35 @@ Partial Friend Class frmMain
         ' Y in adjacent pairs. Odd codes read columns and even codes read rows. arr2 stays 0 when
         ' no rule fits, which lands in Case Else.
         If nd1 = ns And nop = ns And ns = Mfk.DataCount Then
-            If Not bxOpeq3 Then
+            If Not bNoConfPasteDirection3 Then
                 bx_code = 0
-                bxOx3 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
+                nPasteDirection3 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
                                          t2 & "列データ→Yデータ", _
                                          u2 & "行データ→Yデータ", "キャンセル#")
-                If bxOx3 < 0 Or bxOx3 > 1 Then Exit Sub
-                bxOpeq3 = bx_code
+                If nPasteDirection3 < 0 Or nPasteDirection3 > 1 Then Exit Sub
+                bNoConfPasteDirection3 = bx_code
             End If
-            arr2 = bxOx3 + 1
+            arr2 = nPasteDirection3 + 1
         ElseIf nd1 = ns + 1 And nop = ns + 1 Then
-            If Not bxOpeq4 Then
+            If Not bNoConfPasteDirection4 Then
                 bx_code = 0
-                bxOx4 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
+                nPasteDirection4 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
                                          t2 & "第1列→Xデータ, 第2列以降→Yデータ", _
                                          u2 & "第1行→Xデータ, 第2行以降→Yデータ", "キャンセル#")
-                If bxOx4 < 0 Or bxOx4 > 1 Then Exit Sub
-                bxOpeq4 = bx_code
+                If nPasteDirection4 < 0 Or nPasteDirection4 > 1 Then Exit Sub
+                bNoConfPasteDirection4 = bx_code
             End If
-            arr2 = bxOx4 + 3
+            arr2 = nPasteDirection4 + 3
         ElseIf nd1 = 2 * ns And nop = 2 * ns Then
-            If Not bxOpeq5 Then
+            If Not bNoConfPasteDirection5 Then
                 bx_code = 0
-                bxOx5 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
+                nPasteDirection5 = ChooseBoxExCheck("データの貼り付け", t1, "", bx_code, _
                                          t2 & "奇数列→Xデータ, 偶数列→Yデータ", _
                                          u2 & "奇数行→Xデータ, 偶数行→Yデータ", "キャンセル#")
-                If bxOx5 < 0 Or bxOx5 > 1 Then Exit Sub
-                bxOpeq5 = bx_code
+                If nPasteDirection5 < 0 Or nPasteDirection5 > 1 Then Exit Sub
+                bNoConfPasteDirection5 = bx_code
             End If
-            arr2 = bxOx5 + 5
+            arr2 = nPasteDirection5 + 5
         ElseIf nd1 = ns And nop = Mfk.DataCount Then
             arr2 = 1
         ElseIf nop = ns And nd1 = Mfk.DataCount Then

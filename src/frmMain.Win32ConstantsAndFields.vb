@@ -136,9 +136,9 @@ Partial Friend Class frmMain
     Private rectSheet As Rectangle
     Private bNoConfGroup As Boolean
 
-    ' データ貼り付けの方向の選択（bxOpeq がオンなら前回の選択を使う）
-    Private bxOx, bxOx2, bxOx3, bxOx4, bxOx5 As Integer
-    Private bxOpeq, bxOpeq2, bxOpeq3, bxOpeq4, bxOpeq5 As Boolean
+    ' データ貼り付けの方向の選択（bNoConfPasteDirection がオンなら前回の選択を使う）
+    Private nPasteDirection, nPasteDirection2, nPasteDirection3, nPasteDirection4, nPasteDirection5 As Integer
+    Private bNoConfPasteDirection, bNoConfPasteDirection2, bNoConfPasteDirection3, bNoConfPasteDirection4, bNoConfPasteDirection5 As Boolean
 
     ' マウスカーソル
     Private curTrash As Cursor
