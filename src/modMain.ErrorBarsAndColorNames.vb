@@ -543,55 +543,55 @@ Partial Module modMain
     '-------------------------------------------------------------------------------------------------
     '    注意メッセージ（チェックされた後は表示しない）
     '-------------------------------------------------------------------------------------------------
-    Private ub As Boolean
-    Private uc As Boolean
-    Private ue As Boolean
-    Private uf As Boolean
-    Private ug As Boolean
-    Private uh As Boolean
+    Private bNoConfTableFormat As Boolean
+    Private bNoConfPitch As Boolean
+    Private bNoConfTableIgnored As Boolean
+    Private bNoConfStringAlone As Boolean
+    Private bNoConfSWBorder As Boolean
+    Private bNoConfLineStyle As Boolean
     Public Sub AlertTable(s As String)
         ' Each flag starts False and is set from the dialog's check box after GMsgBox returns;
         ' once True, this hint is skipped from then on. Nothing here stores the flag.
-        If ub = False Then
+        If bNoConfTableFormat = False Then
             frmMsgBox.SetHtmlHelp("tooltable#format")
             frmMsgBox.SetFeedback()
             GMsgBox("テーブルオブジェクトの" & s & "を変更するには、テーブルオブジェクトをダブルクリックして<Blue>[テーブルの編集]</Col>ウィンドウを開き、<Blue>[書式]</Col>メニューの<Blue>[テーブルの様式]</Col>を実行してください。", vbInformation, "", Nothing, 0)
-            ub = frmMsgBox.Checked()
+            bNoConfTableFormat = frmMsgBox.Checked()
         End If
     End Sub
     Public Sub AlertPitch()
-        If uc = False Then
+        If bNoConfPitch = False Then
             frmMsgBox.SetFeedback()
             GMsgBox("線幅が" & "0のオブジェクトでは、点線のピッチは変更できません。<BR>点線のピッチを有効にするには、線幅に" & "0" & "よりも大きい値を設定してください。", vbInformation, "", Nothing, 0)
-            uc = frmMsgBox.Checked()
+            bNoConfPitch = frmMsgBox.Checked()
         End If
     End Sub
     Public Sub AlertTable2(s As String)
-        If ue = False Then
+        If bNoConfTableIgnored = False Then
             frmMsgBox.SetFeedback()
             GMsgBox("テーブルオブジェクトでは、" & s & "は無視されます。", vbInformation, "", Nothing, 0)
-            ue = frmMsgBox.Checked
+            bNoConfTableIgnored = frmMsgBox.Checked
         End If
     End Sub
     Public Sub AlertStringAlone(s As String)
-        If uf = False Then
+        If bNoConfStringAlone = False Then
             frmMsgBox.SetFeedback()
             GMsgBox("図形の種類が<Blue>[文字列のみ]</Col>に設定されている基本図形オブジェクトでは、" & s & "は無視されます。", vbInformation, "", Nothing, 0)
-            uf = frmMsgBox.Checked
+            bNoConfStringAlone = frmMsgBox.Checked
         End If
     End Sub
     Public Sub AlertSWBorder()
-        If ug = False Then
+        If bNoConfSWBorder = False Then
             frmMsgBox.SetFeedback()
             GMsgBox("<Blue>[設定]</Col>メニューの<Blue>[メタファイルのオプション]→[拡張スタイルで点線を描く]</Col>がチェックされていません。<BR>輪郭線に拡張スタイルを許すときは、<Blue>[拡張スタイルで点線を描く]</Col>をチェックしてください。", vbOKOnly, "", Nothing, 0)
-            ug = frmMsgBox.Checked
+            bNoConfSWBorder = frmMsgBox.Checked
         End If
     End Sub
     Public Sub AlertLineStyle()
-        If uh = False Then
+        If bNoConfLineStyle = False Then
             frmMsgBox.SetFeedback()
             GMsgBox("<Blue>[設定]</Col>メニューの<Blue>[メタファイルのオプション]→[拡張スタイルで点線を描く]</Col>がチェックされていません。<BR>線の太さが1よりも大きいときに、点線などのスタイルを有効にするには、<Blue>[拡張スタイルで点線を描く]</Col>をチェックしてください。", vbOKOnly, "", Nothing, 0)
-            uh = frmMsgBox.Checked
+            bNoConfLineStyle = frmMsgBox.Checked
         End If
     End Sub
 
