@@ -656,12 +656,12 @@ ErrorHandler:
             ' Only one atom per instance exists, because the previous one is deleted before a new
             ' one is added. The atom is published as the "EditFile" property of the main window,
             ' where CheckInstance in another instance reads it.
-            If vq Then GlobalDeleteAtom(vq)
+            If nEditFileAtom Then GlobalDeleteAtom(nEditFileAtom)
             If Len(Value) Then
-                vq = GlobalAddAtomA(Value)
-                SetPropA(frmMain.Handle.ToInt32, "EditFile", vq)
+                nEditFileAtom = GlobalAddAtomA(Value)
+                SetPropA(frmMain.Handle.ToInt32, "EditFile", nEditFileAtom)
             Else
-                vq = 0
+                nEditFileAtom = 0
                 RemovePropA(frmMain.Handle.ToInt32, "EditFile")
             End If
         End Set

@@ -29,8 +29,8 @@ Partial Module modMain
 
     Public Declare Ansi Function GetCurrentObject Lib "gdi32" (ByVal hdc As Integer, ByVal uObjectType As Integer) As Integer
 
-    ' vq is the global atom that publishes the edited file's name (CommonFileName).
-    Private vq As Integer
+    ' nEditFileAtom is the global atom that publishes the edited file's name (CommonFileName).
+    Private nEditFileAtom As Integer
     ' vr is the colour expression last given to the colour conversion, reused when none is given.
     Private vr As String = ""
 
