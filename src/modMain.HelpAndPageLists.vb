@@ -685,10 +685,10 @@ ReDimDouble_Err:
         NumSet("B", ((nColor And &HFF0000) \ &H10000) / 255)
         If Len(eq) > 0 Then
             Eval(eq)
-            ' A given expression is also stored in vr and reused by later calls that pass none.
-            vr = eq
+            ' A given expression is also stored in sLastColorEq and reused by later calls that pass none.
+            sLastColorEq = eq
         Else
-            Eval(vr)
+            Eval(sLastColorEq)
         End If
         r = NumGet("R1") * 255
         g = NumGet("G1") * 255

@@ -31,7 +31,7 @@ Partial Module modMain
 
     ' nEditFileAtom is the global atom that publishes the edited file's name (CommonFileName).
     Private nEditFileAtom As Integer
-    ' vr is the colour expression last given to the colour conversion, reused when none is given.
-    Private vr As String = ""
+    ' sLastColorEq is the colour expression last given to the colour conversion, reused when none is given.
+    Private sLastColorEq As String = ""
 
 End Module
