@@ -409,7 +409,7 @@ Public Class frmTableFormat
             End If
 
             If chkHorz.Checked Then
-                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colHorz), lw((lwHorz)))
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colHorz), PreviewPenWidth((lwHorz)))
                     pen.DashStyle = lsHorz
                     For i = 1 To rows - 1
                         .DrawLine(pen, 2, 2 + hc * i, 2 + xl, 2 + hc * i)
@@ -418,7 +418,7 @@ Public Class frmTableFormat
             End If
 
             If chkVert.Checked Then
-                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colVert), lw((lwVert)))
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colVert), PreviewPenWidth((lwVert)))
                     pen.DashStyle = lsVert
                     For i = 1 To cols - 1
                         .DrawLine(pen, 2 + wc * i, 2, 2 + wc * i, 2 + yl)
@@ -427,14 +427,14 @@ Public Class frmTableFormat
             End If
 
             If chkTop.Checked Then
-                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colTop), lw((lwTop)))
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colTop), PreviewPenWidth((lwTop)))
                     pen.DashStyle = lsTop
                     .DrawLine(pen, 2, 2 + hc, 2 + xl, 2 + hc)
                 End Using
             End If
 
             If chkLeft.Checked Then
-                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colLeft), lw((lwLeft)))
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colLeft), PreviewPenWidth((lwLeft)))
                     pen.DashStyle = lsLeft
                     .DrawLine(pen, 2 + wc, 2, 2 + wc, 2 + yl)
                 End Using
@@ -443,7 +443,7 @@ Public Class frmTableFormat
             ' Outer lines are drawn last so they lie over the inner and first row or column lines
             ' at the edges.
             If chkOuterUD.Checked Then
-                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colOuterUD), lw((lwOuterUD)))
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colOuterUD), PreviewPenWidth((lwOuterUD)))
                     pen.DashStyle = lsOuterUD
                     .DrawLine(pen, 2, 2, 2 + xl, 2)
                     .DrawLine(pen, 2, 2 + yl, 2 + xl, 2 + yl)
@@ -451,7 +451,7 @@ Public Class frmTableFormat
             End If
 
             If chkOuterLR.Checked Then
-                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colOuterLR), lw((lwOuterLR)))
+                Using pen As New System.Drawing.Pen(System.Drawing.ColorTranslator.FromOle(colOuterLR), PreviewPenWidth((lwOuterLR)))
                     pen.DashStyle = lsOuterLR
                     .DrawLine(pen, 2, 2, 2, 2 + yl)
                     .DrawLine(pen, 2 + xl, 2, 2 + xl, 2 + yl)
@@ -464,9 +464,9 @@ Public Class frmTableFormat
     ''' <summary>
     ''' Widths below 1 are drawn as 1 so a thin line still shows in the preview.
     ''' </summary>
-    Private Function lw(ByVal s As String) As Single
-        lw = CSng(Eval(s).Real)
-        If lw < 1 Then lw = 1
+    Private Function PreviewPenWidth(ByVal s As String) As Single
+        PreviewPenWidth = CSng(Eval(s).Real)
+        If PreviewPenWidth < 1 Then PreviewPenWidth = 1
     End Function
 
     Private Sub txtCols_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtCols.Validating
