@@ -392,9 +392,10 @@ Partial Friend Class frmMain
 #Region "オブジェクトの分割"
     Private Function SeparateObject(ByRef MfItem As MfMake, pIndex As Integer) As MfMake
         ' These statics keep their values between calls on this form. Once the dialog's check box
-        ' is ticked, the question is not asked again and the last Yes/No answer in gb is reused.
-        Static ga As Boolean
-        Static gb As Boolean
+        ' is ticked, the question is not asked again and the last Yes/No answer in
+        ' bSplineSeparatedHasVector is reused.
+        Static bNoConfirmSplineSeparate As Boolean
+        Static bSplineSeparatedHasVector As Boolean
         Dim NewLen As Single
         Dim NewVec As Single
         Dim mfitm As MfMake
@@ -405,18 +406,18 @@ Partial Friend Class frmMain
         ' neither piece is left with a single point.
         If pIndex <= 0 Or pIndex >= MfItem.DataCount - 1 Then Return Nothing
 
-        If MfItem.IsSpline AndAlso Not ga Then
+        If MfItem.IsSpline AndAlso Not bNoConfirmSplineSeparate Then
             frmMsgBox.SetFeedback()
             Dim resp = GMsgBox("分離したスプライン曲線の形状が変わらないように、始点ベクトルと終点ベクトルを設定しますか。", vbYesNoCancel Or vbQuestion, "", Nothing, 0)
             If resp = vbYes Then
-                gb = True
+                bSplineSeparatedHasVector = True
             ElseIf resp = vbNo Then
-                gb = False
+                bSplineSeparatedHasVector = False
             ElseIf resp = vbCancel Then
                 ' Cancel returns before the figure is changed.
                 Return Nothing
             End If
-            ga = frmMsgBox.Checked()
+            bNoConfirmSplineSeparate = frmMsgBox.Checked()
         End If
 
         MfItem.Closed = False
@@ -469,7 +470,7 @@ Partial Friend Class frmMain
             For I = pIndex To MfItem.LastIndex
                 .AddData(MfItem(I), MfItem.DataY(I))
             Next
-            If gb Then
+            If bSplineSeparatedHasVector Then
                 ' SplineVectors runs before SetLastIndex at 450, while MfItem still holds the
                 ' points on both sides of pIndex. The same tangent becomes the new piece's start
                 ' vector and the original's end vector.
@@ -482,7 +483,7 @@ Partial Friend Class frmMain
             .CalcPoints(False)
         End With
         With MfItem
-            If gb Then
+            If bSplineSeparatedHasVector Then
                 .EndVecLength = NewLen
                 .EndVector = NewVec
                 .UseVector = (.UseVector And MfMake.VectorStyleConstants.VECTOR_START_FROMLINE) Or
