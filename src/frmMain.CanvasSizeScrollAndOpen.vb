@@ -336,15 +336,15 @@ Partial Friend Class frmMain
     '既存の画像を消去する
     Private Sub PCls()
         On Error Resume Next
-        Static fv As Single
-        Static fy As Integer
-        Static fz As Integer
+        Static fLastZoom As Single
+        Static nLastCanvasWidth As Integer
+        Static nLastCanvasHeight As Integer
 
         With Me.picCanvas
             ' The statics hold the zoom and size of the last call, so the 24-bit buffer is rebuilt
             ' only when one of them changes. Otherwise it is created only if it is missing. A
             ' failed allocation lowers the zoom through ReduceZoom.
-            If fv <> ZoomCanvas Or fy <> CanvasWidth Or fz <> CanvasHeight Then
+            If fLastZoom <> ZoomCanvas Or nLastCanvasWidth <> CanvasWidth Or nLastCanvasHeight <> CanvasHeight Then
                 If hbmCanvas Then
                     DeleteObject(hbmCanvas)
                     hbmCanvas = 0
@@ -363,9 +363,9 @@ Partial Friend Class frmMain
                 '32ビットbmpにすると、うまく作れないか、作っても透過情報が正しく反映されない
             End If
         End With
-        fv = ZoomCanvas
-        fy = CanvasWidth
-        fz = CanvasHeight
+        fLastZoom = ZoomCanvas
+        nLastCanvasWidth = CanvasWidth
+        nLastCanvasHeight = CanvasHeight
     End Sub
 
     'ステータスバーにメッセージを表示する
