@@ -514,10 +514,10 @@ Partial Friend Class frmMain
     End Sub
     Private Sub MenuData_Paste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData_Paste.Click
         On Error Resume Next
-        ' Static values keep the paste choice between calls. While hv is nonzero, the stored hw
-        ' answer is reused without asking. Once hw is 1, every later paste skips the link check
-        ' and pastes normally.
-        Static hv, hw As Integer
+        ' Static values keep the paste choice between calls. While nNoConfLinkPaste is nonzero,
+        ' the stored nLinkPasteChoice answer is reused without asking. Once nLinkPasteChoice is 1,
+        ' every later paste skips the link check and pastes normally.
+        Static nNoConfLinkPaste, nLinkPasteChoice As Integer
         Dim sArray() As String
         Dim oldnClips As Integer
         Dim intTemp As Integer
@@ -533,7 +533,7 @@ Partial Friend Class frmMain
             ScrollUpDown(1)
         Else
             pubDialogTitle = GetMenuName(sender)
-            If hw = 1 Then
+            If nLinkPasteChoice = 1 Then
                 DoMenuLineReadSub(1)
                 ptsTemp = Nothing : pteTemp = Nothing
                 EndMenu()
@@ -600,16 +600,16 @@ Partial Friend Class frmMain
                                 If bError Then Exit Sub
                             End If
                             If bFlag Then
-                                If hv = 0 Then
+                                If nNoConfLinkPaste = 0 Then
                                     frmChoose.SetHtmlHelp("linkpaste")
-                                    hw = ChooseBoxCheck("データの貼り付け", "", hv, "テーブルからリンク貼り付け(&K)*", "通常の貼り付け(&D)", "キャンセル#")
+                                    nLinkPasteChoice = ChooseBoxCheck("データの貼り付け", "", nNoConfLinkPaste, "テーブルからリンク貼り付け(&K)*", "通常の貼り付け(&D)", "キャンセル#")
                                 End If
-                                If hw = 0 Then
+                                If nLinkPasteChoice = 0 Then
                                     DoMenuLinkedLine()
-                                ElseIf hw = 1 Then
+                                ElseIf nLinkPasteChoice = 1 Then
                                     DoMenuLineReadSub(1)
                                 Else
-                                    hv = 0
+                                    nNoConfLinkPaste = 0
                                 End If
                                 ptsTemp = Nothing : pteTemp = Nothing
                                 EndMenu()
