@@ -6,11 +6,11 @@ Partial Friend Class frmMain
 		If (ConvertMode <> ConvertModeConstants.CONVERT_NODIALOG) Then
 			With frmBarGraph
 				If (ConvertMode = ConvertModeConstants.CONVERT_SHOWDIALOG) Then
-					Static ht As Integer
+					Static nBarGraphChoice As Integer
 					
 					If (Len(MfActive.LimZ1Str) > 0) Then
 						Dim ss As Integer
-						ss = ChooseBox2(ht, "棒グラフの設定", "データの編集(&D)", "軸とスタイルの設定(&S)", "リンクを解除(&L)", "キャンセル#")
+						ss = ChooseBox2(nBarGraphChoice, "棒グラフの設定", "データの編集(&D)", "軸とスタイルの設定(&S)", "リンクを解除(&L)", "キャンセル#")
 						If (ss = 0) Then
 							Dim ts As String
 							ts = MfActive.LinkSource()

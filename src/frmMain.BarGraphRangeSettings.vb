@@ -523,7 +523,7 @@ LineExit1:
     ' 一括周期分割
     Private Sub DoMenuPeriodicDivide()
         ' Static keeps the last accepted period between calls, and it starts at 20.
-        Static rv As String
+        Static sLastPeriod As String
         Dim barray As Boolean
         Dim drp As MfMake
         Dim fig As MfMake
@@ -577,15 +577,15 @@ LineExit1:
 
 
         'データの入力
-        If Len(rv) = 0 Then rv = "20"
+        If Len(sLastPeriod) = 0 Then sLastPeriod = "20"
         frmInput.CopyMsgBoxHelp()
         sdiv = Narrow(Trim(GInputBox(Nothing, "データ点を分割する周期（頂点数）を入力してください。", "", _
-                              rv, "", "", False)))
+                              sLastPeriod, "", "", False)))
         If Len(sdiv) = 0 Then Exit Sub
         idiv = CInt2(Eval(sdiv).Real)
         ' A period below 2 is refused, because each piece needs at least two vertices.
         If idiv < 2 Then Exit Sub
-        rv = sdiv
+        sLastPeriod = sdiv
 
 
         '入力されたデータのチェック

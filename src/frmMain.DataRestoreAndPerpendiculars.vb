@@ -129,7 +129,7 @@ Partial Friend Class frmMain
 	''' (MfMake.MeanPeriodic); X and Y, or only Y, are averaged.
 	''' </summary>
 	Private Sub DoMenuPeriodicMean()
-		Static rv As String
+		Static sLastPeriod As String
 		Static nMode As Integer
 		Dim bOK As Boolean
 		If MfActive IsNot Nothing Then bOK = (MfActive.FigType = FigTypeConstants.FIG_LINE Or MfActive.GroupHasLines())
@@ -137,12 +137,12 @@ Partial Friend Class frmMain
 			GMsgBox("このコマンドは周期（頂点数）を指定して頂点を平均します。<BR>直線オブジェクトまたは直線のグループを選択してから実行してください。", MsgBoxStyle.Information, "", Nothing, 0)
 			Exit Sub
 		End If
-		If Len(rv) = 0 Then rv = "20"
-		Dim s As String = Narrow(GInputBox(Nothing, "周期（1周期の頂点数）を入力してください。", "", rv))
+		If Len(sLastPeriod) = 0 Then sLastPeriod = "20"
+		Dim s As String = Narrow(GInputBox(Nothing, "周期（1周期の頂点数）を入力してください。", "", sLastPeriod))
 		If Len(s) = 0 Then Exit Sub
 		Dim n As Integer = CInt2(Eval(s).Real)
 		If n < 1 Then Exit Sub
-		rv = s
+		sLastPeriod = s
 		Dim m As Integer = ChooseBoxEx2(nMode, "", "周期ごとに平均する座標を選んでください。", New Object() {"X座標とY座標を平均(&A)", "Y座標のみ平均(&Y)", "キャンセル#"})
 		If m < 0 Or m > 1 Then Exit Sub
 		nMode = m

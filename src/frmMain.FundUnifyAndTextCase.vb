@@ -445,7 +445,7 @@ Partial Friend Class frmMain
 
     Private Sub DoMenuCase(ByVal Index As Integer)
         ' Static, so the last accepted percent is offered again on the next call.
-        Static oi As String
+        Static sLastSizePercent As String
         Dim b As Boolean
         ' Nothing happens, and no undo entry is made, unless some selected top-level shape has
         ' text.
@@ -467,8 +467,8 @@ Partial Friend Class frmMain
         Dim sz1 As Single
         If Index = 8 Then
             ' Narrow turns full-width digits into narrow ones before Eval. An empty entry, or a
-            ' result of zero or less, leaves everything unchanged and oi is kept.
-            buf = Narrow(GInputBox(Nothing, "文字サイズの変更をパーセントで指定してください。", "", oi, "120"))
+            ' result of zero or less, leaves everything unchanged and sLastSizePercent is kept.
+            buf = Narrow(GInputBox(Nothing, "文字サイズの変更をパーセントで指定してください。", "", sLastSizePercent, "120"))
             If Len(buf) = 0 Then
                 Exit Sub
             End If
@@ -476,7 +476,7 @@ Partial Friend Class frmMain
             If sz1 <= 0 Then
                 Exit Sub
             End If
-            oi = buf
+            sLastSizePercent = buf
         End If
         SetUndo()
         For Each obj As MfMake In MfCollection(MfPage)
