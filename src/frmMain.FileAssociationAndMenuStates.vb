@@ -249,16 +249,16 @@ ERROR_HANDLER:
     End Sub
 
     Private Sub PrintCheck(ByVal bPrint As Boolean)
-        ' mr keeps the box's check state across calls; once True, later switches to unprintable
-        ' skip the confirmation.
-        Static mr As Boolean
+        ' bNoConfUnprintable keeps the box's check state across calls; once True, later switches
+        ' to unprintable skip the confirmation.
+        Static bNoConfUnprintable As Boolean
         '
         If bPrint = False Then
-            If mr = False Then
+            If bNoConfUnprintable = False Then
                 frmMsgBox.SetFeedback()
                 ' Cancel leaves Printable unchanged; making a page printable never asks.
                 If GMsgBox("このページを印刷しないようにします。<BR>このページは全画面表示からも除外されます。", MsgBoxStyle.Information Or vbOKCancel, "") = vbCancel Then Exit Sub
-                mr = frmMsgBox.Checked()
+                bNoConfUnprintable = frmMsgBox.Checked()
             End If
         End If
         MfCollection(MfPage).Printable = bPrint

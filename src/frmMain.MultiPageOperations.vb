@@ -310,9 +310,9 @@ PAGE_ERR:
 
     Private Sub DoMultiPageCopy(tx As String)
         On Error Resume Next
-        ' og is Static, so once the notice's checkbox is ticked it stays suppressed for the rest
-        ' of the session.
-        Static og As Boolean
+        ' bNoConfPageNameRemoved is Static, so once the notice's checkbox is ticked it stays
+        ' suppressed for the rest of the session.
+        Static bNoConfPageNameRemoved As Boolean
         Dim TempS As String
         Dim I As Integer
         Dim J As Integer
@@ -360,13 +360,13 @@ PAGE_ERR:
 COPY_ERR1:
         UseWaitCursor = False
 
-        If og = False Then
+        If bNoConfPageNameRemoved = False Then
             If flag Then
                 frmMsgBox.SetFeedback()
                 GMsgBox("ページ名の重複を避けるために、ページのコピーからはページ名が削除されました。<BR 2>" +
                          "基本図形の<Blue>[他ページの表示]</Col>を用いているときは、ページを貼り付けた後、必要に応じてページ名を付け直してください。",
                         MsgBoxStyle.Information)
-                og = frmMsgBox.Checked
+                bNoConfPageNameRemoved = frmMsgBox.Checked
             End If
         End If
     End Sub
