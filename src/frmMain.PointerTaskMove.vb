@@ -15,10 +15,10 @@ Partial Friend Class frmMain
 
         On Error Resume Next
 
-            Static gl As New Pen(Color.White) With {.DashPattern = New Single() {3, 3}}
+            Static penRangeWhite As New Pen(Color.White) With {.DashPattern = New Single() {3, 3}}
             ' The black pen is offset by 3 so its dashes fill the white pen's gaps, giving a
             ' white-black dashed line that shows on any background.
-            Static gn As New Pen(Color.Black) With {.DashPattern = New Single() {3, 3}, .DashOffset = 3}
+            Static penRangeBlack As New Pen(Color.Black) With {.DashPattern = New Single() {3, 3}, .DashOffset = 3}
 
 
         Dim m As MfMake
@@ -158,10 +158,10 @@ Partial Friend Class frmMain
                     ' drawn in the page background colour, so it is effectively hidden. Example:
                     ' zoom 2, dx 3, dy 2 gives 2*(3+2)=10, so it is drawn dashed.
                     If ZoomCanvas * (Math.Abs(X - MouseX) + Math.Abs(Y - MouseY)) >= 10 Then
-                        g.DrawLines(gl, pts)
-                        g.DrawLines(gl, pts2)
-                        g.DrawLines(gn, pts)
-                        g.DrawLines(gn, pts2)
+                        g.DrawLines(penRangeWhite, pts)
+                        g.DrawLines(penRangeWhite, pts2)
+                        g.DrawLines(penRangeBlack, pts)
+                        g.DrawLines(penRangeBlack, pts2)
                     Else
                         Dim col As Color = ColorTranslator.FromOle(ColorVisible(MfCollection(MfPage).BackColor))
                         Using p As New Pen(col)
