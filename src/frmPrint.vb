@@ -47,13 +47,13 @@ Public Class frmPrint
 
     Private Sub Combo1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combo1.SelectedIndexChanged
         ' プリンタドライバの能力を検出（異なるドライバの場合のみ）
-        Static sl As String
+        Static sLastPrinter As String
         ' Any failing driver property is skipped, and the remaining controls are still updated.
         On Error Resume Next
         ' Reselecting the same printer skips the driver query, so the copies, orientation and
         ' paper size the user set are not overwritten.
-        If sl = Combo1.Text Then Exit Sub
-        sl = Combo1.Text
+        If sLastPrinter = Combo1.Text Then Exit Sub
+        sLastPrinter = Combo1.Text
         Dim p As New System.Drawing.Printing.PrinterSettings
         p.PrinterName = Combo1.Text
         If p.MaximumCopies <= 1 Then
