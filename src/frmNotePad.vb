@@ -597,15 +597,15 @@ ErrorHandler:
 
     End Sub
 
-    Dim sj As Boolean
+    Dim bInNoteTextChanged As Boolean
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
 
         Dim s As String
 
-        ' sj stops a nested run of this handler while the caption update and redraw below are
-        ' still in progress.
-        If Not sj Then
-            sj = True
+        ' bInNoteTextChanged stops a nested run of this handler while the caption update and
+        ' redraw below are still in progress.
+        If Not bInNoteTextChanged Then
+            bInNoteTextChanged = True
             s = TextBox1.Text
             ' lstrlenA counts bytes in the system ANSI code page, so under a double-byte code page
             ' "あい" shows 2 characters but 4 bytes.
@@ -632,7 +632,7 @@ ErrorHandler:
                     End If
                 End If
             End If
-            sj = False
+            bInNoteTextChanged = False
         End If
 
     End Sub
