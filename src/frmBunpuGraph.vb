@@ -386,22 +386,23 @@ Friend Class frmBunpuGraph
     End Sub
 
     Private Sub txtData_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtData.TextChanged
-        Static bp As Boolean
+        Static bInDataTextChanged As Boolean
         Dim i As Integer                ' カウンタ
         Dim num As Integer              ' データの個数
         Dim s As String                 ' テキスト
         Dim ss() As String
 
-        ' bp guards against re-entry, because assigning Text below raises TextChanged again.
-        If bp Then Exit Sub
+        ' bInDataTextChanged guards against re-entry, because assigning Text below raises
+        ' TextChanged again.
+        If bInDataTextChanged Then Exit Sub
 
         s = txtData.Text
         If InStr(s, vbTab) > 0 Then
-            bp = True
+            bInDataTextChanged = True
             ' Tabs become line breaks, so a tab-separated row gives one value per line.
             txtData.Text = Replace(s, vbTab, vbCrLf)
             System.Windows.Forms.Application.DoEvents()
-            bp = False
+            bInDataTextChanged = False
         End If
 
         s = txtData.Text
