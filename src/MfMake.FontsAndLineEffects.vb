@@ -12,12 +12,12 @@ Imports System.Runtime.InteropServices
 
 
 Partial Friend Class MfMake
-    Dim vv As Integer
-    Dim vw As Integer
-    Dim vz As Integer
-    Dim wa As Integer
-    Dim wb As Integer
-    Dim wc As Integer
+    Dim hFontDC As Integer
+    Dim hFontDCOld As Integer
+    Dim hFontRef As Integer
+    Dim hFontRefOld As Integer
+    Dim hFontCompDC As Integer
+    Dim hFontCompDCOld As Integer
 
 
     Private Sub SetFont(ByVal hdc As Integer, ByVal hdc_ref As Integer, ByVal cs As Integer, ByVal fn As String, ByVal Mode As Integer, ByVal fontfactor As Single, ByVal fBold As Boolean, ByVal fItalic As Boolean, ByVal fUnder As Boolean, ByVal fStrike As Boolean, ByVal fWidth As Single)
@@ -69,26 +69,26 @@ Partial Friend Class MfMake
         If hdc <> 0 Then
 
             ' Mode 0 skips this cleanup, Mode 1 cleans up and then selects a new font, and Mode 2
-            ' only cleans up. A Mode 0 call leaves the earlier vv selected and never deletes it.
+            ' only cleans up. A Mode 0 call leaves the earlier hFontDC selected and never deletes it.
             If (Mode > 0) Then
-                If vw Then
-                    SelectObject(hdc, vw)
+                If hFontDCOld Then
+                    SelectObject(hdc, hFontDCOld)
                 End If
-                If vv Then
-                    DeleteObject(vv)
+                If hFontDC Then
+                    DeleteObject(hFontDC)
                 End If
             End If
 
-            vv = 0
-            vw = 0
+            hFontDC = 0
+            hFontDCOld = 0
             If hFontDropShadow Then
                 DeleteObject(hFontDropShadow)
                 hFontDropShadow = 0
             End If
 
             If (Mode < 2) Then
-                vv = ModifyFont(hfnt, FontEscapement, fWidth)
-                vw = SelectObject(hdc, vv)
+                hFontDC = ModifyFont(hfnt, FontEscapement, fWidth)
+                hFontDCOld = SelectObject(hdc, hFontDC)
 
                 ' The drop-shadow font is built from the same hfnt, escapement and width as the
                 ' one just selected. It is freed at the next SetFont call that draws to a DC.
@@ -105,39 +105,39 @@ Partial Friend Class MfMake
         Else
             bFontRotated = False
             If Mode > 0 Then
-                If wa Then
-                    SelectObject(hdc_ref, wa)
+                If hFontRefOld Then
+                    SelectObject(hdc_ref, hFontRefOld)
                 End If
-                If vz Then
-                    DeleteObject(vz)
+                If hFontRef Then
+                    DeleteObject(hFontRef)
                 End If
             End If
 
-            vz = 0
-            wa = 0
+            hFontRef = 0
+            hFontRefOld = 0
 
             If Mode < 2 Then
                 ' hfnt is deleted at the end of this Sub. Both branches below select it back out
-                ' of hdc_ref before that happens: wa is restored, or vz is selected.
-                wa = SelectObject(hdc_ref, hfnt)
+                ' of hdc_ref before that happens: hFontRefOld is restored, or hFontRef is selected.
+                hFontRefOld = SelectObject(hdc_ref, hfnt)
                 If FontEscapement <> 0.0 Then
                     If pubFontCalcRotation Then
                         ' bFontRotated is True only on this path. It is reset to False on every
                         ' SetFont call that has no DC.
-                        vz = CreateFontFromDC(hdc_ref, 270, fWidth)
+                        hFontRef = CreateFontFromDC(hdc_ref, 270, fWidth)
                         bFontRotated = True
                     Else
-                        vz = CreateFontFromDC(hdc_ref, 0, fWidth)
+                        hFontRef = CreateFontFromDC(hdc_ref, 0, fWidth)
                     End If
                 Else
-                    vz = CreateFontFromDC(hdc_ref, 0, fWidth)
+                    hFontRef = CreateFontFromDC(hdc_ref, 0, fWidth)
                 End If
 
-                If vz = 0 Then
-                    SelectObject(hdc_ref, wa)
-                    wa = 0
+                If hFontRef = 0 Then
+                    SelectObject(hdc_ref, hFontRefOld)
+                    hFontRefOld = 0
                 Else
-                    SelectObject(hdc_ref, vz)
+                    SelectObject(hdc_ref, hFontRef)
                 End If
             End If
         End If
@@ -146,8 +146,8 @@ Partial Friend Class MfMake
     End Sub
 
     ''' <summary>
-    ''' This overload keeps its own handles in wb and wc, apart from vv and vw. It changes nothing
-    ''' in a DC when hdc is 0, and it does not use hdc_ref.
+    ''' This overload keeps its own handles in hFontCompDC and hFontCompDCOld, apart from hFontDC
+    ''' and hFontDCOld. It changes nothing in a DC when hdc is 0, and it does not use hdc_ref.
     ''' </summary>
     Private Sub SetFont(ByVal hdc As Integer, ByVal hdc_ref As MfCompDC, ByVal cs As Integer, ByVal fn As String, ByVal Mode As Integer, ByVal fontfactor As Single, ByVal fBold As Boolean, ByVal fItalic As Boolean, ByVal fUnder As Boolean, ByVal fStrike As Boolean, ByVal fWidth As Single)
 
@@ -187,20 +187,20 @@ Partial Friend Class MfMake
 
             If Mode > 0 Then
                 'Cleanup
-                If wc Then SelectObject(hdc, wc)
-                If wb Then DeleteObject(wb)
+                If hFontCompDCOld Then SelectObject(hdc, hFontCompDCOld)
+                If hFontCompDC Then DeleteObject(hFontCompDC)
             End If
 
-            wb = 0
-            wc = 0
+            hFontCompDC = 0
+            hFontCompDCOld = 0
             If hFontDropShadow Then
                 DeleteObject(hFontDropShadow)
                 hFontDropShadow = 0
             End If
 
             If (Mode < 2) Then
-                wb = ModifyFont(hfnt, FontEscapement, fWidth)
-                wc = SelectObject(hdc, wb)
+                hFontCompDC = ModifyFont(hfnt, FontEscapement, fWidth)
+                hFontCompDCOld = SelectObject(hdc, hFontCompDC)
 
                 If DropShadowMode Then
                     hFontDropShadow = ModifyFont(hfnt, FontEscapement, fWidth)
