@@ -96,7 +96,7 @@ Partial Friend Class MfMake
 	'**********************************************************************************************
 	Private Function HitLine(ByVal X As Single, ByVal Y As Single, ByVal LineX1 As Single, ByVal LineY1 As Single, ByVal LineX2 As Single, ByVal LineY2 As Single) As Boolean
 		
-		Static ws(3, 1) As Integer
+		Static ptsBand(3, 1) As Integer
 		Dim hpen As Integer
 		Dim DX As Single
 		Dim DY As Single
@@ -110,13 +110,13 @@ Partial Friend Class MfMake
 		' endpoints must differ, because scl is the segment length and it divides DX and DY.
 		DX = DX * (2 + m_LineWidth) / scl
 		DY = DY * (2 + m_LineWidth) / scl
-		' SetRect packs two corners at a time into ws as x,y pairs, so ws holds the four polygon
-		' corners in drawing order.
-		SetRect(ws(0, 0), CInt(LineX1 - DY), CInt(LineY1 + DX), CInt(LineX2 - DY), CInt(LineY2 + DX))
-		SetRect(ws(2, 0), CInt(LineX2 + DY), CInt(LineY2 - DX), CInt(LineX1 + DY), CInt(LineY1 - DX))
+		' SetRect packs two corners at a time into ptsBand as x,y pairs, so ptsBand holds the four
+		' polygon corners in drawing order.
+		SetRect(ptsBand(0, 0), CInt(LineX1 - DY), CInt(LineY1 + DX), CInt(LineX2 - DY), CInt(LineY2 + DX))
+		SetRect(ptsBand(2, 0), CInt(LineX2 + DY), CInt(LineY2 - DX), CInt(LineX1 + DY), CInt(LineY1 - DX))
 		' The last argument, 2, is the WINDING fill mode. The region handle must be deleted after
 		' the test, or every hit test leaks a GDI object.
-		hpen = CreatePolygonRgn(ws(0, 0), 4, 2)
+		hpen = CreatePolygonRgn(ptsBand(0, 0), 4, 2)
 		' X and Y are rounded with CInt, so hits are tested in whole units.
 		HitLine = PtInRegion(hpen, CInt(X), CInt(Y))
 		DeleteObject(hpen)
