@@ -296,46 +296,46 @@ Module modEnumMf
     End Function
 
     Private Function LogicalX2(ByVal lgx As Integer) As Single
-        Static wh As Double
+        Static vPtX As Double
         If ndb = 0 Then
             LogicalX2 = lgx
         Else
             With db(ndb)
-                wh = .ViewportOrgX + (lgx - .WindowOrgX) * .ViewportExtX / .WindowExtX
+                vPtX = .ViewportOrgX + (lgx - .WindowOrgX) * .ViewportExtX / .WindowExtX
             End With
             With db(0)
-                LogicalX2 = .WindowOrgX + (wh - .ViewportOrgX) * .WindowExtX / .ViewportExtX
+                LogicalX2 = .WindowOrgX + (vPtX - .ViewportOrgX) * .WindowExtX / .ViewportExtX
             End With
         End If
     End Function
 
     Private Function LogicalY2(ByVal lgy As Integer) As Single
-        Static wi As Double
+        Static vPtY As Double
         If ndb = 0 Then
             LogicalY2 = lgy
         Else
             With db(ndb)
-                wi = .ViewportOrgY + (lgy - .WindowOrgY) * .ViewportExtY / .WindowExtY
+                vPtY = .ViewportOrgY + (lgy - .WindowOrgY) * .ViewportExtY / .WindowExtY
             End With
             With db(0)
-                LogicalY2 = .WindowOrgY + (wi - .ViewportOrgY) * .WindowExtY / .ViewportExtY
+                LogicalY2 = .WindowOrgY + (vPtY - .ViewportOrgY) * .WindowExtY / .ViewportExtY
             End With
         End If
     End Function
 
     Private Function LogicalX(ByVal lgx As Single) As Single
-        Dim wh As Double
-        wh = vOrgX + (lgx - wOrgX) * vExtX / wExtX
+        Dim vPtX As Double
+        vPtX = vOrgX + (lgx - wOrgX) * vExtX / wExtX
         With db(0)
-            LogicalX = .WindowOrgX + (wh - .ViewportOrgX) * .WindowExtX / .ViewportExtX
+            LogicalX = .WindowOrgX + (vPtX - .ViewportOrgX) * .WindowExtX / .ViewportExtX
         End With
     End Function
 
     Private Function LogicalY(ByVal lgy As Single) As Single
-        Dim wi As Double
-        wi = vOrgY + (lgy - wOrgY) * vExtY / wExtY
+        Dim vPtY As Double
+        vPtY = vOrgY + (lgy - wOrgY) * vExtY / wExtY
         With db(0)
-            LogicalY = .WindowOrgY + (wi - .ViewportOrgY) * .WindowExtY / .ViewportExtY
+            LogicalY = .WindowOrgY + (vPtY - .ViewportOrgY) * .WindowExtY / .ViewportExtY
         End With
     End Function
 
