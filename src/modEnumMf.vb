@@ -340,11 +340,11 @@ Module modEnumMf
     End Function
 
     Private Function FreePicName() As String
-        Static wj As Integer
+        Static nPicNameCount As Integer
         Do
-            wj += 1
-        Loop While mfPicCollection.Contains("p" & wj & ".png")
-        FreePicName = "p" & wj & ".png"
+            nPicNameCount += 1
+        Loop While mfPicCollection.Contains("p" & nPicNameCount & ".png")
+        FreePicName = "p" & nPicNameCount & ".png"
     End Function
 
     Public Function EnhMetaFileProc(ByVal hDC As Integer, ByVal lpHTable As Integer, ByVal lpEMFR As Integer, ByVal nObj As Integer, ByVal lpData As Integer) As Integer
