@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports System.IO
 
 Module modReadOut
-    Dim wk As String
+    Dim sLastVoice As String
     Public spkObj As Object
     ''' <summary>
     ''' Index selects the action: 0 speaks, 1 stops speech, 3 edits the conversion table, and 5 and
@@ -246,16 +246,16 @@ Module modReadOut
                                 .NumBaseIndex = 1
                                 .NumCount = nV
                                 .IsNumInput = True
-                                pWork = Narrow(GInputBox(Nothing, "音声を選択してください。<BR 2>" & pWork, "", wk, "1", "", False))
+                                pWork = Narrow(GInputBox(Nothing, "音声を選択してください。<BR 2>" & pWork, "", sLastVoice, "1", "", False))
                                 .IsNumInput = False
                                 ' Val gives 0 for non-numeric input, so both that and any
                                 ' out-of-range number return without speaking.
                                 If Val(pWork) <= 0 Then Exit Sub
                                 If Val(pWork) > nV Then Exit Sub
                             End With
-                            ' wk keeps the last accepted choice between calls. It is set only
-                            ' after the range checks pass.
-                            wk = pWork
+                            ' sLastVoice keeps the last accepted choice between calls. It is set
+                            ' only after the range checks pass.
+                            sLastVoice = pWork
                             spkObj.Voice = spkObj.GetVoices.Item(Val(pWork) - 1)
                         End If
 
