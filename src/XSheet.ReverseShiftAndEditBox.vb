@@ -14,7 +14,7 @@ Partial Friend Class XSheet
 
     '現在選択されているアクティブセル
 
-    Dim wr As Integer
+    Dim nFillChoice As Integer
 
     Public Sub MenuAddRows_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles MenuAddRows.Click
         AddRows(False)
@@ -393,7 +393,7 @@ Partial Friend Class XSheet
     End Sub
 
     Private Function ChooseFill() As Integer
-        ChooseFill = ChooseBox2(wr, "フィル", "下方向にフィル(&D)", "右方向にフィル(&R)", "そのまま入力(ESC)#")
+        ChooseFill = ChooseBox2(nFillChoice, "フィル", "下方向にフィル(&D)", "右方向にフィル(&R)", "そのまま入力(ESC)#")
     End Function
 
     Private Sub Text1_KeyDown(ByVal eventSender As Object, ByVal eventArgs As KeyEventArgs) Handles Text1.KeyDown
