@@ -258,7 +258,7 @@ Partial Friend Class MfMake
         End If
     End Function
 
-    Private Function MinAH(X As Single, Y As Single) As Single
+    Private Function MinDistanceToLine(X As Single, Y As Single) As Single
         Dim buff As Single
         Dim th As Single
         Dim i As Integer
@@ -270,7 +270,7 @@ Partial Friend Class MfMake
                 th = buff
             End If
         Next
-        MinAH = th
+        MinDistanceToLine = th
     End Function
 
     Private Function Square(X As Single, Y As Single) As Single
