@@ -81,7 +81,7 @@ Partial Friend Class frmMain
                         ' 元座標軸座標における座標値に直す
                         If XLogType Then
                             ' Drawing X runs from fMinX to fMaxX and maps linearly onto
-                            ' FromX..To_Renamed; on a log axis the mapping is linear in log space.
+                            ' FromX..ToX; on a log axis the mapping is linear in log space.
                             ' For example, with fMinX=0, fMaxX=100, FromX=1, ToX=100 and
                             ' DataX=50, x = exp(0.5*ln 100) = 10.
                             x = Math.Exp(Math.Log(FromX) + (.DataX(n) - fMinX) * (Math.Log(ToX) - Math.Log(FromX)) / (fMaxX - fMinX))
@@ -98,7 +98,7 @@ Partial Friend Class frmMain
                         ' ここでX座標とY座標が逆転する
                         If XLogType Then
                             ' The old Y value is placed on the X axis scale, so a value outside
-                            ' FromX..To_Renamed lands outside the box. On a log axis it must be
+                            ' FromX..ToX lands outside the box. On a log axis it must be
                             ' positive for Math.Log to give a finite result.
                             .DataX(n) = fMinX + (Math.Log(y) - Math.Log(FromX)) * (fMaxX - fMinX) / (Math.Log(ToX) - Math.Log(FromX))
                         Else
