@@ -114,7 +114,7 @@ Partial Friend Class frmMain
         Dim ds As tagDIBSECTION
         Dim nBytes As Integer, Color32 As Integer, nBits As Short
         Dim tx As Integer, ty As Integer, px As Integer, py As Integer
-        Dim bBot2Top As Boolean, cx As Integer, cy As Integer, nPitch As Integer
+        Dim bBot2Top As Boolean, cx As Integer, cy As Integer, nGridStep As Integer
         Dim p As IntPtr
 
         ' The three colour masks are sized before Marshal.SizeOf measures the structure for
@@ -144,10 +144,10 @@ Partial Friend Class frmMain
             Color32 = Color32 Or (GridColorRGB And &HFF0000) >> 16
 
             ' Grid spacing in screen pixels; nGridSize 8 at zoom 1.5 gives 12.
-            tx = cx - 1 : ty = cy - 1 : nPitch = CInt2(nGridSize * ZoomCanvas)
+            tx = cx - 1 : ty = cy - 1 : nGridStep = CInt2(nGridSize * ZoomCanvas)
             If bBot2Top Then
-                For py = 0 To ty Step nPitch
-                    For px = 0 To tx Step nPitch
+                For py = 0 To ty Step nGridStep
+                    For px = 0 To tx Step nGridStep
                         p = IntPtr.Add(ds.dsBm.bmBits, py * nBytes + 4 * px)
                         ' Only the low 24 colour bits are replaced; the existing top byte of each
                         ' pixel is kept.
@@ -156,28 +156,28 @@ Partial Friend Class frmMain
                     Next
                 Next
                 ' At zoom 2 or more, each dot gets one pixel on each side in x and y, making a
-                ' small cross; with nPitch 10, dots at 0, 10 and 20 gain pixels at 1, 11, 21 and 9,
-                ' 19, 29.
+                ' small cross; with nGridStep 10, dots at 0, 10 and 20 gain pixels at 1, 11, 21
+                ' and 9, 19, 29.
                 If ZoomCanvas >= 2.0 And bZoomGrid Then
-                    For py = 0 To ty Step nPitch
-                        For px = 1 To tx Step nPitch
+                    For py = 0 To ty Step nGridStep
+                        For px = 1 To tx Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, py * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
                         Next
-                        For px = nPitch - 1 To tx Step nPitch
+                        For px = nGridStep - 1 To tx Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, py * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
                         Next
                     Next
-                    For px = 0 To tx Step nPitch
-                        For py = 1 To ty Step nPitch
+                    For px = 0 To tx Step nGridStep
+                        For py = 1 To ty Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, py * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
                         Next
-                        For py = nPitch - 1 To ty Step nPitch
+                        For py = nGridStep - 1 To ty Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, py * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
@@ -185,33 +185,33 @@ Partial Friend Class frmMain
                     Next
                 End If
             Else
-                For py = 0 To ty Step nPitch
-                    For px = 0 To tx Step nPitch
+                For py = 0 To ty Step nGridStep
+                    For px = 0 To tx Step nGridStep
                         p = IntPtr.Add(ds.dsBm.bmBits, (ty - py) * nBytes + 4 * px)
                         Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                         Marshal.WriteInt32(p, c Or Color32)
                     Next
                 Next
                 If ZoomCanvas >= 2.0 And bZoomGrid Then
-                    For py = 0 To ty Step nPitch
-                        For px = 1 To tx Step nPitch
+                    For py = 0 To ty Step nGridStep
+                        For px = 1 To tx Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, (ty - py) * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
                         Next
-                        For px = nPitch - 1 To tx Step nPitch
+                        For px = nGridStep - 1 To tx Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, (ty - py) * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
                         Next
                     Next
-                    For px = 0 To tx Step nPitch
-                        For py = 1 To ty Step nPitch
+                    For px = 0 To tx Step nGridStep
+                        For py = 1 To ty Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, (ty - py) * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
                         Next
-                        For py = nPitch - 1 To ty Step nPitch
+                        For py = nGridStep - 1 To ty Step nGridStep
                             p = IntPtr.Add(ds.dsBm.bmBits, (ty - py) * nBytes + 4 * px)
                             Dim c As Integer = Marshal.ReadInt32(p) And &HFF000000
                             Marshal.WriteInt32(p, c Or Color32)
