@@ -484,19 +484,19 @@ Partial Friend Class frmMain
         Next
         If PO.Count > 0 Then
             Dim s As String, n As Integer
-            ' sVertexDivideCount remembers the last accepted count and starts at "2". Out-of-range input is
+            ' sInterpolateDivisions remembers the last accepted count and starts at "2". Out-of-range input is
             ' ignored and not remembered.
-            If Len(sVertexDivideCount) = 0 Then
-                sVertexDivideCount = "2"
+            If Len(sInterpolateDivisions) = 0 Then
+                sInterpolateDivisions = "2"
             End If
             frmInput.CopyMsgBoxHelp()
-            s = Narrow(GInputBox(Nothing, "直線オブジェクトの各頂点間の線分の分割数を2～100の範囲で入力してください。<BR>2を設定すると、各頂点間に1つの頂点を作成します。", , sVertexDivideCount))
+            s = Narrow(GInputBox(Nothing, "直線オブジェクトの各頂点間の線分の分割数を2～100の範囲で入力してください。<BR>2を設定すると、各頂点間に1つの頂点を作成します。", , sInterpolateDivisions))
             If frmInput.ReturnCancel = False Then
                 n = CInt2(Eval(s).Real)
                 ' n is the number of pieces per segment. n = 2 adds one vertex between each pair,
                 ' and n = 100 adds 99.
                 If n >= 2 AndAlso n <= 100 Then
-                    sVertexDivideCount = s
+                    sInterpolateDivisions = s
                     SetUndo(Nothing)
                     For Each MF In PO
                         MF.Interpolate(n)

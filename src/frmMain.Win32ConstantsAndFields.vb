@@ -97,7 +97,7 @@ Partial Friend Class frmMain
     Private nDivGuideChoice As Integer ' ガイド線で分離するときの選択
     Private rectLastFormBounds As Rectangle ' 前回の Resize のときのフォームの位置とサイズ
     Private bNoConfImageRect As Boolean ' 切り取り範囲の説明
-    Private sVertexDivideCount As String ' 頂点間の分割数
+    Private sInterpolateDivisions As String ' 頂点間の分割数
     Private bNoConfFuncPaste As Boolean ' 関数へのクリップボードの貼り付けの説明
     Private bNoConfManyPoints As Boolean ' 10 万点以上のデータの確認
     Private bNoConfDuplicatePoints As Boolean ' データ点の重複の確認
