@@ -5,7 +5,7 @@ Partial Public Class frmSheet
     Private bLastNoInsertSpace As Boolean
     Private bLastColMatch As Boolean
     Private bLastRowMatch As Boolean
-    Private [to] As Boolean
+    Private bLastDelimTab As Boolean
 
     '積分
     Private Sub DoIntegral()
@@ -166,15 +166,15 @@ Partial Public Class frmSheet
             formCopyCells.chkRowMatch.Enabled = False
         End If
         If i1 = i2 And j1 = j2 Then
-            formCopyCells.optDelimTab.Checked = [to]
-            formCopyCells.optDelimCR.Checked = Not [to]
+            formCopyCells.optDelimTab.Checked = bLastDelimTab
+            formCopyCells.optDelimCR.Checked = Not bLastDelimTab
         Else
             ' A single row defaults to tab and a single column to CR. For a block neither is set
-            ' unless [to] selects tab. If the CR option is left unset, bDelimCR reads False, which
+            ' unless bLastDelimTab selects tab. If the CR option is left unset, bDelimCR reads False, which
             ' gives the side-by-side layout.
             formCopyCells.optDelimTab.Checked = (i1 = i2)
             formCopyCells.optDelimCR.Checked = (j1 = j2)
-            If formCopyCells.optDelimTab.Checked = False AndAlso formCopyCells.optDelimCR.Checked = False AndAlso [to] Then
+            If formCopyCells.optDelimTab.Checked = False AndAlso formCopyCells.optDelimCR.Checked = False AndAlso bLastDelimTab Then
                 formCopyCells.optDelimTab.Checked = True
                 formCopyCells.optDelimCR.Checked = False
             End If
@@ -201,7 +201,7 @@ Partial Public Class frmSheet
             frmMain.sGetPageList = Narrow(formCopyCells.txtPages.Text)
             bCopyAsValue = formCopyCells.chkCopyAsValue.Checked
             bDelimCR = formCopyCells.optDelimCR.Checked
-            [to] = formCopyCells.optDelimTab.Checked
+            bLastDelimTab = formCopyCells.optDelimTab.Checked
             bPageNum = formCopyCells.chkPageNum.Checked
             sPageNum = formCopyCells.txtPageNum.Text
             bInsertSpace = formCopyCells.chkInsertSpace.Checked
