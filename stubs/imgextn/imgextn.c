@@ -257,8 +257,8 @@ EXPORT int64_t TransparentAlphaEx(int32_t DstDC, int32_t DstX, int32_t DstY, int
 /* Perspective correction: fills (x1, y1, w1, h1) of hDC1 with the
  * quadrilateral of hDC2 whose corners are (u1,v1) (u2,v2) (u3,v3) (u4,v4),
  * mapped projectively onto the rectangle's top-left, bottom-left,
- * bottom-right and top-right corners (the order in which frmMain.ResolutionFullScreenClickCount's crop
- * frame lists them: (minx,miny) (minx,maxy) (maxx,maxy) (maxx,miny)).
+ * bottom-right and top-right corners (the order in which the crop frame of
+ * frmMain.mmCreateRange lists them: (minx,miny) (minx,maxy) (maxx,maxy) (maxx,miny)).
  * sm = 0 samples bilinearly, other values take the nearest pixel.  Points
  * outside the source come out white.  Nonzero on success, 0 when out of
  * memory. */
