@@ -600,17 +600,17 @@ Partial Friend Class frmMain
     ''' Once True, the confirmation before making a page a master page is no longer shown while this
     ''' form exists.
     ''' </summary>
-    Private [of] As Boolean
+    Private bNoConfMasterPage As Boolean
     Private Sub MasterCheck(ByVal bMaster As Boolean)
         ' Clearing the master flag never asks for confirmation.
         If bMaster Then
-            If Not [of] Then
+            If Not bNoConfMasterPage Then
                 frmMsgBox.SetFeedback()
                 frmMsgBox.SetHtmlHelp("masterpage")
                 ' Cancel leaves both the page and the skip flag unchanged.
                 If GMsgBox("このページをマスターページにします。", MsgBoxStyle.OkCancel Or MsgBoxStyle.Information, "", Nothing, 0) = MsgBoxResult.Cancel Then Exit Sub
                 ' The skip flag takes the message box's check state only after OK.
-                [of] = frmMsgBox.Checked
+                bNoConfMasterPage = frmMsgBox.Checked
             End If
         End If
         MfCollection(MfPage).Master = bMaster
