@@ -1,6 +1,6 @@
 /*
  * Stand-in for VbEval.dll, the native expression evaluator the program calls
- * (declarations: src/modMain.vb "VbEval.dll" and src/modMain.RegressionAndCirclePoints.vb).
+ * (declarations: src/modMain.vb "VbEval.dll").
  * Built as libvbeval.so; the program's .exe.config maps "VbEval.dll" to it.
  * Written from the callers only. The statistics functions are handed on to
  * Debian's r-mathlib (libRmath).
