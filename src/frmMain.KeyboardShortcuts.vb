@@ -914,7 +914,7 @@ Partial Friend Class frmMain
     Private Sub ZoomUp()
         Dim idx As Integer, nn As Integer, stitem As String
         If Not bInZoomUp Then
-            bInZoomUp = 1
+            bInZoomUp = True
             With PopupMenuZoom
 
                 nn = -1
@@ -932,7 +932,7 @@ Partial Friend Class frmMain
                 End If
                 .Items.Item(nn).PerformClick()
             End With
-            bInZoomUp = 0
+            bInZoomUp = False
         End If
     End Sub
 
@@ -943,7 +943,7 @@ Partial Friend Class frmMain
     Private Sub ZoomDown()
         Dim idx As Integer, nn As Integer, stitem As String
         If Not bInZoomDown Then
-            bInZoomDown = 1
+            bInZoomDown = True
             With PopupMenuZoom
                 nn = 0
                 For idx = .Items.Count - 2 To 0 Step -1 'Sub-menuでカウントを戻す
@@ -957,7 +957,7 @@ Partial Friend Class frmMain
                 Next
                 .Items.Item(nn).PerformClick()
             End With
-            bInZoomDown = 0
+            bInZoomDown = False
         End If
     End Sub
 End Class
