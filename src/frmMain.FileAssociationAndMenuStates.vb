@@ -646,7 +646,7 @@ ERROR_HANDLER:
                 ' Option 0 sets both sides, option 1 only LeftPar, option 2 only RightPar.
                 .LeftPar = frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(1).Checked
                 .RightPar = frmParenthesis.optDir(0).Checked Or frmParenthesis.optDir(2).Checked
-                .ExchangeXY = CBool(frmParenthesis.chkRotate.CheckState = CheckState.Checked)
+                .ExchangeXY = frmParenthesis.chkRotate.CheckState = CheckState.Checked
             End With
         End If
         UpdateParenthesis(MfActive, True)
