@@ -496,8 +496,8 @@ L100:
             Next
         End If
         ' Operated keeps a closed chain from being drawn twice.
-        If Not MfPrev Is Nothing Then MfPrev.ShowPlgHorz(phdc, TanR, nDeformMode, 0, False)
-        If Not MfNext Is Nothing Then MfNext.ShowPlgHorz(phdc, TanR, nDeformMode, 0, False)
+        If Not MfPrev Is Nothing Then MfPrev.ShowPlgHorz(phdc, TanR, nDeformMode, ValueY, False)
+        If Not MfNext Is Nothing Then MfNext.ShowPlgHorz(phdc, TanR, nDeformMode, ValueY, False)
 L100:
     End Sub
 
@@ -581,8 +581,8 @@ L100:
                 Circ(phdc, ZoomCanvas * xx, ZoomCanvas * yy, 2)
             Next
         End If
-        If Not MfPrev Is Nothing Then MfPrev.ShowPlgVert(phdc, TanR, nDeformMode, 0, False)
-        If Not MfNext Is Nothing Then MfNext.ShowPlgVert(phdc, TanR, nDeformMode, 0, False)
+        If Not MfPrev Is Nothing Then MfPrev.ShowPlgVert(phdc, TanR, nDeformMode, ValueX, False)
+        If Not MfNext Is Nothing Then MfNext.ShowPlgVert(phdc, TanR, nDeformMode, ValueX, False)
 L100:
     End Sub
 

@@ -193,6 +193,38 @@ Public Class GeometryJobTests
     End Sub
 
     <Fact>
+    Public Sub SlantPreviewOfAGroupShearsLinkedLinesAboutTheGroupsEdge()
+        ' a group of two joined lines (100,200)-(100,300) and (100,300)-(200,300), previewed with
+        ' the factor 0.5 about its top edge y = 200 and its left edge x = 100
+        Dim a = Line(100, 200, 100, 300)
+        Dim b = Line(100, 300, 200, 300)
+        p.Run(Sub()
+                  a.MfNext = b
+                  b.MfPrev = a
+              End Sub)
+        SelectOnly(a, b)
+        Menu(p, "MenuGroup_Group")
+        Dim g = Active(p)
+        Dim dark = Function(horz As Boolean, x As Integer, y As Integer)
+                       Return p.Run(Function()
+                                        Using bm As New Bitmap(480, 480), gr = Graphics.FromImage(bm)
+                                            gr.Clear(Color.White)
+                                            Dim hdc = gr.GetHdc().ToInt32()
+                                            ClearOperation()
+                                            If horz Then g.ShowPlgHorz(hdc, 0.5, DeformModeConstants.DEFORMMODE_LEFTTOP) Else g.ShowPlgVert(hdc, 0.5, DeformModeConstants.DEFORMMODE_LEFTTOP)
+                                            gr.ReleaseHdc()
+                                            Return {-1, 0, 1}.Any(Function(d) bm.GetPixel(x, y + d).GetBrightness() < 0.5)
+                                        End Using
+                                    End Function)
+                   End Function
+        ' the joined line is drawn from (150,300) to (250,300), not 150 further right
+        Assert.Equal({True, False}, {dark(True, 175, 300), dark(True, 300, 300)})
+        ' and from (100,300) to (200,350), not 50 lower
+        Assert.Equal({True, False}, {dark(False, 125, 312), dark(False, 125, 362)})
+        p.Run(Sub() ClearOperation())
+    End Sub
+
+    <Fact>
     Public Sub ScaleSetSizeFreeTransformAndMirror()
         Menu(p, "MenuDeformMode_LeftTop")
         Dim s = Line(100, 100, 200, 100, 200, 200, 100, 200)
