@@ -512,7 +512,7 @@ Partial Friend Class MfMake
         Next
         If FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
             Select Case m_TextAlign And TextAlignConstants.TA_HORZ_MASK
-                Case TextAlignConstants.TA_VCENTER
+                Case TextAlignConstants.TA_HCENTER
                     ax = (dx(0) + dx(1)) / 2 : dx(0) = ax - vd / 2 : dx(1) = ax + vd / 2
                 Case TextAlignConstants.TA_LEFT
                     dx(1) = dx(0) + vd
