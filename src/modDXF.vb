@@ -1099,7 +1099,7 @@ Module modDXF
 		Dim lz As Double = defth * sc
 		
 		Dim m0 As MfMake
-		Dim m As MfMake
+		Dim m As New MfMake
 		
 		Dim colr As Integer = C_BYLAYER
 		Dim dimtyp As Integer
