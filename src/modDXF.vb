@@ -2222,9 +2222,9 @@ Module modDXF
 							Dim aa As Double = Val(.XFuncStr)
 							Dim bb As Double = Val(.YFuncStr)
 							t0 = .CommentStr
-							For Each m In .Children
+							For Each mc As MfMake In .Children
 								dr = New MfMake
-								m.CopyObject(dr, False, False)
+								mc.CopyObject(dr, False, False)
 								Dim o As MfMake = dr
 								With o
 									For il = 0 To .DataCount() - 1
