@@ -2230,8 +2230,10 @@ Module modDXF
 									For il = 0 To .DataCount() - 1
 										dx = .DataX(il) / sc + xmin - aa
 										dy = (canh - .DataY(il)) / sc + ymin - bb
-										.DataX(il) = sc * (xl + dx - xmin)
-										.DataY(il) = canh - sc * (yl + dy - ymin)
+										' xl and yl are page coordinates already, so only the offset from the
+										' block base point is scaled.
+										.DataX(il) = xl + sc * dx
+										.DataY(il) = yl - sc * dy
 									Next 
 									.CalcPoints()
 								End With
