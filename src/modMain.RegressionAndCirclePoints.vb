@@ -151,7 +151,7 @@ Partial Module modMain
     ''' returns True, leaving the children alone. Under On Error Resume Next a failing step does not
     ''' stop it.
     ''' </summary>
-    Public Function UpdateCircPoint(ByVal gg As MfMake, ByVal mout As MfMake, ByVal bTest As Boolean) As Boolean
+    Public Function UpdateCircPoint(ByVal gg As MfMake, ByRef mout As MfMake, ByVal bTest As Boolean) As Boolean
 
         On Error Resume Next
 
