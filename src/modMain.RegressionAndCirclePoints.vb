@@ -247,7 +247,9 @@ Partial Module modMain
                     X1 = .MinX() + (Log(xf1) - Log(x1t)) / (Log(x2t) - Log(x1t)) * .SizeX
                     X2 = .MinX() + (Log(xf2) - Log(x1t)) / (Log(x2t) - Log(x1t)) * .SizeX
                 End If
-                If Err.Number <> 0 Then
+                ' Log gives NaN or -Infinity for 0 and below instead of an error, so those values are
+                ' checked as well.
+                If Err.Number <> 0 Or dX1 <= 0 Or (bXFunc And (xf1 <= 0 Or xf2 <= 0)) Then
                     Call GMsgBox("対数軸では0以下のX座標を表示できません。", MsgBoxStyle.Exclamation)
                     Exit Function
                 End If
@@ -270,7 +272,7 @@ Partial Module modMain
                     Y1 = .MinY() + (Log(yf1) - Log(y2t)) / (Log(y1t) - Log(y2t)) * .SizeY
                     Y3 = .MinY() + (Log(yf2) - Log(y2t)) / (Log(y1t) - Log(y2t)) * .SizeY
                 End If
-                If Err.Number <> 0 Then
+                If Err.Number <> 0 Or dY <= 0 Or (bYFunc And (yf1 <= 0 Or yf2 <= 0)) Then
                     Call GMsgBox("対数軸では0以下のY座標を表示できません。", MsgBoxStyle.Exclamation)
                     Exit Function
                 End If
