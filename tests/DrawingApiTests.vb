@@ -153,4 +153,28 @@ Public Class DrawingApiTests
         Menu(p, "MenuLoadMetafile")
         Assert.Equal({"20,20 120,40"}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Select(Function(m) m.StartX & "," & m.StartY & " " & m.TermX & "," & m.TermY).ToArray()))
     End Sub
+
+    ''' <summary>
+    ''' DXF drawings read with the File menu's DXF import, each on a new page: a hidden DIMENSION
+    ''' (group 60) does not end the import, and a LEADER keeps its line, with the block of its
+    ''' dimension style copied to its point. The extent 10..110 on the 640 x 480 page less 20 gives
+    ''' the scale 4.6, so (20,20) comes to 46,414.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportedDxfKeepsItsDimensionsAndLeaders()
+        Dim head = "0|SECTION|2|HEADER|9|$EXTMIN|10|10|20|10|9|$EXTMAX|10|110|20|110|0|ENDSEC|0|SECTION|2|"
+        Dim lines = Function(body As String)
+                        Dim file = IO.Path.Combine(dir, "drawing.dxf")
+                        IO.File.WriteAllText(file, (head & body & "|0|ENDSEC|0|EOF|").Replace("|", vbLf))
+                        NewDocument(p)
+                        AnswerOwnFile(file)
+                        p.Answer(Of frmDXF)(Sub(d) d.cmdOK.PerformClick())
+                        Menu(p, "MenuLoadDXF")
+                        Return p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Select(Function(m) String.Join(" ", Enumerable.Range(0, m.DataCount).Select(Function(i) Math.Round(m.DataX(i)) & "," & Math.Round(m.DataY(i))))).OrderBy(Function(t) t).ToArray())
+                    End Function
+        ' the dimension's line from 15/25 to 10/20, and the LINE after it
+        Assert.Equal({"230,138 46,138", "46,414 230,368"}, lines("ENTITIES|0|DIMENSION|8|0|60|1|70|3|10|20|20|80|15|60|25|80|0|LINE|8|0|10|20|20|20|11|60|21|30"))
+        ' the leader from (50,50) to (90,90), and the block's line of 5 from its base put at the leader's point
+        Assert.Equal({"184,276 368,92", "368,92 391,92"}, lines("TABLES|0|DIMSTYLE|2|ARR|341|1F|0|ENDSEC|0|SECTION|2|BLOCKS|0|BLOCK|8|0|2|ARROW|5|1F|10|0|20|0|0|LINE|8|0|10|0|20|0|11|5|21|0|0|ENDBLK|0|ENDSEC|0|SECTION|2|ENTITIES|0|LEADER|8|0|3|ARR|10|50|20|50|10|90|20|90"))
+    End Sub
 End Class
