@@ -102,4 +102,14 @@ Public Class DialogTests
         Assert.Empty(failed)
     End Sub
 
+    ''' <summary>The message box with the retry/cancel and abort/retry/ignore sets shows OK and Cancel.</summary>
+    <Fact>
+    Public Sub MessageBoxWithRetryButtonsAnswersOKOrCancel()
+        p.Answer(Of frmMsgBox)(Sub(d) d.cmdCancel.PerformClick())
+        Dim retry = p.Run(Function() GMsgBox("?", MsgBoxStyle.RetryCancel))
+        p.Answer(Of frmMsgBox)(Sub(d) d.cmdOK.PerformClick())
+        Dim abort = p.Run(Function() GMsgBox("?", MsgBoxStyle.AbortRetryIgnore))
+        Assert.Equal({MsgBoxResult.Cancel, MsgBoxResult.Ok}, {retry, abort})
+    End Sub
+
 End Class
