@@ -432,4 +432,26 @@ Public Class GraphTests
         Assert.Equal(0, n)
         Assert.Equal("first one second one", p.Run(Function() String.Join(" ", g.Children.Cast(Of MfMake)().Select(Function(c) c.Caption))))
     End Sub
+
+    ''' <summary>
+    ''' A marker with an X bar on a log axis area (UpdateCircPoint): the caller gets the marker
+    ''' back, and a center at 0 is refused with the warning.
+    ''' </summary>
+    <Fact>
+    Public Sub CircPointHandsBackItsMarkerAndRefusesZeroOnALogAxis()
+        Dim make = Function(center As String)
+                       Dim g As New MfMake With {.FigType = FigTypeConstants.FIG_FUNDAMENTAL, .FundType = "rect", .LogX = True, .LimX1Str = "1", .LimX2Str = "100", .LimY1Str = "0", .LimY2Str = "10",
+                           .MinStr = center, .MaxStr = "10", .XFuncStr = "1|0.5", .YFuncStr = "0", .PointStr = "0", .LoopStr = "rect|1|0|0|0|0"}
+                       g.SetDiagonal(100, 100, 300, 300)
+                       g.CalcPoints()
+                       Return g
+                   End Function
+        Dim mout As MfMake = Nothing
+        Assert.True(p.Run(Function() UpdateCircPoint(make("10,5"), mout, False)))
+        ' 10 is halfway from 1 to 100 on X (100..300), 5 halfway on Y: the marker of 10 around 200,200
+        Assert.Equal("195,195-205,205", p.Run(Function() mout.MinX & "," & mout.MinY & "-" & mout.MaxX & "," & mout.MaxY))
+        Dim built = True
+        Assert.Equal(1, Told(Sub() built = p.Run(Function() UpdateCircPoint(make("0,5"), mout, False))))
+        Assert.False(built)
+    End Sub
 End Class
