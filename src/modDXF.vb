@@ -512,6 +512,9 @@ Module modDXF
 		End If
 		
 		mn = Nothing
+		' The module's m0 may still hold the last line of an earlier import, which the first LINE
+		' would otherwise be joined onto.
+		modDXF.m0 = Nothing
 		bNoRead = False
 		bWithinBlock = False
 		angdir = 0
