@@ -176,5 +176,8 @@ Public Class DrawingApiTests
         Assert.Equal({"230,138 46,138", "46,414 230,368"}, lines("ENTITIES|0|DIMENSION|8|0|60|1|70|3|10|20|20|80|15|60|25|80|0|LINE|8|0|10|20|20|20|11|60|21|30"))
         ' the leader from (50,50) to (90,90), and the block's line of 5 from its base put at the leader's point
         Assert.Equal({"184,276 368,92", "368,92 391,92"}, lines("TABLES|0|DIMSTYLE|2|ARR|341|1F|0|ENDSEC|0|SECTION|2|BLOCKS|0|BLOCK|8|0|2|ARROW|5|1F|10|0|20|0|0|LINE|8|0|10|0|20|0|11|5|21|0|0|ENDBLK|0|ENDSEC|0|SECTION|2|ENTITIES|0|LEADER|8|0|3|ARR|10|50|20|50|10|90|20|90"))
+        ' a square of four LINEs imported twice gives the same lines the second time
+        Dim square = "ENTITIES|0|LINE|8|0|10|20|20|20|11|60|21|20|0|LINE|8|0|10|60|20|20|11|60|21|60|0|LINE|8|0|10|60|20|60|11|20|21|60|0|LINE|8|0|10|20|20|60|11|20|21|20"
+        Assert.Equal(lines(square), lines(square))
     End Sub
 End Class
