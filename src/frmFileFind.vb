@@ -68,7 +68,7 @@ Public Class frmFileFind
 
     Dim Dir As IO.DirectoryInfo
     Dir = My.Computer.FileSystem.GetDirectoryInfo(txtPath.Text)
-    If Dir Is Nothing Then
+    If Dir Is Nothing OrElse Not Dir.Exists Then
       GMsgBox("検索場所が見つかりません。", MsgBoxStyle.Exclamation, "", Nothing, 0)
       FindEnd(True)
     Else
