@@ -105,34 +105,39 @@ Public Class frmFileFind
       If LCase(ff.Name) Like strFileName Then
         lblResult.Text = ff.Name & " [検索中...]"
         Application.DoEvents()
-        Using sr As New IO.StreamReader(ff.FullName, EncodingShiftJIS())
-          While sr.EndOfStream = False
-            str2 = sr.ReadLine()
-            ' Only the first matching CAPTION line counts per file. Option Compare Text makes Like
-            ' ignore case; ?, #, [ and * in the phrase act as wildcards.
-            If str2.StartsWith("""CAPTION""", StringComparison.Ordinal) AndAlso str2 Like strPattern Then
-              'ｷｬﾌﾟｼｮﾝを含んでいる
-              strLine = ff.Name & " @ " & Path
-              If ListBox1.FindStringExact(strLine) < 0 Then
-                ListBox1.Items.Add(strLine)
-                ListBox1.TopIndex = ListBox1.Items.Count - 1
-              End If
-              Exit While
-            End If
-
-            ' Yields to the message loop every 100 lines so Abort and Esc are seen inside long
-            ' files. The count runs on across files of one folder.
-            iKeyInCount = (iKeyInCount + 1) Mod 100
-            If iKeyInCount = 0 Then
-              Application.DoEvents()
-              If bAbort Then
-                '検索中止
+        ' A file that cannot be opened or read is skipped, and the search goes on.
+        Try
+          Using sr As New IO.StreamReader(ff.FullName, EncodingShiftJIS())
+            While sr.EndOfStream = False
+              str2 = sr.ReadLine()
+              ' Only the first matching CAPTION line counts per file. Option Compare Text makes Like
+              ' ignore case; ?, #, [ and * in the phrase act as wildcards.
+              If str2.StartsWith("""CAPTION""", StringComparison.Ordinal) AndAlso str2 Like strPattern Then
+                'ｷｬﾌﾟｼｮﾝを含んでいる
+                strLine = ff.Name & " @ " & Path
+                If ListBox1.FindStringExact(strLine) < 0 Then
+                  ListBox1.Items.Add(strLine)
+                  ListBox1.TopIndex = ListBox1.Items.Count - 1
+                End If
                 Exit While
               End If
-            End If
-          End While
-          sr.Close()
-        End Using
+
+              ' Yields to the message loop every 100 lines so Abort and Esc are seen inside long
+              ' files. The count runs on across files of one folder.
+              iKeyInCount = (iKeyInCount + 1) Mod 100
+              If iKeyInCount = 0 Then
+                Application.DoEvents()
+                If bAbort Then
+                  '検索中止
+                  Exit While
+                End If
+              End If
+            End While
+            sr.Close()
+          End Using
+        Catch ex As UnauthorizedAccessException
+        Catch ex As IO.IOException
+        End Try
       End If
       Application.DoEvents()
       If bAbort Then
@@ -143,7 +148,12 @@ Public Class frmFileFind
 
     If chkSubdir.Checked Then
       For Each di2 In Folder.GetDirectories
-        PerformFind(di2, False)
+        ' A folder that cannot be listed is skipped, and the search goes on.
+        Try
+          PerformFind(di2, False)
+        Catch ex As UnauthorizedAccessException
+        Catch ex As IO.IOException
+        End Try
         Application.DoEvents()
         ' Each recursion level checks bAbort, so an abort unwinds the whole tree.
         If bAbort Then

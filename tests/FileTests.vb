@@ -100,6 +100,33 @@ Public Class FileTests
         Assert.Equal("needle 保存", Captions())
     End Sub
 
+    <Fact>
+    Public Sub FileSearchTellsAMissingFolderAndGoesPastAFileItCannotOpen()
+        ' the hit lies in a subfolder; beside it, in the folder searched first, a link to a file that is gone
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(dir, "sub")).FullName
+        IO.File.WriteAllText(IO.Path.Combine(folder, "found.mfx"), """CAPTION"",""needle""" & vbCrLf)
+        Diagnostics.Process.Start("ln", "-s /nonexistent.mfx " & IO.Path.Combine(dir, "gone.mfx")).WaitForExit()
+        Dim said As New List(Of String), hits As String = Nothing
+        p.Answer(Of frmFileFind)(Sub(d)
+                                     d.txtName.Text = "*"
+                                     d.txtWord.Text = "needle"
+                                     For Each path In {IO.Path.Combine(dir, "none"), dir}
+                                         d.txtPath.Text = path
+                                         Answer(Of frmMsgBox)(p, Sub(m)
+                                                                     said.Add(MsgText(m))
+                                                                     m.cmdOK.PerformClick()
+                                                                 End Sub)
+                                         d.cmdFindStart.PerformClick()
+                                     Next
+                                     hits = String.Join("|", d.ListBox1.Items.Cast(Of String)())
+                                     d.cmdCloseDialog.PerformClick()
+                                 End Sub)
+        Menu(p, "MenuFindText")
+        Assert.Equal(0, Stuck)
+        Assert.Equal({"検索場所が見つかりません。", "1個のファイルが見つかりました。"}, said)
+        Assert.Equal("found.mfx @ " & folder, hits)
+    End Sub
+
     ''' <summary>cups-pdf's output folder for this user: the Out line of its configuration.</summary>
     Private Shared Function PdfFolder() As String
         Dim home = IO.File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = Environment.UserName)(5)
