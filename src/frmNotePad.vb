@@ -61,6 +61,7 @@ Public Class frmNotePad
         Dim k As Integer
         Dim p As Integer
         Dim i As Integer
+        Dim n As Integer
 
         On Error GoTo ErrorHandler
 
@@ -137,7 +138,9 @@ Public Class frmNotePad
             End If
 
             ' s collects the text already handled. For b = "a<FORMAT 0.0>[1.23]z" and v = "4", x
-            ' is 13, s gets "a<FORMAT 0.0>[4]" and b becomes "z".
+            ' is 13, s gets "a<FORMAT 0.0>[4]" and b becomes "z". n keeps the length before, so an
+            ' unmatched bracket below can take this tag back out.
+            n = Len(s)
             s = s & Strings.Left(b, x) & "[" & v & "]"
 
             ' Depth counting skips nested brackets, so the old value is removed up to its matching
@@ -154,6 +157,7 @@ Public Class frmNotePad
             Loop
 
             If x > Len(b) Then
+                s = Strings.Left(s, n)
                 modMain.GMsgBox("FORMATタグの括弧が対応していません。" + _
                     "<BR>処理は中断されました。", vbExclamation, "", Nothing, 0)
                 Exit Do
