@@ -642,9 +642,7 @@ ErrorHandler:
     End Sub
 
     Private Sub MenuTag_Fonts_Click(sender As Object, e As EventArgs) Handles MenuTag_Symbol.Click,
-        MenuTag_FontEnd.Click, MenuTag_FontUser.Click, MenuTag_Min.Click, MenuTag_Got.Click, MenuTag_MinP.Click,
-        MenuTag_GotP.Click, MenuTag_Meiryo.Click, MenuTag_Times.Click, MenuTag_Arial.Click, MenuTag_Courier.Click,
-        MenuTag_Tahoma.Click
+        MenuTag_FontEnd.Click, MenuTag_FontUser.Click
 
         Dim m As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         Dim s As String = TextBox1.SelectedText

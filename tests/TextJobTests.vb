@@ -86,6 +86,32 @@ Public Class TextJobTests
     End Sub
 
     <Fact>
+    Public Sub EditorFillsNumbersUpToAnUnmatchedBracketAndPutsAFontTagOnce()
+        Shape("Hello", 100)
+        Dim filled As String = Nothing, tagged As String = Nothing
+        p.Answer(Of frmNotePad)(Sub(d)
+                                    ' the second FORMAT tag's bracket is never closed: it stays as it was
+                                    d.TextBox1.Text = "a<FORMAT 0>[1]b<FORMAT 0>[2c"
+                                    d.TextBox1.Select(0, 0)
+                                    Clipboard.SetText("7" & vbTab & "8")
+                                    Reply(Function(m)
+                                              Reply(Function(x) x.cmdOK)
+                                              Return m.cmdOK
+                                          End Function)
+                                    d.MenuPasteNumbers.PerformClick()
+                                    filled = d.TextBox1.Text
+                                    d.TextBox1.Text = "abc"
+                                    d.TextBox1.SelectAll()
+                                    d.MenuTag_Times.PerformClick()
+                                    tagged = d.TextBox1.Text
+                                    d.Close()
+                                End Sub)
+        Menu(p, "PopupMenuTextEdit")
+        Assert.Equal("a<FORMAT 0>[7]b<FORMAT 0>[2c", filled)
+        Assert.Equal("<Times>abc</Font>", tagged)
+    End Sub
+
+    <Fact>
     Public Sub FontsAreReplacedOnThePage()
         Dim a = Shape("A", 100), b = Shape("B", 200)
         ' the fonts as this machine's font system names them
