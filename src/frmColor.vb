@@ -525,6 +525,7 @@ Public Class frmColor
     Private Sub MenuRGBFromAO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuRGBFromAO.Click
 
         Try
+            LastColor = MfActive.GetTypicalColor()
             SetCustomColor()
         Catch ex As Exception
         End Try

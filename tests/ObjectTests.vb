@@ -118,6 +118,32 @@ Public Class ObjectTests
     End Sub
 
     <Fact>
+    Public Sub PickerSwatchTakesTheActiveFiguresColour()
+        NewDocument(p)
+        DrawShape(p, "rect", "", New Rectangle(20, 20, 80, 60))
+        Menu(p, "MenuToolPointer")
+        Click(p, 20, 50)
+        p.Run(Sub()
+                  Active(p).LineColor = &H1EC80A
+                  Active(p).FillColor = &H123456
+              End Sub)
+        ' the picker of the fill colour: its first user swatch, right-clicked, takes the figure's
+        ' own colour, that of its line
+        Dim took As Integer
+        p.Answer(Of frmColor)(Sub(c)
+                                  Dim keep = c.btnColorUser_0.BackColor
+                                  GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c.btnColorUser_0, {New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0)})
+                                  c.MenuRGBFromAO.PerformClick()
+                                  took = ColorTranslator.ToOle(c.btnColorUser_0.BackColor)
+                                  c.btnColorUser_0.BackColor = keep
+                                  c.Close()
+                              End Sub)
+        Menu(p, "PMenuFillColor")
+        p.Run(Sub() p.Main.SaveCustColors())
+        Assert.Equal(&H1EC80A, took)
+    End Sub
+
+    <Fact>
     Public Sub ColourToneFormulaIsCheckedThenApplied()
         NewDocument(p)
         DrawShape(p, "rect", "", New Rectangle(20, 20, 80, 60))
