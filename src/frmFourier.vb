@@ -206,6 +206,8 @@ Public Class frmFourier
 
 			If bHarmonics Then
 				nHarDrawn = CInt2(Eval(harList(nHar - 1)).Real)
+				' Only harmonics 0 to nPts/2 have coefficients; others in the list are left out.
+				If nHarDrawn < 0 Or nHarDrawn > nCoef Then Continue For
 			ElseIf bFrequency Then
 				nHarDrawn = nHar
 			Else

@@ -235,6 +235,34 @@ Public Class GraphTests
     End Sub
 
     ''' <summary>
+    ''' The same 20 points with the harmonics listed as 3, 15 and -1: only 0 to 10 have a
+    ''' coefficient, so harmonic 3 alone is drawn and its gain 0.25 copied.
+    ''' </summary>
+    <Fact>
+    Public Sub FourierHarmonicsListLeavesOutThoseBeyondHalfThePoints()
+        Dim xy As New List(Of Single)
+        For i = 0 To 19
+            Dim t = 2 * Math.PI * i / 20
+            xy.Add(20 + 10 * i) : xy.Add(CSng(200 + 2 * Math.Sin(t) + 0.5 * Math.Sin(3 * t)))
+        Next
+        AddLine(xy.ToArray())
+        p.Run(Sub() Clipboard.SetText("none"))
+        Dim dlg As frmFourier = Nothing
+        p.Answer(Of frmFourier)(Sub(d)
+                                    dlg = d
+                                    d.optHarmonics.Checked = True
+                                    d.txtNumHarmonics.Text = "3,15,-1"
+                                    d.chkGain.Checked = True
+                                    d.chkPhase.Checked = False
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        Menu(p, "MenuFourier")
+        p.Run(Sub() dlg.optFrequency.Checked = True)
+        Dim gains = p.Run(Function() Clipboard.GetText()).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(0.25, Val(gains.Single()), 3)
+    End Sub
+
+    ''' <summary>
     ''' The right angle (100,200)-(200,200)-(200,100) has the bisector y = x, which leaves the
     ''' canvas at its corner (0,0) and at the bottom edge (h,h).
     ''' </summary>
