@@ -624,10 +624,10 @@ Public Class frmPicShow
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                             If Len(.PictureName) > 0 Then
-                                ' A match needs all four bounds equal to the stored range, so a
-                                ' picture moved or resized by any amount on another page is not
-                                ' found.
-                                If .MinX() = Me.RangeMinX AndAlso .MaxX() = Me.RangeMaxX AndAlso .MinY() = Me.RangeMinY AndAlso .MaxY() = Me.RangeMaxY Then
+                                ' A match needs all four bounds, rounded by CInt2 as the stored
+                                ' range is, equal to that range, so a picture on another page
+                                ' whose rounded bounds differ by any amount is not found.
+                                If CInt2(.MinX()) = Me.RangeMinX AndAlso CInt2(.MaxX()) = Me.RangeMaxX AndAlso CInt2(.MinY()) = Me.RangeMinY AndAlso CInt2(.MaxY()) = Me.RangeMaxY Then
                                     Me.Page = i
                                     Me.Text = .PictureName
                                     blnOK = True

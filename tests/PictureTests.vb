@@ -90,4 +90,50 @@ Public Class PictureTests
         Assert.Equal(Color.White.ToArgb(), Canvas(325, 225))
         Assert.NotEqual(Color.White.ToArgb(), Canvas(375, 225))
     End Sub
+
+    ''' <summary>
+    ''' The same picture at 300.4,200.4 on pages 1 and 2: the picture window of the first finds
+    ''' the second at the same place with Next.
+    ''' </summary>
+    <Fact>
+    Public Sub PictureWindowFindsThePictureAtTheSamePlaceOnTheNextPage()
+        Dim kept = GetAllSettings("メタファイル コンポーザ", "PicShow")
+        Dim pics As New List(Of MfMake)
+        For pg = 0 To 1
+            If pg = 1 Then Menu(p, "MenuNewPage") : Choose(0)
+            Assert.True(CBool(p.CallPrivate("DropOnCanvas", png, 300.0F, 200.0F)))
+            pics.Add(Figures(p).Single())
+            p.Run(Sub() pics(pg).OffsetData(0.4F, 0.4F))
+        Next
+        Menu(p, "MenuTopPage")
+        p.Run(Sub() p.Main.SetMfActive(pics(0), False))
+        p.CallPrivate("DoGroupPicture", pics(0).PictureName)
+        Dim w As frmPicShow = Nothing
+        For i = 1 To 50
+            w = p.Run(Function() Application.OpenForms.OfType(Of frmPicShow)().FirstOrDefault(Function(f) f.Visible))
+            If w IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Dim told = 0
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each m In Application.OpenForms.OfType(Of frmMsgBox)().Where(Function(f) f.Visible).ToList()
+                                    told += 1
+                                    m.cmdOK.PerformClick()
+                                Next
+                            End Sub
+        p.Run(Sub() tm.Start())
+        p.Run(Sub() w.MenuNext.PerformClick())
+        p.Run(Sub()
+                  tm.Dispose()
+                  w.Close()
+              End Sub)
+        ' the window's place, saved as it closes, put back
+        DeleteSetting("メタファイル コンポーザ", "PicShow")
+        For i = 0 To If(kept Is Nothing, -1, kept.GetUpperBound(0))
+            SaveSetting("メタファイル コンポーザ", "PicShow", kept(i, 0), kept(i, 1))
+        Next
+        Assert.Equal(0, told)
+        Assert.Equal(1, w.Page)
+    End Sub
 End Class
