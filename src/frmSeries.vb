@@ -833,6 +833,9 @@ Public Class frmSeries
         Dim i As Integer
         Dim sSetting As String
 
+        ' The first time the form is shown, the colour button loads before the form does, while
+        ' cmbMarkerWidth still holds its default text and not the series' width.
+        If Not bLoaded Then Exit Sub
         sSetting = cmbMarkerWidth.Text
 
         If VB.Right(sSetting, 1) = "*" Then

@@ -76,6 +76,35 @@ Public Class DialogTests
         Assert.Equal(10.0F, m.MfHead.EchoX)
     End Sub
 
+    ''' <summary>
+    ''' A group of one line whose marker has an outline 3 wide, edited as a data series and
+    ''' answered OK as shown: the remade marker keeps the width 3.
+    ''' </summary>
+    <Fact>
+    Public Sub SeriesDialogKeepsTheMarkerOutlineWidth()
+        NewDocument(p)
+        Dim a = p.Run(Function()
+                          Dim mk As New MfMake With {.FigType = FigTypeConstants.FIG_FUNDAMENTAL, .FundType = "rect", .LineWidth = 3, .Isotropic = True, .IsLineMarker = True}
+                          mk.AddData(0, 0) : mk.AddData(8, 0) : mk.AddData(8, 8) : mk.AddData(0, 8)
+                          Dim line As New MfMake With {.FigType = FigTypeConstants.FIG_LINE}
+                          line.AddData(50, 50) : line.AddData(150, 100)
+                          Dim g As New MfMake With {.FigType = FigTypeConstants.FIG_GROUP}
+                          For Each m In {mk, line, g}
+                              m.CalcPoints(False)
+                              AddMfItem(m)
+                          Next
+                          line.Children.Add(mk, Nothing, Nothing, Nothing) : mk.MfParent = line
+                          g.Children.Add(line, Nothing, Nothing, Nothing) : line.MfParent = g
+                          g.CalcPoints(False)
+                          g.Selected = True
+                          p.Main.SetMfActive(g, False)
+                          Return line
+                      End Function)
+        p.Answer(Of frmSeries)(Sub(d) d.cmdOK.PerformClick())
+        p.Run(Sub() p.Main.MenuConvert.PerformClick())
+        Assert.Equal(3.0F, p.Run(Function() a.Children(1).LineWidth))
+    End Sub
+
     ''' <summary>Forms that nothing in the program opens (JOBS.md section 6).</summary>
     Private Shared ReadOnly Unopened As String() = {"frmCalc", "frmCanvas", "frmColorTone", "frmHilight", "frmMultiCombine", "frmOLE", "frmPickup", "frmCalcTF", "frmCopyVertexData", "frmOrder", "frmPageView", "frmTFFit"}
 
