@@ -347,7 +347,7 @@ Public Class frmPicShow
             Dim minynew As Integer
             minxnew = -1000000
             minynew = -1000000
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -360,7 +360,7 @@ Public Class frmPicShow
                     End If
                 End With
             Next
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -378,7 +378,7 @@ Public Class frmPicShow
             Next
             minxnew = -1000000
             minynew = -1000000
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -391,7 +391,7 @@ Public Class frmPicShow
                     End If
                 End With
             Next
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then

@@ -92,8 +92,9 @@ Public Class PictureTests
     End Sub
 
     ''' <summary>
-    ''' The same picture at 300.4,200.4 on pages 1 and 2: the picture window of the first finds
-    ''' the second at the same place with Next.
+    ''' The same picture at 300.4,200.4 on pages 1 and 2, and at 400,300 on page 2: the picture
+    ''' window of the first finds the second at the same place with Next, and then, while the
+    ''' editor still shows page 1, the right-bottom picture of page 2.
     ''' </summary>
     <Fact>
     Public Sub PictureWindowFindsThePictureAtTheSamePlaceOnTheNextPage()
@@ -105,6 +106,8 @@ Public Class PictureTests
             pics.Add(Figures(p).Single())
             p.Run(Sub() pics(pg).OffsetData(0.4F, 0.4F))
         Next
+        Choose(0)
+        Assert.True(CBool(p.CallPrivate("DropOnCanvas", png, 400.0F, 300.0F)))
         Menu(p, "MenuTopPage")
         p.Run(Sub() p.Main.SetMfActive(pics(0), False))
         p.CallPrivate("DoGroupPicture", pics(0).PictureName)
@@ -124,6 +127,8 @@ Public Class PictureTests
                             End Sub
         p.Run(Sub() tm.Start())
         p.Run(Sub() w.MenuNext.PerformClick())
+        Dim page = w.Page
+        p.Run(Sub() w.MenuShowRightDown.PerformClick())
         p.Run(Sub()
                   tm.Dispose()
                   w.Close()
@@ -134,6 +139,7 @@ Public Class PictureTests
             SaveSetting("メタファイル コンポーザ", "PicShow", kept(i, 0), kept(i, 1))
         Next
         Assert.Equal(0, told)
-        Assert.Equal(1, w.Page)
+        Assert.Equal(1, page)
+        Assert.Equal(400, w.RangeMinX)
     End Sub
 End Class
