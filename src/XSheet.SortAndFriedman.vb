@@ -473,6 +473,14 @@ Partial Friend Class XSheet
         ' differing only in the flag passed.
         Select Case nMode
             Case 1
+                ' The exact route walks up to (k!)^n orderings of the ranks. 4 treatments with 6
+                ' subjects, 24^6, take some 15 seconds; larger designs run for minutes or more, or
+                ' run out of memory, and from 13 treatments k! overflows.
+                Dim dOrders As Double = 1
+                For i = 2 To nRow
+                    dOrders *= i
+                Next i
+                If dOrders ^ nAvaildata > 24.0# ^ 6 Then Return CALC_ERROR
                 Return CStr(FriedmanP_ExactTies(nRow, nAvaildata, r))
 
             Case 2

@@ -89,6 +89,17 @@ Public Class SheetTests
     End Sub
 
     ''' <summary>
+    ''' Friedman's test with the exact route asked for (third argument 1) on 13 treatments, one a row,
+    ''' of 2 subjects: its (13!)² orderings of the ranks cannot be walked, so the cell says so.
+    ''' </summary>
+    <Fact>
+    Public Sub ExactFriedmanOfThirteenTreatmentsCannotBeComputed()
+        Dim x = Sheet(Enumerable.Range(1, 13).Select(Function(i) {CStr(i), CStr(2 * i)}).Concat({({"=friedman(R1C1:R13C2,1,1)"})}).ToArray())
+        Assert.Equal(0, Stuck)
+        Assert.Equal("*計算不能*", p.Run(Function() x.CellTextEx(13, 0, True)))
+    End Sub
+
+    ''' <summary>
     ''' butter(1, 0.5), a first-order lowpass at half the Nyquist frequency (sin 1, cos 0): numerator
     ''' b = 1 / 2 twice, denominator a = 1 and (1 - 0 - 1) / 2 = 0. Row 1 holds b and row 2 a.
     ''' </summary>
