@@ -370,7 +370,7 @@ Friend Module modScaleRec
                 ' has no effect on the output.
                 RtlMoveMemoryShortFromPtr(iArrayScaleViewport(0), lpmfr, bytSize)
                 EnumMetaFileProc = 1
-			Case 0
+			Case META_SETVIEWPORTORG
 				If rdSize < 5 Then Return 1
 				Dim iArrayViewPort(rdSize - 1) As Short
 				RtlMoveMemoryShortFromPtr(iArrayViewPort(0), lpmfr, bytSize)

@@ -60,6 +60,11 @@ Public Class DrawingApiTests
               End Sub)
     End Sub
 
+    ''' <summary>Calls a Windows API function that the program declares privately in type t.</summary>
+    Private Shared Function Api(ByVal t As Type, ByVal name As String, ParamArray args() As Object) As Integer
+        Return CInt(t.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, args.Select(Function(a) a.GetType()).ToArray(), Nothing).Invoke(Nothing, args))
+    End Function
+
     <Fact>
     Public Sub FontSizeListHasTheSizes()
         p.Run(Sub() p.Main.btnFontSize.PerformClick())
@@ -179,5 +184,29 @@ Public Class DrawingApiTests
         ' a square of four LINEs imported twice gives the same lines the second time
         Dim square = "ENTITIES|0|LINE|8|0|10|20|20|20|11|60|21|20|0|LINE|8|0|10|60|20|20|11|60|21|60|0|LINE|8|0|10|60|20|60|11|20|21|60|0|LINE|8|0|10|20|20|60|11|20|21|20"
         Assert.Equal(lines(square), lines(square))
+    End Sub
+
+    ''' <summary>
+    ''' A WMF that sets its viewport origin to (50, 20) and draws a 10 x 10 rectangle at (0, 0),
+    ''' replayed 1:1 into x 100 to 200 of a bitmap: the record's origin takes the destination's
+    ''' place, so the rectangle's left edge is at x 50, not moved by both to x 150.
+    ''' </summary>
+    <Fact>
+    Public Sub ScaledReplayTakesTheMetafilesViewportOrigin()
+        Dim dark = p.Run(Function()
+                             Dim dc = Api(GetType(MFDraw), "CreateMetaFile", 0)
+                             Api(GetType(MfPicture), "SetViewportOrgEx", dc, 50, 20, 0)
+                             Api(GetType(MFDraw), "Rectangle", dc, 0, 0, 10, 10)
+                             Dim hmf = Api(GetType(MFDraw), "CloseMetaFile", dc)
+                             Using bm As New Bitmap(200, 100), g = Graphics.FromImage(bm)
+                                 g.Clear(Color.White)
+                                 Dim hdc = g.GetHdc()
+                                 modScaleRec.PlayMetaFileScaled(hdc.ToInt32(), hmf, 100, 0, 100, 100, 0, 0, 100, 100)
+                                 g.ReleaseHdc(hdc)
+                                 Api(GetType(MFDraw), "DeleteMetaFile", hmf)
+                                 Return {50, 150}.Select(Function(x) bm.GetPixel(x, 25).GetBrightness() < 0.5).ToArray()
+                             End Using
+                         End Function)
+        Assert.Equal({True, False}, dark)
     End Sub
 End Class
