@@ -570,6 +570,7 @@ DataOK:
 	
 	Private Sub MenuRGBFromAO_Click(sender As Object, e As EventArgs) Handles MenuRGBFromAO.Click
 		Try
+			LastUsedColor = MfActive.GetTypicalColor()
 			Call SetCustomColor()
         Catch ex As Exception
 		End Try

@@ -141,6 +141,17 @@ Public Class ObjectTests
         Menu(p, "PMenuFillColor")
         p.Run(Sub() p.Main.SaveCustColors())
         Assert.Equal(&H1EC80A, took)
+        ' the main window's own user swatch does the same
+        Dim b0 = p.Main.btnColorUser_0, keep0 = b0.BackColor
+        p.Run(Sub() GetType(frmMain).GetField("LastUsedColor", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(p.Main, &H10203))
+        p.CallPrivate("btnColorUser_MouseDown", b0, New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))
+        Menu(p, "MenuRGBFromAO")
+        took = ColorTranslator.ToOle(b0.BackColor)
+        p.Run(Sub()
+                  b0.BackColor = keep0
+                  p.Main.SaveCustColors()
+              End Sub)
+        Assert.Equal(&H1EC80A, took)
     End Sub
 
     <Fact>
