@@ -426,7 +426,7 @@ Partial Friend Class frmMain
                 End If
             Next
         End If
-        SetEvalErrorMode(EvalErrorMode.EEM_NoShow)
+        SetEvalErrorMode(EvalErrorMode.EEM_DefaultShow)
         If Len(ErrStr) > 0 Then
             GMsgBox("数値に変換できないデータが含まれています。<BR>" & ErrStr)
         Else

@@ -482,4 +482,11 @@ Public Class GraphTests
         Assert.Equal(1, Told(Sub() built = p.Run(Function() UpdateCircPoint(make("0,5"), mout, False))))
         Assert.False(built)
     End Sub
+
+    ''' <summary>The numeric check of pasted text leaves the evaluator's error messages on.</summary>
+    <Fact>
+    Public Sub NumericCheckOfPastedTextLeavesEvalErrorsShown()
+        Assert.True(CBool(p.CallPrivate("IsTextNumeric", "1" & vbTab & "2" & vbCrLf & "3" & vbTab & "4")))
+        Assert.Equal(EvalErrorMode.EEM_DefaultShow, p.Run(Function() GetEvalErrorMode()))
+    End Sub
 End Class
