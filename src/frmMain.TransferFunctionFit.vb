@@ -225,8 +225,9 @@ Partial Friend Class frmMain
                 bOverwriteFlag = True
                 strPair = True
             End If
+            k1 = 0
             Do
-                k1 = InStr(tmpx, "y=")
+                k1 = InStr(k1 + 1, tmpx, "y=")
                 If k1 = 0 Then Exit Do
                 tmpstr = Mid(tmpx, k1 - 1, 1)
                 If tmpstr = " " Or tmpstr = ":" Then
@@ -241,8 +242,9 @@ Partial Friend Class frmMain
                 tmpx = "h =" & Mid(tmpx, 4)
                 bOverwriteFlag = True
             End If
+            k1 = 0
             Do
-                k1 = InStr(tmpx, "y =")
+                k1 = InStr(k1 + 1, tmpx, "y =")
                 If k1 = 0 Then Exit Do
                 tmpstr = Mid(tmpx, k1 - 1, 1)
                 If tmpstr = " " Or tmpstr = ":" Then
@@ -257,8 +259,9 @@ Partial Friend Class frmMain
                 strPair = True
                 bOverwriteFlag = True
             End If
+            k1 = 0
             Do
-                k1 = InStr(tmpx, "Y=")
+                k1 = InStr(k1 + 1, tmpx, "Y=")
                 If k1 = 0 Then Exit Do
                 tmpstr = Mid(tmpx, k1 - 1, 1)
                 If tmpstr = " " Or tmpstr = ":" Then
@@ -273,8 +276,9 @@ Partial Friend Class frmMain
                 tmpx = "H =" & Mid(tmpx, 4)
                 bOverwriteFlag = True
             End If
+            k1 = 0
             Do
-                k1 = InStr(tmpx, "Y =")
+                k1 = InStr(k1 + 1, tmpx, "Y =")
                 If k1 = 0 Then Exit Do
                 tmpstr = Mid(tmpx, k1 - 1, 1)
                 If tmpstr = " " Or tmpstr = ":" Then

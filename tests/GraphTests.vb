@@ -483,6 +483,40 @@ Public Class GraphTests
         Assert.False(built)
     End Sub
 
+    ''' <summary>
+    ''' Gain and phase read onto an axis 1..100 / -5..5 are fitted with a model that also sets a
+    ''' name ending in y: only the model's own y becomes H, and both curves are built on it.
+    ''' </summary>
+    <Fact>
+    Public Sub TransferFunctionFitRenamesOnlyTheModelsOwnY()
+        p.Run(Sub() p.Main.MenuToolAxis.PerformClick())
+        p.Answer(Of frmAxis)(Sub(d)
+                                 d.txtXMin.Text = "1" : d.txtXMax.Text = "100"
+                                 d.txtYMin.Text = "-5" : d.txtYMax.Text = "5"
+                                 d.cmdOK.PerformClick()
+                             End Sub)
+        Drag(p, 100, 100, 300, 300)
+        Dim g = {"1" & vbTab & "1" & vbCrLf & "10" & vbTab & "0.7" & vbCrLf & "100" & vbTab & "0.1",
+                 "1" & vbTab & "-0.1" & vbCrLf & "10" & vbTab & "-0.8" & vbCrLf & "100" & vbTab & "-1.5"}.Select(
+            Function(data)
+                p.Run(Sub() Clipboard.SetText(data))
+                Answer(Of frmMsgBox)(p, Sub(m) m.cmdYes.PerformClick())
+                Return ReadData("MenuData_Paste", (Sub(d) d.chkXYPlot.Checked = True), True)
+            End Function).ToArray()
+        p.Answer(Of frmTFFit)(Sub(d)
+                                  d.txtFunction.Text = "y=P1/(1+X*P2*1j):ay=arg(y)"
+                                  d.txtNumParam.Text = "2"
+                                  d.txtParamInit(0).Text = "1" : d.txtParamInit(1).Text = "0.1"
+                                  d.cmdFit.PerformClick()
+                                  d.cmdOK.PerformClick()
+                              End Sub)
+        Dim recall = sTFFitRecall
+        Told(Sub() p.CallPrivate("AddFunc2", g(0), g(1)))
+        sTFFitRecall = recall
+        Assert.Equal({"h=P1/(1+X*P2*1j):ay=arg(y):Y=abs(H)", "h=P1/(1+X*P2*1j):ay=arg(y):Y=arg(H)"},
+                     Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_FUNC2).Select(Function(m) m.YFuncStr).ToArray())
+    End Sub
+
     ''' <summary>The numeric check of pasted text leaves the evaluator's error messages on.</summary>
     <Fact>
     Public Sub NumericCheckOfPastedTextLeavesEvalErrorsShown()
