@@ -347,7 +347,7 @@ Public Class frmPicShow
             Dim minynew As Integer
             minxnew = -1000000
             minynew = -1000000
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -360,7 +360,7 @@ Public Class frmPicShow
                     End If
                 End With
             Next
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -378,7 +378,7 @@ Public Class frmPicShow
             Next
             minxnew = -1000000
             minynew = -1000000
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -391,7 +391,7 @@ Public Class frmPicShow
                     End If
                 End With
             Next
-            For Each curMf In MfCollection(MfPage)
+            For Each curMf In MfCollection(Page)
                 With curMf
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
@@ -624,10 +624,10 @@ Public Class frmPicShow
                     If .NoParent = True Then
                         If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
                             If Len(.PictureName) > 0 Then
-                                ' A match needs all four bounds equal to the stored range, so a
-                                ' picture moved or resized by any amount on another page is not
-                                ' found.
-                                If .MinX() = Me.RangeMinX AndAlso .MaxX() = Me.RangeMaxX AndAlso .MinY() = Me.RangeMinY AndAlso .MaxY() = Me.RangeMaxY Then
+                                ' A match needs all four bounds, rounded by CInt2 as the stored
+                                ' range is, equal to that range, so a picture on another page
+                                ' whose rounded bounds differ by any amount is not found.
+                                If CInt2(.MinX()) = Me.RangeMinX AndAlso CInt2(.MaxX()) = Me.RangeMaxX AndAlso CInt2(.MinY()) = Me.RangeMinY AndAlso CInt2(.MaxY()) = Me.RangeMaxY Then
                                     Me.Page = i
                                     Me.Text = .PictureName
                                     blnOK = True

@@ -512,6 +512,9 @@ Module modDXF
 		End If
 		
 		mn = Nothing
+		' The module's m0 may still hold the last line of an earlier import, which the first LINE
+		' would otherwise be joined onto.
+		modDXF.m0 = Nothing
 		bNoRead = False
 		bWithinBlock = False
 		angdir = 0
@@ -1099,7 +1102,7 @@ Module modDXF
 		Dim lz As Double = defth * sc
 		
 		Dim m0 As MfMake
-		Dim m As MfMake
+		Dim m As New MfMake
 		
 		Dim colr As Integer = C_BYLAYER
 		Dim dimtyp As Integer
@@ -2222,16 +2225,18 @@ Module modDXF
 							Dim aa As Double = Val(.XFuncStr)
 							Dim bb As Double = Val(.YFuncStr)
 							t0 = .CommentStr
-							For Each m In .Children
+							For Each mc As MfMake In .Children
 								dr = New MfMake
-								m.CopyObject(dr, False, False)
+								mc.CopyObject(dr, False, False)
 								Dim o As MfMake = dr
 								With o
 									For il = 0 To .DataCount() - 1
 										dx = .DataX(il) / sc + xmin - aa
 										dy = (canh - .DataY(il)) / sc + ymin - bb
-										.DataX(il) = sc * (xl + dx - xmin)
-										.DataY(il) = canh - sc * (yl + dy - ymin)
+										' xl and yl are page coordinates already, so only the offset from the
+										' block base point is scaled.
+										.DataX(il) = xl + sc * dx
+										.DataY(il) = yl - sc * dy
 									Next 
 									.CalcPoints()
 								End With

@@ -235,6 +235,34 @@ Public Class GraphTests
     End Sub
 
     ''' <summary>
+    ''' The same 20 points with the harmonics listed as 3, 15 and -1: only 0 to 10 have a
+    ''' coefficient, so harmonic 3 alone is drawn and its gain 0.25 copied.
+    ''' </summary>
+    <Fact>
+    Public Sub FourierHarmonicsListLeavesOutThoseBeyondHalfThePoints()
+        Dim xy As New List(Of Single)
+        For i = 0 To 19
+            Dim t = 2 * Math.PI * i / 20
+            xy.Add(20 + 10 * i) : xy.Add(CSng(200 + 2 * Math.Sin(t) + 0.5 * Math.Sin(3 * t)))
+        Next
+        AddLine(xy.ToArray())
+        p.Run(Sub() Clipboard.SetText("none"))
+        Dim dlg As frmFourier = Nothing
+        p.Answer(Of frmFourier)(Sub(d)
+                                    dlg = d
+                                    d.optHarmonics.Checked = True
+                                    d.txtNumHarmonics.Text = "3,15,-1"
+                                    d.chkGain.Checked = True
+                                    d.chkPhase.Checked = False
+                                    d.cmdOK.PerformClick()
+                                End Sub)
+        Menu(p, "MenuFourier")
+        p.Run(Sub() dlg.optFrequency.Checked = True)
+        Dim gains = p.Run(Function() Clipboard.GetText()).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(0.25, Val(gains.Single()), 3)
+    End Sub
+
+    ''' <summary>
     ''' The right angle (100,200)-(200,200)-(200,100) has the bisector y = x, which leaves the
     ''' canvas at its corner (0,0) and at the bottom edge (h,h).
     ''' </summary>
@@ -431,5 +459,68 @@ Public Class GraphTests
         Dim g = Figures(p).Last(Function(m) m.NoParent)
         Assert.Equal(0, n)
         Assert.Equal("first one second one", p.Run(Function() String.Join(" ", g.Children.Cast(Of MfMake)().Select(Function(c) c.Caption))))
+    End Sub
+
+    ''' <summary>
+    ''' A marker with an X bar on a log axis area (UpdateCircPoint): the caller gets the marker
+    ''' back, and a center at 0 is refused with the warning.
+    ''' </summary>
+    <Fact>
+    Public Sub CircPointHandsBackItsMarkerAndRefusesZeroOnALogAxis()
+        Dim make = Function(center As String)
+                       Dim g As New MfMake With {.FigType = FigTypeConstants.FIG_FUNDAMENTAL, .FundType = "rect", .LogX = True, .LimX1Str = "1", .LimX2Str = "100", .LimY1Str = "0", .LimY2Str = "10",
+                           .MinStr = center, .MaxStr = "10", .XFuncStr = "1|0.5", .YFuncStr = "0", .PointStr = "0", .LoopStr = "rect|1|0|0|0|0"}
+                       g.SetDiagonal(100, 100, 300, 300)
+                       g.CalcPoints()
+                       Return g
+                   End Function
+        Dim mout As MfMake = Nothing
+        Assert.True(p.Run(Function() UpdateCircPoint(make("10,5"), mout, False)))
+        ' 10 is halfway from 1 to 100 on X (100..300), 5 halfway on Y: the marker of 10 around 200,200
+        Assert.Equal("195,195-205,205", p.Run(Function() mout.MinX & "," & mout.MinY & "-" & mout.MaxX & "," & mout.MaxY))
+        Dim built = True
+        Assert.Equal(1, Told(Sub() built = p.Run(Function() UpdateCircPoint(make("0,5"), mout, False))))
+        Assert.False(built)
+    End Sub
+
+    ''' <summary>
+    ''' Gain and phase read onto an axis 1..100 / -5..5 are fitted with a model that also sets a
+    ''' name ending in y: only the model's own y becomes H, and both curves are built on it.
+    ''' </summary>
+    <Fact>
+    Public Sub TransferFunctionFitRenamesOnlyTheModelsOwnY()
+        p.Run(Sub() p.Main.MenuToolAxis.PerformClick())
+        p.Answer(Of frmAxis)(Sub(d)
+                                 d.txtXMin.Text = "1" : d.txtXMax.Text = "100"
+                                 d.txtYMin.Text = "-5" : d.txtYMax.Text = "5"
+                                 d.cmdOK.PerformClick()
+                             End Sub)
+        Drag(p, 100, 100, 300, 300)
+        Dim g = {"1" & vbTab & "1" & vbCrLf & "10" & vbTab & "0.7" & vbCrLf & "100" & vbTab & "0.1",
+                 "1" & vbTab & "-0.1" & vbCrLf & "10" & vbTab & "-0.8" & vbCrLf & "100" & vbTab & "-1.5"}.Select(
+            Function(data)
+                p.Run(Sub() Clipboard.SetText(data))
+                Answer(Of frmMsgBox)(p, Sub(m) m.cmdYes.PerformClick())
+                Return ReadData("MenuData_Paste", (Sub(d) d.chkXYPlot.Checked = True), True)
+            End Function).ToArray()
+        p.Answer(Of frmTFFit)(Sub(d)
+                                  d.txtFunction.Text = "y=P1/(1+X*P2*1j):ay=arg(y)"
+                                  d.txtNumParam.Text = "2"
+                                  d.txtParamInit(0).Text = "1" : d.txtParamInit(1).Text = "0.1"
+                                  d.cmdFit.PerformClick()
+                                  d.cmdOK.PerformClick()
+                              End Sub)
+        Dim recall = sTFFitRecall
+        Told(Sub() p.CallPrivate("AddFunc2", g(0), g(1)))
+        sTFFitRecall = recall
+        Assert.Equal({"h=P1/(1+X*P2*1j):ay=arg(y):Y=abs(H)", "h=P1/(1+X*P2*1j):ay=arg(y):Y=arg(H)"},
+                     Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_FUNC2).Select(Function(m) m.YFuncStr).ToArray())
+    End Sub
+
+    ''' <summary>The numeric check of pasted text leaves the evaluator's error messages on.</summary>
+    <Fact>
+    Public Sub NumericCheckOfPastedTextLeavesEvalErrorsShown()
+        Assert.True(CBool(p.CallPrivate("IsTextNumeric", "1" & vbTab & "2" & vbCrLf & "3" & vbTab & "4")))
+        Assert.Equal(EvalErrorMode.EEM_DefaultShow, p.Run(Function() GetEvalErrorMode()))
     End Sub
 End Class

@@ -118,6 +118,43 @@ Public Class ObjectTests
     End Sub
 
     <Fact>
+    Public Sub PickerSwatchTakesTheActiveFiguresColour()
+        NewDocument(p)
+        DrawShape(p, "rect", "", New Rectangle(20, 20, 80, 60))
+        Menu(p, "MenuToolPointer")
+        Click(p, 20, 50)
+        p.Run(Sub()
+                  Active(p).LineColor = &H1EC80A
+                  Active(p).FillColor = &H123456
+              End Sub)
+        ' the picker of the fill colour: its first user swatch, right-clicked, takes the figure's
+        ' own colour, that of its line
+        Dim took As Integer
+        p.Answer(Of frmColor)(Sub(c)
+                                  Dim keep = c.btnColorUser_0.BackColor
+                                  GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c.btnColorUser_0, {New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0)})
+                                  c.MenuRGBFromAO.PerformClick()
+                                  took = ColorTranslator.ToOle(c.btnColorUser_0.BackColor)
+                                  c.btnColorUser_0.BackColor = keep
+                                  c.Close()
+                              End Sub)
+        Menu(p, "PMenuFillColor")
+        p.Run(Sub() p.Main.SaveCustColors())
+        Assert.Equal(&H1EC80A, took)
+        ' the main window's own user swatch does the same
+        Dim b0 = p.Main.btnColorUser_0, keep0 = b0.BackColor
+        p.Run(Sub() GetType(frmMain).GetField("LastUsedColor", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(p.Main, &H10203))
+        p.CallPrivate("btnColorUser_MouseDown", b0, New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))
+        Menu(p, "MenuRGBFromAO")
+        took = ColorTranslator.ToOle(b0.BackColor)
+        p.Run(Sub()
+                  b0.BackColor = keep0
+                  p.Main.SaveCustColors()
+              End Sub)
+        Assert.Equal(&H1EC80A, took)
+    End Sub
+
+    <Fact>
     Public Sub ColourToneFormulaIsCheckedThenApplied()
         NewDocument(p)
         DrawShape(p, "rect", "", New Rectangle(20, 20, 80, 60))
