@@ -539,7 +539,9 @@ Partial Module modMain
                 If f.DesiredWidth < 224 Then f.DesiredWidth = 224
                 Button1.Left = (f.DesiredWidth - (200 + 8)) / 2
                 Button2.Left = (Button1.Left + C_NMAXSER + 8)
-            Case MsgBoxStyle.OkCancel
+            Case MsgBoxStyle.OkCancel, MsgBoxStyle.AbortRetryIgnore, 16386, MsgBoxStyle.RetryCancel, 16389
+                ' The form has no Abort, Retry or Ignore button, so those sets show OK and Cancel
+                ' too, and give Ok or Cancel back.
                 Button1 = f.cmdOK
                 Button2 = f.cmdCancel
                 If f.DesiredWidth < 224 Then f.DesiredWidth = 224
@@ -587,14 +589,6 @@ Partial Module modMain
                 Button2.Left = (Button1.Left + C_NMAXSER + 8)
                 Button3.Left = (Button2.Left + C_NMAXSER + 8)
                 Button4.Left = (Button3.Left + C_NMAXSER + 8)
-            Case MsgBoxStyle.AbortRetryIgnore, 16386, MsgBoxStyle.RetryCancel, 16389
-                ' The form has no Abort, Retry or Ignore button, so these sets show OK and Cancel
-                ' as OkCancel does, and give Ok or Cancel back.
-                Button1 = f.cmdOK
-                Button2 = f.cmdCancel
-                If f.DesiredWidth < 224 Then f.DesiredWidth = 224
-                Button1.Left = (f.DesiredWidth - (200 + 8)) / 2
-                Button2.Left = (Button1.Left + C_NMAXSER + 8)
         End Select
 
         Button1.Top = f.ButtonTop
