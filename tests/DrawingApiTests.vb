@@ -187,6 +187,25 @@ Public Class DrawingApiTests
     End Sub
 
     ''' <summary>
+    ''' DXFSaveFile writes its file (c:\dxf\testdxf.dxf, under the current folder here) with one
+    ''' group code or value a line and closes it with 0 and EOF.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedDxfHasOneCodeOrValueALine()
+        Dim made = Not IO.Directory.Exists("c:")
+        IO.Directory.CreateDirectory("c:/dxf")
+        Try
+            p.Run(Sub() modDXF.DXFSaveFile())
+            Dim t = IO.File.ReadAllLines("c:/dxf/testdxf.dxf").Select(Function(l) l.Trim()).ToArray()
+            Assert.Equal({"0", "SECTION", "2", "HEADER", "9", "$EXTMIN"}, t.Take(6))
+            Assert.Equal({"0", "ENDSEC", "0", "EOF"}, t.Skip(t.Length - 4))
+        Finally
+            IO.Directory.Delete("c:/dxf", True)
+            If made Then IO.Directory.Delete("c:")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A WMF that sets its viewport origin to (50, 20) and draws a 10 x 10 rectangle at (0, 0),
     ''' replayed 1:1 into x 100 to 200 of a bitmap: the record's origin takes the destination's
     ''' place, so the rectangle's left edge is at x 50, not moved by both to x 150.
