@@ -3434,6 +3434,12 @@ Module modDXF
 		' xmin still at its 1E+33 start value means no extents were read.
 		If xmin = 1.0E+33 Then
 			sc = 1.0# ' No contents
+			' The drawing then keeps its own origin: the page area stands in for its extents, so
+			' x - xmin leaves x as it is and later calls give the same scale of 1.
+			xmin = 0
+			ymin = 0
+			xmax = canw
+			ymax = canh
 		Else
 			' Uses one scale for both axes, the smaller ratio, so the whole extent fits without
 			' distortion. Example: an extent of 100 by 50 on a 780 by 580 area gives min(7.8,

@@ -187,6 +187,24 @@ Public Class DrawingApiTests
     End Sub
 
     ''' <summary>
+    ''' More DXF imports. A drawing whose header has no extents keeps its origin at the scale 1:
+    ''' the LINE from (20,20) to (60,30) comes to 20,440 and 60,430 on the 640 x 480 page less 20.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportedDxfKeepsItsOrigin()
+        Dim import = Sub(dxf As String)
+                         Dim file = IO.Path.Combine(dir, "drawing.dxf")
+                         IO.File.WriteAllText(file, dxf.Replace("|", vbLf))
+                         NewDocument(p)
+                         AnswerOwnFile(file)
+                         p.Answer(Of frmDXF)(Sub(d) d.cmdOK.PerformClick())
+                         Menu(p, "MenuLoadDXF")
+                     End Sub
+        import("0|SECTION|2|ENTITIES|0|LINE|8|0|10|20|20|20|11|60|21|30|0|ENDSEC|0|EOF|")
+        Assert.Equal({"20,440 60,430"}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Select(Function(m) Math.Round(m.StartX) & "," & Math.Round(m.StartY) & " " & Math.Round(m.TermX) & "," & Math.Round(m.TermY)).ToArray()))
+    End Sub
+
+    ''' <summary>
     ''' DXFSaveFile writes its file (c:\dxf\testdxf.dxf, under the current folder here) with one
     ''' group code or value a line and closes it with 0 and EOF.
     ''' </summary>
