@@ -906,7 +906,7 @@ Module modDXF
 							'-------------------------------------------------------------------------------
 						Case "$TEXTSIZE"
 							gcode = CInt2(DXFInputValue())
-							defth = CInt2(DXFInputValue())
+							defth = DXFInputValue()
 							'-------------------------------------------------------------------------------
 							' EXTMIN
 							'-------------------------------------------------------------------------------
@@ -2530,7 +2530,7 @@ Module modDXF
 				If st(ins).Vertical Then
 					rw = 90
 				End If
-				If st(ins).FixedHeight > 0 Then th = st(ins).FixedHeight
+				If st(ins).FixedHeight > 0 Then th = st(ins).FixedHeight * GetScale()
 				If st(ins).WidthFactor > 0 Then
 					wf = st(ins).WidthFactor
 					Exit Sub
@@ -2548,6 +2548,7 @@ Module modDXF
 		Dim colr As Integer
 		Dim x, y, x1, y1 As Double
 		Dim sc1 As Double
+		Dim th As Double
 		Dim t As Double
 		Dim ah, av As Integer
 		Dim ins As Integer
@@ -2599,9 +2600,9 @@ Module modDXF
 				Case 21
 					y1 = canh - sc * (DXFInputValue() - ymin)
 				Case 40
-					ins = CInt2(DXFInputValue())
-					If ins <= 0 Then Exit Select
-					sc1 = sc * ins
+					th = DXFInputValue()
+					If th <= 0 Then Exit Select
+					sc1 = sc * th
 				Case 41
 					wf = DXFInputValue()
 				Case 50

@@ -189,9 +189,12 @@ Public Class DrawingApiTests
     ''' <summary>
     ''' More DXF imports. A drawing whose header has no extents keeps its origin at the scale 1:
     ''' the LINE from (20,20) to (60,30) comes to 20,440 and 60,430 on the 640 x 480 page less 20.
+    ''' TEXT heights keep their fractions at the scale 4.6 of the extent 10..110: 2.5 gives 11.5
+    ''' pixels, 0.4 gives 1.84, no height takes $TEXTSIZE 2.5, and the style of fixed height 5
+    ''' gives 23.
     ''' </summary>
     <Fact>
-    Public Sub ImportedDxfKeepsItsOrigin()
+    Public Sub ImportedDxfKeepsItsOriginAndTextHeights()
         Dim import = Sub(dxf As String)
                          Dim file = IO.Path.Combine(dir, "drawing.dxf")
                          IO.File.WriteAllText(file, dxf.Replace("|", vbLf))
@@ -202,6 +205,11 @@ Public Class DrawingApiTests
                      End Sub
         import("0|SECTION|2|ENTITIES|0|LINE|8|0|10|20|20|20|11|60|21|30|0|ENDSEC|0|EOF|")
         Assert.Equal({"20,440 60,430"}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Select(Function(m) Math.Round(m.StartX) & "," & Math.Round(m.StartY) & " " & Math.Round(m.TermX) & "," & Math.Round(m.TermY)).ToArray()))
+        import("0|SECTION|2|HEADER|9|$EXTMIN|10|10|20|10|9|$EXTMAX|10|110|20|110|9|$TEXTSIZE|40|2.5|0|ENDSEC|" &
+               "0|SECTION|2|TABLES|0|TABLE|2|STYLE|0|STYLE|2|BIG|70|0|40|5|41|1|0|ENDTAB|0|ENDSEC|0|SECTION|2|ENTITIES|" &
+               "0|TEXT|8|0|10|20|20|20|40|2.5|1|A|0|TEXT|8|0|10|20|20|40|40|0.4|1|B|0|TEXT|8|0|10|20|20|60|1|C|" &
+               "0|TEXT|8|0|10|20|20|80|40|5|1|D|7|BIG|0|ENDSEC|0|EOF|")
+        Assert.Equal({1.84, 11.5, 11.5, 23}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_FUNDAMENTAL).Select(Function(m) Math.Round(m.FontSize / Pixel2PointY(1), 2)).OrderBy(Function(h) h).ToArray()))
     End Sub
 
     ''' <summary>
