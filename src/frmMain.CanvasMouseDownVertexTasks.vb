@@ -718,15 +718,7 @@ Partial Friend Class frmMain
                     End If
                 End If
             End If
-            ' A closed head cannot link as it is. Its next object is detached and marked Closed,
-            ' and MfFirst is hung after MfSecond so that UnionPrev can merge them.
-            If MfFirst.MfPrev Is Nothing Then
-                MfFirst.MfNext.MfPrev = Nothing
-                MfFirst.MfNext.Closed = True
-                MfFirst.MfNext = Nothing
-                MfFirst.MfPrev = MfSecond
-                MfSecond.MfNext = MfFirst
-            Else
+            If MfFirst.MfPrev IsNot Nothing Then
                 ' When the nearest start point is not a chain head, the object to merge into is
                 ' its own predecessor. Any MfSecond found earlier is dropped.
                 MfSecond = MfFirst.MfPrev
@@ -742,6 +734,16 @@ Partial Friend Class frmMain
                     If modMain.GMsgBox("オブジェクトを単一化します。", vbOKCancel, "", Nothing, 0) = vbOK Then
                         zdummy = Nothing
                         SetUndo(zdummy)
+                        ' A closed head cannot link as it is. Its next object is detached and marked
+                        ' Closed, and MfFirst is hung after MfSecond so that UnionPrev can merge them.
+                        ' This is done only now, so a refusal or Cancel leaves the chain as it was.
+                        If MfFirst.MfPrev Is Nothing Then
+                            MfFirst.MfNext.MfPrev = Nothing
+                            MfFirst.MfNext.Closed = True
+                            MfFirst.MfNext = Nothing
+                            MfFirst.MfPrev = MfSecond
+                            MfSecond.MfNext = MfFirst
+                        End If
                         ' The union comes first, then MfFirst is removed and MfSecond becomes the
                         ' active, selected object.
                         MfFirst.UnionPrev()
