@@ -734,13 +734,16 @@ Partial Friend Class frmMain
                     If modMain.GMsgBox("オブジェクトを単一化します。", vbOKCancel, "", Nothing, 0) = vbOK Then
                         zdummy = Nothing
                         SetUndo(zdummy)
-                        ' A closed head cannot link as it is. Its next object is detached and marked
-                        ' Closed, and MfFirst is hung after MfSecond so that UnionPrev can merge them.
-                        ' This is done only now, so a refusal or Cancel leaves the chain as it was.
+                        ' A closed head cannot link as it is. Its next object, if any (a closed single
+                        ' object has none), is detached and marked Closed, and MfFirst is hung after
+                        ' MfSecond so that UnionPrev can merge them. This is done only now, so a
+                        ' refusal or Cancel leaves the chain as it was.
                         If MfFirst.MfPrev Is Nothing Then
-                            MfFirst.MfNext.MfPrev = Nothing
-                            MfFirst.MfNext.Closed = True
-                            MfFirst.MfNext = Nothing
+                            If MfFirst.MfNext IsNot Nothing Then
+                                MfFirst.MfNext.MfPrev = Nothing
+                                MfFirst.MfNext.Closed = True
+                                MfFirst.MfNext = Nothing
+                            End If
                             MfFirst.MfPrev = MfSecond
                             MfSecond.MfNext = MfFirst
                         End If
