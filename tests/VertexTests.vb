@@ -49,6 +49,48 @@ Public Class VertexTests
         Assert.Equal({2, 2}, p.Run(Function() {f(0).DataCount, Figures(p)(1).DataCount}))
     End Sub
 
+    <Fact>
+    Public Sub VertexBindAtAClosedHead()
+        ' three lines bound into a closed chain; binding its joint again and cancelling keeps the links
+        NewDocument(p)
+        DrawLine(p, "MenuToolLine", New Point(20, 20), New Point(100, 20))
+        DrawLine(p, "MenuToolLine", New Point(106, 20), New Point(60, 80))
+        DrawLine(p, "MenuToolLine", New Point(60, 86), New Point(26, 24))
+        Menu(p, "MenuToolPointer")
+        Click(p, 40, 20)
+        Dim f = Figures(p)
+        For Each pt In {New Point(103, 20), New Point(60, 83), New Point(23, 22)}
+            Menu(p, "MenuTool_VertexBind")
+            Click(p, pt.X, pt.Y)
+        Next
+        Assert.True(p.Run(Function() f(0).Closed AndAlso f(2).MfNext Is Nothing))
+        Menu(p, "MenuTool_VertexBind")
+        p.Answer(Of frmMsgBox)(Sub(d)
+                                   d.Enabled = True
+                                   d.cmdCancel.PerformClick()
+                               End Sub)
+        Click(p, 26, 24)
+        Assert.True(p.Run(Function() f(0).MfPrev Is Nothing AndAlso f(0).MfNext Is f(1) AndAlso f(1).MfNext Is f(2) AndAlso f(2).MfNext Is Nothing AndAlso Not f(1).Closed))
+        ' a closed single line whose start another line ends at is joined after that line
+        NewDocument(p)
+        DrawLine(p, "MenuToolLine", New Point(200, 100), New Point(300, 100), New Point(300, 200), New Point(206, 104))
+        Menu(p, "MenuToolPointer")
+        Click(p, 250, 100)
+        Menu(p, "MenuTool_VertexBind")
+        Click(p, 203, 102)
+        DrawLine(p, "MenuToolLine", New Point(150, 150), New Point(199, 99))
+        Menu(p, "MenuToolPointer")
+        Click(p, 250, 100)
+        Menu(p, "MenuTool_VertexBind")
+        p.Answer(Of frmMsgBox)(Sub(d)
+                                   d.Enabled = True
+                                   d.cmdOK.PerformClick()
+                               End Sub)
+        Click(p, 200, 100)
+        Dim g = Figures(p)
+        Assert.Equal(5, p.Run(Function() g.Single().DataCount))
+    End Sub
+
     ''' <summary>A two-page document: a line on page 1, a rectangle on page 2.</summary>
     Private Sub TwoPages()
         NewDocument(p)
