@@ -372,7 +372,7 @@ Partial Friend Class frmMain
                     End If
                 End If
             Next
-            If b Then Redraw(False)
+            If b Then Redraw(False) : bEditFlag = True
         Else
             I = MfActive.NearPoint(X, Y)
             If I >= 0 Then
@@ -381,6 +381,7 @@ Partial Friend Class frmMain
                     SetUndo(zdummy)
                     MfActive.DeleteData(I)
                     Redraw(False)
+                    bEditFlag = True
                 End If
             Else
                 SelectActive(X, Y)
@@ -703,6 +704,7 @@ Partial Friend Class frmMain
                             MfSecond.Closed = True
                             MfSecond.CalcPointsAll()
                             Redraw(False)
+                            bEditFlag = True
                         End If
                         Return
                     End If
@@ -755,6 +757,7 @@ Partial Friend Class frmMain
                         MfSecond.Selected = True
                         SetMfActive(MfSecond, False)
                         Redraw(False)
+                        bEditFlag = True
                         FigTypeTask(FigTypeConstants.FIG_POINTER)
                     End If
                 End If

@@ -22,8 +22,10 @@ Public Class VertexTests
         Click(p, 70, 20)
         Assert.Equal({20.0F, 70.0F, 120.0F}, p.Run(Function() {MfActive(0), MfActive(1), MfActive(2)}))
         Menu(p, "MenuTool_VertexDelete")
+        p.Run(Sub() p.Main.bEditFlag = False)
         Click(p, 70, 20)
         Assert.Equal(2, p.Run(Function() MfActive.DataCount))
+        Assert.True(p.Main.bEditFlag)
     End Sub
 
     <Fact>
@@ -77,7 +79,9 @@ Public Class VertexTests
         Menu(p, "MenuToolPointer")
         Click(p, 250, 100)
         Menu(p, "MenuTool_VertexBind")
+        p.Run(Sub() p.Main.bEditFlag = False)
         Click(p, 203, 102)
+        Assert.True(p.Main.bEditFlag)
         DrawLine(p, "MenuToolLine", New Point(150, 150), New Point(199, 99))
         Menu(p, "MenuToolPointer")
         Click(p, 250, 100)
@@ -86,9 +90,11 @@ Public Class VertexTests
                                    d.Enabled = True
                                    d.cmdOK.PerformClick()
                                End Sub)
+        p.Run(Sub() p.Main.bEditFlag = False)
         Click(p, 200, 100)
         Dim g = Figures(p)
         Assert.Equal(5, p.Run(Function() g.Single().DataCount))
+        Assert.True(p.Main.bEditFlag)
     End Sub
 
     ''' <summary>A two-page document: a line on page 1, a rectangle on page 2.</summary>
