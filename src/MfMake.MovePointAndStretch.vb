@@ -455,6 +455,7 @@ L100:
                         mf.ShowPlgHorz(phdc, TanR, DeformModeConstants.DEFORMMODE_VALUE, vy, True)
                     Next
                 Else
+                    DeleteObject(SelectObject(phdc, hOldPen))
                     GoTo L100
                 End If
             Case Else
@@ -543,6 +544,7 @@ L100:
                         mf.ShowPlgVert(phdc, TanR, DeformModeConstants.DEFORMMODE_VALUE, vx, True)
                     Next
                 Else
+                    DeleteObject(SelectObject(phdc, hOldPen))
                     GoTo L100
                 End If
             Case Else

@@ -221,6 +221,23 @@ Public Class GeometryJobTests
         Assert.Equal({True, False}, {dark(True, 175, 300), dark(True, 300, 300)})
         ' and from (100,300) to (200,350), not 50 lower
         Assert.Equal({True, False}, {dark(False, 125, 312), dark(False, 125, 362)})
+        ' a group of another kind (a function drawing) is not sheared, and its preview puts the
+        ' DC's pen back rather than leaving its own pen selected
+        Dim penKept = Function(horz As Boolean)
+                          Return p.Run(Function()
+                                           Using bm As New Bitmap(480, 480), gr = Graphics.FromImage(bm)
+                                               Dim hdc = gr.GetHdc().ToInt32()
+                                               Dim pen0 = GetCurrentObject(hdc, 1)
+                                               ClearOperation()
+                                               If horz Then g.ShowPlgHorz(hdc, 0.5, DeformModeConstants.DEFORMMODE_LEFTTOP) Else g.ShowPlgVert(hdc, 0.5, DeformModeConstants.DEFORMMODE_LEFTTOP)
+                                               Dim kept = GetCurrentObject(hdc, 1) = pen0
+                                               gr.ReleaseHdc()
+                                               Return kept
+                                           End Using
+                                       End Function)
+                      End Function
+        p.Run(Sub() g.FundType = "draw")
+        Assert.Equal({True, True}, {penKept(True), penKept(False)})
         p.Run(Sub() ClearOperation())
     End Sub
 
