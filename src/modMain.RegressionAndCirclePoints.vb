@@ -430,6 +430,7 @@ Partial Module modMain
         ' n two-point polylines matching nc.
         Dim pc(n - 1, 3) As Integer, nc(n - 1) As Integer
 
+        X = X1
         For i = 0 To n - 1
             pc(i, 0) = X : pc(i, 1) = Y1 : pc(i, 2) = X + 2 : pc(i, 3) = Y1
             nc(i) = 2
@@ -452,6 +453,7 @@ Partial Module modMain
 
         Dim pc(n - 1, 3) As Integer, nc(n - 1) As Integer
 
+        y = Y1
         For i = 0 To n - 1
             pc(i, 0) = X1 : pc(i, 1) = y : pc(i, 2) = X1 : pc(i, 3) = y + 2
             nc(i) = 2

@@ -254,4 +254,25 @@ Public Class DrawingApiTests
                          End Function)
         Assert.Equal({True, False}, dark)
     End Sub
+
+    ''' <summary>
+    ''' Dotted lines from x 40 to 60 at y 10 and from y 40 to 60 at x 80: the dashes begin at
+    ''' the start point, not at 0.
+    ''' </summary>
+    <Fact>
+    Public Sub DottedLinesStartAtTheirStartPoint()
+        Dim dark = p.Run(Function()
+                             Using bm As New Bitmap(100, 100), g = Graphics.FromImage(bm)
+                                 g.Clear(Color.White)
+                                 Dim hdc = g.GetHdc()
+                                 DottedLineH(40, 10, 60, hdc.ToInt32())
+                                 DottedLineV(80, 40, 60, hdc.ToInt32())
+                                 g.ReleaseHdc(hdc)
+                                 Dim any = Function(from As Integer, count As Integer, pt As Func(Of Integer, Point)) Enumerable.Range(from, count).Any(Function(i) bm.GetPixel(pt(i).X, pt(i).Y).GetBrightness() < 0.5)
+                                 Return {any(0, 30, Function(x) New Point(x, 10)), any(40, 22, Function(x) New Point(x, 10)),
+                                         any(0, 30, Function(y) New Point(80, y)), any(40, 22, Function(y) New Point(80, y))}
+                             End Using
+                         End Function)
+        Assert.Equal({False, True, False, True}, dark)
+    End Sub
 End Class
