@@ -185,10 +185,11 @@ Partial Friend Class MfMake
                                         End If
                                         t = .CellTextEx(ky + i, kx, True)
                                         ' Only rows where both cells are numeric are kept. dn
-                                        ' counts those rows, so it can be less than n.
+                                        ' counts those rows, so it can be less than n, and the
+                                        ' k-th kept row pairs with point k.
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
-                                            m8.AddData(CSng(Val(s)), dx(i))
-                                            m9.AddData(CSng(Val(t)), dy(i))
+                                            m8.AddData(CSng(Val(s)), dx(m8.DataCount))
+                                            m9.AddData(CSng(Val(t)), dy(m9.DataCount))
                                         End If
                                     Next i
                                 End With
@@ -282,8 +283,8 @@ Partial Friend Class MfMake
                                         End If
                                         t = .CellTextEx(ky, kx + i, True)
                                         If IsNumeric(s) AndAlso IsNumeric(t) Then
-                                            m8.AddData(CSng(Val(s)), dx(i))
-                                            m9.AddData(CSng(Val(t)), dy(i))
+                                            m8.AddData(CSng(Val(s)), dx(m8.DataCount))
+                                            m9.AddData(CSng(Val(t)), dy(m9.DataCount))
                                         End If
                                     Next i
                                 End With

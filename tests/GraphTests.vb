@@ -523,4 +523,58 @@ Public Class GraphTests
         Assert.True(CBool(p.CallPrivate("IsTextNumeric", "1" & vbTab & "2" & vbCrLf & "3" & vbTab & "4")))
         Assert.Equal(EvalErrorMode.EEM_DefaultShow, p.Run(Function() GetEvalErrorMode()))
     End Sub
+
+    ''' <summary>The table tool dragged over r; the worksheet is given the cells (rows of
+    ''' tab-separated text) and closed with its menu. The new table is handed back.</summary>
+    Private Function MakeTable(ByVal r As Rectangle, ByVal cells As String) As MfMake
+        Menu(p, "MenuToolTable")
+        p.Answer(Of frmTableFormat)(Sub(d) If d.Visible Then d.cmdOK.PerformClick())
+        p.Answer(Of frmSheet)(Sub(s)
+                                  Dim rows = Split(cells, vbLf)
+                                  s.XSheet1.RowCount = rows.Length
+                                  s.XSheet1.ColCount = rows.Max(Function(row) Split(row, vbTab).Length)
+                                  For i = 0 To rows.Length - 1
+                                      Dim c = Split(rows(i), vbTab)
+                                      For j = 0 To c.Length - 1
+                                          s.XSheet1(i, j) = c(j)
+                                      Next
+                                  Next
+                                  s.MenuClose.PerformClick()
+                              End Sub)
+        Drag(p, r.Left, r.Top, r.Right, r.Bottom)
+        Menu(p, "MenuToolPointer")
+        Return Figures(p).Last(Function(m) m.FundType = "table")
+    End Function
+
+    ''' <summary>
+    ''' A grouped line linked to a table, built when the table's second X, Y pair was blank: its three
+    ''' points (110,280) (130,240) (140,220) are 100+10·x, 300-10·y of x, y = 1,2 3,6 4,8. With the
+    ''' pair filled in as 2,4, the refresh from the old table (as the worksheet's copy to pages
+    ''' does) keeps that map and adds (120,260). Data in a column and data in a row alike.
+    ''' </summary>
+    <Fact>
+    Public Sub LinkedLineRefreshedFromItsOldTableKeepsItsMapPastABlankCell()
+        Dim refresh = Function(oldCells As String, newCells As String, name As String, x As String, y As String)
+                          Dim bak = MakeTable(New Rectangle(320, 40, 120, 80), oldCells)
+                          Dim t = MakeTable(New Rectangle(320, 200, 120, 80), newCells)
+                          Dim ln = AddLine(110, 280, 130, 240, 140, 220)
+                          Return p.Run(Function()
+                                           ' the line sits in a plain group, which holds no axis limits
+                                           Dim g As New MfMake With {.FigType = FigTypeConstants.FIG_GROUP}
+                                           g.Children.Add(ln, Nothing, Nothing, Nothing)
+                                           ln.MfParent = g
+                                           t.ObjectName = name
+                                           ln.XFuncStr = UCase(name) & x
+                                           ln.YFuncStr = UCase(name) & y
+                                           ln.LinkUpdate(MfPage, Nothing, bak)
+                                           Return String.Join(" ", Enumerable.Range(0, ln.DataCount).Select(Function(i) Math.Round(ln.DataX(i)) & "," & Math.Round(ln.DataY(i))))
+                                       End Function)
+                      End Function
+        Assert.Equal("110,280 120,260 130,240 140,220",
+                     refresh("1" & vbTab & "2" & vbLf & vbTab & vbLf & "3" & vbTab & "6" & vbLf & "4" & vbTab & "8",
+                             "1" & vbTab & "2" & vbLf & "2" & vbTab & "4" & vbLf & "3" & vbTab & "6" & vbLf & "4" & vbTab & "8", "c1", "|0|0|0|3", "|1|0|1|3"))
+        Assert.Equal("110,280 120,260 130,240 140,220",
+                     refresh("1" & vbTab & vbTab & "3" & vbTab & "4" & vbLf & "2" & vbTab & vbTab & "6" & vbTab & "8",
+                             "1" & vbTab & "2" & vbTab & "3" & vbTab & "4" & vbLf & "2" & vbTab & "4" & vbTab & "6" & vbTab & "8", "r1", "|0|0|3|0", "|0|1|3|1"))
+    End Sub
 End Class
