@@ -270,7 +270,7 @@ Partial Friend Class frmMain
 QuitError:
 		If Index = 5 Then
 			PptObject = Nothing
-			Kill(strSaveFile)
+			If IO.File.Exists(strSaveFile) Then Kill(strSaveFile)
 		End If
 
 		If Index >= 4 Then

@@ -164,4 +164,21 @@ Public Class ShowTests
         Assert.All(c1.Skip(5), Sub(c) Assert.Equal(Color.White.ToArgb(), c.ToArgb()))
         Assert.False(stillOpen)
     End Sub
+
+    ''' <summary>
+    ''' Slides inserted from a page that is not printable: no picture is written, so the cleanup
+    ''' finds no temporary file, and the cursor and the copying flag are still put back.
+    ''' </summary>
+    <Fact>
+    Public Sub SlideInsertWithNoPrintablePagePutsTheWindowBack()
+        NewDocument(p)
+        Dim slides = New ComHosts.PowerPointApplication().ActivePresentation.Slides
+        Dim n0 = slides.Count
+        p.Run(Sub() MfCollection(0).Printable = False)
+        Menu(p, "MenuSaveMetafile_PowerPoint")
+        Dim after = p.Run(Function() p.Main.Cursor.Equals(Cursors.Default) & " " & pubCopying)
+        p.Run(Sub() MfCollection(0).Printable = True)
+        Assert.Equal("True False", after)
+        Assert.Equal(n0, slides.Count)
+    End Sub
 End Class
