@@ -95,7 +95,7 @@ Friend Module StdPictureCreator
 	Private Declare Sub RMMMetafilePictTypeFromPtr Lib "kernel32" Alias "RtlMoveMemory" (<MarshalAs(UnmanagedType.Struct)> ByRef Dest As METAFILEPICTTYPE, ByVal lpSrc As Integer, ByVal nSize As Integer)
 	Private Declare Auto Function CopyMetaFileZero Lib "gdi32" Alias "CopyMetaFile" (ByVal hMF As Integer, ByVal lpNameDummy As Integer) As Integer
 	Private Declare Auto Function CopyMetaFile Lib "gdi32" (ByVal hMf As Integer, ByRef lpSaveName As String) As Integer
-	Private Declare Auto Function CopyEnhMetaFile Lib "gdi32" (ByVal hEmf As Integer, ByRef lpSaveName As String) As Integer
+	Private Declare Auto Function CopyEnhMetaFile Lib "gdi32" (ByVal hEmf As Integer, ByVal lpSaveName As String) As Integer
 	Private Declare Function DeleteEnhMetaFile Lib "gdi32" (ByVal hEmf As Integer) As Integer
 	Private Declare Function DeleteMetaFile Lib "gdi32" (ByVal hMF As Integer) As Integer
 	Private Declare Function CopyImage Lib "user32" (ByVal hImg As Integer, ByVal uType As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlag As Integer) As Integer

@@ -142,4 +142,37 @@ Public Class PictureTests
         Assert.Equal(1, page)
         Assert.Equal(400, w.RangeMinX)
     End Sub
+
+    ''' <summary>A metafile picture saved under an .emf name is written to that file, with no message.</summary>
+    <Fact>
+    Public Sub MetafilePictureSavedAsEmfIsWrittenUnderItsName()
+        Dim src = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-pictests-src.emf"), dst = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-pictests.emf")
+        DrawLine(p, "MenuToolLine", New Point(20, 20), New Point(120, 40))
+        Menu(p, "MenuToolPointer")
+        Dim emf0 = p.Run(Function() pubOutEMF)
+        p.Run(Sub() pubOutEMF = True)
+        AnswerFile(p, p.Main.SaveFileDialog1, src)
+        Menu(p, "MenuSaveMetafile_Canvas")
+        p.Run(Sub() pubOutEMF = emf0)
+        IO.File.Delete(dst)
+        Dim told = 0
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each m In Application.OpenForms.OfType(Of frmMsgBox)().Where(Function(f) f.Visible).ToList()
+                                    told += 1
+                                    m.cmdOK.PerformClick()
+                                Next
+                            End Sub
+        p.Run(Sub() tm.Start())
+        Dim saved = p.Run(Function()
+                              Using mf As New Imaging.Metafile(src)
+                                  Return StdPictureCreator.SavePicture(mf, dst)
+                              End Using
+                          End Function)
+        p.Run(Sub() tm.Dispose())
+        Assert.Equal(0, told)
+        Assert.Equal(1, saved)
+        ' the " EMF" signature of the header record
+        Assert.Equal(&H464D4520, BitConverter.ToInt32(IO.File.ReadAllBytes(dst), 40))
+    End Sub
 End Class
