@@ -279,10 +279,13 @@ Module modReadOut
                 frmInfoText.ShowDialog()
                 Dim nOutFile As Integer = FreeFile()
                 ' However the dialog closes, the box text overwrites the file. If the file was
-                ' missing, the built-in defaults are written out.
+                ' missing, the built-in defaults are written out. A write that fails is reported,
+                ' as the edits are otherwise lost.
+                Err.Clear()
                 FileOpen(nOutFile, WorkPath, OpenMode.Output)
                 Print(nOutFile, frmInfoText.TextBox1.Text)
                 FileClose(nOutFile)
+                If Err.Number <> 0 Then GMsgBox("読み上げ変換テーブルを保存できませんでした。<BR>" & WorkPath, MsgBoxStyle.Exclamation, "", Nothing, 0)
             Case 5		'( ) で囲まれている場合は読まない
                 With frmMain
                     .MenuRead_5.Checked = Not .MenuRead_5.Checked

@@ -198,4 +198,31 @@ Public Class SettingsJobTests
         Assert.True(p.Run(Function() p.Main.Visible AndAlso pubFormLoaded))
         Assert.Equal(0, Stuck)
     End Sub
+
+    ''' <summary>
+    ''' The read-aloud conversion table that cannot be written (a folder in the place of
+    ''' mfread.tbl in the program folder) is reported, not lost without a word.
+    ''' </summary>
+    <Fact>
+    Public Sub ConversionTableThatCannotBeSavedIsReported()
+        Dim tbl = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "mfread.tbl")
+        IO.Directory.CreateDirectory(tbl)
+        Dim told = 0
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each m In Application.OpenForms.OfType(Of frmMsgBox)().Where(Function(f) f.Visible).ToList()
+                                    told += 1
+                                    m.cmdOK.PerformClick()
+                                Next
+                            End Sub
+        Try
+            p.Run(Sub() tm.Start())
+            p.Answer(Of frmInfoText)(Sub(d) d.Close())
+            Menu(p, "MenuRead_3")
+        Finally
+            p.Run(Sub() tm.Dispose())
+            IO.Directory.Delete(tbl)
+        End Try
+        Assert.Equal(1, told)
+    End Sub
 End Class
