@@ -533,9 +533,17 @@ lblInput:
             PointStr = objActive.PointStr
         End If
 
-        ' Only the active object's values are compared. If they already match the input, other
-        ' selected objects are left unchanged even when theirs differ.
-        If (objActive.MinStr <> MinStr) Or (objActive.MaxStr <> MaxStr) Or (objActive.PointStr <> PointStr) Then
+        ' Every selected top-level function object is compared, so the range is set when any of
+        ' them differs from the input, even if the active one already has it.
+        Dim bDiffer As Boolean = False
+        For Each obj In MfCollection(MfPage)
+            With obj
+                If (.NoParent And .Selected) And (.FigType = FigTypeConstants.FIG_FUNC1 Or .FigType = FigTypeConstants.FIG_FUNC2) Then
+                    If (.MinStr <> MinStr) Or (.MaxStr <> MaxStr) Or (.PointStr <> PointStr) Then bDiffer = True
+                End If
+            End With
+        Next obj
+        If bDiffer Then
 
             ' アンドゥバッファにオブジェクトの現在の状態を記録しておく
             Call SetUndo()

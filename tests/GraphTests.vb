@@ -577,4 +577,34 @@ Public Class GraphTests
                      refresh("1" & vbTab & vbTab & "3" & vbTab & "4" & vbLf & "2" & vbTab & vbTab & "6" & vbTab & "8",
                              "1" & vbTab & "2" & vbTab & "3" & vbTab & "4" & vbLf & "2" & vbTab & "4" & vbTab & "6" & vbTab & "8", "r1", "|0|0|3|0", "|0|1|3|1"))
     End Sub
+
+    ''' <summary>
+    ''' Two function plots selected, the active one already from 0 to 2 in 5 points and the other
+    ''' from 0 to 1: the range 0,2,5 entered is given to the other too.
+    ''' </summary>
+    <Fact>
+    Public Sub SetRangeReachesTheSelectedFunctionsThatLackIt()
+        Dim f As New List(Of MfMake)
+        For Each max In {"2", "1"}
+            p.Answer(Of frmFunc2)(Sub(d)
+                                      d.txtXFunc.Text = "x^2"
+                                      d.txtMin.Text = "0"
+                                      d.txtMax.Text = max
+                                      d.txtPoints.Text = "5"
+                                      d.cmdOK.PerformClick()
+                                  End Sub)
+            Menu(p, "MenuToolFunc1")
+            Drag(p, 100, 100 * f.Count + 100, 300, 100 * f.Count + 150)
+            Menu(p, "MenuToolPointer")
+            f.Add(Active(p))
+        Next
+        p.Run(Sub()
+                  f(0).Selected = True
+                  f(1).Selected = True
+                  p.Main.SetMfActive(f(0), False)
+              End Sub)
+        AnswerInput(p, "0,2,5")
+        Menu(p, "MenuData_SetRange")
+        Assert.Equal({"0 2 5", "0 2 5"}, f.Select(Function(m) m.MinStr & " " & m.MaxStr & " " & m.PointStr).ToArray())
+    End Sub
 End Class
