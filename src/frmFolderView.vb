@@ -1096,6 +1096,8 @@ Err_GetFileExAllData:
             Next i
         End If
         PreviewMaxIndex -= 1
+        ' Deleting the last thumbnail leaves nothing selected, as a click past the last one does.
+        If PreviewSelIndex > PreviewMaxIndex Then PreviewSelIndex = -1
         Panel1.Refresh()
     End Sub
 

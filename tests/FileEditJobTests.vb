@@ -69,6 +69,60 @@ Public Class FileEditJobTests
                                End Sub)
     End Sub
 
+    ' The preview dialog (frmFolderView) shown beside the main window, 6 thumbnails a row.
+    Private Function FolderView() As frmFolderView
+        Return p.Run(Function()
+                         Dim d As New frmFolderView With {.nDiv = 6}
+                         d.Show(p.Main)
+                         Return d
+                     End Function)
+    End Function
+
+    ' Runs a on the program's thread, pressing OK on each message box it shows; gives back how
+    ' many there were.
+    Private Function Confirmed(ByVal a As Action) As Integer
+        Return p.Run(Function()
+                         Dim n = 0
+                         Dim tm As New Timer With {.Interval = 100}
+                         AddHandler tm.Tick, Sub()
+                                                 Dim m = Application.OpenForms.OfType(Of frmMsgBox)().FirstOrDefault(Function(x) x.Visible)
+                                                 If m Is Nothing Then Return
+                                                 n += 1
+                                                 m.Enabled = True
+                                                 m.cmdOK.PerformClick()
+                                             End Sub
+                         tm.Start()
+                         a()
+                         tm.Dispose()
+                         Return n
+                     End Function)
+    End Function
+
+    ' The dialog lists folder as it does for a folder chosen with ディレクトリの変更; gives back
+    ' the number of message boxes shown.
+    Private Function Listed(ByVal d As frmFolderView, ByVal folder As String) As Integer
+        Return Confirmed(Sub()
+                             d.Folder = folder
+                             d.DrawFolder()
+                         End Sub)
+    End Function
+
+    Private Function Member(ByVal d As frmFolderView, ByVal name As String) As Object
+        Return p.Run(Function() GetType(frmFolderView).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d))
+    End Function
+
+    ' A key pressed in the dialog; gives back the number of message boxes shown.
+    Private Function Press(ByVal d As frmFolderView, ByVal key As Keys) As Integer
+        Return Confirmed(Sub() GetType(frmFolderView).GetMethod("frmFolderView_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, New Object() {d, New KeyEventArgs(key)}))
+    End Function
+
+    Private Sub Close(ByVal d As frmFolderView)
+        p.Run(Sub()
+                  d.Close()
+                  d.Dispose()
+              End Sub)
+    End Sub
+
     <Fact>
     Public Sub OpenWithPreviewLoadsTheClickedFile()
         Saved("a", 10, 10, 50, 20)
@@ -108,6 +162,26 @@ Public Class FileEditJobTests
         Assert.Equal({"10,10-50,20"}, Boxes(0))
         Assert.EndsWith("a.mfx", p.Run(Function() pubCommonFileName))
     End Sub
+
+    <Fact>
+    Public Sub FolderViewDeletingTheLastThumbnailClearsTheSelection()
+        Saved("a", 10, 10, 50, 20)
+        Saved("b", 10, 10, 50, 20)
+        Dim c = Saved("c", 10, 10, 50, 20)
+        Dim d = FolderView()
+        Listed(d, dir)
+        ' the listing ends with c selected; Delete, confirmed, deletes it
+        Assert.Equal(1, Press(d, Keys.Delete))
+        Assert.False(IO.File.Exists(c))
+        ' nothing is selected then: Delete asks nothing again, and a and b stay listed
+        Dim boxes = Press(d, Keys.Delete)
+        Dim last = Member(d, "PreviewMaxIndex")
+        Close(d)
+        Assert.Equal(0, boxes)
+        Assert.Equal(1, last)
+        Assert.Equal(2, IO.Directory.GetFiles(dir, "*.mfx").Length)
+    End Sub
+
     <Fact>
     Public Sub AppendAndCombineFiles()
         Dim a = Saved("a", 10, 10, 50, 20)
