@@ -215,254 +215,262 @@ Public Class frmFolderView
         Dim sPicOffset As String = ""
         Dim PageNo As Int32 = 0
         Dim m As MfMake
-        While Not EOF(ffno)
-            Input(ffno, keyword)
-            lLine += 1
-            ' lLine counts keywords read at the top level. If both canvas sizes have not appeared
-            ' among the first three, parsing stops and the page is drawn with the fixed 0.2 scale
-            ' below.
-            If lLine = 4 AndAlso (CanvasWidth = 0 Or CanvasHeight = 0) Then Exit While
-            Select Case keyword
-                Case "CANVASWIDTH"
-                    Input(ffno, CanvasWidth)
-                Case "CANVASHEIGHT"
-                    Input(ffno, CanvasHeight)
-                Case "GROUP"
-                    ' Each figure on the page reads a parent index and a child count, then the
-                    ' child indices. Indices are 1-based. Values outside 1..Count or pointing at
-                    ' the figure itself are ignored, but they are still read.
-                    If PageNo = displaypage Then
-                        Dim j, kFig, nParent, ncolitem, item, nCount As Int32
-                        With p
-                            nCount = .Count
-                            For kFig = 1 To nCount
-                                If EOF(ffno) Then Exit For
-                                Input(ffno, nParent)
-                                Input(ffno, ncolitem)
-                                If nParent > 0 And nParent <= nCount Then
-                                    If nParent <> kFig Then
-                                        ' Curve, line and data-source parents accept only
-                                        ' line-marker children. Other parents accept any figure.
-                                        If .Item(nParent).FigType = FigTypeConstants.FIG_CURVE Or .Item(nParent).FigType = FigTypeConstants.FIG_LINE Or .Item(nParent).FigType = FigTypeConstants.FIG_DATASOURCE Then
-                                            If .Item(kFig).IsLineMarker Then
+        Try
+            While Not EOF(ffno)
+                Input(ffno, keyword)
+                lLine += 1
+                ' lLine counts keywords read at the top level. If both canvas sizes have not appeared
+                ' among the first three, parsing stops and the page is drawn with the fixed 0.2 scale
+                ' below.
+                If lLine = 4 AndAlso (CanvasWidth = 0 Or CanvasHeight = 0) Then Exit While
+                Select Case keyword
+                    Case "CANVASWIDTH"
+                        Input(ffno, CanvasWidth)
+                    Case "CANVASHEIGHT"
+                        Input(ffno, CanvasHeight)
+                    Case "GROUP"
+                        ' Each figure on the page reads a parent index and a child count, then the
+                        ' child indices. Indices are 1-based. Values outside 1..Count or pointing at
+                        ' the figure itself are ignored, but they are still read.
+                        If PageNo = displaypage Then
+                            Dim j, kFig, nParent, ncolitem, item, nCount As Int32
+                            With p
+                                nCount = .Count
+                                For kFig = 1 To nCount
+                                    If EOF(ffno) Then Exit For
+                                    Input(ffno, nParent)
+                                    Input(ffno, ncolitem)
+                                    If nParent > 0 And nParent <= nCount Then
+                                        If nParent <> kFig Then
+                                            ' Curve, line and data-source parents accept only
+                                            ' line-marker children. Other parents accept any figure.
+                                            If .Item(nParent).FigType = FigTypeConstants.FIG_CURVE Or .Item(nParent).FigType = FigTypeConstants.FIG_LINE Or .Item(nParent).FigType = FigTypeConstants.FIG_DATASOURCE Then
+                                                If .Item(kFig).IsLineMarker Then
+                                                    .Item(kFig).MfParent = .Item(nParent)
+                                                End If
+                                            Else
                                                 .Item(kFig).MfParent = .Item(nParent)
                                             End If
-                                        Else
-                                            .Item(kFig).MfParent = .Item(nParent)
                                         End If
                                     End If
-                                End If
-                                If .Item(kFig).FigType = FigTypeConstants.FIG_CURVE Or .Item(kFig).FigType = FigTypeConstants.FIG_LINE Or .Item(kFig).FigType = FigTypeConstants.FIG_DATASOURCE Then
-                                    If ncolitem = 1 Then
-                                        If EOF(ffno) Then Exit For
-                                        Input(ffno, item)
-                                        If item > 0 And item <= nCount Then
-                                            If item <> kFig And item <> nParent Then
-                                                If .Item(item).IsLineMarker Then
-                                                    .Item(kFig).Children.Add(.Item(item), Nothing, Nothing, Nothing)
+                                    If .Item(kFig).FigType = FigTypeConstants.FIG_CURVE Or .Item(kFig).FigType = FigTypeConstants.FIG_LINE Or .Item(kFig).FigType = FigTypeConstants.FIG_DATASOURCE Then
+                                        If ncolitem = 1 Then
+                                            If EOF(ffno) Then Exit For
+                                            Input(ffno, item)
+                                            If item > 0 And item <= nCount Then
+                                                If item <> kFig And item <> nParent Then
+                                                    If .Item(item).IsLineMarker Then
+                                                        .Item(kFig).Children.Add(.Item(item), Nothing, Nothing, Nothing)
+                                                    End If
                                                 End If
                                             End If
+                                        Else
+                                            ' Children that are not used are still read so that the
+                                            ' next keyword lines up.
+                                            For j = 1 To ncolitem
+                                                If EOF(ffno) Then Exit For
+                                                Input(ffno, item)
+                                            Next
                                         End If
                                     Else
-                                        ' Children that are not used are still read so that the
-                                        ' next keyword lines up.
                                         For j = 1 To ncolitem
                                             If EOF(ffno) Then Exit For
                                             Input(ffno, item)
+                                            If item > 0 And item <= nCount Then
+                                                If item <> kFig And item <> nParent Then
+                                                    .Item(kFig).Children.Add(.Item(item), Nothing, Nothing, Nothing)
+                                                End If
+                                            End If
                                         Next
                                     End If
-                                Else
-                                    For j = 1 To ncolitem
-                                        If EOF(ffno) Then Exit For
-                                        Input(ffno, item)
-                                        If item > 0 And item <= nCount Then
-                                            If item <> kFig And item <> nParent Then
-                                                .Item(kFig).Children.Add(.Item(item), Nothing, Nothing, Nothing)
-                                            End If
+                                Next
+                            End With
+                        End If
+                    Case "PICOFFSET"
+                        Input(ffno, sPicOffset)
+
+                    Case "PAGE"
+                        Input(ffno, PageNo)
+                        If PageNo = displaypage Then bPageFound = True
+                        ' Reading stops at the first page number past the one wanted, so later pages
+                        ' are never parsed.
+                        If PageNo > displaypage Then Exit While
+                    Case "BACKGROUNDCOLOR"
+                        Dim bc As Int32
+                        Input(ffno, bc)
+                        p.BackColor = bc
+                    Case "BACKGROUNDCOLOR2"
+                        Dim bc As Int32
+                        Input(ffno, bc)
+                        p.BackColor2 = bc
+                    Case "GRADATION"
+                        Dim gra As Int32
+                        Input(ffno, gra)
+                        p.Gradation = gra
+                    Case "PRINTHEADER"
+                        'プレビューのときにスキップするために用意
+                        Input(ffno, keyword)
+                        If keyword = "ALIGNMENT" Then
+                            Input(ffno, keyword)
+                            Input(ffno, keyword)
+                            Input(ffno, keyword)
+                            Input(ffno, keyword)
+                            Input(ffno, keyword)
+                        End If
+                    Case "BEGIN OBJECT"
+                        ' Objects on every page are loaded so that their tokens are consumed and the
+                        ' stream stays aligned. Only objects on the displayed page are kept.
+                        m = New MfMake
+                        m.LoadObject(ffno, fpic)
+                        If PageNo = displaypage Then
+                            p.Add(m, m.Key, Nothing, Nothing)
+                            If pubPreviewPicture Then
+                                If Len(m.PictureName) > 0 Then
+                                    bPictureLoad = True
+                                End If
+                            Else
+                                ' With picture preview off, clearing the name means no figure asks for
+                                ' a picture from the .mfd file.
+                                m.PictureName = ""
+                            End If
+                        End If
+                    Case "RELATION"
+                        If PageNo = displaypage Then
+                            Dim IPage, KeyRelation1, KeyRelation2 As Int32
+                            With p
+
+                                Dim nDummyCount As Int32
+                                nDummyCount = .Count
+                                ' Each figure reads a previous/next pair of 1-based indices. The
+                                ' passes below drop any link whose target does not point back.
+                                For IPage = 1 To nDummyCount
+                                    If EOF(ffno) Then Exit For
+                                    Input(ffno, KeyRelation1)
+                                    Input(ffno, KeyRelation2)
+                                    If KeyRelation1 > 0 And KeyRelation1 <= nDummyCount Then
+                                        .Item(IPage).MfPrev = .Item(KeyRelation1)
+                                    End If
+                                    If KeyRelation2 > 0 And KeyRelation2 <= nDummyCount Then
+                                        .Item(IPage).MfNext = .Item(KeyRelation2)
+                                    End If
+                                Next
+                                For IPage = 1 To nDummyCount
+                                    If .Item(IPage).HasNext() Then
+                                        If .Item(IPage).MfNext.MfPrev Is .Item(IPage) = False Then
+                                            .Item(IPage).MfNext = Nothing
                                         End If
-                                    Next
-                                End If
-                            Next
-                        End With
-                    End If
-                Case "PICOFFSET"
-                    Input(ffno, sPicOffset)
+                                    End If
+                                    If .Item(IPage).HasPrev Then
+                                        If .Item(IPage).MfPrev.MfNext Is .Item(IPage) = False Then
+                                            .Item(IPage).MfPrev = Nothing
+                                        End If
+                                    End If
+                                Next
 
-                Case "PAGE"
-                    Input(ffno, PageNo)
-                    If PageNo = displaypage Then bPageFound = True
-                    ' Reading stops at the first page number past the one wanted, so later pages
-                    ' are never parsed.
-                    If PageNo > displaypage Then Exit While
-                Case "BACKGROUNDCOLOR"
-                    Dim bc As Int32
-                    Input(ffno, bc)
-                    p.BackColor = bc
-                Case "BACKGROUNDCOLOR2"
-                    Dim bc As Int32
-                    Input(ffno, bc)
-                    p.BackColor2 = bc
-                Case "GRADATION"
-                    Dim gra As Int32
-                    Input(ffno, gra)
-                    p.Gradation = gra
-                Case "PRINTHEADER"
-                    'プレビューのときにスキップするために用意
-                    Input(ffno, keyword)
-                    If keyword = "ALIGNMENT" Then
-                        Input(ffno, keyword)
-                        Input(ffno, keyword)
-                        Input(ffno, keyword)
-                        Input(ffno, keyword)
-                        Input(ffno, keyword)
-                    End If
-                Case "BEGIN OBJECT"
-                    ' Objects on every page are loaded so that their tokens are consumed and the
-                    ' stream stays aligned. Only objects on the displayed page are kept.
-                    m = New MfMake
-                    m.LoadObject(ffno, fpic)
-                    If PageNo = displaypage Then
-                        p.Add(m, m.Key, Nothing, Nothing)
-                        If pubPreviewPicture Then
-                            If Len(m.PictureName) > 0 Then
+                                For IPage = 1 To nDummyCount
+                                    If .Item(IPage).HasNext() Then
+                                        If .Item(IPage).MfNext.MfPrev Is .Item(IPage) = False Then
+                                            .Item(IPage).MfNext = Nothing
+                                        End If
+                                    End If
+                                    If .Item(IPage).HasPrev Then
+                                        If .Item(IPage).MfPrev.MfNext Is .Item(IPage) = False Then
+                                            .Item(IPage).MfPrev = Nothing
+                                        End If
+                                    End If
+                                Next
+
+                            End With
+                        End If
+                End Select
+            End While
+
+            If bPictureLoad And pubPreviewPicture And fpic <> 0 Then
+                If Len(sPicOffset) > 0 Then
+                    ' VB file positions are 1-based, so a stored offset of 0 seeks to the first byte
+                    ' of the .mfd file.
+                    Microsoft.VisualBasic.Seek(fpic, CInt2(1 + Val(sPicOffset)))
+                Else
+                    ' Without PICOFFSET, the remaining DATA blocks are scanned. Each block with figure
+                    ' -1 stores its points in the .mfd file at 8 bytes each, and these are skipped to
+                    ' reach the pictures. For example, 100 points skip 800 bytes.
+                    While ((Not EOF(ffno)))
+                        Dim bufText As String = LineInput(ffno)
+                        If bufText = """DATA""" Then
+
+                            Dim nLen As Int32
+                            Dim nFig As Int32
+                            Input(ffno, nLen)
+                            Input(ffno, nFig)
+                            If nFig = -1 Then
+                                Dim nDataPoints As Int32
+                                Input(ffno, nDataPoints)                 'データの点数
+                                Microsoft.VisualBasic.Seek(fpic, Microsoft.VisualBasic.Seek(fpic) + 8 * nDataPoints)
+                            End If
+                        End If
+                    End While
+                End If
+            End If
+            Microsoft.VisualBasic.FileClose(ffno)
+            If fpic <> 0 Then
+                If bPictureLoad And pubPreviewPicture Then
+                    'Picture Object Load
+                    MfPicCollection = New Collection
+                    ' Only fundamental figures that name a picture remain unmatched. Every other
+                    ' figure starts out as done.
+                    For Each m In p
+                        With m
+                            If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
+                                .Operated = (Len(.PictureName) = 0)
+                            Else
+                                .Operated = True
+                            End If
+                        End With
+                    Next
+                    Dim pic As MfPicture
+                    Dim bnn As Boolean
+                    ' Pictures are read one at a time, in file order, until every figure that needs
+                    ' one has found its name. A picture that fails to load ends the loop, and the
+                    ' remaining figures are left without their pictures.
+                    While (True)
+                        bPictureLoad = False
+                        For Each m In p
+                            If m.Operated = False Then
                                 bPictureLoad = True
+                                Exit For
                             End If
-                        Else
-                            ' With picture preview off, clearing the name means no figure asks for
-                            ' a picture from the .mfd file.
-                            m.PictureName = ""
+                        Next
+                        If bPictureLoad = False Then Exit While
+                        pic = New MfPicture
+                        If pic.LoadObject(fpic) = False Then
+                            'データが壊れました。
+                            Exit While
                         End If
-                    End If
-                Case "RELATION"
-                    If PageNo = displaypage Then
-                        Dim IPage, KeyRelation1, KeyRelation2 As Int32
-                        With p
-
-                            Dim nDummyCount As Int32
-                            nDummyCount = .Count
-                            ' Each figure reads a previous/next pair of 1-based indices. The
-                            ' passes below drop any link whose target does not point back.
-                            For IPage = 1 To nDummyCount
-                                If EOF(ffno) Then Exit For
-                                Input(ffno, KeyRelation1)
-                                Input(ffno, KeyRelation2)
-                                If KeyRelation1 > 0 And KeyRelation1 <= nDummyCount Then
-                                    .Item(IPage).MfPrev = .Item(KeyRelation1)
-                                End If
-                                If KeyRelation2 > 0 And KeyRelation2 <= nDummyCount Then
-                                    .Item(IPage).MfNext = .Item(KeyRelation2)
-                                End If
-                            Next
-                            For IPage = 1 To nDummyCount
-                                If .Item(IPage).HasNext() Then
-                                    If .Item(IPage).MfNext.MfPrev Is .Item(IPage) = False Then
-                                        .Item(IPage).MfNext = Nothing
+                        bnn = False
+                        For Each m In p
+                            If m.Operated = False Then
+                                If m.PictureName = pic.PictureName Then
+                                    ' A picture is added to the collection only once, even when
+                                    ' several figures share its name.
+                                    If bnn = False Then
+                                        MfPicCollection.Add(pic, pic.PictureName)
+                                        bnn = True
                                     End If
+                                    m.Operated = True
                                 End If
-                                If .Item(IPage).HasPrev Then
-                                    If .Item(IPage).MfPrev.MfNext Is .Item(IPage) = False Then
-                                        .Item(IPage).MfPrev = Nothing
-                                    End If
-                                End If
-                            Next
-
-                            For IPage = 1 To nDummyCount
-                                If .Item(IPage).HasNext() Then
-                                    If .Item(IPage).MfNext.MfPrev Is .Item(IPage) = False Then
-                                        .Item(IPage).MfNext = Nothing
-                                    End If
-                                End If
-                                If .Item(IPage).HasPrev Then
-                                    If .Item(IPage).MfPrev.MfNext Is .Item(IPage) = False Then
-                                        .Item(IPage).MfPrev = Nothing
-                                    End If
-                                End If
-                            Next
-
-                        End With
-                    End If
-            End Select
-        End While
-
-        If bPictureLoad And pubPreviewPicture And fpic <> 0 Then
-            If Len(sPicOffset) > 0 Then
-                ' VB file positions are 1-based, so a stored offset of 0 seeks to the first byte
-                ' of the .mfd file.
-                Microsoft.VisualBasic.Seek(fpic, CInt2(1 + Val(sPicOffset)))
-            Else
-                ' Without PICOFFSET, the remaining DATA blocks are scanned. Each block with figure
-                ' -1 stores its points in the .mfd file at 8 bytes each, and these are skipped to
-                ' reach the pictures. For example, 100 points skip 800 bytes.
-                While ((Not EOF(ffno)))
-                    Dim bufText As String = LineInput(ffno)
-                    If bufText = """DATA""" Then
-
-                        Dim nLen As Int32
-                        Dim nFig As Int32
-                        Input(ffno, nLen)
-                        Input(ffno, nFig)
-                        If nFig = -1 Then
-                            Dim nDataPoints As Int32
-                            Input(ffno, nDataPoints)                 'データの点数
-                            Microsoft.VisualBasic.Seek(fpic, Microsoft.VisualBasic.Seek(fpic) + 8 * nDataPoints)
-                        End If
-                    End If
-                End While
-            End If
-        End If
-        Microsoft.VisualBasic.FileClose(ffno)
-        If fpic <> 0 Then
-            If bPictureLoad And pubPreviewPicture Then
-                'Picture Object Load
-                MfPicCollection = New Collection
-                ' Only fundamental figures that name a picture remain unmatched. Every other
-                ' figure starts out as done.
-                For Each m In p
-                    With m
-                        If .FigType = FigTypeConstants.FIG_FUNDAMENTAL Then
-                            .Operated = (Len(.PictureName) = 0)
-                        Else
-                            .Operated = True
-                        End If
-                    End With
-                Next
-                Dim pic As MfPicture
-                Dim bnn As Boolean
-                ' Pictures are read one at a time, in file order, until every figure that needs
-                ' one has found its name. A picture that fails to load ends the loop, and the
-                ' remaining figures are left without their pictures.
-                While (True)
-                    bPictureLoad = False
-                    For Each m In p
-                        If m.Operated = False Then
-                            bPictureLoad = True
-                            Exit For
-                        End If
-                    Next
-                    If bPictureLoad = False Then Exit While
-                    pic = New MfPicture
-                    If pic.LoadObject(fpic) = False Then
-                        'データが壊れました。
-                        Exit While
-                    End If
-                    bnn = False
-                    For Each m In p
-                        If m.Operated = False Then
-                            If m.PictureName = pic.PictureName Then
-                                ' A picture is added to the collection only once, even when
-                                ' several figures share its name.
-                                If bnn = False Then
-                                    MfPicCollection.Add(pic, pic.PictureName)
-                                    bnn = True
-                                End If
-                                m.Operated = True
                             End If
-                        End If
-                    Next
-                End While
+                        Next
+                    End While
+                End If
+                FileClose(fpic)
             End If
-            FileClose(fpic)
-        End If
+        Catch
+            ' A malformed file stops the reading with an error. Both files are closed before it
+            ' is passed on, so neither stays open; closing one that is already closed does nothing.
+            FileClose(ffno)
+            If fpic <> 0 Then FileClose(fpic)
+            Throw
+        End Try
 
         Dim bResult As Boolean
         ' A missing page fails only when it is past page 0. Page 0 is always drawn, even when the

@@ -116,6 +116,15 @@ Public Class FileEditJobTests
         Return Confirmed(Sub() GetType(frmFolderView).GetMethod("frmFolderView_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, New Object() {d, New KeyEventArgs(key)}))
     End Function
 
+    ' folder/bad.mfx: the saved file with its first point read as "10,ab", and a bad.mfd beside it.
+    Private Function Malformed(ByVal saved As String, ByVal folder As String) As String
+        Dim file = IO.Path.Combine(folder, "bad.mfx")
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(file, IO.File.ReadAllText(saved).Replace("10,10", "10,ab"))
+        IO.File.WriteAllBytes(IO.Path.ChangeExtension(file, "mfd"), New Byte(15) {})
+        Return file
+    End Function
+
     Private Sub Close(ByVal d As frmFolderView)
         p.Run(Sub()
                   d.Close()
@@ -180,6 +189,21 @@ Public Class FileEditJobTests
         Assert.Equal(0, boxes)
         Assert.Equal(1, last)
         Assert.Equal(2, IO.Directory.GetFiles(dir, "*.mfx").Length)
+    End Sub
+
+    <Fact>
+    Public Sub FolderViewLeavesNoMalformedFileOpen()
+        Dim bad = Malformed(Saved("a", 10, 10, 50, 20), dir)
+        Dim d = FolderView()
+        ' the listing stops at the malformed file with its message
+        Dim boxes = Listed(d, dir)
+        Close(d)
+        Assert.Equal(1, boxes)
+        ' and neither it nor its .mfd is left open
+        For Each f In {bad, IO.Path.ChangeExtension(bad, "mfd")}
+            Using s As New IO.FileStream(f, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            End Using
+        Next
     End Sub
 
     <Fact>
