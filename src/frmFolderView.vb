@@ -595,6 +595,10 @@ Public Class frmFolderView
             Exit Sub
         End If
         ReDim bmpPage(j - 1)
+        ' The indices left by the previous folder do not fit the new entries, so nothing is listed
+        ' or selected until the loop below draws the first file.
+        PreviewMaxIndex = -1
+        PreviewSelIndex = -1
         i = 0
         With diDir
             For Each diFile In .GetFiles("*.mfx")

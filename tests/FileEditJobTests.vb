@@ -192,6 +192,34 @@ Public Class FileEditJobTests
     End Sub
 
     <Fact>
+    Public Sub FolderViewChangedToAFolderOfOneFileListsIt()
+        Dim a = Saved("a", 10, 10, 50, 20)
+        Saved("b", 10, 10, 50, 20)
+        Dim one = IO.Path.Combine(dir, "one")
+        IO.Directory.CreateDirectory(one)
+        IO.File.Copy(a, IO.Path.Combine(one, "x.mfx"))
+        Malformed(a, IO.Path.Combine(dir, "bad"))
+        Dim d = FolderView()
+        Listed(d, dir)
+        ' the folder changed to one of a single file: listed without an error
+        Dim boxes = Listed(d, one)
+        Dim last = Member(d, "PreviewMaxIndex")
+        ' back to a and b (b selected), then to a folder whose only file is malformed: its message,
+        ' and nothing is left selected, so the menu offers neither Open nor Delete
+        Listed(d, dir)
+        Dim badBoxes = Listed(d, IO.Path.Combine(dir, "bad"))
+        Dim offered = p.Run(Function()
+                                GetType(frmFolderView).GetMethod("MenuFolderView_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, New Object() {d.MenuFolderView, New ComponentModel.CancelEventArgs()})
+                                Return d.MenuOpen.Enabled OrElse d.MenuDelete.Enabled
+                            End Function)
+        Close(d)
+        Assert.Equal(0, boxes)
+        Assert.Equal(0, last)
+        Assert.Equal(1, badBoxes)
+        Assert.False(offered)
+    End Sub
+
+    <Fact>
     Public Sub FolderViewLeavesNoMalformedFileOpen()
         Dim bad = Malformed(Saved("a", 10, 10, 50, 20), dir)
         Dim d = FolderView()
