@@ -1095,6 +1095,9 @@ Err_GetFileExAllData:
         bRet = GMsgBox(RealFile & "<BR 2>このファイルを削除します。削除すると元に戻せません。", MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, "ファイルの削除", My.Resources.CUR_TRASH, 0)
         If bRet = MsgBoxResult.Cancel Then Exit Sub
         System.IO.File.Delete(RealFile)
+        ' A file that could not be deleted (read-only, or open in another program) keeps its
+        ' thumbnail.
+        If System.IO.File.Exists(RealFile) Then Exit Sub
         ' Every listed file matches *.mfx, so replacing the last three characters gives the
         ' companion .mfd path.
         Dim MfdFile As String = Microsoft.VisualBasic.Left$(RealFile, Microsoft.VisualBasic.Len(RealFile) - 3) & "mfd"

@@ -184,11 +184,29 @@ Public Class FileEditJobTests
         Assert.False(IO.File.Exists(c))
         ' nothing is selected then: Delete asks nothing again, and a and b stay listed
         Dim boxes = Press(d, Keys.Delete)
-        Dim last = Member(d, "PreviewMaxIndex")
+        Dim last As Integer = Member(d, "PreviewMaxIndex")
         Close(d)
         Assert.Equal(0, boxes)
         Assert.Equal(1, last)
         Assert.Equal(2, IO.Directory.GetFiles(dir, "*.mfx").Length)
+    End Sub
+
+    <Fact>
+    Public Sub FolderViewKeepsAFileThatCouldNotBeDeleted()
+        Saved("a", 10, 10, 50, 20)
+        Dim b = Saved("b", 10, 10, 50, 20)
+        Dim d = FolderView()
+        Listed(d, dir)
+        ' b, selected, made undeletable (as a read-only file is on Windows); Delete, confirmed,
+        ' fails, and b stays listed
+        Diagnostics.Process.Start("chattr", "+i " & b).WaitForExit()
+        Dim boxes = Press(d, Keys.Delete)
+        Diagnostics.Process.Start("chattr", "-i " & b).WaitForExit()
+        Dim last As Integer = Member(d, "PreviewMaxIndex")
+        Close(d)
+        Assert.Equal(1, boxes)
+        Assert.True(IO.File.Exists(b))
+        Assert.Equal(1, last)
     End Sub
 
     <Fact>
@@ -203,7 +221,7 @@ Public Class FileEditJobTests
         Listed(d, dir)
         ' the folder changed to one of a single file: listed without an error
         Dim boxes = Listed(d, one)
-        Dim last = Member(d, "PreviewMaxIndex")
+        Dim last As Integer = Member(d, "PreviewMaxIndex")
         ' back to a and b (b selected), then to a folder whose only file is malformed: its message,
         ' and nothing is left selected, so the menu offers neither Open nor Delete
         Listed(d, dir)
