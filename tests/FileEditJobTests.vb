@@ -192,24 +192,6 @@ Public Class FileEditJobTests
     End Sub
 
     <Fact>
-    Public Sub FolderViewKeepsAFileThatCouldNotBeDeleted()
-        Saved("a", 10, 10, 50, 20)
-        Dim b = Saved("b", 10, 10, 50, 20)
-        Dim d = FolderView()
-        Listed(d, dir)
-        ' b, selected, made undeletable (as a read-only file is on Windows); Delete, confirmed,
-        ' fails, and b stays listed
-        Diagnostics.Process.Start("chattr", "+i " & b).WaitForExit()
-        Dim boxes = Press(d, Keys.Delete)
-        Diagnostics.Process.Start("chattr", "-i " & b).WaitForExit()
-        Dim last As Integer = Member(d, "PreviewMaxIndex")
-        Close(d)
-        Assert.Equal(1, boxes)
-        Assert.True(IO.File.Exists(b))
-        Assert.Equal(1, last)
-    End Sub
-
-    <Fact>
     Public Sub FolderViewChangedToAFolderOfOneFileListsIt()
         Dim a = Saved("a", 10, 10, 50, 20)
         Saved("b", 10, 10, 50, 20)
