@@ -146,14 +146,7 @@ Public Class PictureTests
     ''' <summary>A metafile picture saved under an .emf name is written to that file, with no message.</summary>
     <Fact>
     Public Sub MetafilePictureSavedAsEmfIsWrittenUnderItsName()
-        Dim src = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-pictests-src.emf"), dst = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-pictests.emf")
-        DrawLine(p, "MenuToolLine", New Point(20, 20), New Point(120, 40))
-        Menu(p, "MenuToolPointer")
-        Dim emf0 = p.Run(Function() pubOutEMF)
-        p.Run(Sub() pubOutEMF = True)
-        AnswerFile(p, p.Main.SaveFileDialog1, src)
-        Menu(p, "MenuSaveMetafile_Canvas")
-        p.Run(Sub() pubOutEMF = emf0)
+        Dim dst = IO.Path.Combine(IO.Path.GetTempPath(), "mfc-pictests.emf")
         IO.File.Delete(dst)
         Dim told = 0
         Dim tm As New Timer With {.Interval = 100}
@@ -165,7 +158,10 @@ Public Class PictureTests
                             End Sub
         p.Run(Sub() tm.Start())
         Dim saved = p.Run(Function()
-                              Using mf As New Imaging.Metafile(src)
+                              ' an enhanced metafile made in memory, as the metafile export makes it
+                              Dim cMf As New MFDraw With {.Enhanced = True}
+                              cMf.StartEnhDraw(0, 0, 0, 120, 40)
+                              Using mf = cMf.EndDraw()
                                   Return StdPictureCreator.SavePicture(mf, dst)
                               End Using
                           End Function)
