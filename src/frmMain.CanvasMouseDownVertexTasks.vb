@@ -372,7 +372,7 @@ Partial Friend Class frmMain
                     End If
                 End If
             Next
-            If b Then Redraw(False)
+            If b Then Redraw(False) : bEditFlag = True
         Else
             I = MfActive.NearPoint(X, Y)
             If I >= 0 Then
@@ -381,6 +381,7 @@ Partial Friend Class frmMain
                     SetUndo(zdummy)
                     MfActive.DeleteData(I)
                     Redraw(False)
+                    bEditFlag = True
                 End If
             Else
                 SelectActive(X, Y)
@@ -703,6 +704,7 @@ Partial Friend Class frmMain
                             MfSecond.Closed = True
                             MfSecond.CalcPointsAll()
                             Redraw(False)
+                            bEditFlag = True
                         End If
                         Return
                     End If
@@ -718,15 +720,7 @@ Partial Friend Class frmMain
                     End If
                 End If
             End If
-            ' A closed head cannot link as it is. Its next object is detached and marked Closed,
-            ' and MfFirst is hung after MfSecond so that UnionPrev can merge them.
-            If MfFirst.MfPrev Is Nothing Then
-                MfFirst.MfNext.MfPrev = Nothing
-                MfFirst.MfNext.Closed = True
-                MfFirst.MfNext = Nothing
-                MfFirst.MfPrev = MfSecond
-                MfSecond.MfNext = MfFirst
-            Else
+            If MfFirst.MfPrev IsNot Nothing Then
                 ' When the nearest start point is not a chain head, the object to merge into is
                 ' its own predecessor. Any MfSecond found earlier is dropped.
                 MfSecond = MfFirst.MfPrev
@@ -742,6 +736,19 @@ Partial Friend Class frmMain
                     If modMain.GMsgBox("オブジェクトを単一化します。", vbOKCancel, "", Nothing, 0) = vbOK Then
                         zdummy = Nothing
                         SetUndo(zdummy)
+                        ' A closed head cannot link as it is. Its next object, if any (a closed single
+                        ' object has none), is detached and marked Closed, and MfFirst is hung after
+                        ' MfSecond so that UnionPrev can merge them. This is done only now, so a
+                        ' refusal or Cancel leaves the chain as it was.
+                        If MfFirst.MfPrev Is Nothing Then
+                            If MfFirst.MfNext IsNot Nothing Then
+                                MfFirst.MfNext.MfPrev = Nothing
+                                MfFirst.MfNext.Closed = True
+                                MfFirst.MfNext = Nothing
+                            End If
+                            MfFirst.MfPrev = MfSecond
+                            MfSecond.MfNext = MfFirst
+                        End If
                         ' The union comes first, then MfFirst is removed and MfSecond becomes the
                         ' active, selected object.
                         MfFirst.UnionPrev()
@@ -750,6 +757,7 @@ Partial Friend Class frmMain
                         MfSecond.Selected = True
                         SetMfActive(MfSecond, False)
                         Redraw(False)
+                        bEditFlag = True
                         FigTypeTask(FigTypeConstants.FIG_POINTER)
                     End If
                 End If

@@ -292,8 +292,8 @@ Module modDXF
 	End Function
 	
 	''' <summary>
-	''' Writes to a fixed path: a header whose extents run from 0 to ten times the canvas size, then
-	''' an LTYPE table of five types.
+	''' Writes to a fixed path, one group code or value a line: a header whose extents run from 0 to
+	''' ten times the canvas size, then an LTYPE table of five types, then the closing EOF.
 	''' </summary>
 	Public Sub DXFSaveFile()
 		
@@ -303,133 +303,135 @@ Module modDXF
 		FileOpen(fid, "c:\dxf\testdxf.dxf", OpenMode.Output)
 		
 		'----- Header section.
-		Print(fid, 0)
-		Print(fid, "SECTION")
-		Print(fid, 2)
-		Print(fid, "HEADER")
-		Print(fid, 9)
-		Print(fid, "$EXTMIN")
-		Print(fid, 10)
-		Print(fid, "0")
-		Print(fid, 20)
-		Print(fid, "0")
-		Print(fid, 9)
-		Print(fid, "$EXTMAX")
-		Print(fid, 10)
-		Print(fid, CStr(CanvasWidth * 10))
-		Print(fid, 20)
-		Print(fid, CStr(CanvasHeight * 10))
-		Print(fid, 0)
-		Print(fid, "ENDSEC")
+		PrintLine(fid, 0)
+		PrintLine(fid, "SECTION")
+		PrintLine(fid, 2)
+		PrintLine(fid, "HEADER")
+		PrintLine(fid, 9)
+		PrintLine(fid, "$EXTMIN")
+		PrintLine(fid, 10)
+		PrintLine(fid, "0")
+		PrintLine(fid, 20)
+		PrintLine(fid, "0")
+		PrintLine(fid, 9)
+		PrintLine(fid, "$EXTMAX")
+		PrintLine(fid, 10)
+		PrintLine(fid, CStr(CanvasWidth * 10))
+		PrintLine(fid, 20)
+		PrintLine(fid, CStr(CanvasHeight * 10))
+		PrintLine(fid, 0)
+		PrintLine(fid, "ENDSEC")
 		
 		'----- Table section
-		Print(fid, 0)
-		Print(fid, "SECTION")
-		Print(fid, 2)
-		Print(fid, "TABLES")
+		PrintLine(fid, 0)
+		PrintLine(fid, "SECTION")
+		PrintLine(fid, 2)
+		PrintLine(fid, "TABLES")
 		
 		'----- LTYPE table.
-		Print(fid, 0)
-		Print(fid, "TABLE")
-		Print(fid, 2)
-		Print(fid, "LTYPE")
-		Print(fid, 70)
-		Print(fid, 9)
-		Print(fid, 0)
-		Print(fid, "LTYPE")
-		Print(fid, 2)
-		Print(fid, "CONTINUOUS")
-		Print(fid, 3)
-		Print(fid, "実線")
-		Print(fid, 72)
-		Print(fid, "65")
+		PrintLine(fid, 0)
+		PrintLine(fid, "TABLE")
+		PrintLine(fid, 2)
+		PrintLine(fid, "LTYPE")
+		PrintLine(fid, 70)
+		PrintLine(fid, 9)
+		PrintLine(fid, 0)
+		PrintLine(fid, "LTYPE")
+		PrintLine(fid, 2)
+		PrintLine(fid, "CONTINUOUS")
+		PrintLine(fid, 3)
+		PrintLine(fid, "実線")
+		PrintLine(fid, 72)
+		PrintLine(fid, "65")
 		' In each LTYPE, 40 is the pattern length, the sum of the absolute 49 values, and 73 is
 		' their count. DASHED is 2 + 2 = 4, DASHDOT is 2 + 1 + 1 + 1 = 5, and DASHDOTDOT is 7 over
 		' six elements. Negative 49 values are gaps.
-		Print(fid, 40)
-		Print(fid, "0")
-		Print(fid, 73)
-		Print(fid, "0")
-		Print(fid, 0)
-		Print(fid, "LTYPE")
-		Print(fid, 2)
-		Print(fid, "DASHED")
-		Print(fid, 3)
-		Print(fid, "破線")
-		Print(fid, 72)
-		Print(fid, "65")
-		Print(fid, 40)
-		Print(fid, "4")
-		Print(fid, 73)
-		Print(fid, "2")
-		Print(fid, 49)
-		Print(fid, "2")
-		Print(fid, 49)
-		Print(fid, "-2")
-		Print(fid, 0)
-		Print(fid, "LTYPE")
-		Print(fid, 2)
-		Print(fid, "DOT")
-		Print(fid, 3)
-		Print(fid, "点線")
-		Print(fid, 72)
-		Print(fid, "65")
-		Print(fid, 40)
-		Print(fid, "2")
-		Print(fid, 73)
-		Print(fid, "2")
-		Print(fid, 49)
-		Print(fid, "1")
-		Print(fid, 49)
-		Print(fid, "-1")
-		Print(fid, 0)
-		Print(fid, "LTYPE")
-		Print(fid, 2)
-		Print(fid, "DASHDOT")
-		Print(fid, 3)
-		Print(fid, "一点鎖線")
-		Print(fid, 72)
-		Print(fid, "65")
-		Print(fid, 40)
-		Print(fid, "5")
-		Print(fid, 73)
-		Print(fid, "4")
-		Print(fid, 49)
-		Print(fid, "2")
-		Print(fid, 49)
-		Print(fid, "-1")
-		Print(fid, 49)
-		Print(fid, "1")
-		Print(fid, 49)
-		Print(fid, "-1")
-		Print(fid, 0)
-		Print(fid, "LTYPE")
-		Print(fid, 2)
-		Print(fid, "DASHDOTDOT")
-		Print(fid, 3)
-		Print(fid, "二点鎖線")
-		Print(fid, 72)
-		Print(fid, "65")
-		Print(fid, 40)
-		Print(fid, "7")
-		Print(fid, 73)
-		Print(fid, "6")
-		Print(fid, 49)
-		Print(fid, "2")
-		Print(fid, 49)
-		Print(fid, "-1")
-		Print(fid, 49)
-		Print(fid, "1")
-		Print(fid, 49)
-		Print(fid, "-1")
-		Print(fid, 49)
-		Print(fid, "1")
-		Print(fid, 49)
-		Print(fid, "-1")
-		Print(fid, 0)
-		Print(fid, "ENDTAB")
-		Print(fid, 0)
-		Print(fid, "ENDSEC")
+		PrintLine(fid, 40)
+		PrintLine(fid, "0")
+		PrintLine(fid, 73)
+		PrintLine(fid, "0")
+		PrintLine(fid, 0)
+		PrintLine(fid, "LTYPE")
+		PrintLine(fid, 2)
+		PrintLine(fid, "DASHED")
+		PrintLine(fid, 3)
+		PrintLine(fid, "破線")
+		PrintLine(fid, 72)
+		PrintLine(fid, "65")
+		PrintLine(fid, 40)
+		PrintLine(fid, "4")
+		PrintLine(fid, 73)
+		PrintLine(fid, "2")
+		PrintLine(fid, 49)
+		PrintLine(fid, "2")
+		PrintLine(fid, 49)
+		PrintLine(fid, "-2")
+		PrintLine(fid, 0)
+		PrintLine(fid, "LTYPE")
+		PrintLine(fid, 2)
+		PrintLine(fid, "DOT")
+		PrintLine(fid, 3)
+		PrintLine(fid, "点線")
+		PrintLine(fid, 72)
+		PrintLine(fid, "65")
+		PrintLine(fid, 40)
+		PrintLine(fid, "2")
+		PrintLine(fid, 73)
+		PrintLine(fid, "2")
+		PrintLine(fid, 49)
+		PrintLine(fid, "1")
+		PrintLine(fid, 49)
+		PrintLine(fid, "-1")
+		PrintLine(fid, 0)
+		PrintLine(fid, "LTYPE")
+		PrintLine(fid, 2)
+		PrintLine(fid, "DASHDOT")
+		PrintLine(fid, 3)
+		PrintLine(fid, "一点鎖線")
+		PrintLine(fid, 72)
+		PrintLine(fid, "65")
+		PrintLine(fid, 40)
+		PrintLine(fid, "5")
+		PrintLine(fid, 73)
+		PrintLine(fid, "4")
+		PrintLine(fid, 49)
+		PrintLine(fid, "2")
+		PrintLine(fid, 49)
+		PrintLine(fid, "-1")
+		PrintLine(fid, 49)
+		PrintLine(fid, "1")
+		PrintLine(fid, 49)
+		PrintLine(fid, "-1")
+		PrintLine(fid, 0)
+		PrintLine(fid, "LTYPE")
+		PrintLine(fid, 2)
+		PrintLine(fid, "DASHDOTDOT")
+		PrintLine(fid, 3)
+		PrintLine(fid, "二点鎖線")
+		PrintLine(fid, 72)
+		PrintLine(fid, "65")
+		PrintLine(fid, 40)
+		PrintLine(fid, "7")
+		PrintLine(fid, 73)
+		PrintLine(fid, "6")
+		PrintLine(fid, 49)
+		PrintLine(fid, "2")
+		PrintLine(fid, 49)
+		PrintLine(fid, "-1")
+		PrintLine(fid, 49)
+		PrintLine(fid, "1")
+		PrintLine(fid, 49)
+		PrintLine(fid, "-1")
+		PrintLine(fid, 49)
+		PrintLine(fid, "1")
+		PrintLine(fid, 49)
+		PrintLine(fid, "-1")
+		PrintLine(fid, 0)
+		PrintLine(fid, "ENDTAB")
+		PrintLine(fid, 0)
+		PrintLine(fid, "ENDSEC")
+		PrintLine(fid, 0)
+		PrintLine(fid, "EOF")
 		
 		FileClose(fid)
 	End Sub
@@ -904,7 +906,7 @@ Module modDXF
 							'-------------------------------------------------------------------------------
 						Case "$TEXTSIZE"
 							gcode = CInt2(DXFInputValue())
-							defth = CInt2(DXFInputValue())
+							defth = DXFInputValue()
 							'-------------------------------------------------------------------------------
 							' EXTMIN
 							'-------------------------------------------------------------------------------
@@ -2528,7 +2530,7 @@ Module modDXF
 				If st(ins).Vertical Then
 					rw = 90
 				End If
-				If st(ins).FixedHeight > 0 Then th = st(ins).FixedHeight
+				If st(ins).FixedHeight > 0 Then th = st(ins).FixedHeight * GetScale()
 				If st(ins).WidthFactor > 0 Then
 					wf = st(ins).WidthFactor
 					Exit Sub
@@ -2546,6 +2548,7 @@ Module modDXF
 		Dim colr As Integer
 		Dim x, y, x1, y1 As Double
 		Dim sc1 As Double
+		Dim th As Double
 		Dim t As Double
 		Dim ah, av As Integer
 		Dim ins As Integer
@@ -2597,9 +2600,9 @@ Module modDXF
 				Case 21
 					y1 = canh - sc * (DXFInputValue() - ymin)
 				Case 40
-					ins = CInt2(DXFInputValue())
-					If ins <= 0 Then Exit Select
-					sc1 = sc * ins
+					th = DXFInputValue()
+					If th <= 0 Then Exit Select
+					sc1 = sc * th
 				Case 41
 					wf = DXFInputValue()
 				Case 50
@@ -3432,6 +3435,12 @@ Module modDXF
 		' xmin still at its 1E+33 start value means no extents were read.
 		If xmin = 1.0E+33 Then
 			sc = 1.0# ' No contents
+			' The drawing then keeps its own origin: the page area stands in for its extents, so
+			' x - xmin leaves x as it is and later calls give the same scale of 1.
+			xmin = 0
+			ymin = 0
+			xmax = canw
+			ymax = canh
 		Else
 			' Uses one scale for both axes, the smaller ratio, so the whole extent fits without
 			' distortion. Example: an extent of 100 by 50 on a 780 by 580 area gives min(7.8,

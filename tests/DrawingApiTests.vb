@@ -187,6 +187,51 @@ Public Class DrawingApiTests
     End Sub
 
     ''' <summary>
+    ''' More DXF imports. A drawing whose header has no extents keeps its origin at the scale 1:
+    ''' the LINE from (20,20) to (60,30) comes to 20,440 and 60,430 on the 640 x 480 page less 20.
+    ''' TEXT heights keep their fractions at the scale 4.6 of the extent 10..110: 2.5 gives 11.5
+    ''' pixels, 0.4 gives 1.84, no height takes $TEXTSIZE 2.5, and the style of fixed height 5
+    ''' gives 23.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportedDxfKeepsItsOriginAndTextHeights()
+        Dim import = Sub(dxf As String)
+                         Dim file = IO.Path.Combine(dir, "drawing.dxf")
+                         IO.File.WriteAllText(file, dxf.Replace("|", vbLf))
+                         NewDocument(p)
+                         AnswerOwnFile(file)
+                         p.Answer(Of frmDXF)(Sub(d) d.cmdOK.PerformClick())
+                         Menu(p, "MenuLoadDXF")
+                     End Sub
+        import("0|SECTION|2|ENTITIES|0|LINE|8|0|10|20|20|20|11|60|21|30|0|ENDSEC|0|EOF|")
+        Assert.Equal({"20,440 60,430"}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_LINE).Select(Function(m) Math.Round(m.StartX) & "," & Math.Round(m.StartY) & " " & Math.Round(m.TermX) & "," & Math.Round(m.TermY)).ToArray()))
+        import("0|SECTION|2|HEADER|9|$EXTMIN|10|10|20|10|9|$EXTMAX|10|110|20|110|9|$TEXTSIZE|40|2.5|0|ENDSEC|" &
+               "0|SECTION|2|TABLES|0|TABLE|2|STYLE|0|STYLE|2|BIG|70|0|40|5|41|1|0|ENDTAB|0|ENDSEC|0|SECTION|2|ENTITIES|" &
+               "0|TEXT|8|0|10|20|20|20|40|2.5|1|A|0|TEXT|8|0|10|20|20|40|40|0.4|1|B|0|TEXT|8|0|10|20|20|60|1|C|" &
+               "0|TEXT|8|0|10|20|20|80|40|5|1|D|7|BIG|0|ENDSEC|0|EOF|")
+        Assert.Equal({1.84, 11.5, 11.5, 23}, p.Run(Function() Figures(p).Where(Function(m) m.FigType = FigTypeConstants.FIG_FUNDAMENTAL).Select(Function(m) Math.Round(m.FontSize / Pixel2PointY(1), 2)).OrderBy(Function(h) h).ToArray()))
+    End Sub
+
+    ''' <summary>
+    ''' DXFSaveFile writes its file (c:\dxf\testdxf.dxf, under the current folder here) with one
+    ''' group code or value a line and closes it with 0 and EOF.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedDxfHasOneCodeOrValueALine()
+        Dim made = Not IO.Directory.Exists("c:")
+        IO.Directory.CreateDirectory("c:/dxf")
+        Try
+            p.Run(Sub() modDXF.DXFSaveFile())
+            Dim t = IO.File.ReadAllLines("c:/dxf/testdxf.dxf").Select(Function(l) l.Trim()).ToArray()
+            Assert.Equal({"0", "SECTION", "2", "HEADER", "9", "$EXTMIN"}, t.Take(6))
+            Assert.Equal({"0", "ENDSEC", "0", "EOF"}, t.Skip(t.Length - 4))
+        Finally
+            IO.Directory.Delete("c:/dxf", True)
+            If made Then IO.Directory.Delete("c:")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A WMF that sets its viewport origin to (50, 20) and draws a 10 x 10 rectangle at (0, 0),
     ''' replayed 1:1 into x 100 to 200 of a bitmap: the record's origin takes the destination's
     ''' place, so the rectangle's left edge is at x 50, not moved by both to x 150.
@@ -208,5 +253,26 @@ Public Class DrawingApiTests
                              End Using
                          End Function)
         Assert.Equal({True, False}, dark)
+    End Sub
+
+    ''' <summary>
+    ''' Dotted lines from x 40 to 60 at y 10 and from y 40 to 60 at x 80: the dashes begin at
+    ''' the start point, not at 0.
+    ''' </summary>
+    <Fact>
+    Public Sub DottedLinesStartAtTheirStartPoint()
+        Dim dark = p.Run(Function()
+                             Using bm As New Bitmap(100, 100), g = Graphics.FromImage(bm)
+                                 g.Clear(Color.White)
+                                 Dim hdc = g.GetHdc()
+                                 DottedLineH(40, 10, 60, hdc.ToInt32())
+                                 DottedLineV(80, 40, 60, hdc.ToInt32())
+                                 g.ReleaseHdc(hdc)
+                                 Dim any = Function(from As Integer, count As Integer, pt As Func(Of Integer, Point)) Enumerable.Range(from, count).Any(Function(i) bm.GetPixel(pt(i).X, pt(i).Y).GetBrightness() < 0.5)
+                                 Return {any(0, 30, Function(x) New Point(x, 10)), any(40, 22, Function(x) New Point(x, 10)),
+                                         any(0, 30, Function(y) New Point(80, y)), any(40, 22, Function(y) New Point(80, y))}
+                             End Using
+                         End Function)
+        Assert.Equal({False, True, False, True}, dark)
     End Sub
 End Class
